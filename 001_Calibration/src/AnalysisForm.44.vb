@@ -1,0 +1,201 @@
+Partial Public NotInheritable Class AnalysisForm
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents txtBPResultsSampleHertz As System.Windows.Forms.TextBox
+    Friend WithEvents Peak_Name As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents Window As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents Weight As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents Volume As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents Density As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents Area As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents Signal As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents Peak_Height As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents Peak_Width As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents RT_at_Max_Signal As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents IsAssigned As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents lblBPResultsTempToggleInfo As System.Windows.Forms.Label
+    Friend WithEvents MenuHelpLogs As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuErrorLog As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuMessageLog As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuTraceLog As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuAutomationLog As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents btnCutPointsByCarbonNumberEditor As System.Windows.Forms.Button
+    Friend WithEvents btnCalibrationImportCalFromProc As System.Windows.Forms.Button
+    Friend WithEvents MenuRecentPDFFiles As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuRecentPDFFilesSeparator As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents MenuRecentOutputFiles As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuRecentOutputFilesSeparator As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents MenuChangeLog As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents btnESTDViewReferenceReport As System.Windows.Forms.Button
+    Friend WithEvents grpCalibrationShortCutKeys As System.Windows.Forms.GroupBox
+    Friend WithEvents Label95 As System.Windows.Forms.Label
+    Friend WithEvents Label94 As System.Windows.Forms.Label
+    Friend WithEvents Label93 As System.Windows.Forms.Label
+    Friend WithEvents Label92 As System.Windows.Forms.Label
+    Friend WithEvents Label91 As System.Windows.Forms.Label
+    Friend WithEvents Label90 As System.Windows.Forms.Label
+    Friend WithEvents Label89 As System.Windows.Forms.Label
+    Friend WithEvents Label96 As System.Windows.Forms.Label
+
+#Region "Enums"
+    ''' <summary>
+    ''' Members are numbered from 0 in the order listed. Inserting or reordering them changes the
+    ''' values of the later members.
+    ''' </summary>
+    Public Enum AnalysisViewMode As Integer
+        LoadingApplication
+        ClosingApplication
+        OpeningProcedure
+        ClosingProcedure
+        OpeningSample
+        ClosingSample
+        OpeningCalibrant
+        ClosingCalibrant
+        CreatingNewProcedure
+        SelectedViewActiveRTMixChart
+        SelectedViewNewRTMixChart
+        SelectedViewSecondaryRTMixChart
+        ChangingAnalysisMethod
+        ReloadBlankSavedSettings
+        ReloadAnalysisSavedSettings
+        ReloadCalibrationSavedSettings
+        ReloadESTDSavedSettings
+        ReloadRGOSavedSettings
+        ReloadCutPointSavedSettings
+        SavingNewRTMixAsActiveRTMix
+        OpeningNewRTMix
+        OpeningSecondRTMix
+        ResettingCalibrationTable
+        LoadingAnalysisRecommendedSettings
+        CancelingNewRTMix
+        ImportingCalFromProcedure
+    End Enum
+    Private Enum SelectionState As Integer
+        First
+        Second
+    End Enum
+    Private Enum CalibrationAction As Integer
+        ShowBPReport
+        PrintBPReportDirect
+        PrintBPReportPDF
+        PrintBPReportForUserApp
+        ShowRGOQCReport
+        PrintRGOQCReportDirect
+        PrintRGOQCReportPDF
+        ShowBlankQCReport
+        PrintBlankQCReportDirect
+        ShowCalibrationReport
+        PrintCalibrationReportDirect
+        PrintBlankQCReportPDF
+        PrintCalibrationReportPDF
+        ShowESTDReferenceReport
+        PrintESTDReferenceReport
+    End Enum
+    ''' <summary>
+    ''' Values count up from 0 in the order listed, so New_Blank is 0 and Active_ESTD is 8. Any
+    ''' stored or compared number shifts if members move.
+    ''' </summary>
+    Public Enum PlotMode As Integer
+        New_Blank
+        Sample
+        New_RTMix
+        Active_RTMix
+        other
+        Second_RTMix
+        Active_Blank
+        New_ESTD
+        Active_ESTD
+    End Enum
+    Public Enum ViewMode As Integer
+        Quality
+        Procedure
+        Calibrant
+        Blank
+        Sample2
+        Results
+        Recent
+        Output
+        Log
+        Summary
+    End Enum
+    Public Enum MixKind As Integer
+        First
+        Second
+        Third
+        Fourth
+        Fifth
+        Sixth
+        Seventh
+    End Enum
+#End Region
+
+    ''' <summary>
+    ''' Pairs an on/off switch with its text value. Value is kept even when Enabled is False.
+    ''' </summary>
+    Public Structure AnalysisOptions
+        Public Enabled As Boolean
+        Public Value As String
+    End Structure
+
+
+    Private Structure CalibrationDialog
+        ''' <summary>
+        ''' Fields declared with Dim in a Structure are Public.
+        ''' </summary>
+        Dim Lower As Integer
+        Dim Upper As Integer
+    End Structure
+
+    Friend NotInheritable Class PeakFilter
+        Public Threshold As Double
+        ''' <summary>
+        ''' The flag is 1 when e is below Threshold and 0 otherwise, including when e equals
+        ''' Threshold.
+        ''' </summary>
+        Friend Function IsBelowThreshold(ByVal e As Double) As Boolean
+            ' NaN counts as below the threshold too, because a comparison with NaN is false, so
+            ' Not (e >= Threshold) is true. The result is true only when this 1 or 0 flag equals
+            ' the integer read from the resource data.
+            Return If(Not (e >= Threshold), 1, 0) = ResourceData.ReadInt32(163236)
+        End Function
+    End Class
+
+End Class
+
+''' <summary>
+''' Holds one AutoReplaceCal value across a piece of sample work, so the procedure's setting can be
+''' put back afterwards.
+''' </summary>
+Module AutoReplaceCalState
+    Public _savedState As AutoReplaceCalSnapshot
+    Public Structure AutoReplaceCalSnapshot
+        Public AutoReplaceCal As Boolean
+    End Structure
+
+    ''' <summary>
+    ''' Both save and restore return early when a procedure file is present, so the pair always
+    ''' skips together. Each call overwrites the single stored snapshot, so only the last saved
+    ''' value can be restored.
+    ''' </summary>
+    Public Sub SaveAutoReplaceCal()
+        If AppHost.Host.BQ.HasProcedureFile Then Return
+        _savedState = New AutoReplaceCalSnapshot
+        ' Only the AutoReplaceCal flag of the current procedure is captured. No other procedure
+        ' setting is kept.
+        _savedState.AutoReplaceCal = AppHost.Host.BQ.Host.CurrProc.AutoReplaceCal
+    End Sub
+
+    ''' <summary>
+    ''' when work with sample is complete, restore original configuration before loading sample
+    ''' </summary>
+    Public Sub RestoreAutoReplaceCal()
+        ' This guard must stay the same as the one in SaveAutoReplaceCal, or a value could be
+        ' restored that was never saved.
+        If AppHost.Host.BQ.HasProcedureFile Then Return
+        If IsNothing(_savedState) Then Return
+
+        ' The procedure gets back the flag it had when SaveAutoReplaceCal last ran.
+        AppHost.Host.BQ.Host.CurrProc.AutoReplaceCal = _savedState.AutoReplaceCal
+    End Sub
+
+End Module

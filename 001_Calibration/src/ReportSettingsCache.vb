@@ -1,0 +1,297 @@
+''' <summary>
+''' Holds a single snapshot; each SaveSettings call overwrites the previous one, and
+''' ApplySavedSettings writes it to whichever procedure is current at that moment.
+''' </summary>
+Module ReportSettingsCache
+
+    Public HasSavedSettings As Boolean
+    Public HasPendingRestore As Boolean
+    Public CurrentSlot As SettingSlot
+    Public SavedSettings As ReportSettingsSnapshot
+    Public SavedCustomBps As SDProcLib.CustomBPItem()
+
+
+    ''' <summary>
+    ''' Returns without touching the snapshot when no procedure is loaded, so any earlier snapshot
+    ''' stays in place.
+    ''' </summary>
+    Public Sub SaveSettings()
+        If IsNothing(AppContext.AppContext.MainForm.SimDis.CurrProc) Then Return
+
+        SavedCustomBps = Nothing
+        SavedCustomBps = ReadCustomBpItems()
+        ' SavedSettings is a structure, so assigning Nothing resets every field to its default
+        ' (False, 0, Nothing) before the copy below.
+        SavedSettings = Nothing
+
+        With AppContext.AppContext.MainForm.SimDis.CurrProc.ReportSettings
+            SavedSettings.BlankQc = .BlankQC
+            SavedSettings.CutPointsReport = .CutPointsReport
+            SavedSettings.D1160Report = .D1160Report
+            SavedSettings.D86Report = .D86Report
+            SavedSettings.EstdQc = .ESTDQC
+            SavedSettings.NoAck = .NOACK
+            SavedSettings.MovD6417 = .MOV_D6417
+            SavedSettings.FlashD56 = .FLASH_D56
+            SavedSettings.FlashD93 = .FLASH_D93
+            SavedSettings.FlashD3828 = .FLASH_D3828
+            SavedSettings.PlotCalibrationCurve = .PlotCalibrationCurve
+            SavedSettings.PrintDistillationCurvesReport = .PrintDistillationCurvesReport
+            SavedSettings.PlotBp = .PlotBP
+            SavedSettings.PlotGraph = .PlotGraph
+            SavedSettings.PrintSimDis = .PrintSimDis
+            SavedSettings.PrintSimDis2 = .PrintSimDis2
+            SavedSettings.ReferenceQc = .ReferenceQC
+            SavedSettings.ReportBpEveryOnePercent = .ReportBPEveryOnePercent
+            SavedSettings.ReportBpForMerge = .ReportBPForMerge
+            SavedSettings.RtQc = .RTQC
+            SavedSettings.ShowFullPathNames = .ShowFullPathNames
+            SavedSettings.ShowMaterialLines = .ShowMaterialLines
+            SavedSettings.StoreSigBp = .StoreSigBP
+            SavedSettings.StoreSigCsv = .StoreSigCSV
+            SavedSettings.StoreToAscii = .StoreToASCII
+            SavedSettings.StoreToDelim = .StoreToDelim
+            SavedSettings.StripTextDateTime = .StripTextDateTime
+            SavedSettings.CarbonNumberDistributionWeight = CBool(.Enable_EstimatedD6417_SD)
+            SavedSettings.StripCommaFromDateTimeFields = .StripCommaFromDateTimeFields
+            SavedSettings.D1160Model = .D1160Model
+            SavedSettings.D86Model = .D86Model
+            SavedSettings.LimsExportFolder = .LIMSExportFolder
+            SavedSettings.NumCopies = .NumCopies
+            SavedSettings.ReportPercOff = .ReportPercOff
+            SavedSettings.RevFinal = .RevFinal
+            SavedSettings.RevInit = .RevInit
+            SavedSettings.RevInterval = .RevInterval
+            ' This also writes to the live procedure: SameAsReporting is replaced there by
+            ' OneWtPct before the copy. A later restore therefore brings back OneWtPct, not
+            ' SameAsReporting.
+            If .OutputFilePctOffResolution = enuOutputFilePctOffResolution.SameAsReporting Then
+                .OutputFilePctOffResolution = enuOutputFilePctOffResolution.OneWtPct
+            End If
+            SavedSettings.OutputFilePctOffResolution = .OutputFilePctOffResolution
+            SavedSettings.TempPrecision = .TempPrecision
+            SavedSettings.ReportPrecision = .ReportPrecision
+            SavedSettings.OutputFileSaveCutpoints = .OutputFileSaveCutpoints
+            SavedSettings.OutputFileSaveReversePctOffs = .OutputFileSaveReversePctOffs
+            SavedSettings.ReportTempFandC = .ReportTempFandC 'Report Temps in F&C - Gas Processing Report ONLY
+        End With
+        SavedSettings.ShowTempsBelowCal = AppContext.AppContext.MainForm.SimDis.CurrProc.ShowTempsBelowCal
+    End Sub
+
+    ''' <summary>
+    ''' Returns Nothing when SimDis is missing or the list is empty. The list is read 1-based, so
+    ''' positions map directly to array indices.
+    ''' </summary>
+    Public Function ReadCustomBpItems() As SDProcLib.CustomBPItem()
+        If IsNothing(AppContext.AppContext.MainForm.SimDis) Then Return Nothing
+        Dim count As Int32 = 0
+        count = AppContext.AppContext.MainForm.SimDis.CurrProc.ReportSettings.CustomBPList.Get_Count
+        Dim items As SDProcLib.CustomBPItem() = Nothing
+        If count > 0 Then
+            ' Upper bound count + 4 gives count + 5 slots. For example, 3 items give an array of 8
+            ' with slots 1 to 3 filled and slots 0 and 4 to 7 left Nothing.
+            ReDim items(count + 4)
+
+            Dim item As SDProcLib.CustomBPItem = Nothing
+
+            For index As Int32 = 1 To count
+                item = CType(AppContext.AppContext.MainForm.SimDis.CurrProc.ReportSettings.CustomBPList.Get_Item(index), SDProcLib.CustomBPItem)
+                items(index) = item
+            Next index
+            item = Nothing
+        End If
+
+        Return items
+    End Function
+
+    ''' <summary>
+    ''' Clears the live list first, then adds every slot of SavedCustomBps from index 0 to the upper
+    ''' bound, including the slots ReadCustomBpItems left as Nothing.
+    ''' </summary>
+    Public Sub RestoreCustomBps()
+        If IsNothing(AppContext.AppContext.MainForm.SimDis.CurrProc) Then Return
+
+        ClearCustomBpList()
+        If IsNothing(SavedCustomBps) = False Then
+            For index As Int32 = 0 To SavedCustomBps.GetUpperBound(0)
+                Dim item As SDProcLib.CustomBPItem = SavedCustomBps(index)
+                AppContext.AppContext.MainForm.SimDis.CurrProc.ReportSettings.CustomBPList.Add(item)
+            Next index
+        End If
+    End Sub
+
+    Private Sub ClearCustomBpList()
+        If IsNothing(AppContext.AppContext.MainForm.SimDis.CurrProc) Then Return
+
+        ' Only an entry at position 1 that is Nothing gets removed, and removal never takes the
+        ' count below 1.
+        Do While AppContext.AppContext.MainForm.SimDis.CurrProc.ReportSettings.CustomBPList.Get_Count > 1
+            Dim item As SDProcLib.CustomBPItem = CType(AppContext.AppContext.MainForm.SimDis.CurrProc.ReportSettings.CustomBPList.Get_Item(1), SDProcLib.CustomBPItem)
+            If IsNothing(item) = True Then
+                item = Nothing
+                AppContext.AppContext.MainForm.SimDis.CurrProc.ReportSettings.CustomBPList.Remove(1)
+            End If
+        Loop
+    End Sub
+
+    ''' <summary>
+    ''' Nothing here checks HasSavedSettings. Without an earlier SaveSettings the snapshot holds
+    ''' defaults (False, 0, Nothing), and those are what get written.
+    ''' </summary>
+    Public Sub ApplySavedSettings()
+        If IsNothing(AppContext.AppContext.MainForm.SimDis.CurrProc) Then Return
+        RestoreCustomBps()
+
+        With AppContext.AppContext.MainForm.SimDis.CurrProc.ReportSettings
+            .BlankQC = SavedSettings.BlankQc
+            .CutPointsReport = SavedSettings.CutPointsReport
+            .D1160Report = SavedSettings.D1160Report
+            .D86Report = SavedSettings.D86Report
+            .ESTDQC = SavedSettings.EstdQc
+            .NOACK = SavedSettings.NoAck
+            .MOV_D6417 = SavedSettings.MovD6417
+            .FLASH_D56 = SavedSettings.FlashD56
+            .FLASH_D93 = SavedSettings.FlashD93
+            .FLASH_D3828 = SavedSettings.FlashD3828
+            .PlotCalibrationCurve = SavedSettings.PlotCalibrationCurve
+            .PrintDistillationCurvesReport = SavedSettings.PrintDistillationCurvesReport
+            .PlotBP = SavedSettings.PlotBp
+            .PlotGraph = SavedSettings.PlotGraph
+            .PrintSimDis = SavedSettings.PrintSimDis
+            .PrintSimDis2 = SavedSettings.PrintSimDis2
+            .ReferenceQC = SavedSettings.ReferenceQc
+            .ReportBPEveryOnePercent = SavedSettings.ReportBpEveryOnePercent
+            .ReportBPForMerge = SavedSettings.ReportBpForMerge
+            .RTQC = SavedSettings.RtQc
+            .ShowFullPathNames = SavedSettings.ShowFullPathNames
+            .ShowMaterialLines = SavedSettings.ShowMaterialLines
+            .StoreSigBP = SavedSettings.StoreSigBp
+            .StoreSigCSV = SavedSettings.StoreSigCsv
+            .StoreToASCII = SavedSettings.StoreToAscii
+            .StoreToDelim = SavedSettings.StoreToDelim
+            .StripTextDateTime = SavedSettings.StripTextDateTime
+            .OutputFileSaveReversePctOffs = SavedSettings.OutputFileSaveReversePctOffs
+            .ReportTempFandC = SavedSettings.ReportTempFandC 'Report Temps in F&C - Gas Processing Report ONLY
+            .CarbonNumberDistributionWeight = SavedSettings.CarbonNumberDistributionWeight
+            .StripCommaFromDateTimeFields = SavedSettings.StripCommaFromDateTimeFields
+            .D1160Model = SavedSettings.D1160Model
+            .D86Model = SavedSettings.D86Model
+            .LIMSExportFolder = SavedSettings.LimsExportFolder
+            .NumCopies = SavedSettings.NumCopies
+            .ReportPrecision = SavedSettings.ReportPrecision
+            .TempPrecision = SavedSettings.TempPrecision
+            .ReportPercOff = SavedSettings.ReportPercOff
+            .RevFinal = SavedSettings.RevFinal
+            .RevInit = SavedSettings.RevInit
+            .RevInterval = SavedSettings.RevInterval
+            .OutputFilePctOffResolution = SavedSettings.OutputFilePctOffResolution
+
+        End With
+        AppContext.AppContext.MainForm.SimDis.CurrProc.ShowTempsBelowCal = SavedSettings.ShowTempsBelowCal
+    End Sub
+
+    ''' <summary>
+    ''' Every get and set goes straight to the given settings file; this module caches nothing for
+    ''' it.
+    ''' </summary>
+    Public Property OwnerLabel(ByVal settingsFile As IniFile) As String
+        Get
+            Return SettingsStore.GetOutputFormat(SettingsStore.OutputSetting.OwnerLabel, settingsFile)
+        End Get
+        Set(ByVal value As String)
+            Dim succeeded As Boolean
+            SettingsStore.SetOutputFormat(SettingsStore.OutputSetting.OwnerLabel, value, succeeded, settingsFile)
+        End Set
+    End Property
+
+    Public Property OwnerIndex(ByVal settingsFile As IniFile) As Byte
+        Get
+            Return SettingsStore.GetOutputByte(SettingsStore.OutputSetting.OwnerIndex, settingsFile)
+        End Get
+        Set(ByVal value As Byte)
+            Dim succeeded As Byte
+            ' The byte is stored as text via CStr and read back through GetOutputByte.
+            SettingsStore.SetOutputFormatValue(SettingsStore.OutputSetting.OwnerIndex, CStr(value), succeeded, settingsFile)
+        End Set
+    End Property
+
+    ''' <summary>
+    ''' Members after the first take consecutive values 1 through 10, so inserting or reordering a
+    ''' member renumbers everything after it.
+    ''' </summary>
+    Public Enum ReportNameFormat
+        SampleName_mmddyyyy = 0
+        SampleName_mmddyyyy_hhmm
+        mmddyyyy_SampleName
+        mmddyyyy_hhmm_SampleName
+        GCFileName_mmddyyyy
+        GCFileName_mmddyyyy_hhmm
+        mmddyyyy_GCFileName
+        mmddyyyy_hhmm_GCFileName
+        yyyymmdd_hhmm_SampleName
+        yyyymmdd_hhmm_GCFileName
+        SampleName_GCFileName_mmddyyyy
+    End Enum
+
+    ''' <summary>
+    ''' As a value type, it is copied field by field on assignment, so the snapshot does not change
+    ''' when the live ReportSettings are edited afterwards.
+    ''' </summary>
+    Public Structure ReportSettingsSnapshot
+        Public BlankQc As Boolean
+        Public CutPointsReport As Boolean
+        Public D1160Report As Boolean
+        Public D86Report As Boolean
+        Public EstdQc As Boolean
+        Public NoAck As Boolean
+        Public MovD6417 As Boolean
+        Public FlashD56 As Boolean
+        Public FlashD93 As Boolean
+        Public FlashD3828 As Boolean
+        Public PlotBp As Boolean
+        Public PlotGraph As Boolean
+        Public PrintSimDis As Boolean
+        Public PrintSimDis2 As Boolean
+        Public ReferenceQc As Boolean
+        Public ReportBpEveryOnePercent As Boolean
+        Public ReportBpForMerge As Boolean
+        Public RtQc As Boolean
+        Public ShowFullPathNames As Boolean
+        Public ShowMaterialLines As Boolean
+        Public StoreSigBp As Boolean
+        Public StoreSigCsv As Boolean
+        Public StoreToAscii As Boolean
+        Public StoreToDelim As Boolean
+        Public StripTextDateTime As Boolean
+        Public ShowTempsBelowCal As Boolean
+        Public OutputFileSaveCutpoints As Boolean
+        Public OutputFileSaveReversePctOffs As Boolean
+        Public PlotCalibrationCurve As Boolean
+        Public PrintDistillationCurvesReport As Boolean
+        Public ReportTempFandC As Boolean
+        Public CarbonNumberDistributionWeight As Boolean
+        Public StripCommaFromDateTimeFields As Boolean
+        Public D1160Model As String
+        Public D86Model As String
+        Public LimsExportFolder As String
+        Public NumCopies As Int32
+        Public TempPrecision As Int32
+        Public ReportPrecision As Int32
+        Public ReportPercOff As Double
+        Public RevFinal As Double
+        Public RevInit As Double
+        Public RevInterval As Double
+        Public OutputFilePctOffResolution As Double
+    End Structure
+
+    Public Enum SettingSlot
+        First = 0
+        Second = 1
+        Third = 2
+        Fourth = 3
+        Fifth = 4
+        Sixth = 5
+        Seventh = 6
+    End Enum
+
+End Module
