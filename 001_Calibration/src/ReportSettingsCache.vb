@@ -52,7 +52,7 @@ Module ReportSettingsCache
             SavedSettings.StoreToAscii = .StoreToASCII
             SavedSettings.StoreToDelim = .StoreToDelim
             SavedSettings.StripTextDateTime = .StripTextDateTime
-            SavedSettings.CarbonNumberDistributionWeight = CBool(.Enable_EstimatedD6417_SD)
+            SavedSettings.CarbonNumberDistributionWeight = CBool(.CarbonNumberDistributionWeight)
             SavedSettings.StripCommaFromDateTimeFields = .StripCommaFromDateTimeFields
             SavedSettings.D1160Model = .D1160Model
             SavedSettings.D86Model = .D86Model

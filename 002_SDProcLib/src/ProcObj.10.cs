@@ -1,5 +1,4 @@
 using System;
-using SDFile;
 using netCDF_AX;
 
 namespace SDProcLib

@@ -1,22 +1,18 @@
 namespace SDProcLib {
-    using robotwriter;
-    using EnvDTE;
     using System.Windows.Forms;
 
-    using WPF;
 
 
     using netCDF_AX;
 
-    using DragonSimdisFileLib;
 
-    using WPFToolLib;
 
-    using CommonTypeLib;
 	
 
     public partial class ProcObj : IProcObj
     {
+        private enum ColIndx { Time, OrgTime, OrgBPF, CalcBPF, Area, Height, Name, CalibRangeOffset, CalibRangeOut, Response_Factor, ResponseOffset, ResponseRangeOut, Volume, OrgVolume, AStart, AEnd, Apex, Skew, RangePassed, PeakIndex, ResponsePassed, SkewPassed, VolumePassed, PolarityPassed, CalibIndex, Width }
+
         /// <summary>
         /// Fills _rtmixList with one RTMixItem per "rtmix_number" entry in the data file. If the
         /// dimension is missing or zero, or RT_Time is absent, the method returns before the list

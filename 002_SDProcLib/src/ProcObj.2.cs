@@ -1,11 +1,5 @@
 using System;
 using netCDF_AX;
-using SDCommon;
-using SDChannelFile;
-using SDBlankFile;
-using SDCalFile;
-using SDNumericFile;
-using SDGraphicFile;
 
 namespace SDProcLib
 {

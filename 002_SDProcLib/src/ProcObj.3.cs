@@ -1,7 +1,5 @@
 using System;
-using DragonBaseLib;
 using netCDF_AX;
-using SDReportGenLib;
 using SDFileLib;
 
 namespace SDProcLib

@@ -2,8 +2,6 @@ using System;
 using System.Windows.Forms;
 
 using netCDF_AX;
-using MapLib;
-using SDBaseLib;
 using SDFileLib;
 
 namespace SDProcLib

@@ -1,11 +1,4 @@
 using System;
-using DragonBaseLib;
-using DragonBaseLib.Enumerators;
-using DragonBaseLib.Interfaces;
-using DragonBaseLib.Interfaces.File;
-using DragonBaseLib.Interfaces.Process;
-using DragonBaseLib.Structures;
-using DragonBaseLib.Types;
 using netCDF_AX;
 
 namespace SDProcLib

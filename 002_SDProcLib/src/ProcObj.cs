@@ -26,6 +26,76 @@ namespace SDProcLib
         private FileObj _rtmixObj;
         private FileObj _estdObj;
         private Collection _rtmixFiles;
+        private string _description;
+        private string _name;
+        private string _operatorID;
+        private string _refOilName;
+        private double _autoQuenchEnd;
+        private double _autoQuenchFactor;
+        private double _autoQuenchStart;
+        private double _autoQuenchThreshold;
+        private double _blankMaxPeakArea;
+        private double _eomForceValue;
+        private double _eomRestrictValue;
+        private double _estdEndTime;
+        private double _estdLockEndTime;
+        private double _estdLockStartTime;
+        private double _estdSampleWeight;
+        private double _estdSolventWeight;
+        private double _estdStartTime;
+        private double _expectedFBP;
+        private double _expectedFBPTime;
+        private double _expectedIBP;
+        private double _expectedIBPTime;
+        private double _fbpWindow;
+        private double _ibpWindow;
+        private double _maxBaselineDiff;
+        private double _noackFactor;
+        private double _responseFactor;
+        private double _sampleMinimumArea;
+        private double _sampleWeight;
+        private double _slopeEndPercent;
+        private double _slopeStartPercent;
+        private double _solventWeight;
+        private double _somForceValue;
+        private double _somRestrictValue;
+        private double _targetTemp;
+        private Int32 _blankMaxPeakCount;
+        private Int32 _lastSlices;
+        private bool _abortReplaceOnInvalidBlank;
+        private bool _autoQuench;
+        private bool _autoReplaceBlank;
+        private bool _autoReplaceCal;
+        private bool _bleedCorrectBlank;
+        private bool _calcBaselineZero;
+        private bool _calcResponseFactor;
+        private bool _eomForceTemp;
+        private bool _eomForceTime;
+        private bool _eomRestrictTemp;
+        private bool _eomRestrictTime;
+        private bool _hideBPAfterFBP;
+        private bool _isCelsius;
+        private bool _printBlankQC;
+        private bool _saveExpected;
+        private bool _showTempsBelowCal;
+        private bool _somForceTemp;
+        private bool _somForceTime;
+        private bool _somRestrictTemp;
+        private bool _somRestrictTime;
+        private bool _subtractBlank;
+        private bool _useCalcMatBalance;
+        private bool _usePeaks;
+        private System.DateTime _dateCreated;
+        private System.DateTime _lastCalUpdate;
+        private System.DateTime _lastEdited;
+        private ReportSettings _reportSettings;
+        private BlankQCResults _blankQCData;
+        private Collection _calibrationPoints;
+        private Collection _cutPoints;
+        private Collection _exclusions;
+        private Collection _rtmixList;
+        private Collection _quenchFactors;
+        private AnalysisTypes _analysisType;
 
         public string BlankFileName
         {
@@ -37,7 +107,7 @@ namespace SDProcLib
             get { return _calFileName; }
             set { _calFileName = value; }
         }
-        public string Description { get; set; }
+        public string Description { get { return _description; } set { _description = value; } }
         public string ExtStdFileName
         {
             get { return _extStdFileName; }
@@ -48,50 +118,50 @@ namespace SDProcLib
             get { return _fileName; }
             set { _fileName = value; }
         }
-        public string Name { get; set; }
-        public string OperatorID { get; set; }
-        public string RefOilName { get; set; }
+        public string Name { get { return _name; } set { _name = value; } }
+        public string OperatorID { get { return _operatorID; } set { _operatorID = value; } }
+        public string RefOilName { get { return _refOilName; } set { _refOilName = value; } }
 
-        public double AutoQuenchEnd { get; set; }
-        public double AutoQuenchFactor { get; set; }
-        public double AutoQuenchStart { get; set; }
-        public double AutoQuenchThreshhold { get; set; }
-        public double BlankMaxPeakArea { get; set; }
-        public double EOMForceValue { get; set; }
-        public double EOMRestrictValue { get; set; }
-        public double ESTDEndTime { get; set; }
+        public double AutoQuenchEnd { get { return _autoQuenchEnd; } set { _autoQuenchEnd = value; } }
+        public double AutoQuenchFactor { get { return _autoQuenchFactor; } set { _autoQuenchFactor = value; } }
+        public double AutoQuenchStart { get { return _autoQuenchStart; } set { _autoQuenchStart = value; } }
+        public double AutoQuenchThreshhold { get { return _autoQuenchThreshold; } set { _autoQuenchThreshold = value; } }
+        public double BlankMaxPeakArea { get { return _blankMaxPeakArea; } set { _blankMaxPeakArea = value; } }
+        public double EOMForceValue { get { return _eomForceValue; } set { _eomForceValue = value; } }
+        public double EOMRestrictValue { get { return _eomRestrictValue; } set { _eomRestrictValue = value; } }
+        public double ESTDEndTime { get { return _estdEndTime; } set { _estdEndTime = value; } }
         public double ESTDForcedStart
         {
             get { return _estdForcedStart; }
             set { _estdForcedStart = value; }
         }
-        public double ESTDLockEndTime { get; set; }
-        public double ESTDLockStartTime { get; set; }
-        public double ESTDSampleWeight { get; set; }
-        public double ESTDSolventWeight { get; set; }
-        public double ESTDStartTime { get; set; }
-        public double ExpectedFBP { get; set; }
-        public double ExpectedFBPTime { get; set; }
-        public double ExpectedIBP { get; set; }
-        public double ExpectedIBPTime { get; set; }
-        public double FBPWindow { get; set; }
+        public double ESTDLockEndTime { get { return _estdLockEndTime; } set { _estdLockEndTime = value; } }
+        public double ESTDLockStartTime { get { return _estdLockStartTime; } set { _estdLockStartTime = value; } }
+        public double ESTDSampleWeight { get { return _estdSampleWeight; } set { _estdSampleWeight = value; } }
+        public double ESTDSolventWeight { get { return _estdSolventWeight; } set { _estdSolventWeight = value; } }
+        public double ESTDStartTime { get { return _estdStartTime; } set { _estdStartTime = value; } }
+        public double ExpectedFBP { get { return _expectedFBP; } set { _expectedFBP = value; } }
+        public double ExpectedFBPTime { get { return _expectedFBPTime; } set { _expectedFBPTime = value; } }
+        public double ExpectedIBP { get { return _expectedIBP; } set { _expectedIBP = value; } }
+        public double ExpectedIBPTime { get { return _expectedIBPTime; } set { _expectedIBPTime = value; } }
+        public double FBPWindow { get { return _fbpWindow; } set { _fbpWindow = value; } }
         public double ForceMatBalThreshold
         {
             get { return _forceMatBalThreshold; }
             set { _forceMatBalThreshold = value; }
         }
-        public double IBPWindow { get; set; }
-        public double MaxBaselineDiff { get; set; }
-        public double NOACKFactor { get; set; }
-        public double ResponseFactor { get; set; }
-        public double SampleMinimumArea { get; set; }
-        public double SampleWeight { get; set; }
-        public double SlopeEndPercent { get; set; }
-        public double SlopeStartPercent { get; set; }
-        public double SolventWeight { get; set; }
-        public double SOMForceValue { get; set; }
-        public double SOMRestrictValue { get; set; }
-        public double TargetTemp { get; set; }
+        public double IBPWindow { get { return _ibpWindow; } set { _ibpWindow = value; } }
+        public double MaxBaselineDiff { get { return _maxBaselineDiff; } set { _maxBaselineDiff = value; } }
+        public double NOACKFactor { get { return _noackFactor; } set { _noackFactor = value; } }
+        public double ResponseFactor { get { return _responseFactor; } set { _responseFactor = value; } }
+        public double SampleMinimumArea { get { return _sampleMinimumArea; } set { _sampleMinimumArea = value; } }
+        public double SampleWeight { get { return _sampleWeight; } set { _sampleWeight = value; } }
+        public double SlopeEndPercent { get { return _slopeEndPercent; } set { _slopeEndPercent = value; } }
+        public double SlopeStartPercent { get { return _slopeStartPercent; } set { _slopeStartPercent = value; } }
+        public double SolventWeight { get { return _solventWeight; } set { _solventWeight = value; } }
+        public double SOMForceValue { get { return _somForceValue; } set { _somForceValue = value; } }
+        public double SOMRestrictValue { get { return _somRestrictValue; } set { _somRestrictValue = value; } }
+        public double TargetTemp { get { return _targetTemp; } set { _targetTemp = value; } }
 
         public Int32 RTMixCount
         {
@@ -111,36 +181,36 @@ namespace SDProcLib
                 }
             }
         }
-        public Int32 BlankMaxPeakCount { get; set; }
-        public Int32 LastSlices { get; set; }
+        public Int32 BlankMaxPeakCount { get { return _blankMaxPeakCount; } set { _blankMaxPeakCount = value; } }
+        public Int32 LastSlices { get { return _lastSlices; } set { _lastSlices = value; } }
 
-        public bool AbortReplaceOnInvalidBlank { get; set; }
-        public bool AutoQuench { get; set; }
-        public bool AutoReplaceBlank { get; set; }
-        public bool AutoReplaceCal { get; set; }
-        public bool BleedCorrectBlank { get; set; }
-        public bool CalcBaselineZero { get; set; }
-        public bool CalcResponseFactor { get; set; }
-        public bool EOMForceTemp { get; set; }
-        public bool EOMForceTime { get; set; }
-        public bool EOMRestrictTemp { get; set; }
-        public bool EOMRestrictTime { get; set; }
-        public bool HideBPAfterFBP { get; set; }
-        public bool IsCelsius { get; set; }
-        public bool PrintBlankQC { get; set; }
-        public bool SaveExpected { get; set; }
-        public bool ShowTempsBelowCal { get; set; }
-        public bool SOMForceTemp { get; set; }
-        public bool SOMForceTime { get; set; }
-        public bool SOMRestrictTemp { get; set; }
-        public bool SOMRestrictTime { get; set; }
-        public bool SubtractBlank { get; set; }
-        public bool UseCalcMatBalance { get; set; }
-        public bool UsePeaks { get; set; }
+        public bool AbortReplaceOnInvalidBlank { get { return _abortReplaceOnInvalidBlank; } set { _abortReplaceOnInvalidBlank = value; } }
+        public bool AutoQuench { get { return _autoQuench; } set { _autoQuench = value; } }
+        public bool AutoReplaceBlank { get { return _autoReplaceBlank; } set { _autoReplaceBlank = value; } }
+        public bool AutoReplaceCal { get { return _autoReplaceCal; } set { _autoReplaceCal = value; } }
+        public bool BleedCorrectBlank { get { return _bleedCorrectBlank; } set { _bleedCorrectBlank = value; } }
+        public bool CalcBaselineZero { get { return _calcBaselineZero; } set { _calcBaselineZero = value; } }
+        public bool CalcResponseFactor { get { return _calcResponseFactor; } set { _calcResponseFactor = value; } }
+        public bool EOMForceTemp { get { return _eomForceTemp; } set { _eomForceTemp = value; } }
+        public bool EOMForceTime { get { return _eomForceTime; } set { _eomForceTime = value; } }
+        public bool EOMRestrictTemp { get { return _eomRestrictTemp; } set { _eomRestrictTemp = value; } }
+        public bool EOMRestrictTime { get { return _eomRestrictTime; } set { _eomRestrictTime = value; } }
+        public bool HideBPAfterFBP { get { return _hideBPAfterFBP; } set { _hideBPAfterFBP = value; } }
+        public bool IsCelsius { get { return _isCelsius; } set { _isCelsius = value; } }
+        public bool PrintBlankQC { get { return _printBlankQC; } set { _printBlankQC = value; } }
+        public bool SaveExpected { get { return _saveExpected; } set { _saveExpected = value; } }
+        public bool ShowTempsBelowCal { get { return _showTempsBelowCal; } set { _showTempsBelowCal = value; } }
+        public bool SOMForceTemp { get { return _somForceTemp; } set { _somForceTemp = value; } }
+        public bool SOMForceTime { get { return _somForceTime; } set { _somForceTime = value; } }
+        public bool SOMRestrictTemp { get { return _somRestrictTemp; } set { _somRestrictTemp = value; } }
+        public bool SOMRestrictTime { get { return _somRestrictTime; } set { _somRestrictTime = value; } }
+        public bool SubtractBlank { get { return _subtractBlank; } set { _subtractBlank = value; } }
+        public bool UseCalcMatBalance { get { return _useCalcMatBalance; } set { _useCalcMatBalance = value; } }
+        public bool UsePeaks { get { return _usePeaks; } set { _usePeaks = value; } }
 
-        public System.DateTime DateCreated { get; set; }
-        public System.DateTime LastCalUpdate { get; set; }
-        public System.DateTime LastEdited { get; set; }
+        public System.DateTime DateCreated { get { return _dateCreated; } set { _dateCreated = value; } }
+        public System.DateTime LastCalUpdate { get { return _lastCalUpdate; } set { _lastCalUpdate = value; } }
+        public System.DateTime LastEdited { get { return _lastEdited; } set { _lastEdited = value; } }
 
         public FileObj BlankObj
         {
@@ -159,22 +229,22 @@ namespace SDProcLib
             set { _estdObj = value; }
         }
 
-        public ReportSettings ReportSettings { get; set; }
+        public ReportSettings ReportSettings { get { return _reportSettings; } set { _reportSettings = value; } }
 
-        public BlankQCResults BlankQCData { get; set; }
+        public BlankQCResults BlankQCData { get { return _blankQCData; } set { _blankQCData = value; } }
 
-        public Collection CalibrationPoints { get; set; }
-        public Collection CutPoints { get; set; }
-        public Collection Exclusions { get; set; }
+        public Collection CalibrationPoints { get { return _calibrationPoints; } set { _calibrationPoints = value; } }
+        public Collection CutPoints { get { return _cutPoints; } set { _cutPoints = value; } }
+        public Collection Exclusions { get { return _exclusions; } set { _exclusions = value; } }
         public Collection RTMixFiles
         {
             get { return _rtmixFiles; }
             set { _rtmixFiles = value; }
         }
-        public Collection RTMixList { get; set; }
-        public Collection QuenchFactors { get; set; }
+        public Collection RTMixList { get { return _rtmixList; } set { _rtmixList = value; } }
+        public Collection QuenchFactors { get { return _quenchFactors; } set { _quenchFactors = value; } }
 
-        public AnalysisTypes AnalysisType { get; set; }
+        public AnalysisTypes AnalysisType { get { return _analysisType; } set { _analysisType = value; } }
 
         private bool _disposed = false;
 
@@ -645,6 +715,9 @@ namespace SDProcLib
             }
             // /Blank File
             // RTMix File
+            for (int cnt = 0; cnt < _rtmixCount; cnt++)
+            {
+            FileObj rtmObj = cnt == 0 ? _rtmixObj : new FileObj();
             ReadBinaryHeader(ref fs, ref br, ref bh);
             if (bh.RecSize > 0)
             {
@@ -654,13 +727,14 @@ namespace SDProcLib
                 CreateTemporaryFile(tempFile, buffer);
                 // A single record is read into _rtmixObj and appended to RTMixFiles. That same
                 // object also stays in RTMixObj.
-                _rtmixObj.OpenDataFile(tempFile, 1);
-                _rtmixObj.FileName = bh.OrgFileName;
+                rtmObj.OpenDataFile(tempFile, 1);
+                rtmObj.FileName = bh.OrgFileName;
                 // Add appends, so loading into an object whose RTMixFiles already holds entries
                 // keeps those entries.
-                _rtmixFiles.Add(_rtmixObj);
+                _rtmixFiles.Add(rtmObj);
                 _calFileName = bh.OrgFileName;
                 File.Delete(tempFile);
+            }
             }
             // /RTMIX File
             // ESTD FILE
