@@ -146,7 +146,7 @@ Partial Public NotInheritable Class AnalysisForm
     ''' <summary>
     ''' Saves ReferenceFile under a name the user picks.
     ''' </summary>
-    Private Sub SaveDataFileAs() '----------------------------------------------------------------------------------------'
+    Private Sub SaveDataFileAs() Handles MenuExtractBlankFile.Click '----------------------------------------------------------------------------------------'
         '''' <summary>
         '''' Save the blank data file to a new name
         '''' </summary>
@@ -254,7 +254,7 @@ Partial Public NotInheritable Class AnalysisForm
     ''' On cancel, fileName is empty and success is False. On a wrong extension, fileName keeps the
     ''' chosen name but success stays False, so callers must check success.
     ''' </summary>
-    Private Sub ShowOpenFileDialog2(ByRef fileName As String, ByRef success As Boolean, Optional ByVal startFolder As String = Nothing) '---------'
+    Private Sub BrowseSampleFile(ByRef fileName As String, ByRef success As Boolean, Optional ByVal startFolder As String = Nothing) '---------'
         '''' <summary>
         '''' Select a Real or Blank text file to analyze using "Open File Dialog"
         ''''</summary>

@@ -225,7 +225,7 @@ Partial Public NotInheritable Class AnalysisForm
     ''' Same flow as ApplySampleWeights. The difference is that a procedure whose file suffix
     ''' matches gets a read-only view of its stored weights, and nothing is saved or recalculated.
     ''' </summary>
-    Private Sub EditSampleWeights()
+    Private Sub EditSampleWeights() Handles MenuEditSampleAndSolventWeights.Click
         Dim sampleWeight As Double
         Dim solventWeight As Double
 
@@ -325,7 +325,7 @@ Partial Public NotInheritable Class AnalysisForm
     ''' else the procedure file's folder, else the startup path. Exactly one of the three conditions
     ''' holds, so the dialog opens once.
     ''' </summary>
-    Private Sub SaveDataFileAs2()
+    Private Sub SaveDataFileAs2() Handles MenuExtractSampleFile.Click
 
         If HasSampleFile() = False Then Exit Sub
 

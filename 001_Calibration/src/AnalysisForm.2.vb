@@ -21,24 +21,24 @@ Partial Public NotInheritable Class AnalysisForm
     Private _tempUnits As String = My.Application.Info.DirectoryPath & ResourceStrings.GetString(190251)
     Private _pressureUnits As String = My.Application.Info.DirectoryPath & ResourceStrings.GetString(190288)
     Private _massUnits As String = My.Application.Info.DirectoryPath & ResourceStrings.GetString(190325)
-    Private ThirdLabel As String = My.Application.Info.DirectoryPath & ResourceStrings.GetString(190362)
-    Private FourthLabel As String = My.Application.Info.DirectoryPath & ResourceStrings.GetString(190409)
+    Friend ThirdLabel As String = My.Application.Info.DirectoryPath & ResourceStrings.GetString(190362)
+    Friend FourthLabel As String = My.Application.Info.DirectoryPath & ResourceStrings.GetString(190409)
     Private CalibrationFile As String = My.Application.Info.DirectoryPath & ResourceStrings.GetString(190484)
     Private BlankStatus As String = ResourceStrings.GetString(190607)
     Private CalibrantStatus As String = ResourceStrings.GetString(190654)
-    Private SeriesColorBlank As Color = Color.Aqua
-    Private ButtonBackColor As Color = Color.LightGray
-    Private ValidBackColor As Color = Color.Black
-    Private ValidForeColor As Color = Color.LightGreen
-    Private ErrorBackColor As Color = Color.White
-    Private ErrorForeColor As Color = Color.Red
+    Friend SeriesColorBlank As Color = Color.Aqua
+    Friend ButtonBackColor As Color = Color.LightGray
+    Friend ValidBackColor As Color = Color.Black
+    Friend ValidForeColor As Color = Color.LightGreen
+    Friend ErrorBackColor As Color = Color.White
+    Friend ErrorForeColor As Color = Color.Red
     ''' <summary>
     ''' Shadows hides Control.DefaultForeColor and DefaultBackColor, so unqualified uses in this
     ''' class refer to these Object fields.
     ''' </summary>
-    Private Shadows DefaultForeColor As Object = Color.Black
-    Private Shadows DefaultBackColor As Object = Color.White
-    Private ApplicationTitle As String = ResourceStrings.GetString(20157)
+    Friend Shadows DefaultForeColor As Object = Color.Black
+    Friend Shadows DefaultBackColor As Object = Color.White
+    Friend ApplicationTitle As String = ResourceStrings.GetString(20157)
     Private _isBusy2 As Boolean = ResourceData.ReadInt32(129920) <> 0
 
 #Region " Form Settings "
@@ -92,8 +92,8 @@ Partial Public NotInheritable Class AnalysisForm
         Dim targetScreen As Screen
         ' Centres on the main form's screen or on this form's own screen, depending on whether
         ' MainForm is Nothing compared to a stored value.
-        If If(IsNothing(My.Forms.MainForm), 1, 0) = ResourceData.ReadInt32(129928) Then
-            targetScreen = Screen.FromControl(My.Forms.MainForm)
+        If If(IsNothing(My.Forms.AnalysisForm), 1, 0) = ResourceData.ReadInt32(129928) Then
+            targetScreen = Screen.FromControl(My.Forms.AnalysisForm)
         Else
             targetScreen = Screen.FromControl(Me)
         End If
@@ -374,7 +374,7 @@ Partial Public NotInheritable Class AnalysisForm
         If If(File.Exists(OperatorName), 1, 0) = ResourceData.ReadInt32(75120) Then ShowMessage(ResourceStrings.GetString(125981) & OperatorName, CType(ResourceData.ReadInt32(75124), MessageBoxButtons), CType(ResourceData.ReadInt32(75128), MessageBoxIcon))
         If If(File.Exists(ProcedureCreatedDate), 1, 0) = ResourceData.ReadInt32(75132) Then ShowMessage(ResourceStrings.GetString(125981) & ProcedureCreatedDate, CType(ResourceData.ReadInt32(75136), MessageBoxButtons), CType(ResourceData.ReadInt32(75140), MessageBoxIcon))
         If If(File.Exists(ReportSubtitle), 1, 0) = ResourceData.ReadInt32(75144) Then ShowMessage(ResourceStrings.GetString(125981) & ReportSubtitle, CType(ResourceData.ReadInt32(75148), MessageBoxButtons), CType(ResourceData.ReadInt32(75152), MessageBoxIcon))
-        ConfigureControls()
+        ApplyViewState(AnalysisViewMode.LoadingApplication)
         _chartBackground = Me.BackColor
         ' The minimum size is taken from the current size before WindowState changes, so later
         ' resizes cannot go below the starting layout.
@@ -701,11 +701,11 @@ Partial Public NotInheritable Class AnalysisForm
     End Sub
 
     Private Sub ShowSettingsDialog2(sender As Object, e As EventArgs) Handles btnOpenSettings.Click
-        My.Forms.SettingsForm.StartPosition = CType(ResourceData.ReadInt32(75572), FormStartPosition)
-        Dim result As DialogResult = My.Forms.SettingsForm.ShowDialog()
+        My.Forms.OptionsForm.StartPosition = CType(ResourceData.ReadInt32(75572), FormStartPosition)
+        Dim result As DialogResult = My.Forms.OptionsForm.ShowDialog()
         ' Setting a My.Forms entry to Nothing disposes that instance, so the next ShowDialog
         ' builds a new settings form.
-        My.Forms.SettingsForm = Nothing
+        My.Forms.OptionsForm = Nothing
         ' The user applications menu is shown only when both record checks match their stored
         ' values.
         If If(RecordStore.AllRecordsNamed(), 1, 0) = ResourceData.ReadInt32(75576) And If(RecordStore.ValidateRecordFile(), 1, 0) = ResourceData.ReadInt32(75580) Then MenuUserApplications.Visible = ResourceData.ReadInt32(75584) <> 0

@@ -102,7 +102,7 @@ Partial Public NotInheritable Class AnalysisForm
 
             .SOMForceTime = True
             .SOMForceTemp = False
-            .SOMForceValue = CurveCalculations.Limits2.SOMForceValue
+            .SOMForceValue = CurveCalculations.Limits.SomValue
 
             .EOMRestrictTime = False
             .EOMRestrictTemp = False
@@ -110,7 +110,7 @@ Partial Public NotInheritable Class AnalysisForm
 
             .EOMForceTime = True
             .EOMForceTemp = False
-            .EOMForceValue = CurveCalculations.Limits2.EOMForceValue
+            .EOMForceValue = CurveCalculations.Limits.EomValue
 
         End With
 

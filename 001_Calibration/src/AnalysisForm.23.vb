@@ -1,6 +1,5 @@
 Imports System.Math
 Imports System.Text
-Imports DragonSimdis.DragonSimdis
 
 Partial Public Class AnalysisForm
     Inherits Form

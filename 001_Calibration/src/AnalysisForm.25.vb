@@ -67,7 +67,7 @@ Partial Public NotInheritable Class AnalysisForm
 
             'Prepare the results to display. Only bother with tabs if a sample is loaded
             If HasSampleFile() Then
-                LinkResults()
+                ReportWriter.RefreshResultsView()
                 ' The FBP warning tab is chosen only when cut points are visible and the NoB
                 ' matrix is in use. Otherwise the histogram tab is chosen.
                 If ReportWriter.HasVisibleCutPoints() And AppSettings.Definition.MatrixTypeToUse = MatrixTypes.NoB Then

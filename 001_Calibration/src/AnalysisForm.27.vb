@@ -2,7 +2,6 @@ Imports System.Globalization
 Imports System.IO
 Imports Microsoft.VisualBasic.FileIO
 Imports System.Math
-Imports DragonSimdisProcLib
 Partial Public NotInheritable Class AnalysisForm
     Inherits Form
 

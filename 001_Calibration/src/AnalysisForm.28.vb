@@ -53,26 +53,26 @@ Partial Public NotInheritable Class AnalysisForm
                 If Contents.GetUpperBound(ResourceData.ReadInt32(97304)) > ResourceData.ReadInt32(97308) And Responses.GetUpperBound(ResourceData.ReadInt32(97312)) > ResourceData.ReadInt32(97316) And Contents.GetUpperBound(ResourceData.ReadInt32(97320)) = Responses.GetUpperBound(ResourceData.ReadInt32(97324)) Then
 
                     ' Draw the calibration curve with resultant statistics
-                    AppContext.LQ.M = Nothing
-                    AppContext.LQ.M = TitleText
-                    AppContext.LQ.O = Nothing
-                    AppContext.LQ.O = Contents
-                    AppContext.LQ.L = Nothing
-                    AppContext.LQ.L = Responses
+                    AppContext.AppContext.PressureCurveForm._componentLabels = Nothing
+                    AppContext.AppContext.PressureCurveForm._componentLabels = TitleText
+                    AppContext.AppContext.PressureCurveForm.XValues = Nothing
+                    AppContext.AppContext.PressureCurveForm.XValues = Contents
+                    AppContext.AppContext.PressureCurveForm.YValues = Nothing
+                    AppContext.AppContext.PressureCurveForm.YValues = Responses
 
                     ' Draw the Y-Axis Title
-                    AppContext.LQ.D = Nothing
+                    AppContext.AppContext.PressureCurveForm.ChartTitle = Nothing
 
-                    If CInt(CurrentMode) = ResourceData.ReadInt32(97328) Then AppContext.LQ.D = ChartStyles.PrimaryColors.N
-                    If CInt(CurrentMode) = ResourceData.ReadInt32(97332) Or CInt(CurrentMode) = ResourceData.ReadInt32(97336) Then AppContext.LQ.D = ChartStyles.SecondaryColors.N
+                    If CInt(CurrentMode) = ResourceData.ReadInt32(97328) Then AppContext.AppContext.PressureCurveForm.ChartTitle = ChartStyles.PrimaryColors.N
+                    If CInt(CurrentMode) = ResourceData.ReadInt32(97332) Or CInt(CurrentMode) = ResourceData.ReadInt32(97336) Then AppContext.AppContext.PressureCurveForm.ChartTitle = ChartStyles.SecondaryColors.N
 
                     If Host.CurrProc.IsCelsius Then
-                        AppContext.LQ.U = ResourceStrings.GetString(145894) & Chr(ResourceData.ReadInt32(97340)) & ResourceStrings.GetString(4390)
+                        AppContext.AppContext.PressureCurveForm.YAxisTitle = ResourceStrings.GetString(145894) & Chr(ResourceData.ReadInt32(97340)) & ResourceStrings.GetString(4390)
                     Else
-                        AppContext.LQ.U = ResourceStrings.GetString(145894) & Chr(ResourceData.ReadInt32(97344)) & ResourceStrings.GetString(4387)
+                        AppContext.AppContext.PressureCurveForm.YAxisTitle = ResourceStrings.GetString(145894) & Chr(ResourceData.ReadInt32(97344)) & ResourceStrings.GetString(4387)
                     End If
 
-                    GeneralHelpers.CenterFormOver(Me, AppContext.LQ, CType(ResourceData.ReadInt32(97348), FormStartPosition))
+                    GeneralHelpers.CenterFormOver(Me, AppContext.AppContext.PressureCurveForm, CType(ResourceData.ReadInt32(97348), FormStartPosition))
                 End If
                 ' Same direction rule as in ApplyChartSelection and LoadCalibrationFile, so the
                 ' table looks the same after the curve closes.
@@ -146,11 +146,11 @@ Partial Public NotInheritable Class AnalysisForm
             ShowMessage(ResourceStrings.GetString(146735), CType(ResourceData.ReadInt32(97464), MessageBoxButtons), CType(ResourceData.ReadInt32(97468), MessageBoxIcon))
             Exit Sub
         End If
-        AppContext.UQ.StartPosition = CType(ResourceData.ReadInt32(97472), FormStartPosition)
-        Dim Response3 As DialogResult = AppContext.UQ.ShowDialog()
+        AppContext.AppContext.QcReportForm.StartPosition = CType(ResourceData.ReadInt32(97472), FormStartPosition)
+        Dim Response3 As DialogResult = AppContext.AppContext.QcReportForm.ShowDialog()
         ' The reference is cleared after the modal dialog closes, so the next click uses whatever
-        ' AppContext.UQ supplies then.
-        AppContext.UQ = Nothing
+        ' AppContext.AppContext.QcReportForm supplies then.
+        AppContext.AppContext.QcReportForm = Nothing
     End Sub
 
 #End Region
@@ -450,17 +450,17 @@ Partial Public NotInheritable Class AnalysisForm
                 If Response = CType(ResourceData.ReadInt32(97992), DialogResult) Then Exit Sub
             End If
             Response = CType(ResourceData.ReadInt32(97996), DialogResult)
-            AppContext.VQ.H = CType(ResourceData.ReadInt32(98000), D.DataMode)
-            AppContext.VQ.StartPosition = CType(ResourceData.ReadInt32(98004), FormStartPosition)
-            AppContext.VQ.Y = Names
-            AppContext.VQ.P = OtherNames
-            Response = AppContext.VQ.ShowDialog()
+            AppContext.AppContext.VQ.H = CType(ResourceData.ReadInt32(98000), DataMode)
+            AppContext.AppContext.VQ.StartPosition = CType(ResourceData.ReadInt32(98004), FormStartPosition)
+            AppContext.AppContext.VQ.Y = Names
+            AppContext.AppContext.VQ.P = OtherNames
+            Response = AppContext.AppContext.VQ.ShowDialog()
             Dim RowsAdded As Boolean = ResourceData.ReadInt32(98008) <> 0
             If (Response = CType(ResourceData.ReadInt32(98012), DialogResult)) = (ResourceData.ReadInt32(98016) <> 0) Then
-                ' AppContext.VQ.J must be set whenever the dialog returns the accepting result,
+                ' AppContext.AppContext.VQ.J must be set whenever the dialog returns the accepting result,
                 ' because GetUpperBound is called on it without a null check.
-                For Index As Integer = ResourceData.ReadInt32(98024) To AppContext.VQ.J.GetUpperBound(ResourceData.ReadInt32(98020)) Step ResourceData.ReadInt32(98028)
-                    CalibrationCalculator.AddRow(AppContext.VQ.J(Index))
+                For Index As Integer = ResourceData.ReadInt32(98024) To AppContext.AppContext.VQ.J.GetUpperBound(ResourceData.ReadInt32(98020)) Step ResourceData.ReadInt32(98028)
+                    CalibrationCalculator.AddRow(AppContext.AppContext.VQ.J(Index))
                 Next
                 CalibrationCalculator.LoadRowsKeepingValues(ResourceData.ReadInt32(98032) <> 0)
                 CalibrationCalculator.LoadGridFromRows(CurrentMode)

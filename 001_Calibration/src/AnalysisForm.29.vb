@@ -216,10 +216,10 @@ Partial Public NotInheritable Class AnalysisForm
         Select Case action
             Case CType(ResourceData.ReadInt32(98580), CalibrationAction)
                 Dim result As DialogResult
-                AppContext.AppContext.ComparisonTableForm.StartPosition = CType(ResourceData.ReadInt32(98588), FormStartPosition)
-                result = AppContext.AppContext.ComparisonTableForm.ShowDialog
+                AppContext.AppContext.ReportForm.StartPosition = CType(ResourceData.ReadInt32(98588), FormStartPosition)
+                result = AppContext.AppContext.ReportForm.ShowDialog
                 ' The form reference is dropped once the modal dialog closes.
-                AppContext.AppContext.ComparisonTableForm = Nothing
+                AppContext.AppContext.ReportForm = Nothing
 
             Case CType(ResourceData.ReadInt32(98584), CalibrationAction)
                 ReportWriter.ShowReport(names)
@@ -697,7 +697,7 @@ Partial Public NotInheritable Class AnalysisForm
         End If
     End Sub
 
-    Private Sub SaveCalibrantFileAs()
+    Private Sub SaveCalibrantFileAs() Handles MenuExtractRTMixFile.Click
 
         'Purpose: Allow a user to save the current RTMix file under a new name/path (does not save the file under the current RTMix filename)
 
@@ -772,35 +772,35 @@ Partial Public NotInheritable Class AnalysisForm
         ' Retention times and temperatures are parallel arrays and must have equal upper
         ' bounds. The names array is not compared with them.
         If (retentionTimes.GetUpperBound(ResourceData.ReadInt32(99096)) > ResourceData.ReadInt32(99100) And temperatures.GetUpperBound(ResourceData.ReadInt32(99104)) > ResourceData.ReadInt32(99108) And retentionTimes.GetUpperBound(ResourceData.ReadInt32(99112)) = temperatures.GetUpperBound(ResourceData.ReadInt32(99116))) Then
-            AppContext.AppContext.BpCurveForm.ComponentNames = Nothing
-            AppContext.AppContext.BpCurveForm.ComponentNames = names
-            AppContext.AppContext.BpCurveForm.RetentionTimes = Nothing
-            AppContext.AppContext.BpCurveForm.RetentionTimes = retentionTimes
-            AppContext.AppContext.BpCurveForm.Temperatures = Nothing
-            AppContext.AppContext.BpCurveForm.Temperatures = temperatures
-            AppContext.AppContext.BpCurveForm.LabelColor = Nothing
+            AppContext.AppContext.PressureCurveForm._componentLabels = Nothing
+            AppContext.AppContext.PressureCurveForm._componentLabels = names
+            AppContext.AppContext.PressureCurveForm.XValues = Nothing
+            AppContext.AppContext.PressureCurveForm.XValues = retentionTimes
+            AppContext.AppContext.PressureCurveForm.YValues = Nothing
+            AppContext.AppContext.PressureCurveForm.YValues = temperatures
+            AppContext.AppContext.PressureCurveForm.ChartTitle = Nothing
 
             ' In any other mode LabelColor stays Nothing.
-            If CInt(CurrentMode) = ResourceData.ReadInt32(99120) Then AppContext.AppContext.BpCurveForm.LabelColor = ChartStyles.PrimaryColors.Label
-            If CInt(CurrentMode) = ResourceData.ReadInt32(99124) Or CInt(CurrentMode) = ResourceData.ReadInt32(99128) Then AppContext.AppContext.BpCurveForm.LabelColor = ChartStyles.SecondaryColors.Label
+            If CInt(CurrentMode) = ResourceData.ReadInt32(99120) Then AppContext.AppContext.PressureCurveForm.ChartTitle = ChartStyles.PrimaryColors.Label
+            If CInt(CurrentMode) = ResourceData.ReadInt32(99124) Or CInt(CurrentMode) = ResourceData.ReadInt32(99128) Then AppContext.AppContext.PressureCurveForm.ChartTitle = ChartStyles.SecondaryColors.Label
 
             If Me.Host.CurrProc.IsCelsius Then
-                AppContext.AppContext.BpCurveForm.TemperatureAxisTitle = ResourceStrings.GetString(145894) & Chr(ResourceData.ReadInt32(99132)) & ResourceStrings.GetString(4390)
+                AppContext.AppContext.PressureCurveForm.YAxisTitle = ResourceStrings.GetString(145894) & Chr(ResourceData.ReadInt32(99132)) & ResourceStrings.GetString(4390)
             Else
-                AppContext.AppContext.BpCurveForm.TemperatureAxisTitle = ResourceStrings.GetString(145894) & Chr(ResourceData.ReadInt32(99136)) & ResourceStrings.GetString(4387)
+                AppContext.AppContext.PressureCurveForm.YAxisTitle = ResourceStrings.GetString(145894) & Chr(ResourceData.ReadInt32(99136)) & ResourceStrings.GetString(4387)
             End If
 
-            AppContext.AppContext.BpCurveForm.Visible = ResourceData.ReadInt32(99140) <> 0
-            AppContext.AppContext.BpCurveForm.Show()
-            AppContext.AppContext.BpCurveForm.chkShowComponentLabels.Checked = ResourceData.ReadInt32(99144) <> 0
-            AppContext.AppContext.BpCurveForm.chkShowComponentTemperatures.Checked = ResourceData.ReadInt32(99148) <> 0
-            AppContext.AppContext.BpCurveForm.chartBPCurve.ChartAreas(ResourceData.ReadInt32(99152)).BackColor = Color.White
-            AppContext.AppContext.BpCurveForm.chartBPCurve.Titles.Clear()
-            Dim imagePath As String = GetBpCurveImagePath()
+            AppContext.AppContext.PressureCurveForm.Visible = ResourceData.ReadInt32(99140) <> 0
+            AppContext.AppContext.PressureCurveForm.Show()
+            AppContext.AppContext.PressureCurveForm.chkShowComponentLabels.Checked = ResourceData.ReadInt32(99144) <> 0
+            AppContext.AppContext.PressureCurveForm.chkShowComponentTemperatures.Checked = ResourceData.ReadInt32(99148) <> 0
+            AppContext.AppContext.PressureCurveForm.chartBPCurve.ChartAreas(ResourceData.ReadInt32(99152)).BackColor = Color.White
+            AppContext.AppContext.PressureCurveForm.chartBPCurve.Titles.Clear()
+            Dim imagePath As String = BuildOutputFilePath()
             ' The image is saved while the form is shown, and Close follows the save.
-            GeneralHelpers.SaveChartImage(AppContext.AppContext.BpCurveForm.chartBPCurve, imagePath)
+            GeneralHelpers.SaveChartImage(AppContext.AppContext.PressureCurveForm.chartBPCurve, imagePath)
 
-            AppContext.AppContext.BpCurveForm.Close()
+            AppContext.AppContext.PressureCurveForm.Close()
             success = ResourceData.ReadInt32(99156) <> 0
         End If
 

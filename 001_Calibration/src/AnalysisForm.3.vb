@@ -1,8 +1,5 @@
 Imports System.IO
-Imports DragonSimdisProcLib
 Imports System.Windows.Forms.DataVisualization
-Imports DragonSimdisFileLib
-Imports DragonSimdisLib.Classes
 
 
 Partial Public Class AnalysisForm
@@ -605,7 +602,7 @@ Partial Public Class AnalysisForm
         ' height of 600 gives 450 for a 900-high container. The Double result is rounded into an
         ' Integer. An InitialHeight of zero makes the quotient infinite or NaN, and the conversion
         ' then throws.
-        i = (splitMain.Height * (Me._viewState.InitialSplitterDistance / Me._viewState.InitialHeight))
+        i = (splitMain.Height * (Me._viewState.SplitterDistance / Me._viewState.SplitHeight))
         If splitMain.SplitterDistance >= i Then Exit Sub
 
     End Sub

@@ -1,9 +1,6 @@
 Imports System.Windows.Forms
 
-Imports SDCC = SDFileLib.SDFileClassCollection
 
-Imports DragonSimdisProcLib
-Imports Simdis_Extension = DragonSimdisProcLib.ReportViewerBaseExtension
 
 Imports System.Windows.Forms.DataVisualization.Charting
 Imports Microsoft.Reporting.WinForms
@@ -157,7 +154,7 @@ Partial Public NotInheritable Class AnalysisForm
     ' (case-insensitive) or binary comparison, as a stored flag selects, and a match on either
     ' name sorts descending. This also runs when no point was found, so every call re-sorts the
     ' grid.
-    If (StrComp(AppSettings.ActiveOptions.SourceName, ResourceStrings.GetString(6194), If(ResourceData.ReadInt32(100488) <> 0, CompareMethod.Text, CompareMethod.Binary)) = ResourceData.ReadInt32(100492)) Or (StrComp(AppSettings.ActiveOptions.SourceName, ResourceStrings.GetString(5539), If(ResourceData.ReadInt32(100496) <> 0, CompareMethod.Text, CompareMethod.Binary)) = ResourceData.ReadInt32(100500)) Then
+    If (StrComp(AppSettings.ActiveOptions.SourceName, ResourceStrings.GetString(6194), If(ResourceData.ReadInt32(100488) <> 0, Microsoft.VisualBasic.CompareMethod.Text, Microsoft.VisualBasic.CompareMethod.Binary)) = ResourceData.ReadInt32(100492)) Or (StrComp(AppSettings.ActiveOptions.SourceName, ResourceStrings.GetString(5539), If(ResourceData.ReadInt32(100496) <> 0, Microsoft.VisualBasic.CompareMethod.Text, Microsoft.VisualBasic.CompareMethod.Binary)) = ResourceData.ReadInt32(100500)) Then
       Call CalibrationCalculator.SortGridDescending()
     Else
       Call CalibrationCalculator.SortGridAscending()
@@ -214,7 +211,7 @@ Partial Public NotInheritable Class AnalysisForm
 
               Call UpdatePointLabels(Me.CurrentMode)
 
-              If (StrComp(AppSettings.ActiveOptions.SourceName, ResourceStrings.GetString(6194), If(ResourceData.ReadInt32(100568) <> 0, CompareMethod.Text, CompareMethod.Binary)) = ResourceData.ReadInt32(100572)) Or (StrComp(AppSettings.ActiveOptions.SourceName, ResourceStrings.GetString(5539), If(ResourceData.ReadInt32(100576) <> 0, CompareMethod.Text, CompareMethod.Binary)) = ResourceData.ReadInt32(100580)) Then
+              If (StrComp(AppSettings.ActiveOptions.SourceName, ResourceStrings.GetString(6194), If(ResourceData.ReadInt32(100568) <> 0, Microsoft.VisualBasic.CompareMethod.Text, Microsoft.VisualBasic.CompareMethod.Binary)) = ResourceData.ReadInt32(100572)) Or (StrComp(AppSettings.ActiveOptions.SourceName, ResourceStrings.GetString(5539), If(ResourceData.ReadInt32(100576) <> 0, Microsoft.VisualBasic.CompareMethod.Text, Microsoft.VisualBasic.CompareMethod.Binary)) = ResourceData.ReadInt32(100580)) Then
                 Call CalibrationCalculator.SortGridDescending()
               Else
                 Call CalibrationCalculator.SortGridAscending()
@@ -255,7 +252,7 @@ Partial Public NotInheritable Class AnalysisForm
       If IsNothing(pnt) Then Exit Sub
 
       ' pnt.Name is upper-cased before the comparison, so the point must have a name here.
-      If StrComp(pnt.Name.ToUpper(), ResourceStrings.GetString(151181), If(ResourceData.ReadInt32(100620) <> 0, CompareMethod.Text, CompareMethod.Binary)) <> ResourceData.ReadInt32(100624) Then Exit Sub
+      If StrComp(pnt.Name.ToUpper(), ResourceStrings.GetString(151181), If(ResourceData.ReadInt32(100620) <> 0, Microsoft.VisualBasic.CompareMethod.Text, Microsoft.VisualBasic.CompareMethod.Binary)) <> ResourceData.ReadInt32(100624) Then Exit Sub
 
       ' Fixed points are never reassigned by this routine.
       If pnt.IsFixed Then Exit Sub
@@ -266,7 +263,7 @@ Partial Public NotInheritable Class AnalysisForm
 
       Dim candidates As Dictionary(Of String, Double) = CalibrationCalculator.GetRowValues()
 
-      If (StrComp(AppSettings.ActiveOptions.SourceName, ResourceStrings.GetString(5539), If(ResourceData.ReadInt32(100628) <> 0, CompareMethod.Text, CompareMethod.Binary)) = ResourceData.ReadInt32(100632)) Or (StrComp(AppSettings.ActiveOptions.SourceName, ResourceStrings.GetString(6194), If(ResourceData.ReadInt32(100636) <> 0, CompareMethod.Text, CompareMethod.Binary)) = ResourceData.ReadInt32(100640)) Then
+      If (StrComp(AppSettings.ActiveOptions.SourceName, ResourceStrings.GetString(5539), If(ResourceData.ReadInt32(100628) <> 0, Microsoft.VisualBasic.CompareMethod.Text, Microsoft.VisualBasic.CompareMethod.Binary)) = ResourceData.ReadInt32(100632)) Or (StrComp(AppSettings.ActiveOptions.SourceName, ResourceStrings.GetString(6194), If(ResourceData.ReadInt32(100636) <> 0, Microsoft.VisualBasic.CompareMethod.Text, Microsoft.VisualBasic.CompareMethod.Binary)) = ResourceData.ReadInt32(100640)) Then
         ' Called only for the two named sources. For all other sources, the candidates are used
         ' exactly as GetRowValues returns them.
         Call NormalizeCalibrationNames(candidates)
@@ -394,7 +391,7 @@ Partial Public NotInheritable Class AnalysisForm
 
       Call UpdatePointLabels(Me.CurrentMode)
 
-      If (StrComp(AppSettings.ActiveOptions.SourceName, ResourceStrings.GetString(6194), If(ResourceData.ReadInt32(100760) <> 0, CompareMethod.Text, CompareMethod.Binary)) = ResourceData.ReadInt32(100764)) Or (StrComp(AppSettings.ActiveOptions.SourceName, ResourceStrings.GetString(5539), If(ResourceData.ReadInt32(100768) <> 0, CompareMethod.Text, CompareMethod.Binary)) = ResourceData.ReadInt32(100772)) Then
+      If (StrComp(AppSettings.ActiveOptions.SourceName, ResourceStrings.GetString(6194), If(ResourceData.ReadInt32(100760) <> 0, Microsoft.VisualBasic.CompareMethod.Text, Microsoft.VisualBasic.CompareMethod.Binary)) = ResourceData.ReadInt32(100764)) Or (StrComp(AppSettings.ActiveOptions.SourceName, ResourceStrings.GetString(5539), If(ResourceData.ReadInt32(100768) <> 0, Microsoft.VisualBasic.CompareMethod.Text, Microsoft.VisualBasic.CompareMethod.Binary)) = ResourceData.ReadInt32(100772)) Then
         Call CalibrationCalculator.SortGridDescending()
       Else
         Call CalibrationCalculator.SortGridAscending()
@@ -431,7 +428,7 @@ Partial Public NotInheritable Class AnalysisForm
       ' Exit if a valid point was not found
       If IsNothing(pnt) Then Exit Sub
 
-      If StrComp(pnt.Name.ToUpper(), ResourceStrings.GetString(151181), If(ResourceData.ReadInt32(100804) <> 0, CompareMethod.Text, CompareMethod.Binary)) <> ResourceData.ReadInt32(100808) Then Exit Sub
+      If StrComp(pnt.Name.ToUpper(), ResourceStrings.GetString(151181), If(ResourceData.ReadInt32(100804) <> 0, Microsoft.VisualBasic.CompareMethod.Text, Microsoft.VisualBasic.CompareMethod.Binary)) <> ResourceData.ReadInt32(100808) Then Exit Sub
 
       If pnt.IsFixed Then Exit Sub
 
@@ -439,7 +436,7 @@ Partial Public NotInheritable Class AnalysisForm
 
       ' The two named sources pick the target with FindNeighborName, and all others use
       ' FindNearestName. Either one may return an empty name, which ends the routine below.
-      If (StrComp(AppSettings.ActiveOptions.SourceName, ResourceStrings.GetString(5539), If(ResourceData.ReadInt32(100812) <> 0, CompareMethod.Text, CompareMethod.Binary)) = ResourceData.ReadInt32(100816)) Or (StrComp(AppSettings.ActiveOptions.SourceName, ResourceStrings.GetString(6194), If(ResourceData.ReadInt32(100820) <> 0, CompareMethod.Text, CompareMethod.Binary)) = ResourceData.ReadInt32(100824)) Then
+      If (StrComp(AppSettings.ActiveOptions.SourceName, ResourceStrings.GetString(5539), If(ResourceData.ReadInt32(100812) <> 0, Microsoft.VisualBasic.CompareMethod.Text, Microsoft.VisualBasic.CompareMethod.Binary)) = ResourceData.ReadInt32(100816)) Or (StrComp(AppSettings.ActiveOptions.SourceName, ResourceStrings.GetString(6194), If(ResourceData.ReadInt32(100820) <> 0, Microsoft.VisualBasic.CompareMethod.Text, Microsoft.VisualBasic.CompareMethod.Binary)) = ResourceData.ReadInt32(100824)) Then
         target = CalibrationCalculator.FindNeighborName(pnt)
       Else
         target = CalibrationCalculator.FindNearestName(pnt)
@@ -460,7 +457,7 @@ Partial Public NotInheritable Class AnalysisForm
 
       Call UpdatePointLabels(Me.CurrentMode)
 
-      If (StrComp(AppSettings.ActiveOptions.SourceName, ResourceStrings.GetString(6194), If(ResourceData.ReadInt32(100844) <> 0, CompareMethod.Text, CompareMethod.Binary)) = ResourceData.ReadInt32(100848)) Or (StrComp(AppSettings.ActiveOptions.SourceName, ResourceStrings.GetString(5539), If(ResourceData.ReadInt32(100852) <> 0, CompareMethod.Text, CompareMethod.Binary)) = ResourceData.ReadInt32(100856)) Then
+      If (StrComp(AppSettings.ActiveOptions.SourceName, ResourceStrings.GetString(6194), If(ResourceData.ReadInt32(100844) <> 0, Microsoft.VisualBasic.CompareMethod.Text, Microsoft.VisualBasic.CompareMethod.Binary)) = ResourceData.ReadInt32(100848)) Or (StrComp(AppSettings.ActiveOptions.SourceName, ResourceStrings.GetString(5539), If(ResourceData.ReadInt32(100852) <> 0, Microsoft.VisualBasic.CompareMethod.Text, Microsoft.VisualBasic.CompareMethod.Binary)) = ResourceData.ReadInt32(100856)) Then
         Call CalibrationCalculator.SortGridDescending()
       Else
         Call CalibrationCalculator.SortGridAscending()
@@ -496,7 +493,7 @@ Partial Public NotInheritable Class AnalysisForm
       Call CalibrationCalculator.ScrollToFirstMatch()
     End If
 
-    If (StrComp(AppSettings.ActiveOptions.SourceName, ResourceStrings.GetString(6194), If(ResourceData.ReadInt32(100872) <> 0, CompareMethod.Text, CompareMethod.Binary)) = ResourceData.ReadInt32(100876)) Or (StrComp(AppSettings.ActiveOptions.SourceName, ResourceStrings.GetString(5539), If(ResourceData.ReadInt32(100880) <> 0, CompareMethod.Text, CompareMethod.Binary)) = ResourceData.ReadInt32(100884)) Then
+    If (StrComp(AppSettings.ActiveOptions.SourceName, ResourceStrings.GetString(6194), If(ResourceData.ReadInt32(100872) <> 0, Microsoft.VisualBasic.CompareMethod.Text, Microsoft.VisualBasic.CompareMethod.Binary)) = ResourceData.ReadInt32(100876)) Or (StrComp(AppSettings.ActiveOptions.SourceName, ResourceStrings.GetString(5539), If(ResourceData.ReadInt32(100880) <> 0, Microsoft.VisualBasic.CompareMethod.Text, Microsoft.VisualBasic.CompareMethod.Binary)) = ResourceData.ReadInt32(100884)) Then
       Call CalibrationCalculator.SortGridDescending()
     Else
       Call CalibrationCalculator.SortGridAscending()
@@ -508,7 +505,7 @@ Partial Public NotInheritable Class AnalysisForm
   ''' other source takes the remove path.
   ''' </summary>
   Private Sub DispatchRemoveCalibration()
-    If (StrComp(AppSettings.ActiveOptions.SourceName, ResourceStrings.GetString(5539), If(ResourceData.ReadInt32(100888) <> 0, CompareMethod.Text, CompareMethod.Binary)) = ResourceData.ReadInt32(100892)) Or (StrComp(AppSettings.ActiveOptions.SourceName, ResourceStrings.GetString(6194), If(ResourceData.ReadInt32(100896) <> 0, CompareMethod.Text, CompareMethod.Binary)) = ResourceData.ReadInt32(100900)) Then
+    If (StrComp(AppSettings.ActiveOptions.SourceName, ResourceStrings.GetString(5539), If(ResourceData.ReadInt32(100888) <> 0, Microsoft.VisualBasic.CompareMethod.Text, Microsoft.VisualBasic.CompareMethod.Binary)) = ResourceData.ReadInt32(100892)) Or (StrComp(AppSettings.ActiveOptions.SourceName, ResourceStrings.GetString(6194), If(ResourceData.ReadInt32(100896) <> 0, Microsoft.VisualBasic.CompareMethod.Text, Microsoft.VisualBasic.CompareMethod.Binary)) = ResourceData.ReadInt32(100900)) Then
       Call ReplaceCalibrationPoint()
     Else
       Call RemoveCalibrationPoint()
@@ -626,7 +623,7 @@ Partial Public NotInheritable Class AnalysisForm
       Call CalibrationCalculator.ScrollToFirstMatch()
     End If
 
-    If (StrComp(AppSettings.ActiveOptions.SourceName, ResourceStrings.GetString(6194), If(ResourceData.ReadInt32(101040) <> 0, CompareMethod.Text, CompareMethod.Binary)) = ResourceData.ReadInt32(101044)) Or (StrComp(AppSettings.ActiveOptions.SourceName, ResourceStrings.GetString(5539), If(ResourceData.ReadInt32(101048) <> 0, CompareMethod.Text, CompareMethod.Binary)) = ResourceData.ReadInt32(101052)) Then
+    If (StrComp(AppSettings.ActiveOptions.SourceName, ResourceStrings.GetString(6194), If(ResourceData.ReadInt32(101040) <> 0, Microsoft.VisualBasic.CompareMethod.Text, Microsoft.VisualBasic.CompareMethod.Binary)) = ResourceData.ReadInt32(101044)) Or (StrComp(AppSettings.ActiveOptions.SourceName, ResourceStrings.GetString(5539), If(ResourceData.ReadInt32(101048) <> 0, Microsoft.VisualBasic.CompareMethod.Text, Microsoft.VisualBasic.CompareMethod.Binary)) = ResourceData.ReadInt32(101052)) Then
       Call CalibrationCalculator.SortGridDescending()
     Else
       Call CalibrationCalculator.SortGridAscending()
@@ -705,7 +702,7 @@ Partial Public NotInheritable Class AnalysisForm
 
     If String.IsNullOrEmpty(pnt.Name) Then
     Else
-      If StrComp(pnt.Name.ToUpper(), ResourceStrings.GetString(151181), If(ResourceData.ReadInt32(101148) <> 0, CompareMethod.Text, CompareMethod.Binary)) <> ResourceData.ReadInt32(101152) Then Exit Sub
+      If StrComp(pnt.Name.ToUpper(), ResourceStrings.GetString(151181), If(ResourceData.ReadInt32(101148) <> 0, Microsoft.VisualBasic.CompareMethod.Text, Microsoft.VisualBasic.CompareMethod.Binary)) <> ResourceData.ReadInt32(101152) Then Exit Sub
 
       If found Then
         ' The text box gets the area formatted with a stored pattern, while the threshold gets

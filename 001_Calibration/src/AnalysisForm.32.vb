@@ -624,7 +624,7 @@ Partial Public NotInheritable Class AnalysisForm
         Dim strMessage As String = Nothing
         Dim blnShowMessage As Boolean = False
 
-        ReloadSavedAnalysis(strMessage, blnShowMessage)
+        RefreshAnalysis(strMessage, blnShowMessage)
 
         If blnShowMessage = True Then
             ShowMessage(strMessage, MessageBoxButtons.OK, MessageBoxIcon.Information)

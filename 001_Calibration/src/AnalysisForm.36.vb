@@ -280,7 +280,7 @@ Partial Public NotInheritable Class AnalysisForm
 
 #Region "ESTDSettings Obj Functions"
 
-    Private Sub SaveDataFileAs3()
+    Private Sub SaveDataFileAs3() Handles MenuExtractESTDFile.Click
         If If(HasProcedureFile(), 1, 0) = ResourceData.ReadInt32(104232) Then Exit Sub
         ' The save logic sits in the Else branch. It runs unless a procedure file exists and
         ' SourceName differs from the expected source.
@@ -441,10 +441,10 @@ Partial Public NotInheritable Class AnalysisForm
         RefreshChart()
         Select Case DefaultOption
             Case CType(ResourceData.ReadInt32(104444), CalibrationAction)
-                AppContext.AppContext.ResultsDialog.StartPosition = CType(ResourceData.ReadInt32(104452), FormStartPosition)
-                AppContext.AppContext.ResultsDialog.ShowDialog()
+                AppContext.AppContext.ReportForm.StartPosition = CType(ResourceData.ReadInt32(104452), FormStartPosition)
+                AppContext.AppContext.ReportForm.ShowDialog()
                 ' The dialog reference is dropped after the modal dialog closes.
-                AppContext.AppContext.ResultsDialog = Nothing
+                AppContext.AppContext.ReportForm = Nothing
             Case CType(ResourceData.ReadInt32(104448), CalibrationAction)
                 ReportWriter.ShowReport(Nothing)
         End Select

@@ -140,7 +140,7 @@ Partial Public NotInheritable Class AnalysisForm
             Dim VAR_ITEM_ARRAY(lstQuenchList.Items.Count + 0) As ListViewItem
             ' The array from the line above is replaced by the sorted result. The loop below
             ' reads it from index 1 up to its own upper bound.
-            VAR_ITEM_ARRAY = SortQuenchItems(VAR_ITEM_TEMP_ARRAY)
+            VAR_ITEM_ARRAY = SortByStartTime(VAR_ITEM_TEMP_ARRAY)
 
             ' The list can be cleared here because every value needed is already held in the
             ' sorted array.
@@ -266,7 +266,7 @@ Partial Public NotInheritable Class AnalysisForm
         Dim VAR_ARRAY_STR As String = Nothing
         Dim VAR_EXEC_BOL As Boolean = 1
 
-        Call CheckSavedQuenchSettings(VAR_ARRAY_STR, VAR_EXEC_BOL)
+        Call ValidateQuenchSetup(VAR_ARRAY_STR, VAR_EXEC_BOL)
 
         If VAR_EXEC_BOL = 0 Then
             ShowMessage(VAR_ARRAY_STR, MessageBoxButtons.OK, MessageBoxIcon.Error)

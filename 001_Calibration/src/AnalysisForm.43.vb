@@ -1,6 +1,6 @@
 Option Compare Text
 
-Imports DragonSimdisProcLib.SDProcLib
+Imports SDProcLib
 
 Imports System.Windows.Forms.DataVisualization.Charting
 Imports System.IO

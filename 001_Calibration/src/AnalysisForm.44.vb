@@ -69,6 +69,33 @@ Partial Public NotInheritable Class AnalysisForm
         LoadingAnalysisRecommendedSettings
         CancelingNewRTMix
         ImportingCalFromProcedure
+        AbsoluteMode
+        Apply
+        Cancel
+        Clear
+        Closed
+        Closing
+        DefaultMode
+        e_TopTabEoe
+        e_TopTabFileInfo
+        e_TopTabResults
+        e_TopTabReview
+        Initialized
+        Load
+        Loaded
+        LoadProcedure
+        LoadRecommended
+        Normal
+        Opened
+        Opening
+        Refresh
+        ReloadSaved
+        Save
+        Saved
+        STDMenu
+        TemperatureMode
+        Update
+        UseFileMode
     End Enum
     Private Enum SelectionState As Integer
         First
@@ -90,6 +117,16 @@ Partial Public NotInheritable Class AnalysisForm
         PrintCalibrationReportPDF
         ShowESTDReferenceReport
         PrintESTDReferenceReport
+        e_BalanceLoadBlank
+        e_BalanceLoadSampleFromESTStep
+        e_EDCHECKSETFILE
+        e_EDSAMPLEFILE
+        e_IONCHECKSETFILE
+        e_IONSAMPLEFILE
+        e_LoadBlank
+        e_Saved
+        Print
+        SaveToFile
     End Enum
     ''' <summary>
     ''' Values count up from 0 in the order listed, so New_Blank is 0 and Active_ESTD is 8. Any
@@ -105,6 +142,30 @@ Partial Public NotInheritable Class AnalysisForm
         Active_Blank
         New_ESTD
         Active_ESTD
+        Active
+        B
+        Backup
+        ChannelThree
+        COARSE_MAP_BLANK_SELECT_COLUMN
+        Data_Table_In_Use
+        e_BaseLineChannel
+        e_BlankFile
+        e_loadSample
+        EQUAL
+        F
+        Generic
+        HAYABUSA
+        HAYABUSA2
+        InternalStandard
+        L
+        Mass
+        MIO
+        New_MS_Calibration
+        New_UV_Calibration
+        Procedure
+        RetentionTime
+        Standard
+        WholeCell
     End Enum
     Public Enum ViewMode As Integer
         Quality
@@ -117,6 +178,13 @@ Partial Public NotInheritable Class AnalysisForm
         Output
         Log
         Summary
+        analysisSettings
+        blankSettings
+        CalibrationSettings
+        chartSettings
+        exclusionSettings
+        QuenchingSettings
+        RGOSettings
     End Enum
     Public Enum MixKind As Integer
         First
@@ -135,6 +203,8 @@ Partial Public NotInheritable Class AnalysisForm
     Public Structure AnalysisOptions
         Public Enabled As Boolean
         Public Value As String
+        Public AutoNameFiles, IsActive, IsAutoMode, IsBatchMode, Q As Boolean
+        Public BatchSource As String
     End Structure
 
 
@@ -144,6 +214,8 @@ Partial Public NotInheritable Class AnalysisForm
         ''' </summary>
         Dim Lower As Integer
         Dim Upper As Integer
+        Dim SplitHeight As Integer
+        Dim SplitterDistance As Integer
     End Structure
 
     Friend NotInheritable Class PeakFilter
@@ -168,8 +240,13 @@ End Class
 ''' </summary>
 Module AutoReplaceCalState
     Public _savedState As AutoReplaceCalSnapshot
+    ''' <summary>
+    ''' AdminFlag follows the auto-replace check box of the calibration page.
+    ''' </summary>
+    Public IsAdmin As AutoReplaceCalSnapshot
     Public Structure AutoReplaceCalSnapshot
         Public AutoReplaceCal As Boolean
+        Public AdminFlag As Boolean
     End Structure
 
     ''' <summary>
@@ -178,11 +255,11 @@ Module AutoReplaceCalState
     ''' value can be restored.
     ''' </summary>
     Public Sub SaveAutoReplaceCal()
-        If AppHost.Host.BQ.HasProcedureFile Then Return
+        If AppContext.AppContext.AnalysisForm.HasProcedureFile Then Return
         _savedState = New AutoReplaceCalSnapshot
         ' Only the AutoReplaceCal flag of the current procedure is captured. No other procedure
         ' setting is kept.
-        _savedState.AutoReplaceCal = AppHost.Host.BQ.Host.CurrProc.AutoReplaceCal
+        _savedState.AutoReplaceCal = AppContext.AppContext.AnalysisForm.Host.CurrProc.AutoReplaceCal
     End Sub
 
     ''' <summary>
@@ -191,11 +268,11 @@ Module AutoReplaceCalState
     Public Sub RestoreAutoReplaceCal()
         ' This guard must stay the same as the one in SaveAutoReplaceCal, or a value could be
         ' restored that was never saved.
-        If AppHost.Host.BQ.HasProcedureFile Then Return
+        If AppContext.AppContext.AnalysisForm.HasProcedureFile Then Return
         If IsNothing(_savedState) Then Return
 
         ' The procedure gets back the flag it had when SaveAutoReplaceCal last ran.
-        AppHost.Host.BQ.Host.CurrProc.AutoReplaceCal = _savedState.AutoReplaceCal
+        AppContext.AppContext.AnalysisForm.Host.CurrProc.AutoReplaceCal = _savedState.AutoReplaceCal
     End Sub
 
 End Module

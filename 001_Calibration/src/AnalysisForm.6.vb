@@ -1,8 +1,5 @@
 Imports System.IO
 Imports System.Threading
-Imports DragonSimdisFileLib
-Imports DragonSimdisProcLib
-Imports DragonSimdis
 Imports DragonBaseLib
 
 Partial Public NotInheritable Class AnalysisForm
@@ -660,7 +657,7 @@ Partial Public NotInheritable Class AnalysisForm
         If ReportSettingsCache.SavedSettings.ShowOverlay Then RefreshCharts()
 
         ' save image of the chart
-        GeneralHelpers.SaveChartImage(Me.Chart1, GetChartImagePath())
+        GeneralHelpers.SaveChartImage(Me.Chart1, GetOutputFolder())
 
         If ReportSettingsCache.SavedSettings.ShowOverlay Then RemoveOverlayChartArea()
         If ReportSettingsCache.SavedSettings.ReloadCurves Then LoadCurveData()
@@ -683,11 +680,11 @@ Partial Public NotInheritable Class AnalysisForm
                 ReportWriter.ExportHeader = Nothing
                 ReportWriter.GroupLabel = Nothing
 
-                My.Forms.ReportPreviewForm.StartPosition = FormStartPosition.CenterScreen
-                My.Forms.ReportPreviewForm.ShowDialog()
+                My.Forms.ReportForm.StartPosition = FormStartPosition.CenterScreen
+                My.Forms.ReportForm.ShowDialog()
                 ' Setting the default instance to Nothing disposes it, so the next preview opens a
                 ' new form.
-                My.Forms.ReportPreviewForm = Nothing
+                My.Forms.ReportForm = Nothing
 
             Case CalibrationAction.PrintBPReportDirect
 

@@ -70,7 +70,7 @@ Partial Public NotInheritable Class AnalysisForm
 
     ' The image is written while the filter-driven states are in effect. The original states
     ' come back only after this call returns.
-    GeneralHelpers.SaveChartImage(Me.Chart1, XKQ())
+    GeneralHelpers.SaveChartImage(Me.Chart1, GetOutputFolder())
     'Return back original series status
     Me.Chart1.Series.Item(ResourceStrings.GetString(126281)).Enabled = sslds
     Me.Chart1.Series.Item(ResourceStrings.GetString(126302)).Enabled = slf
@@ -85,11 +85,11 @@ Partial Public NotInheritable Class AnalysisForm
     ' slot and cursor are still reset.
     Select Case CInt(action) - ResourceData.ReadInt32(80556)
       Case 0
-        My.Forms.EQ.StartPosition = CType(ResourceData.ReadInt32(80560), FormStartPosition)
-        My.Forms.EQ.ShowDialog()
+        My.Forms.ReportForm.StartPosition = CType(ResourceData.ReadInt32(80560), FormStartPosition)
+        My.Forms.ReportForm.ShowDialog()
         ' Setting the My.Forms default instance to Nothing disposes it, so the next access
         ' creates a fresh dialog.
-        My.Forms.EQ = Nothing
+        My.Forms.ReportForm = Nothing
       Case 1
         ReportWriter.ShowReport(Nothing)
       Case 2
@@ -128,9 +128,9 @@ Partial Public NotInheritable Class AnalysisForm
     ' cursor are still reset.
     Select Case CInt(action) - ResourceData.ReadInt32(80584)
       Case 0
-        My.Forms.EQ.StartPosition = CType(ResourceData.ReadInt32(80588), FormStartPosition)
-        My.Forms.EQ.ShowDialog()
-        My.Forms.EQ = Nothing
+        My.Forms.ReportForm.StartPosition = CType(ResourceData.ReadInt32(80588), FormStartPosition)
+        My.Forms.ReportForm.ShowDialog()
+        My.Forms.ReportForm = Nothing
       Case 1
         ReportWriter.ShowReport(Nothing)
       Case 4
@@ -181,7 +181,7 @@ Partial Public NotInheritable Class AnalysisForm
   Private Sub LoadOptionsTabs()
     ' OptionsTabs must already exist. Dictionary.Add throws on a duplicate page name, so a
     ' second call without clearing the dictionary throws.
-    For Each page As TabPage In My.Forms.ZQ.tabOptions.TabPages
+    For Each page As TabPage In My.Forms.OptionsForm.tabOptions.TabPages
       OptionsTabs.Add(page.Name, page)
     Next
   End Sub
@@ -192,7 +192,7 @@ Partial Public NotInheritable Class AnalysisForm
   ''' <remarks></remarks>
   Private Sub LoadCorrelationTabs()
     ' CorrelationTabs must already exist. A repeated page name throws from Dictionary.Add.
-    For Each page As TabPage In My.Forms.XQ.tabCorrelations.TabPages
+    For Each page As TabPage In My.Forms.CorrelationModelForm.tabCorrelations.TabPages
       CorrelationTabs.Add(page.Name, page)
     Next
   End Sub
@@ -298,7 +298,7 @@ Partial Public NotInheritable Class AnalysisForm
   ''' Clears the appearance menu item and adds the color name that matches the stored theme
   ''' </summary>
   ''' <remarks></remarks>
-  Private Sub BuildAppearanceMenu()
+  Private Sub BuildAppearanceMenu() Handles MenuAppearance.DropDownOpening
 
     ' The menu is cleared first, so repeated calls leave exactly one entry rather than piling up
     ' names.
@@ -376,7 +376,7 @@ Partial Public NotInheritable Class AnalysisForm
   ''' Rebuilds the chart style, sets the grid lines and applies the chart titles
   ''' </summary>
   ''' <remarks></remarks>
-  Private Sub ResetChartStyle()
+  Friend Sub ResetChartStyle()
     If LogWriter.R = ResourceData.ReadInt32(80972) Then LogWriter.WriteDebugLog(ResourceStrings.GetString(130960), ResourceData.ReadInt32(80976) <> 0)
     CurrentMode = CType(ResourceData.ReadInt32(80980), PlotMode)
     ColorSettings.XQ()

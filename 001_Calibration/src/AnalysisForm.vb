@@ -192,9 +192,7 @@ Partial Public NotInheritable Class AnalysisForm
     Friend WithEvents _ignoreSmallPeakAreasMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents _autoIdPeaksForwardMenu As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents _mainMenu As System.Windows.Forms.MenuStrip
-    Friend WithEvents _fileMenu As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents _editMenuItem As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents _helpMenu As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents _toolsMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents _userApplicationsMenuItem As System.Windows.Forms.ToolStripMenuItem
     ''' <summary>

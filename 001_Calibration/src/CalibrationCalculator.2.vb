@@ -9,13 +9,13 @@ Partial Public Module CalibrationCalculator
     ' Description:  loops over all rows; if no flagged cell is found, returns false
     '******************************************************************************************
     Public Function HasFlaggedRows() As Boolean
-        If AppContext.AppContext.MainForm.gridCalibrationTable.RowCount = 0 Then
+        If AppContext.AppContext.AnalysisForm.gridCalibrationTable.RowCount = 0 Then
             Return False
         End If
-        For i As Integer = 0 To AppContext.AppContext.MainForm.gridCalibrationTable.RowCount - 1
+        For i As Integer = 0 To AppContext.AppContext.AnalysisForm.gridCalibrationTable.RowCount - 1
             ' Only the background of column 2 decides the result; its text colour and all other
             ' cells are ignored.
-            Dim cell As DataGridViewCell = AppContext.AppContext.MainForm.gridCalibrationTable.Rows(i).Cells(2)
+            Dim cell As DataGridViewCell = AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows(i).Cells(2)
             ' Only the named colours Color.Red and Color.Yellow count. Color equality also
             ' compares how the colour was made, so a colour built with FromArgb from the same
             ' values does not match.
@@ -36,8 +36,8 @@ Partial Public Module CalibrationCalculator
         Dim point As CalibrationPoint = Nothing
         ' An empty grid gives Nothing rather than an empty list, so callers must test for Nothing
         ' before using Count or For Each. A grid with rows but no matches gives an empty list.
-        If AppContext.AppContext.MainForm.gridCalibrationTable.Rows.Count > 0 Then
-            For i As Integer = 0 To AppContext.AppContext.MainForm.gridCalibrationTable.RowCount - 1
+        If AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows.Count > 0 Then
+            For i As Integer = 0 To AppContext.AppContext.AnalysisForm.gridCalibrationTable.RowCount - 1
                 point = ReadRow(i)
                 If IsAffirmative(point.Name) = True Then
                     result.Add(point)
@@ -58,7 +58,7 @@ Partial Public Module CalibrationCalculator
     Public Function FindFirstRowAtLeast(ByVal value As Double) As CalibrationPoint
         Dim point As CalibrationPoint
         ' Both this exit and the one after the loop return Nothing, so callers must test for it.
-        If AppContext.AppContext.MainForm.gridCalibrationTable.Rows.Count = 0 Then
+        If AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows.Count = 0 Then
             Return Nothing
         End If
         ' With NumberStyles.AllowDecimalPoint alone, a sign, an exponent, a thousands separator or
@@ -66,9 +66,9 @@ Partial Public Module CalibrationCalculator
         ' 0. Every column 2 cell must hold a value, because ToString is called on it directly.
         Dim rowValue As Double = -1
         'for each row
-        For i As Integer = 0 To AppContext.AppContext.MainForm.gridCalibrationTable.RowCount - 1
+        For i As Integer = 0 To AppContext.AppContext.AnalysisForm.gridCalibrationTable.RowCount - 1
             'get the value for that row
-            Double.TryParse(AppContext.AppContext.MainForm.gridCalibrationTable.Rows(i).Cells(2).Value.ToString(),
+            Double.TryParse(AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows(i).Cells(2).Value.ToString(),
                       Globalization.NumberStyles.AllowDecimalPoint,
                       CultureInfo.InvariantCulture, rowValue)
             'have we reached the record yet
@@ -139,10 +139,10 @@ Partial Public Module CalibrationCalculator
     'returns an empty record if the grid has no rows
     '*****************************************************************************************************
     Public Function GetLastRow() As CalibrationPoint
-        If AppContext.AppContext.MainForm.gridCalibrationTable.Rows.Count = 0 Then
+        If AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows.Count = 0 Then
             Return Nothing
         Else
-            Return ReadRow(AppContext.AppContext.MainForm.gridCalibrationTable.RowCount - 1)
+            Return ReadRow(AppContext.AppContext.AnalysisForm.gridCalibrationTable.RowCount - 1)
         End If
     End Function
 
@@ -151,7 +151,7 @@ Partial Public Module CalibrationCalculator
     '   if unscale is true, the value is unscaled before it is returned
     '***********************************************************************
     Public Function GetFirstCellValue(ByVal unscale As Boolean) As Double
-        If AppContext.AppContext.MainForm.gridCalibrationTable.Rows.Count = 0 Then
+        If AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows.Count = 0 Then
             ' An empty grid returns 0.0, the same result as a first row whose column 2 holds 0 or
             ' fails to parse.
             Return 0.0
@@ -159,7 +159,7 @@ Partial Public Module CalibrationCalculator
         Dim rowValue As Double = 0.0
         Dim parsed As Boolean = False
         'Take the first value in the grid
-        parsed = Double.TryParse(AppContext.AppContext.MainForm.gridCalibrationTable.Rows(0).Cells(2).Value.ToString(),
+        parsed = Double.TryParse(AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows(0).Cells(2).Value.ToString(),
         Globalization.NumberStyles.AllowDecimalPoint,
         CultureInfo.InvariantCulture, rowValue)
         If unscale = True Then
@@ -174,15 +174,15 @@ Partial Public Module CalibrationCalculator
     ' if unscale is true, the value is unscaled before it is returned
     '****************************************************************************
     Public Function GetLastCellValue(ByVal unscale As Boolean) As Double
-        If AppContext.AppContext.MainForm.gridCalibrationTable.Rows.Count = 0 Then
+        If AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows.Count = 0 Then
             ' An empty grid returns 0.0, the same result as a last row whose column 2 holds 0 or
             ' fails to parse.
             Return 0.0
         End If
         Dim rowValue As Double = 0.0
-        Dim lastIndex As Integer = AppContext.AppContext.MainForm.gridCalibrationTable.Rows.Count - 1
+        Dim lastIndex As Integer = AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows.Count - 1
         'Take the last value in the grid
-        Double.TryParse(AppContext.AppContext.MainForm.gridCalibrationTable.Rows(lastIndex).Cells(2).Value.ToString(),
+        Double.TryParse(AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows(lastIndex).Cells(2).Value.ToString(),
              Globalization.NumberStyles.AllowDecimalPoint,
              CultureInfo.InvariantCulture, rowValue)
         If unscale = True Then
@@ -195,13 +195,13 @@ Partial Public Module CalibrationCalculator
     ''' This gives the same result as GetLastCellValue(False).
     ''' </summary>
     Public Function GetLastRowValue() As Double
-        If AppContext.AppContext.MainForm.gridCalibrationTable.Rows.Count = 0 Then
+        If AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows.Count = 0 Then
             Return 0.0
         End If
         Dim rowValue As Double = 0.0
-        Dim lastIndex As Integer = AppContext.AppContext.MainForm.gridCalibrationTable.Rows.Count - 1
+        Dim lastIndex As Integer = AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows.Count - 1
         'Take the last value in the grid
-        Dim parsed As Boolean = Double.TryParse(AppContext.AppContext.MainForm.gridCalibrationTable.Rows(lastIndex).Cells(2).Value.ToString(),
+        Dim parsed As Boolean = Double.TryParse(AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows(lastIndex).Cells(2).Value.ToString(),
              Globalization.NumberStyles.AllowDecimalPoint,
              CultureInfo.InvariantCulture, rowValue)
 
@@ -215,39 +215,39 @@ Partial Public Module CalibrationCalculator
     '***********************************************************************************
     Public Function InterpolateValue(ByVal value As Double) As Double
         ' An empty grid returns 0.0, which callers cannot tell apart from a nearest row holding 0.
-        If AppContext.AppContext.MainForm.gridCalibrationTable.Rows.Count = 0 Then
+        If AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows.Count = 0 Then
             Return 0.0
         End If
         Dim rowIndex As Integer = 0
         Dim previousValue As Double = 0.0
         Dim currentValue As Double = 0.0
-        Dim rowCount As Integer = AppContext.AppContext.MainForm.gridCalibrationTable.Rows.Count
+        Dim rowCount As Integer = AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows.Count
 
         'check if less than the first value
-        Double.TryParse(AppContext.AppContext.MainForm.gridCalibrationTable.Rows(0).Cells(2).Value.ToString(),
+        Double.TryParse(AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows(0).Cells(2).Value.ToString(),
                  Globalization.NumberStyles.AllowDecimalPoint,
                  CultureInfo.InvariantCulture, currentValue)
 
         If value < currentValue Then
             ' The cell value is an Object, and returning it converts it to Double implicitly.
             ' Column 7 must therefore hold a number or numeric text.
-            Return AppContext.AppContext.MainForm.gridCalibrationTable.Rows(0).Cells(7).Value
+            Return AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows(0).Cells(7).Value
         End If
 
         'check if larger than the last value
-        Double.TryParse(AppContext.AppContext.MainForm.gridCalibrationTable.Rows(rowCount - 1).Cells(2).Value.ToString(),
+        Double.TryParse(AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows(rowCount - 1).Cells(2).Value.ToString(),
              Globalization.NumberStyles.AllowDecimalPoint,
              CultureInfo.InvariantCulture, currentValue)
 
         If value > currentValue Then
-            Return AppContext.AppContext.MainForm.gridCalibrationTable.Rows(rowCount - 1).Cells(7).Value
+            Return AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows(rowCount - 1).Cells(7).Value
         End If
 
         ' Column 2 must be in ascending order. The two range checks above then guarantee that some
         ' row passes the test, so the loop always leaves through Exit For, and rowIndex points at
         ' a real row whose value is in currentValue.
-        For rowIndex = 0 To AppContext.AppContext.MainForm.gridCalibrationTable.RowCount - 1
-            Double.TryParse(AppContext.AppContext.MainForm.gridCalibrationTable.Rows(rowIndex).Cells(2).Value.ToString(), Globalization.NumberStyles.AllowDecimalPoint, CultureInfo.InvariantCulture, currentValue)
+        For rowIndex = 0 To AppContext.AppContext.AnalysisForm.gridCalibrationTable.RowCount - 1
+            Double.TryParse(AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows(rowIndex).Cells(2).Value.ToString(), Globalization.NumberStyles.AllowDecimalPoint, CultureInfo.InvariantCulture, currentValue)
             'the first value after (or equal to) the passed value
             If currentValue >= value Then
                 Exit For
@@ -256,10 +256,10 @@ Partial Public Module CalibrationCalculator
         ' rowIndex is 0 only when value equals the first row's value, because smaller values
         ' returned above. There is no earlier row to compare with.
         If rowIndex = 0 Then
-            Return AppContext.AppContext.MainForm.gridCalibrationTable.Rows(rowIndex).Cells(7).Value '    if the passed value is at the first entry, return the first
+            Return AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows(rowIndex).Cells(7).Value '    if the passed value is at the first entry, return the first
         End If
 
-        Double.TryParse(AppContext.AppContext.MainForm.gridCalibrationTable.Rows(rowIndex - 1).Cells(2).Value.ToString(), Globalization.NumberStyles.AllowDecimalPoint, CultureInfo.InvariantCulture, previousValue)
+        Double.TryParse(AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows(rowIndex - 1).Cells(2).Value.ToString(), Globalization.NumberStyles.AllowDecimalPoint, CultureInfo.InvariantCulture, previousValue)
         ' Worked numbers: with column 2 values 1.0, 2.0 and 4.0, a value of 3.0 stops at 4.0 and
         ' is 1.0 from both rows, so the tie returns the 2.0 row. A value of 3.5 is 1.5 before and
         ' 0.5 after, so it returns the 4.0 row. The result is the nearest row's column 7, not a
@@ -268,10 +268,10 @@ Partial Public Module CalibrationCalculator
         Dim distanceBefore As Double = value - previousValue
         'we are closer to the later value, so return that one
         If distanceBefore > distanceAfter Then
-            Return AppContext.AppContext.MainForm.gridCalibrationTable.Rows(rowIndex).Cells(7).Value
+            Return AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows(rowIndex).Cells(7).Value
             'we are closer to the earlier value, or exactly between them, so return that one
         Else
-            Return AppContext.AppContext.MainForm.gridCalibrationTable.Rows(rowIndex - 1).Cells(7).Value
+            Return AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows(rowIndex - 1).Cells(7).Value
         End If
     End Function
 
@@ -292,12 +292,12 @@ Partial Public Module CalibrationCalculator
         ' The file is parsed before the grid is touched. On an unreadable file the message is
         ' shown and the current rows stay as they were; clearing first would lose them.
         If hasError = True Then
-            AppContext.AppContext.MainForm.ShowMessage("Static [Error 0201]: The specified file is not a static calibration file", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            AppContext.AppContext.AnalysisForm.ShowMessage("Static [Error 0201]: The specified file is not a static calibration file", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Return
         End If
         'remove all data and load every entry
         If IsNothing(rowName) = True Then
-            With AppContext.AppContext.MainForm.gridCalibrationTable
+            With AppContext.AppContext.AnalysisForm.gridCalibrationTable
                 .Rows.Clear()
                 For i As Integer = 0 To entries.Count - 1
                     ' After Clear, the row added on pass i sits at index i. That is why i, not the
@@ -346,10 +346,10 @@ Partial Public Module CalibrationCalculator
             End With
         End If
         'count the number of rows in the grid before the entry is appended
-        Dim newRow As Integer = AppContext.AppContext.MainForm.gridCalibrationTable.RowCount
+        Dim newRow As Integer = AppContext.AppContext.AnalysisForm.gridCalibrationTable.RowCount
         'append the first entry with the given name
         If IsNothing(rowName) = False Then
-            With AppContext.AppContext.MainForm.gridCalibrationTable
+            With AppContext.AppContext.AnalysisForm.gridCalibrationTable
 
                 ' Only the first entry with a matching label is appended. If none matches, nothing
                 ' is added and no message is shown.
@@ -405,14 +405,14 @@ Partial Public Module CalibrationCalculator
         Dim hasError As Boolean = False
         Dim entry As CalibrationRow = TableFile.FindEntry(name, hasError)
         If hasError = True Then
-            AppContext.AppContext.MainForm.ShowMessage("Static [Error 0201]: The specified file is not a static calibration file", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            AppContext.AppContext.AnalysisForm.ShowMessage("Static [Error 0201]: The specified file is not a static calibration file", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Return
         End If
         ' RowCount read before Rows.Add is the index the new row receives.
-        Dim rowIndex As Integer = AppContext.AppContext.MainForm.gridCalibrationTable.RowCount
+        Dim rowIndex As Integer = AppContext.AppContext.AnalysisForm.gridCalibrationTable.RowCount
 
         If IsNothing(name) = False Then
-            With AppContext.AppContext.MainForm.gridCalibrationTable
+            With AppContext.AppContext.AnalysisForm.gridCalibrationTable
                 ' A row is added only when the returned entry's label equals the requested name;
                 ' otherwise the call does nothing.
                 If entry.Label = name Then
@@ -461,19 +461,19 @@ Partial Public Module CalibrationCalculator
     ' Returns:      nothing
     '********************************************************************************************
     Public Sub SelectRowByName(ByVal name As String)
-        For i As Integer = 0 To AppContext.AppContext.MainForm.gridCalibrationTable.RowCount - 1
+        For i As Integer = 0 To AppContext.AppContext.AnalysisForm.gridCalibrationTable.RowCount - 1
             ' The comparison ignores case through ToUpper under the current culture. name must not
             ' be Nothing, and every column 8 cell must hold a value. Every matching row is
             ' selected, and each match scrolls the grid, so the last match ends up as the first
             ' displayed row.
-            If name.ToUpper() = AppContext.AppContext.MainForm.gridCalibrationTable.Rows(i).Cells(8).Value.ToString.ToUpper() = True Then
-                AppContext.AppContext.MainForm.gridCalibrationTable.Rows(i).Selected = True
-                AppContext.AppContext.MainForm.gridCalibrationTable.FirstDisplayedScrollingRowIndex = i
+            If name.ToUpper() = AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows(i).Cells(8).Value.ToString.ToUpper() = True Then
+                AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows(i).Selected = True
+                AppContext.AppContext.AnalysisForm.gridCalibrationTable.FirstDisplayedScrollingRowIndex = i
             Else
-                AppContext.AppContext.MainForm.gridCalibrationTable.Rows(i).Selected = False
+                AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows(i).Selected = False
             End If
         Next
-        AppContext.AppContext.MainForm.gridCalibrationTable.Refresh()
+        AppContext.AppContext.AnalysisForm.gridCalibrationTable.Refresh()
     End Sub
 
     'restores the values of the row with the given name from the point list of the current mode
@@ -483,16 +483,16 @@ Partial Public Module CalibrationCalculator
         ' Mode must be 0, 1 or 4. For any other mode, point stays Nothing while the point overload
         ' of SetCell still reads its fields. index selects from the point array and is independent
         ' of rowIndex, which comes from the name.
-        If CInt(AppContext.AppContext.MainForm.Mode) = 0 Then
+        If CInt(AppContext.AppContext.AnalysisForm.CurrentMode) = 0 Then
             point = ActivePoints(index) 'restore current backup values to current row
         End If
-        If CInt(AppContext.AppContext.MainForm.Mode) = 1 Then
+        If CInt(AppContext.AppContext.AnalysisForm.CurrentMode) = 1 Then
             point = BackupPoints(index) 'restore current backup values to current row
         End If
-        If CInt(AppContext.AppContext.MainForm.Mode) = 4 Then
+        If CInt(AppContext.AppContext.AnalysisForm.CurrentMode) = 4 Then
             point = ChannelThreePeaks(index) 'restore current backup values to current row
         End If
-        With AppContext.AppContext.MainForm.gridCalibrationTable.Rows(rowIndex)
+        With AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows(rowIndex)
             ' Only these ten kinds are copied. The point overload maps each kind to its own cell
             ' and field, and its cell numbers differ from the Double overload's: Bpc goes to cell
             ' 1 here but to cell 7 there.
@@ -515,7 +515,7 @@ Partial Public Module CalibrationCalculator
         ' which is stored unrounded. Math.Round leaves PositiveInfinity unchanged, so the infinity
         ' placeholders survive. Kinds not listed here, such as Name and Offset, are ignored by
         ' this overload.
-        With AppContext.AppContext.MainForm.gridCalibrationTable
+        With AppContext.AppContext.AnalysisForm.gridCalibrationTable
             Select Case kind
                 Case ColumnKind.Area
                     .Rows(rowIndex).Cells(7).Value = Math.Round(value, 4)
@@ -553,7 +553,7 @@ Partial Public Module CalibrationCalculator
 
     'sets the name cell
     Public Sub SetCell(ByVal rowIndex As Integer, ByVal kind As ColumnKind, ByVal value As String)
-        With AppContext.AppContext.MainForm.gridCalibrationTable
+        With AppContext.AppContext.AnalysisForm.gridCalibrationTable
             Select Case kind
                 Case ColumnKind.Name
                     ' Nothing is stored as an empty string, so later ToString calls on this cell
@@ -569,7 +569,7 @@ Partial Public Module CalibrationCalculator
 
     'sets the flag cell
     Public Sub SetCell(ByVal rowIndex As Integer, ByVal kind As ColumnKind, ByVal value As Boolean)
-        With AppContext.AppContext.MainForm.gridCalibrationTable
+        With AppContext.AppContext.AnalysisForm.gridCalibrationTable
             Select Case kind
                 Case ColumnKind.Offset
                     ' Only Offset is handled here; other kinds are ignored.
@@ -582,7 +582,7 @@ Partial Public Module CalibrationCalculator
     Public Sub SetCell(ByVal rowIndex As Integer, ByVal kind As ColumnKind, ByVal value As CalibrationPoint)
         ' value must not be Nothing, since every case reads one of its fields. Width keeps 13
         ' decimals and Window 9; RetentionTime and IsFixed are stored unrounded.
-        With AppContext.AppContext.MainForm.gridCalibrationTable
+        With AppContext.AppContext.AnalysisForm.gridCalibrationTable
             Select Case kind
                 Case ColumnKind.Width
                     .Rows(rowIndex).Cells(6).Value = Math.Round(value.Area, 13)

@@ -295,7 +295,7 @@ Partial Public Module CalibrationCalculator
                     If ActivePoints(a).Name.ToUpper = o.ToUpper Then
                         ' The series point index is T × Scale × 2, rounded to a whole index.
                         ' Example: T 4 and Scale 1.5 give point 12.
-                        Return AppContext.AppContext.BQ.Chart1.Series(p).Points(r * ActivePoints(a).Scale * 2).YValues(0)
+                        Return AppContext.AppContext.AnalysisForm.Chart1.Series(p).Points(r * ActivePoints(a).Scale * 2).YValues(0)
                     End If
                 Next
 
@@ -311,7 +311,7 @@ Partial Public Module CalibrationCalculator
                 If r <= 0 Then Return Nothing
                 For a As Integer = 0 To BackupPoints.GetUpperBound(0)
                     If BackupPoints(a).Name.ToUpper = o.ToUpper Then
-                        Return AppContext.AppContext.BQ.Chart1.Series(p).Points(r * BackupPoints(a).Scale * 2).YValues(0)
+                        Return AppContext.AppContext.AnalysisForm.Chart1.Series(p).Points(r * BackupPoints(a).Scale * 2).YValues(0)
                     End If
                 Next
 
@@ -356,13 +356,13 @@ Partial Public Module CalibrationCalculator
         ' PlotMode.F reads ActiveRTMixFile and PlotMode.L reads NewRTMixFile; every other mode was
         ' rejected above.
         If e = PlotMode.F Then
-            If IsNothing(AppContext.AppContext.BQ.ActiveRTMixFile) Then Return Nothing
-            y = AppContext.AppContext.BQ.ActiveRTMixFile
+            If IsNothing(AppContext.AppContext.AnalysisForm.ActiveRTMixFile) Then Return Nothing
+            y = AppContext.AppContext.AnalysisForm.ActiveRTMixFile
         End If
 
         If e = PlotMode.L Then
-            If IsNothing(AppContext.AppContext.BQ.NewRTMixFile) Then Return Nothing
-            y = AppContext.AppContext.BQ.NewRTMixFile
+            If IsNothing(AppContext.AppContext.AnalysisForm.NewRTMixFile) Then Return Nothing
+            y = AppContext.AppContext.AnalysisForm.NewRTMixFile
         End If
 
         t = y.SampleRate
@@ -467,13 +467,13 @@ Partial Public Module CalibrationCalculator
 
         'Get file
         If e = PlotMode.F Then
-            If IsNothing(AppContext.AppContext.BQ.ActiveRTMixFile) Then Exit Sub
-            source = AppContext.AppContext.BQ.ActiveRTMixFile
+            If IsNothing(AppContext.AppContext.AnalysisForm.ActiveRTMixFile) Then Exit Sub
+            source = AppContext.AppContext.AnalysisForm.ActiveRTMixFile
         End If
 
         If e = PlotMode.L Then
-            If IsNothing(AppContext.AppContext.BQ.NewRTMixFile) Then Exit Sub
-            source = AppContext.AppContext.BQ.NewRTMixFile
+            If IsNothing(AppContext.AppContext.AnalysisForm.NewRTMixFile) Then Exit Sub
+            source = AppContext.AppContext.AnalysisForm.NewRTMixFile
         End If
 
         u = source.SampleRate
@@ -728,21 +728,21 @@ Partial Public Module CalibrationCalculator
                 a = ChartStyles.PrimaryColors.T
                 ' b limits the rightward walk to the point count of the file for this mode: B uses
                 ' ActiveRTMixFile, F uses NewRTMixFile and L uses ResultFile.
-                b = AppContext.AppContext.BQ.ActiveRTMixFile.PointCount
+                b = AppContext.AppContext.AnalysisForm.ActiveRTMixFile.PointCount
             Case PlotMode.F
                 If IsNothing(BackupPoints) Then Exit Sub
                 If IsNothing(ChartStyles.SecondaryColors) Then Exit Sub
                 If ChartStyles.SecondaryColors.T <= 0 Then Exit Sub
                 c = ResourceStrings.GetString(18125)
                 a = ChartStyles.SecondaryColors.T
-                b = AppContext.AppContext.BQ.NewRTMixFile.PointCount
+                b = AppContext.AppContext.AnalysisForm.NewRTMixFile.PointCount
             Case PlotMode.L
                 If IsNothing(ChannelThreePeaks) Then Exit Sub
                 If IsNothing(ChartStyles.TertiaryColors) Then Exit Sub
                 If ChartStyles.TertiaryColors.T <= 0 Then Exit Sub
                 c = ResourceStrings.GetString(129259)
                 a = ChartStyles.TertiaryColors.T
-                b = AppContext.AppContext.BQ.ResultFile.PointCount
+                b = AppContext.AppContext.AnalysisForm.ResultFile.PointCount
         End Select
 
         ' a stays 0 for any other mode, so the sub ends here with both outputs at 0.
@@ -751,27 +751,27 @@ Partial Public Module CalibrationCalculator
         ' The chart index is T × time × 2, rounded into a Long. Example: T 5 and time 3.2 give
         ' point 32.
         d = a * o * 2
-        p = AppContext.AppContext.BQ.Chart1.Series(c).Points(d).YValues(0)
-        r = AppContext.AppContext.BQ.Chart1.Series(c).Points(d).XValue
+        p = AppContext.AppContext.AnalysisForm.Chart1.Series(c).Points(d).YValues(0)
+        r = AppContext.AppContext.AnalysisForm.Chart1.Series(c).Points(d).XValue
 
         ' The first walk climbs left while values do not drop, and >= lets it cross flat
         ' stretches. The second walk compares against the value the first walk reached, so it only
         ' moves right while values stay at or above that.
         For i As Integer = d To 0 Step -1
-            Dim z As Double = AppContext.AppContext.BQ.Chart1.Series(c).Points(i).YValues(0)
+            Dim z As Double = AppContext.AppContext.AnalysisForm.Chart1.Series(c).Points(i).YValues(0)
             If z >= p = True Then
                 p = z
-                r = AppContext.AppContext.BQ.Chart1.Series(c).Points(i).XValue
+                r = AppContext.AppContext.AnalysisForm.Chart1.Series(c).Points(i).XValue
             Else
                 Exit For
             End If
         Next
 
         For i As Integer = d To b - 1
-            Dim z As Double = AppContext.AppContext.BQ.Chart1.Series(c).Points(i).YValues(0)
+            Dim z As Double = AppContext.AppContext.AnalysisForm.Chart1.Series(c).Points(i).YValues(0)
             If z >= p = True Then
                 p = z
-                r = AppContext.AppContext.BQ.Chart1.Series(c).Points(i).XValue
+                r = AppContext.AppContext.AnalysisForm.Chart1.Series(c).Points(i).XValue
             Else
                 Exit For
             End If

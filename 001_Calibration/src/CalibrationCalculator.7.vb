@@ -14,8 +14,8 @@ Partial Public Module CalibrationCalculator
 
         ' Only HAYABUSA and HAYABUSA2 choose a file. Any other mode leaves dataFile as
         ' Nothing, so the mode must be one of these two before SampleRate is read.
-        If mode = AnalysisForm.PlotMode.HAYABUSA Then dataFile = AppContext.AppContext.MainForm.PrimaryFile
-        If mode = AnalysisForm.PlotMode.HAYABUSA2 Then dataFile = AppContext.AppContext.MainForm.SecondaryFile
+        If mode = AnalysisForm.PlotMode.HAYABUSA Then dataFile = AppContext.AppContext.AnalysisForm.ActiveRTMixFile
+        If mode = AnalysisForm.PlotMode.HAYABUSA2 Then dataFile = AppContext.AppContext.AnalysisForm.NewRTMixFile
         Dim sampleRate As Double = dataFile.SampleRate
 
         Dim band As CalibrationPoint
@@ -97,8 +97,8 @@ Partial Public Module CalibrationCalculator
 
         Dim dataFile As SDFileLib.FileObj = Nothing
 
-        If mode = AnalysisForm.PlotMode.HAYABUSA Then dataFile = AppContext.AppContext.MainForm.PrimaryFile
-        If mode = AnalysisForm.PlotMode.HAYABUSA2 Then dataFile = AppContext.AppContext.MainForm.SecondaryFile
+        If mode = AnalysisForm.PlotMode.HAYABUSA Then dataFile = AppContext.AppContext.AnalysisForm.ActiveRTMixFile
+        If mode = AnalysisForm.PlotMode.HAYABUSA2 Then dataFile = AppContext.AppContext.AnalysisForm.NewRTMixFile
 
         Dim samples As New List(Of Double)
         Dim deviation As Double
@@ -120,8 +120,8 @@ Partial Public Module CalibrationCalculator
 
         Dim dataFile As SDFileLib.FileObj = Nothing
 
-        If mode = AnalysisForm.PlotMode.HAYABUSA Then dataFile = AppContext.AppContext.MainForm.PrimaryFile
-        If mode = AnalysisForm.PlotMode.HAYABUSA2 Then dataFile = AppContext.AppContext.MainForm.SecondaryFile
+        If mode = AnalysisForm.PlotMode.HAYABUSA Then dataFile = AppContext.AppContext.AnalysisForm.ActiveRTMixFile
+        If mode = AnalysisForm.PlotMode.HAYABUSA2 Then dataFile = AppContext.AppContext.AnalysisForm.NewRTMixFile
 
         Dim samples As New List(Of Double)
         Dim sampleCount As Integer = dataFile.SampleRate
@@ -165,17 +165,17 @@ Partial Public Module CalibrationCalculator
         ' maximum.
         If Double.IsNaN(seconds) Then seconds = 0
         If seconds < 0 Then seconds = 0
-        If seconds > AppContext.AppContext.MainForm.Chart1.ChartAreas(0).AxisX.Maximum Then seconds = AppContext.AppContext.MainForm.Chart1.ChartAreas(0).AxisX.Maximum
+        If seconds > AppContext.AppContext.AnalysisForm.Chart1.ChartAreas(0).AxisX.Maximum Then seconds = AppContext.AppContext.AnalysisForm.Chart1.ChartAreas(0).AxisX.Maximum
 
-        Dim pointCount As Long = AppContext.AppContext.MainForm.Chart1.Series(seriesName).Points.Count
+        Dim pointCount As Long = AppContext.AppContext.AnalysisForm.Chart1.Series(seriesName).Points.Count
         ' The chart index is rate × seconds × 2000, rounded to a whole number. Rate 0.5 and 3
         ' s give point 3000.
         pointIndex = rate * seconds * 2000
         If pointIndex > pointCount Then
-            point = AppContext.AppContext.MainForm.Chart1.Series(seriesName).Points(pointIndex)
+            point = AppContext.AppContext.AnalysisForm.Chart1.Series(seriesName).Points(pointIndex)
             Return point.YValues(0)
         Else
-            point = AppContext.AppContext.MainForm.Chart1.Series(seriesName).Points(pointCount - 1)
+            point = AppContext.AppContext.AnalysisForm.Chart1.Series(seriesName).Points(pointCount - 1)
             Return point.YValues(0)
         End If
 
@@ -230,10 +230,10 @@ Partial Public Module CalibrationCalculator
         Dim lowerValue As Double
         ' The last three grid rows are never read. Rows are expected in ascending order of the
         ' upper value.
-        For rowIndex As Integer = 0 To AppContext.AppContext.MainForm.gridCalibrationTable.RowCount - 4
-            rangeName = AppContext.AppContext.MainForm.gridCalibrationTable.Rows(rowIndex).Cells(0).Value.ToString
-            Double.TryParse(AppContext.AppContext.MainForm.gridCalibrationTable.Rows(rowIndex).Cells(1).Value, System.Globalization.NumberStyles.Any, System.Globalization.CultureInfo.InvariantCulture, lowerValue)
-            Double.TryParse(AppContext.AppContext.MainForm.gridCalibrationTable.Rows(rowIndex).Cells(2).Value, System.Globalization.NumberStyles.Any, System.Globalization.CultureInfo.InvariantCulture, upperValue)
+        For rowIndex As Integer = 0 To AppContext.AppContext.AnalysisForm.gridCalibrationTable.RowCount - 4
+            rangeName = AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows(rowIndex).Cells(0).Value.ToString
+            Double.TryParse(AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows(rowIndex).Cells(1).Value, System.Globalization.NumberStyles.Any, System.Globalization.CultureInfo.InvariantCulture, lowerValue)
+            Double.TryParse(AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows(rowIndex).Cells(2).Value, System.Globalization.NumberStyles.Any, System.Globalization.CultureInfo.InvariantCulture, upperValue)
             ' Clear before Add keeps at most one entry, the last qualifying row below the
             ' limit. A row whose cell fails to parse reads as 0 and is skipped by the
             ' lowerValue > 0 test.
@@ -253,10 +253,10 @@ Partial Public Module CalibrationCalculator
         Dim upperValue As Double
         Dim rangeName As String
         Dim lowerValue As Double
-        For rowIndex As Integer = 0 To AppContext.AppContext.MainForm.gridCalibrationTable.RowCount - 4
-            rangeName = AppContext.AppContext.MainForm.gridCalibrationTable.Rows(rowIndex).Cells(0).Value.ToString
-            Dim parsed As Boolean = Double.TryParse(AppContext.AppContext.MainForm.gridCalibrationTable.Rows(rowIndex).Cells(1).Value, System.Globalization.NumberStyles.Any, System.Globalization.CultureInfo.InvariantCulture, lowerValue)
-            Double.TryParse(AppContext.AppContext.MainForm.gridCalibrationTable.Rows(rowIndex).Cells(2).Value, System.Globalization.NumberStyles.Any, System.Globalization.CultureInfo.InvariantCulture, upperValue)
+        For rowIndex As Integer = 0 To AppContext.AppContext.AnalysisForm.gridCalibrationTable.RowCount - 4
+            rangeName = AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows(rowIndex).Cells(0).Value.ToString
+            Dim parsed As Boolean = Double.TryParse(AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows(rowIndex).Cells(1).Value, System.Globalization.NumberStyles.Any, System.Globalization.CultureInfo.InvariantCulture, lowerValue)
+            Double.TryParse(AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows(rowIndex).Cells(2).Value, System.Globalization.NumberStyles.Any, System.Globalization.CultureInfo.InvariantCulture, upperValue)
             ' Only the first row above the limit is kept. The value stored is that row's lower
             ' value, not its upper.
             If upperValue > limit And lowerValue > 0 Then
@@ -274,10 +274,10 @@ Partial Public Module CalibrationCalculator
         Dim upperValue As Double
         Dim rangeName As String
         Dim lowerValue As Double
-        For rowIndex As Integer = 0 To AppContext.AppContext.MainForm.gridCalibrationTable.RowCount - 4
-            rangeName = AppContext.AppContext.MainForm.gridCalibrationTable.Rows(rowIndex).Cells(0).Value.ToString
-            Double.TryParse(AppContext.AppContext.MainForm.gridCalibrationTable.Rows(rowIndex).Cells(1).Value, System.Globalization.NumberStyles.Any, System.Globalization.CultureInfo.InvariantCulture, lowerValue)
-            Dim parsed As Boolean = Double.TryParse(AppContext.AppContext.MainForm.gridCalibrationTable.Rows(rowIndex).Cells(2).Value, System.Globalization.NumberStyles.Any, System.Globalization.CultureInfo.InvariantCulture, upperValue)
+        For rowIndex As Integer = 0 To AppContext.AppContext.AnalysisForm.gridCalibrationTable.RowCount - 4
+            rangeName = AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows(rowIndex).Cells(0).Value.ToString
+            Double.TryParse(AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows(rowIndex).Cells(1).Value, System.Globalization.NumberStyles.Any, System.Globalization.CultureInfo.InvariantCulture, lowerValue)
+            Dim parsed As Boolean = Double.TryParse(AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows(rowIndex).Cells(2).Value, System.Globalization.NumberStyles.Any, System.Globalization.CultureInfo.InvariantCulture, upperValue)
             If lowerValue > lowerBound And lowerValue < upperBound Then
                 ' Add throws when two rows share a name in column 0, so range names must be
                 ' unique among the matching rows.
@@ -292,9 +292,9 @@ Partial Public Module CalibrationCalculator
         Dim entries As New Dictionary(Of String, Double)
         Dim rangeName As String
         Dim value As Double
-        For rowIndex As Integer = 0 To AppContext.AppContext.MainForm.gridCalibrationTable.RowCount - 4
-            rangeName = AppContext.AppContext.MainForm.gridCalibrationTable.Rows(rowIndex).Cells(0).Value.ToString
-            Dim parsed As Boolean = Double.TryParse(AppContext.AppContext.MainForm.gridCalibrationTable.Rows(rowIndex).Cells(2).Value, System.Globalization.NumberStyles.Any, System.Globalization.CultureInfo.InvariantCulture, value)
+        For rowIndex As Integer = 0 To AppContext.AppContext.AnalysisForm.gridCalibrationTable.RowCount - 4
+            rangeName = AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows(rowIndex).Cells(0).Value.ToString
+            Dim parsed As Boolean = Double.TryParse(AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows(rowIndex).Cells(2).Value, System.Globalization.NumberStyles.Any, System.Globalization.CultureInfo.InvariantCulture, value)
             If value > lowerBound And value < upperBound Then
                 ' Both bounds are exclusive. Duplicate names among matching rows throw, as
                 ' Dictionary.Add does.
@@ -322,7 +322,7 @@ Partial Public Module CalibrationCalculator
             factor = 0
         Else
             Dim rowIndex As Integer = 0
-            Dim rowCount As Integer = AppContext.AppContext.MainForm.gridCalibrationTable.RowCount
+            Dim rowCount As Integer = AppContext.AppContext.AnalysisForm.gridCalibrationTable.RowCount
             ' Sized beyond rowCount so the loops up to rowCount - 4 stay inside the array.
             Dim summaries(rowCount + 4) As CalibrationSummary
             Dim point As CalibrationPoint

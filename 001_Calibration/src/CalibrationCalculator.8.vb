@@ -19,6 +19,26 @@ Partial Public Module CalibrationCalculator
         Offset = 14
         Scale = 15
         IsFixed = 16
+        B1
+        B2
+        IS_AD
+        IS_BL
+        IS_EnableUse
+        IS_Integral_RT
+        IS_MN
+        IS_MX
+        IS_RT
+        IS_Sigma_RT
+        IS_WN
+        ISE_Integral_RT
+        ISE_Sigma_RT
+        Note
+        ReplicateBaseName
+        ReplicateName
+        ReplicateNameNum
+        ReplicateNameNumV
+        RT
+        Sigma_RT
     End Enum
 
     ''' <summary>
@@ -109,6 +129,72 @@ Partial Public Module CalibrationCalculator
                 Return RetentionTime + Window
             End Get
         End Property
+        ' The names the callers use for the band edges, its time and its label.
+        ReadOnly Property StartTime() As Double
+            Get
+                Return RangeStart
+            End Get
+        End Property
+        ReadOnly Property WindowStart() As Double
+            Get
+                Return RangeStart
+            End Get
+        End Property
+        ReadOnly Property LowerLimit() As Double
+            Get
+                Return RangeStart
+            End Get
+        End Property
+        ReadOnly Property Z() As Double
+            Get
+                Return RangeStart
+            End Get
+        End Property
+        ReadOnly Property EndTime() As Double
+            Get
+                Return RangeEnd
+            End Get
+        End Property
+        ReadOnly Property WindowEnd() As Double
+            Get
+                Return RangeEnd
+            End Get
+        End Property
+        ReadOnly Property UpperLimit() As Double
+            Get
+                Return RangeEnd
+            End Get
+        End Property
+        ReadOnly Property K() As Double
+            Get
+                Return RangeEnd
+            End Get
+        End Property
+        ReadOnly Property AdjustedTime() As Double
+            Get
+                Return RetentionTime
+            End Get
+        End Property
+        ReadOnly Property CutTime() As Double
+            Get
+                Return RetentionTime
+            End Get
+        End Property
+        ReadOnly Property OnsetTime() As Double
+            Get
+                Return RetentionTime
+            End Get
+        End Property
+        ReadOnly Property PeakHeight() As Double
+            Get
+                Return Height
+            End Get
+        End Property
+        ReadOnly Property Label() As String
+            Get
+                Return Name
+            End Get
+        End Property
         ''' <summary>
         ''' The sort key depends on the module-level ActiveConfig, so changing ActiveConfig between
         ''' sorts changes the order of the same points. If no Case matches, the function returns the
@@ -141,7 +227,7 @@ Partial Public Module CalibrationCalculator
     Public Function ValidateCalibration(ByRef errorMessage As String) As Boolean
         errorMessage = Nothing
         ' nRows is taken once here, while the loops below re-read Rows.Count.
-        Dim nRows As Integer = AppContext.AppContext.BQ.gridCalibrationTable.Rows.Count
+        Dim nRows As Integer = AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows.Count
         Select Case AppSettings.ActiveOptions.SourceName
             Case ResourceStrings.GetString(6194), ResourceStrings.GetString(5539)
                 Dim nameIndex As Integer = IndexOfName(ResourceStrings.GetString(17199))
@@ -151,22 +237,22 @@ Partial Public Module CalibrationCalculator
                 End If
                 Dim nComments As Integer = ResourceData.ReadInt32(139384)
                 Dim vc As Double
-                For i As Integer = ResourceData.ReadInt32(139392) To AppContext.AppContext.BQ.gridCalibrationTable.Rows.Count - ResourceData.ReadInt32(139388) Step ResourceData.ReadInt32(139412)
+                For i As Integer = ResourceData.ReadInt32(139392) To AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows.Count - ResourceData.ReadInt32(139388) Step ResourceData.ReadInt32(139412)
                     ' Every row needs a value in this cell, since a cell Value of Nothing throws
                     ' NullReferenceException on ToString.
-                    Dim possibleName As String = AppContext.AppContext.BQ.gridCalibrationTable.Rows(i).Cells(ResourceData.ReadInt32(139396)).Value.ToString()
+                    Dim possibleName As String = AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows(i).Cells(ResourceData.ReadInt32(139396)).Value.ToString()
                     If IsAffirmative(possibleName) = (ResourceData.ReadInt32(139400) <> 0) Then
                         nComments += ResourceData.ReadInt32(139408)
                     End If
                 Next
 
                 vc = ResourceData.ReadDouble(139416)
-                For i As Integer = ResourceData.ReadInt32(139428) To AppContext.AppContext.BQ.gridCalibrationTable.Rows.Count - ResourceData.ReadInt32(139424) Step ResourceData.ReadInt32(139448)
+                For i As Integer = ResourceData.ReadInt32(139428) To AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows.Count - ResourceData.ReadInt32(139424) Step ResourceData.ReadInt32(139448)
                     Dim d As Double = ResourceData.ReadDouble(139432)
                     ' InvariantCulture makes parsing independent of the machine's regional
                     ' settings. When TryParse fails it sets d to 0, so an unreadable cell adds
                     ' nothing to vc.
-                    Dim s As Boolean = Double.TryParse(CStr(AppContext.AppContext.BQ.gridCalibrationTable.Rows(i).Cells(ResourceData.ReadInt32(139440)).Value), CType(ResourceData.ReadInt32(139444), System.Globalization.NumberStyles), System.Globalization.CultureInfo.InvariantCulture, d)
+                    Dim s As Boolean = Double.TryParse(CStr(AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows(i).Cells(ResourceData.ReadInt32(139440)).Value), CType(ResourceData.ReadInt32(139444), System.Globalization.NumberStyles), System.Globalization.CultureInfo.InvariantCulture, d)
                     vc += d
                 Next
 
@@ -246,12 +332,12 @@ Partial Public Module CalibrationCalculator
     ''' </summary>
     Public Sub RemoveEmptyCalibrationPoints()
         ' Count is read again on each pass, because Remove shrinks the collection.
-        While AppContext.AppContext.BQ.Q.CurrProc.CalibrationPoints.Count > ResourceData.ReadInt32(139604)
-            Dim msfp As SDProcLib.CalibPointItem = AppContext.AppContext.BQ.Q.CurrProc.CalibrationPoints.Item(ResourceData.ReadInt32(139592))
+        While AppContext.AppContext.AnalysisForm.Host.CurrProc.CalibrationPoints.Count > ResourceData.ReadInt32(139604)
+            Dim msfp As SDProcLib.CalibPointItem = AppContext.AppContext.AnalysisForm.Host.CurrProc.CalibrationPoints.Item(ResourceData.ReadInt32(139592))
 
             If IsNothing(msfp) = (ResourceData.ReadInt32(139596) <> 0) Then
                 msfp = Nothing
-                AppContext.AppContext.BQ.Q.CurrProc.CalibrationPoints.Remove(ResourceData.ReadInt32(139600))
+                AppContext.AppContext.AnalysisForm.Host.CurrProc.CalibrationPoints.Remove(ResourceData.ReadInt32(139600))
             End If
         End While
     End Sub
@@ -263,7 +349,7 @@ Partial Public Module CalibrationCalculator
         Dim i As Integer, mcpp As CalibrationPoint
         ' A new CalibPointItem is created for each row, so no two added points share an object.
         ' This method only adds and never removes existing points.
-        For i = ResourceData.ReadInt32(139612) To AppContext.AppContext.BQ.gridCalibrationTable.Rows.Count - ResourceData.ReadInt32(139608) Step ResourceData.ReadInt32(139616)
+        For i = ResourceData.ReadInt32(139612) To AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows.Count - ResourceData.ReadInt32(139608) Step ResourceData.ReadInt32(139616)
             Dim ms As New SDProcLib.CalibPointItem
             mcpp = ReadRow(i)
             ms.Area = mcpp.Area
@@ -285,7 +371,7 @@ Partial Public Module CalibrationCalculator
             ms.AStart = mcpp.RangeStart
             ms.AEnd = mcpp.RangeEnd
             ms.ID = mcpp.Name       'within the calibration file, the ID = the name of the substance
-            AppContext.AppContext.BQ.Q.CurrProc.CalibrationPoints.Add(ms, Nothing, Nothing)
+            AppContext.AppContext.AnalysisForm.Host.CurrProc.CalibrationPoints.Add(ms, Nothing, Nothing)
 
             ms = Nothing
         Next
@@ -295,7 +381,7 @@ Partial Public Module CalibrationCalculator
     ''' Clears out the proc's previous mcp files.
     ''' </summary>
     Public Sub ClearMixFiles()
-        With AppContext.AppContext.BQ.Q.CurrProc
+        With AppContext.AppContext.AnalysisForm.Host.CurrProc
             While .RTMixFiles.Count >= ResourceData.ReadInt32(139624)
                 .RTMixFiles.Remove(ResourceData.ReadInt32(139620))
             End While
@@ -307,9 +393,9 @@ Partial Public Module CalibrationCalculator
     ''' </summary>
     Public Sub AttachCalibrationFile()
         ' Adding here does not clear earlier mix files, because ClearMixFiles is a separate step.
-        With AppContext.AppContext.BQ.Q.CurrProc
-            .CalFileName = AppContext.AppContext.BQ.G.FileName
-            .RTMixFiles.Add(AppContext.AppContext.BQ.G, Nothing, Nothing)
+        With AppContext.AppContext.AnalysisForm.Host.CurrProc
+            .CalFileName = AppContext.AppContext.AnalysisForm.ActiveRTMixFile.FileName
+            .RTMixFiles.Add(AppContext.AppContext.AnalysisForm.ActiveRTMixFile, Nothing, Nothing)
         End With
     End Sub
 

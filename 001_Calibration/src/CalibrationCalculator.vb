@@ -99,10 +99,10 @@ Partial Public Module CalibrationCalculator
     Function ContainsName(ByVal name As String) As Boolean
         ' Without this early return, name.ToUpper below would throw on Nothing.
         If IsNothing(name) Then Return ResourceData.ReadInt32(130096) <> 0
-        For i As Integer = ResourceData.ReadInt32(130104) To AppContext.AppContext.BQ.gridCalibrationTable.RowCount - ResourceData.ReadInt32(130100) Step ResourceData.ReadInt32(130124)
+        For i As Integer = ResourceData.ReadInt32(130104) To AppContext.AppContext.AnalysisForm.gridCalibrationTable.RowCount - ResourceData.ReadInt32(130100) Step ResourceData.ReadInt32(130124)
             ' Both sides are upper-cased with the current culture before StrComp, so letter case
             ' does not decide the match whichever compare mode is chosen.
-            If StrComp(AppContext.AppContext.BQ.gridCalibrationTable.Rows(i).Cells(ResourceData.ReadInt32(130108)).Value.ToString.ToUpper, name.ToUpper, If(ResourceData.ReadInt32(130112) <> 0, CompareMethod.Text, CompareMethod.Binary)) = ResourceData.ReadInt32(130116) Then
+            If StrComp(AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows(i).Cells(ResourceData.ReadInt32(130108)).Value.ToString.ToUpper, name.ToUpper, If(ResourceData.ReadInt32(130112) <> 0, CompareMethod.Text, CompareMethod.Binary)) = ResourceData.ReadInt32(130116) Then
                 Return ResourceData.ReadInt32(130120) <> 0
             End If
         Next
@@ -115,13 +115,13 @@ Partial Public Module CalibrationCalculator
         Dim high As Double = ResourceData.ReadDouble(130156)
         ' rowIndex is set before the scan so it holds a defined value when no row matches.
         rowIndex = ResourceData.ReadInt32(130164)
-        For i As Integer = ResourceData.ReadInt32(130172) To AppContext.AppContext.BQ.gridCalibrationTable.RowCount - ResourceData.ReadInt32(130168) Step ResourceData.ReadInt32(130204)
+        For i As Integer = ResourceData.ReadInt32(130172) To AppContext.AppContext.AnalysisForm.gridCalibrationTable.RowCount - ResourceData.ReadInt32(130168) Step ResourceData.ReadInt32(130204)
             ' Double.TryParse writes 0 into center or tolerance when a cell cannot be read as a
             ' number, so such a row is tested as a window around 0, not with the previous row's
             ' values. Cells are read with the invariant culture, so "12.5" means twelve and a half
             ' under every regional setting.
-            Double.TryParse(AppContext.AppContext.BQ.gridCalibrationTable.Rows(i).Cells(ResourceData.ReadInt32(130176)).Value.ToString, CType(ResourceData.ReadInt32(130180), NumberStyles), CultureInfo.InvariantCulture, center)
-            Double.TryParse(AppContext.AppContext.BQ.gridCalibrationTable.Rows(i).Cells(ResourceData.ReadInt32(130184)).Value.ToString, CType(ResourceData.ReadInt32(130188), NumberStyles), CultureInfo.InvariantCulture, tolerance)
+            Double.TryParse(AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows(i).Cells(ResourceData.ReadInt32(130176)).Value.ToString, CType(ResourceData.ReadInt32(130180), NumberStyles), CultureInfo.InvariantCulture, center)
+            Double.TryParse(AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows(i).Cells(ResourceData.ReadInt32(130184)).Value.ToString, CType(ResourceData.ReadInt32(130188), NumberStyles), CultureInfo.InvariantCulture, tolerance)
             ' The window runs from center minus tolerance to center plus tolerance; a center of
             ' 12.5 with a tolerance of 0.2 gives 12.3 to 12.7. The first row reached in scan order
             ' whose test passes is returned, so overlapping windows resolve to the earlier row.
@@ -138,10 +138,10 @@ Partial Public Module CalibrationCalculator
     ''' Returns the first row whose name cell matches, or a stored fallback value when none does.
     ''' </summary>
     Function IndexOfName(ByVal name As String) As Integer
-        For i As Integer = ResourceData.ReadInt32(130216) To AppContext.AppContext.BQ.gridCalibrationTable.RowCount - ResourceData.ReadInt32(130212) Step ResourceData.ReadInt32(130232)
+        For i As Integer = ResourceData.ReadInt32(130216) To AppContext.AppContext.AnalysisForm.gridCalibrationTable.RowCount - ResourceData.ReadInt32(130212) Step ResourceData.ReadInt32(130232)
             ' name.ToUpper throws on Nothing, so unlike ContainsName this needs a name that is not
             ' Nothing.
-            If StrComp(name.ToUpper, AppContext.AppContext.BQ.gridCalibrationTable.Rows(i).Cells(ResourceData.ReadInt32(130220)).Value.ToString.ToUpper, If(ResourceData.ReadInt32(130224) <> 0, CompareMethod.Text, CompareMethod.Binary)) = ResourceData.ReadInt32(130228) Then
+            If StrComp(name.ToUpper, AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows(i).Cells(ResourceData.ReadInt32(130220)).Value.ToString.ToUpper, If(ResourceData.ReadInt32(130224) <> 0, CompareMethod.Text, CompareMethod.Binary)) = ResourceData.ReadInt32(130228) Then
                 Return i
             End If
         Next
@@ -151,27 +151,27 @@ Partial Public Module CalibrationCalculator
         If rowIndex < ResourceData.ReadInt32(130240) Then Return Nothing
         Dim point As CalibrationPoint
         With point
-            .Name = AppContext.AppContext.BQ.gridCalibrationTable.Rows(rowIndex).Cells(ResourceData.ReadInt32(130244)).Value.ToString
+            .Name = AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows(rowIndex).Cells(ResourceData.ReadInt32(130244)).Value.ToString
             ' Each field is parsed with the invariant culture; an empty or unparsable cell leaves
             ' 0 in that field without raising.
-            Double.TryParse(CStr(AppContext.AppContext.BQ.gridCalibrationTable.Rows(rowIndex).Cells(ResourceData.ReadInt32(130248)).Value), CType(ResourceData.ReadInt32(130252), NumberStyles), CultureInfo.InvariantCulture, .Area)
-            Double.TryParse(CStr(AppContext.AppContext.BQ.gridCalibrationTable.Rows(rowIndex).Cells(ResourceData.ReadInt32(130256)).Value), CType(ResourceData.ReadInt32(130260), NumberStyles), CultureInfo.InvariantCulture, .Bpc)
-            Double.TryParse(CStr(AppContext.AppContext.BQ.gridCalibrationTable.Rows(rowIndex).Cells(ResourceData.ReadInt32(130264)).Value), CType(ResourceData.ReadInt32(130268), NumberStyles), CultureInfo.InvariantCulture, .Bpf)
-            Double.TryParse(CStr(AppContext.AppContext.BQ.gridCalibrationTable.Rows(rowIndex).Cells(ResourceData.ReadInt32(130272)).Value), CType(ResourceData.ReadInt32(130276), NumberStyles), CultureInfo.InvariantCulture, .Density)
-            Double.TryParse(CStr(AppContext.AppContext.BQ.gridCalibrationTable.Rows(rowIndex).Cells(ResourceData.ReadInt32(130280)).Value), CType(ResourceData.ReadInt32(130284), NumberStyles), CultureInfo.InvariantCulture, .MolecularWeight)
-            Double.TryParse(CStr(AppContext.AppContext.BQ.gridCalibrationTable.Rows(rowIndex).Cells(ResourceData.ReadInt32(130288)).Value), CType(ResourceData.ReadInt32(130292), NumberStyles), CultureInfo.InvariantCulture, .ResponseFactor)
-            Double.TryParse(CStr(AppContext.AppContext.BQ.gridCalibrationTable.Rows(rowIndex).Cells(ResourceData.ReadInt32(130296)).Value), CType(ResourceData.ReadInt32(130300), NumberStyles), CultureInfo.InvariantCulture, .Rmr)
-            Double.TryParse(CStr(AppContext.AppContext.BQ.gridCalibrationTable.Rows(rowIndex).Cells(ResourceData.ReadInt32(130304)).Value), CType(ResourceData.ReadInt32(130308), NumberStyles), CultureInfo.InvariantCulture, .RetentionTime)
-            Double.TryParse(CStr(AppContext.AppContext.BQ.gridCalibrationTable.Rows(rowIndex).Cells(ResourceData.ReadInt32(130312)).Value), CType(ResourceData.ReadInt32(130316), NumberStyles), CultureInfo.InvariantCulture, .Offset)
-            Double.TryParse(CStr(AppContext.AppContext.BQ.gridCalibrationTable.Rows(rowIndex).Cells(ResourceData.ReadInt32(130320)).Value), CType(ResourceData.ReadInt32(130324), NumberStyles), CultureInfo.InvariantCulture, .Volume)
-            Double.TryParse(CStr(AppContext.AppContext.BQ.gridCalibrationTable.Rows(rowIndex).Cells(ResourceData.ReadInt32(130328)).Value), CType(ResourceData.ReadInt32(130332), NumberStyles), CultureInfo.InvariantCulture, .Window)
-            Double.TryParse(CStr(AppContext.AppContext.BQ.gridCalibrationTable.Rows(rowIndex).Cells(ResourceData.ReadInt32(130336)).Value), CType(ResourceData.ReadInt32(130340), NumberStyles), CultureInfo.InvariantCulture, .Weight)
-            Double.TryParse(CStr(AppContext.AppContext.BQ.gridCalibrationTable.Rows(rowIndex).Cells(ResourceData.ReadInt32(130344)).Value), CType(ResourceData.ReadInt32(130348), NumberStyles), CultureInfo.InvariantCulture, .Height)
-            Double.TryParse(CStr(AppContext.AppContext.BQ.gridCalibrationTable.Rows(rowIndex).Cells(ResourceData.ReadInt32(130352)).Value), CType(ResourceData.ReadInt32(130356), NumberStyles), CultureInfo.InvariantCulture, .Width)
-            Double.TryParse(CStr(AppContext.AppContext.BQ.gridCalibrationTable.Rows(rowIndex).Cells(ResourceData.ReadInt32(130360)).Value), CType(ResourceData.ReadInt32(130364), NumberStyles), CultureInfo.InvariantCulture, .Scale)
+            Double.TryParse(CStr(AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows(rowIndex).Cells(ResourceData.ReadInt32(130248)).Value), CType(ResourceData.ReadInt32(130252), NumberStyles), CultureInfo.InvariantCulture, .Area)
+            Double.TryParse(CStr(AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows(rowIndex).Cells(ResourceData.ReadInt32(130256)).Value), CType(ResourceData.ReadInt32(130260), NumberStyles), CultureInfo.InvariantCulture, .Bpc)
+            Double.TryParse(CStr(AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows(rowIndex).Cells(ResourceData.ReadInt32(130264)).Value), CType(ResourceData.ReadInt32(130268), NumberStyles), CultureInfo.InvariantCulture, .Bpf)
+            Double.TryParse(CStr(AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows(rowIndex).Cells(ResourceData.ReadInt32(130272)).Value), CType(ResourceData.ReadInt32(130276), NumberStyles), CultureInfo.InvariantCulture, .Density)
+            Double.TryParse(CStr(AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows(rowIndex).Cells(ResourceData.ReadInt32(130280)).Value), CType(ResourceData.ReadInt32(130284), NumberStyles), CultureInfo.InvariantCulture, .MolecularWeight)
+            Double.TryParse(CStr(AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows(rowIndex).Cells(ResourceData.ReadInt32(130288)).Value), CType(ResourceData.ReadInt32(130292), NumberStyles), CultureInfo.InvariantCulture, .ResponseFactor)
+            Double.TryParse(CStr(AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows(rowIndex).Cells(ResourceData.ReadInt32(130296)).Value), CType(ResourceData.ReadInt32(130300), NumberStyles), CultureInfo.InvariantCulture, .Rmr)
+            Double.TryParse(CStr(AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows(rowIndex).Cells(ResourceData.ReadInt32(130304)).Value), CType(ResourceData.ReadInt32(130308), NumberStyles), CultureInfo.InvariantCulture, .RetentionTime)
+            Double.TryParse(CStr(AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows(rowIndex).Cells(ResourceData.ReadInt32(130312)).Value), CType(ResourceData.ReadInt32(130316), NumberStyles), CultureInfo.InvariantCulture, .Offset)
+            Double.TryParse(CStr(AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows(rowIndex).Cells(ResourceData.ReadInt32(130320)).Value), CType(ResourceData.ReadInt32(130324), NumberStyles), CultureInfo.InvariantCulture, .Volume)
+            Double.TryParse(CStr(AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows(rowIndex).Cells(ResourceData.ReadInt32(130328)).Value), CType(ResourceData.ReadInt32(130332), NumberStyles), CultureInfo.InvariantCulture, .Window)
+            Double.TryParse(CStr(AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows(rowIndex).Cells(ResourceData.ReadInt32(130336)).Value), CType(ResourceData.ReadInt32(130340), NumberStyles), CultureInfo.InvariantCulture, .Weight)
+            Double.TryParse(CStr(AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows(rowIndex).Cells(ResourceData.ReadInt32(130344)).Value), CType(ResourceData.ReadInt32(130348), NumberStyles), CultureInfo.InvariantCulture, .Height)
+            Double.TryParse(CStr(AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows(rowIndex).Cells(ResourceData.ReadInt32(130352)).Value), CType(ResourceData.ReadInt32(130356), NumberStyles), CultureInfo.InvariantCulture, .Width)
+            Double.TryParse(CStr(AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows(rowIndex).Cells(ResourceData.ReadInt32(130360)).Value), CType(ResourceData.ReadInt32(130364), NumberStyles), CultureInfo.InvariantCulture, .Scale)
             ' CBool gives False for an empty cell and throws on text that is neither a Boolean nor
             ' a number.
-            .IsFixed = CBool(AppContext.AppContext.BQ.gridCalibrationTable.Rows(rowIndex).Cells(ResourceData.ReadInt32(130368)).Value)
+            .IsFixed = CBool(AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows(rowIndex).Cells(ResourceData.ReadInt32(130368)).Value)
         End With
         Return point
     End Function
@@ -179,12 +179,12 @@ Partial Public Module CalibrationCalculator
         Dim result As New Dictionary(Of String, Double)
         Dim value As Double = ResourceData.ReadDouble(130372)
         Dim name As String = Nothing
-        For i As Integer = ResourceData.ReadInt32(130384) To AppContext.AppContext.BQ.gridCalibrationTable.RowCount - ResourceData.ReadInt32(130380) Step ResourceData.ReadInt32(130412)
-            If AppContext.AppContext.BQ.gridCalibrationTable.Rows(i).Cells(ResourceData.ReadInt32(130388)).Value = (ResourceData.ReadInt32(130392) <> 0) Then
-                name = AppContext.AppContext.BQ.gridCalibrationTable.Rows(i).Cells(ResourceData.ReadInt32(130400)).Value.ToString
+        For i As Integer = ResourceData.ReadInt32(130384) To AppContext.AppContext.AnalysisForm.gridCalibrationTable.RowCount - ResourceData.ReadInt32(130380) Step ResourceData.ReadInt32(130412)
+            If AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows(i).Cells(ResourceData.ReadInt32(130388)).Value = (ResourceData.ReadInt32(130392) <> 0) Then
+                name = AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows(i).Cells(ResourceData.ReadInt32(130400)).Value.ToString
                 ' value is overwritten on every row; a failed parse stores 0 instead of keeping
                 ' the previous row's number.
-                Double.TryParse(CStr(AppContext.AppContext.BQ.gridCalibrationTable.Rows(i).Cells(ResourceData.ReadInt32(130404)).Value), CType(ResourceData.ReadInt32(130408), NumberStyles), CultureInfo.InvariantCulture, value)
+                Double.TryParse(CStr(AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows(i).Cells(ResourceData.ReadInt32(130404)).Value), CType(ResourceData.ReadInt32(130408), NumberStyles), CultureInfo.InvariantCulture, value)
                 ' Add throws on a repeated name, so the selected rows must carry distinct names.
                 result.Add(name, value)
             End If
@@ -266,14 +266,14 @@ Partial Public Module CalibrationCalculator
     End Function
     Function GetRowValues() As Dictionary(Of String, Double)
         Dim result As New Dictionary(Of String, Double)
-        For i As Integer = ResourceData.ReadInt32(130612) To AppContext.AppContext.BQ.gridCalibrationTable.RowCount - ResourceData.ReadInt32(130608) Step ResourceData.ReadInt32(130636)
-            If AppContext.AppContext.BQ.gridCalibrationTable.Rows(i).Cells(ResourceData.ReadInt32(130616)).Value = (ResourceData.ReadInt32(130620) <> 0) Then
+        For i As Integer = ResourceData.ReadInt32(130612) To AppContext.AppContext.AnalysisForm.gridCalibrationTable.RowCount - ResourceData.ReadInt32(130608) Step ResourceData.ReadInt32(130636)
+            If AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows(i).Cells(ResourceData.ReadInt32(130616)).Value = (ResourceData.ReadInt32(130620) <> 0) Then
                 ' CDbl converts text with the current culture and throws on text it cannot
                 ' convert, unlike the invariant-culture TryParse calls elsewhere in this module;
                 ' on a machine using a comma as decimal separator, "1.5" may not read as one and a
                 ' half.
-                Dim value As Double = CDbl(AppContext.AppContext.BQ.gridCalibrationTable.Rows(i).Cells(ResourceData.ReadInt32(130628)).Value)
-                Dim name As String = AppContext.AppContext.BQ.gridCalibrationTable.Rows(i).Cells(ResourceData.ReadInt32(130632)).Value.ToString
+                Dim value As Double = CDbl(AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows(i).Cells(ResourceData.ReadInt32(130628)).Value)
+                Dim name As String = AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows(i).Cells(ResourceData.ReadInt32(130632)).Value.ToString
                 ' Dictionary.Add throws ArgumentException on a repeated key, so the selected rows
                 ' must carry distinct names.
                 result.Add(name, value)
@@ -284,18 +284,18 @@ Partial Public Module CalibrationCalculator
     Function FindLowerBoundRow(ByVal value As Double) As Dictionary(Of String, Integer)
         ' An empty grid returns Nothing, while a grid with no qualifying row returns an empty
         ' dictionary, so callers can receive either.
-        If AppContext.AppContext.BQ.gridCalibrationTable.Rows.Count = ResourceData.ReadInt32(130640) Then Return Nothing
+        If AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows.Count = ResourceData.ReadInt32(130640) Then Return Nothing
         Dim result As New Dictionary(Of String, Integer)
         Dim name As String = String.Empty
         Dim rowValue As Double = ResourceData.ReadDouble(130644)
         Dim index As Integer = ResourceData.ReadInt32(130652)
         Dim isChecked As Boolean = ResourceData.ReadInt32(130656) <> 0
         Dim foundRow As Integer = ResourceData.ReadInt32(130660)
-        For i As Integer = ResourceData.ReadInt32(130668) To AppContext.AppContext.BQ.gridCalibrationTable.RowCount - ResourceData.ReadInt32(130664) Step ResourceData.ReadInt32(130688)
-            Double.TryParse(CStr(AppContext.AppContext.BQ.gridCalibrationTable.Rows(i).Cells(ResourceData.ReadInt32(130672)).Value), CType(ResourceData.ReadInt32(130676), NumberStyles), CultureInfo.InvariantCulture, rowValue)
+        For i As Integer = ResourceData.ReadInt32(130668) To AppContext.AppContext.AnalysisForm.gridCalibrationTable.RowCount - ResourceData.ReadInt32(130664) Step ResourceData.ReadInt32(130688)
+            Double.TryParse(CStr(AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows(i).Cells(ResourceData.ReadInt32(130672)).Value), CType(ResourceData.ReadInt32(130676), NumberStyles), CultureInfo.InvariantCulture, rowValue)
             ' CBool of an empty cell (Nothing) gives False, so a blank check cell counts as
             ' unchecked.
-            isChecked = CBool(AppContext.AppContext.BQ.gridCalibrationTable.Rows(i).Cells(ResourceData.ReadInt32(130680)).Value)
+            isChecked = CBool(AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows(i).Cells(ResourceData.ReadInt32(130680)).Value)
             ' Keeps the last checked row seen below the target. With rows visited in ascending
             ' order of this column, checked rows at 2.0, 3.5 and 5.1 and a target of 4.0 leave the
             ' 3.5 row.
@@ -305,25 +305,25 @@ Partial Public Module CalibrationCalculator
         ' The result holds at most one entry: the row's name mapped to GetIndexOfLabel of that
         ' name.
         If foundRow > ResourceData.ReadInt32(130692) Then
-            name = AppContext.AppContext.BQ.gridCalibrationTable.Rows(foundRow).Cells(ResourceData.ReadInt32(130696)).Value.ToString
+            name = AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows(foundRow).Cells(ResourceData.ReadInt32(130696)).Value.ToString
             index = GetIndexOfLabel(name)
             result.Add(name, index)
         End If
         Return result
     End Function
     Function FindRowInRange(ByVal low As Double, ByVal high As Double) As Dictionary(Of String, Integer)
-        If AppContext.AppContext.BQ.gridCalibrationTable.Rows.Count = ResourceData.ReadInt32(130700) Then Return Nothing
+        If AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows.Count = ResourceData.ReadInt32(130700) Then Return Nothing
         Dim result As New Dictionary(Of String, Integer)
         Dim name As String = String.Empty
         Dim rowValue As Double = ResourceData.ReadDouble(130704)
         Dim index As Integer = ResourceData.ReadInt32(130712)
         Dim isChecked As Boolean = ResourceData.ReadInt32(130716) <> 0
         Dim foundRow As Integer = ResourceData.ReadInt32(130720)
-        For i As Integer = ResourceData.ReadInt32(130728) To AppContext.AppContext.BQ.gridCalibrationTable.RowCount - ResourceData.ReadInt32(130724) Step ResourceData.ReadInt32(130752)
-            Double.TryParse(CStr(AppContext.AppContext.BQ.gridCalibrationTable.Rows(i).Cells(ResourceData.ReadInt32(130732)).Value), CType(ResourceData.ReadInt32(130736), NumberStyles), CultureInfo.InvariantCulture, rowValue)
+        For i As Integer = ResourceData.ReadInt32(130728) To AppContext.AppContext.AnalysisForm.gridCalibrationTable.RowCount - ResourceData.ReadInt32(130724) Step ResourceData.ReadInt32(130752)
+            Double.TryParse(CStr(AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows(i).Cells(ResourceData.ReadInt32(130732)).Value), CType(ResourceData.ReadInt32(130736), NumberStyles), CultureInfo.InvariantCulture, rowValue)
             If If(Not (rowValue <= low), 1, 0) = ResourceData.ReadInt32(130740) Then Continue For
             If If(Not (rowValue >= high), 1, 0) = ResourceData.ReadInt32(130744) Then Exit For
-            isChecked = CBool(AppContext.AppContext.BQ.gridCalibrationTable.Rows(i).Cells(ResourceData.ReadInt32(130748)).Value)
+            isChecked = CBool(AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows(i).Cells(ResourceData.ReadInt32(130748)).Value)
             ' Unlike FindLowerBoundRow, which keeps the last match, this stops at the first
             ' checked row that gets past both range tests.
             If isChecked Then
@@ -332,7 +332,7 @@ Partial Public Module CalibrationCalculator
             End If
         Next
         If foundRow > ResourceData.ReadInt32(130756) Then
-            name = AppContext.AppContext.BQ.gridCalibrationTable.Rows(foundRow).Cells(ResourceData.ReadInt32(130760)).Value.ToString
+            name = AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows(foundRow).Cells(ResourceData.ReadInt32(130760)).Value.ToString
             index = GetIndexOfLabel(name)
             result.Add(name, index)
         End If
@@ -340,9 +340,9 @@ Partial Public Module CalibrationCalculator
     End Function
     Function GetRowIndices() As Dictionary(Of String, Integer)
         Dim result As New Dictionary(Of String, Integer)
-        For i As Integer = ResourceData.ReadInt32(130768) To AppContext.AppContext.BQ.gridCalibrationTable.RowCount - ResourceData.ReadInt32(130764) Step ResourceData.ReadInt32(130788)
-            If AppContext.AppContext.BQ.gridCalibrationTable.Rows(i).Cells(ResourceData.ReadInt32(130772)).Value = (ResourceData.ReadInt32(130776) <> 0) Then
-                Dim name As String = AppContext.AppContext.BQ.gridCalibrationTable.Rows(i).Cells(ResourceData.ReadInt32(130784)).Value.ToString
+        For i As Integer = ResourceData.ReadInt32(130768) To AppContext.AppContext.AnalysisForm.gridCalibrationTable.RowCount - ResourceData.ReadInt32(130764) Step ResourceData.ReadInt32(130788)
+            If AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows(i).Cells(ResourceData.ReadInt32(130772)).Value = (ResourceData.ReadInt32(130776) <> 0) Then
+                Dim name As String = AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows(i).Cells(ResourceData.ReadInt32(130784)).Value.ToString
                 Dim index As Integer = GetIndexOfLabel(name)
                 ' Add throws on a repeated name among the selected rows.
                 result.Add(name, index)
@@ -384,8 +384,8 @@ Partial Public Module CalibrationCalculator
         End If
         Dim limit As Double
         ' If BQ.M equals neither stored value, limit keeps its default of 0.
-        If AppContext.AppContext.BQ.M = ResourceData.ReadInt32(130848) Then limit = ChartStyles.LowerLimit.V
-        If AppContext.AppContext.BQ.M = ResourceData.ReadInt32(130852) Then limit = ChartStyles.UpperLimit.V
+        If AppContext.AppContext.AnalysisForm.CurrentMode = ResourceData.ReadInt32(130848) Then limit = ChartStyles.LowerLimit.V
+        If AppContext.AppContext.AnalysisForm.CurrentMode = ResourceData.ReadInt32(130852) Then limit = ChartStyles.UpperLimit.V
         Dim upperByValue As Dictionary(Of String, Double) = SelectCalibrationByValueRange(peakTime, limit)
         Dim upperByLevel As Dictionary(Of String, Double) = SelectCalibrationByLevelRange(peakTime, limit)
         Dim upperValue As Double = ResourceData.ReadDouble(130856)
@@ -467,8 +467,8 @@ Partial Public Module CalibrationCalculator
         Dim lowerName As String = lower.Keys.ElementAtOrDefault(ResourceData.ReadInt32(130952))
         Dim lowerIndex As Integer = lower.Values.ElementAtOrDefault(ResourceData.ReadInt32(130956))
         Dim limit As Double
-        If AppContext.AppContext.BQ.M = ResourceData.ReadInt32(130960) Then limit = ChartStyles.LowerLimit.V
-        If AppContext.AppContext.BQ.M = ResourceData.ReadInt32(130964) Then limit = ChartStyles.UpperLimit.V
+        If AppContext.AppContext.AnalysisForm.CurrentMode = ResourceData.ReadInt32(130960) Then limit = ChartStyles.LowerLimit.V
+        If AppContext.AppContext.AnalysisForm.CurrentMode = ResourceData.ReadInt32(130964) Then limit = ChartStyles.UpperLimit.V
         ' If BQ.M equals neither stored value, limit keeps its default of 0.
         Dim upper As Dictionary(Of String, Integer) = FindRowInRange(peakTime, limit)
         Dim upperName As String = upper.Keys.ElementAtOrDefault(ResourceData.ReadInt32(130968))

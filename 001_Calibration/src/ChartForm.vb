@@ -418,7 +418,7 @@ Public Class ChartForm
         If Strings.Right(ReturnedFileName.ToUpper, 3) = ".DB" Then
             mNoOpenFileErrorsYet = True : Exit Sub
         Else
-            result = MessageBox.Show("Support %BBG1DIR% expects file ending with .db", AppContext.AppContext.BQ.HT, MessageBoxButtons.OK)
+            result = MessageBox.Show("Support %BBG1DIR% expects file ending with .db", AppContext.AppContext.AnalysisForm.ApplicationTitle, MessageBoxButtons.OK)
             mNoOpenFileErrorsYet = False : Exit Sub
         End If
     End Sub
@@ -452,7 +452,7 @@ Public Class ChartForm
                     txtSampleName1.Text = Nothing
                     Chart1.Series("File1: ").Points.Clear()
                     Dim result As System.Windows.Forms.DialogResult
-                    result = MessageBox.Show("Support File must be filled with valid data to continue.", AppContext.AppContext.BQ.HT, MessageBoxButtons.OK, MessageBoxIcon.Hand)
+                    result = MessageBox.Show("Support File must be filled with valid data to continue.", AppContext.AppContext.AnalysisForm.ApplicationTitle, MessageBoxButtons.OK, MessageBoxIcon.Hand)
                 End If
             Case 1
                 DataFile2 = Nothing
@@ -471,7 +471,7 @@ Public Class ChartForm
                     txtSampleName2.Text = Nothing
                     Chart1.Series("File2: ").Points.Clear()
                     Dim result As System.Windows.Forms.DialogResult
-                    result = MessageBox.Show("Support File must be filled with valid data to continue.", AppContext.AppContext.BQ.HT, MessageBoxButtons.OK, MessageBoxIcon.Hand)
+                    result = MessageBox.Show("Support File must be filled with valid data to continue.", AppContext.AppContext.AnalysisForm.ApplicationTitle, MessageBoxButtons.OK, MessageBoxIcon.Hand)
                 End If
             Case 2
                 DataFile3 = Nothing
@@ -490,7 +490,7 @@ Public Class ChartForm
                     txtSampleName3.Text = Nothing
                     Chart1.Series("File3: ").Points.Clear()
                     Dim result As System.Windows.Forms.DialogResult
-                    result = MessageBox.Show("Support File must be filled with valid data to continue.", AppContext.AppContext.BQ.HT, MessageBoxButtons.OK, MessageBoxIcon.Hand)
+                    result = MessageBox.Show("Support File must be filled with valid data to continue.", AppContext.AppContext.AnalysisForm.ApplicationTitle, MessageBoxButtons.OK, MessageBoxIcon.Hand)
                 End If
             Case 3
                 DataFile4 = Nothing
@@ -508,7 +508,7 @@ Public Class ChartForm
                     txtFilePath4.Text = Nothing
                     txtSampleName4.Text = Nothing
                     Chart1.Series("File4: ").Points.Clear()
-                    MessageBox.Show("Support File must be filled with valid data to continue.", AppContext.AppContext.BQ.HT, MessageBoxButtons.OK, MessageBoxIcon.Hand)
+                    MessageBox.Show("Support File must be filled with valid data to continue.", AppContext.AppContext.AnalysisForm.ApplicationTitle, MessageBoxButtons.OK, MessageBoxIcon.Hand)
                 End If
             Case 4
                 DataFile5 = Nothing
@@ -526,7 +526,7 @@ Public Class ChartForm
                     txtFilePath5.Text = Nothing
                     txtSampleName5.Text = Nothing
                     Chart1.Series("File5: ").Points.Clear()
-                    MessageBox.Show("Support File must be filled with valid data to continue.", AppContext.AppContext.BQ.HT, MessageBoxButtons.OK, MessageBoxIcon.Hand)
+                    MessageBox.Show("Support File must be filled with valid data to continue.", AppContext.AppContext.AnalysisForm.ApplicationTitle, MessageBoxButtons.OK, MessageBoxIcon.Hand)
                 End If
         End Select
     End Sub

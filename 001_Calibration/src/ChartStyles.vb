@@ -11,6 +11,8 @@ Friend Module ChartStyles
     Public ScrollStyles As AxisMetrics
     Public CursorStyles As AxisMetrics
     Public LabelStyles As LabelMetrics
+    Public PrimaryMarker, RangeMarker, LoadMarker, AxisBounds As AxisMetrics
+    Public LowerLimit, UpperLimit As ColorPalette
     Public ChartNote As RectangleAnnotation
     Public DefaultLabel As String
 
@@ -153,7 +155,7 @@ Friend Module ChartStyles
                 .ChartType = SeriesChartType.Bar
                 .Color = System.Drawing.ColorTranslator.FromWin32(CInt(ColorSettings.DisplayInfo.asMaterialLines))
                 .SmartLabelStyle.Enabled = True
-                .SmartLabelStyle.CalloutStyle = LabelCalloutStyle.Borderless
+                .SmartLabelStyle.CalloutStyle = LabelCalloutStyle.None
                 .MarkerColor = System.Drawing.ColorTranslator.FromWin32(CInt(ColorSettings.DisplayInfo.asMaterialLines))
                 .BorderWidth = 5
                 .Points.Clear()
@@ -289,6 +291,9 @@ Friend Module ChartStyles
         Dim Fourth As Double
         Dim Fifth As Double
         Dim Label As String
+        Dim AreaReject, AverageWidth, F, G, Q, Rate, SampleRate, T, Threshold, V As Double
+        Dim N As String
+        Dim AnalysisColumn, AreaColumn, CheckColumn, PeakColumn As Integer
     End Structure
 
     Public Structure LabelMetrics
@@ -300,6 +305,7 @@ Friend Module ChartStyles
         Dim Height As Double
         Dim Margin As Double
         Dim Spacing As Double
+        Dim PrimaryMinimum, PrimaryMaximum, SecondaryMinimum, SecondaryMaximum As Double
     End Structure
 
     Public Structure AxisMetrics
@@ -312,6 +318,9 @@ Friend Module ChartStyles
         Dim Gap As Double
         Dim Extent As Double
         Dim Title As String
+        Dim LowerValue, UpperValue, MarkerValue, DistanceValue, F, Q, T, Start, [End], O, R, G, N, Lower As Double
+        Dim Upper, V As Double
+        Dim L As String
     End Structure
 
 End Module

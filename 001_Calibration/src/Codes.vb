@@ -9,6 +9,9 @@ Public Module Codes
         NONE = 0
         SIMDIS_2000
         DRAGON_1
+        Preflight
+        Simdis
+        V811
     End Enum
 
     Public Enum ToggleOption

@@ -32,7 +32,7 @@ Partial Public NotInheritable Class CorrelationModelForm
                 File.Delete(FilePath)
             Catch ex As Exception
                 Dim ErrMsg As String = "Unable to save this file: " & FilePath
-                MessageBox.Show(ErrMsg, AppContext.AppContext.Settings.AppName, MessageBoxButtons.OK, MessageBoxIcon.Error)
+                MessageBox.Show(ErrMsg, AppContext.AppContext.AnalysisForm.ApplicationTitle, MessageBoxButtons.OK, MessageBoxIcon.Error)
                 ' If Open succeeded but Delete threw, the handle may still be open at this point.
                 If Not (aFS Is Nothing) Then aFS.Close()
                 Return
@@ -174,15 +174,15 @@ Partial Public NotInheritable Class CorrelationModelForm
         Dim sectionName As String
         Dim value As String
 
-        If Not File.Exists(AppContext.AppContext.Settings.TagFilePath) Then
+        If Not File.Exists(AppContext.AppContext.AnalysisForm.ReportFooter) Then
             ' A missing tag file is created empty so later reads find it. This call still returns
             ' Nothing.
-            Dim aFS As FileStream = File.Create(AppContext.AppContext.Settings.TagFilePath)
+            Dim aFS As FileStream = File.Create(AppContext.AppContext.AnalysisForm.ReportFooter)
             aFS.Close()
             result = Nothing
         Else
             Try
-                lines = File.ReadAllLines(AppContext.AppContext.Settings.TagFilePath)
+                lines = File.ReadAllLines(AppContext.AppContext.AnalysisForm.ReportFooter)
             Catch ex As Exception
                 result = Nothing
                 Return result
@@ -255,7 +255,7 @@ Partial Public NotInheritable Class CorrelationModelForm
     ''' </summary>
     Private Function LoadModelEntries() As List(Of CalibrationRecord)
 
-        Dim folder As String = AppContext.AppContext.Settings.ModelDirectory
+        Dim folder As String = AppContext.AppContext.AnalysisForm.ProcedureModifiedDate
         Dim firstExtension As String = ResourceStrings.GetString(64663)
         Dim secondExtension As String = ResourceStrings.GetString(64682)
 
@@ -517,8 +517,8 @@ Partial Public NotInheritable Class CorrelationModelForm
         ' Any mode other than "MODEL" or the default is treated as the default.
         If mode <> ResourceStrings.GetString(56882) And mode <> "MODEL" Then mode = ResourceStrings.GetString(56882)
 
-        Dim folder As String = AppContext.AppContext.Settings.ModelDirectory
-        Dim fileName As String = AppContext.AppContext.Settings.ModelFileName
+        Dim folder As String = AppContext.AppContext.AnalysisForm.ProcedureModifiedDate
+        Dim fileName As String = AppContext.AppContext.AnalysisForm.ThirdLabel
 
         If mode = "MODEL" Then fileName = fileName.Replace(ResourceStrings.GetString(64708), ResourceStrings.GetString(64717))
 

@@ -261,7 +261,7 @@ Partial Public NotInheritable Class CorrelationModelForm
 			' checks above.
 			Dim myResult As DialogResult =
 				MessageBox.Show(myCautionMessage,
-				                AppContext.AppContext.BQ.HT,
+				                AppContext.AppContext.AnalysisForm.ApplicationTitle,
 				                CType(ResourceData.ReadInt32(25744), MessageBoxButtons),
 				                CType(ResourceData.ReadInt32(25748), MessageBoxIcon))
 		End If
@@ -333,7 +333,7 @@ Partial Public NotInheritable Class CorrelationModelForm
 			' holds, which is nothing when the count is zero.
 			Dim myResult As DialogResult =
 				MessageBox.Show(ResourceStrings.GetString(59233),
-				                AppContext.AppContext.BQ.HT,
+				                AppContext.AppContext.AnalysisForm.ApplicationTitle,
 				                CType(ResourceData.ReadInt32(25780), MessageBoxButtons),
 				                CType(ResourceData.ReadInt32(25784), MessageBoxIcon))
 		End If
@@ -405,7 +405,7 @@ Partial Public NotInheritable Class CorrelationModelForm
 		If (If(IsNothing(myErrorMessage), 1, 0) = ResourceData.ReadInt32(25828)) Then
 			Dim myMsgBoxResult As DialogResult =
 				MessageBox.Show(myErrorMessage,
-				                AppContext.AppContext.BQ.HT,
+				                AppContext.AppContext.AnalysisForm.ApplicationTitle,
 				                CType(ResourceData.ReadInt32(25832), MessageBoxButtons),
 				                CType(ResourceData.ReadInt32(25836), MessageBoxIcon))
 			'
@@ -418,7 +418,7 @@ Partial Public NotInheritable Class CorrelationModelForm
 		' match shows the message and stops the save.
 		If (If(ValidateInputs(myErrorMessage), 1, 0) = ResourceData.ReadInt32(25840)) Then
 			MessageBox.Show(myErrorMessage,
-			                AppContext.AppContext.BQ.HT,
+			                AppContext.AppContext.AnalysisForm.ApplicationTitle,
 			                CType(ResourceData.ReadInt32(25844), MessageBoxButtons),
 			                CType(ResourceData.ReadInt32(25848), MessageBoxIcon))
 			'
@@ -462,7 +462,7 @@ Partial Public NotInheritable Class CorrelationModelForm
 		'
 		Dim myDialogResult As DialogResult = CType(ResourceData.ReadInt32(25868), DialogResult)
 		myDialogResult = MessageBox.Show(ResourceStrings.GetString(59312),
-		                                 AppContext.AppContext.BQ.HT,
+		                                 AppContext.AppContext.AnalysisForm.ApplicationTitle,
 		                                 CType(ResourceData.ReadInt32(25872), MessageBoxButtons),
 		                                 CType(ResourceData.ReadInt32(25876), MessageBoxIcon))
 
@@ -730,11 +730,11 @@ Partial Public NotInheritable Class CorrelationModelForm
 		' Does the .ini file exist?
 		' If not, warn user that this file is missing.
 		'
-		If (If(File.Exists(AppContext.AppContext.BQ.bs), 1, 0) = ResourceData.ReadInt32(25904)) Then
+		If (If(File.Exists(AppContext.AppContext.AnalysisForm.OperatorName), 1, 0) = ResourceData.ReadInt32(25904)) Then
 			' When the file is missing, the grid is left untouched, because the clear below has
 			' not run yet.
 			MessageBox.Show(ResourceStrings.GetString(59526),
-			                AppContext.AppContext.BQ.HT,
+			                AppContext.AppContext.AnalysisForm.ApplicationTitle,
 			                CType(ResourceData.ReadInt32(25908), MessageBoxButtons),
 			                CType(ResourceData.ReadInt32(25912), MessageBoxIcon))
 			Exit Sub
@@ -743,7 +743,7 @@ Partial Public NotInheritable Class CorrelationModelForm
 		'
 		' Read .ini file
 		'
-		Dim myIniFile As New IniFile(AppContext.AppContext.BQ.bs)
+		Dim myIniFile As New IniFile(AppContext.AppContext.AnalysisForm.OperatorName)
 		Dim myRowCounter As Integer = ResourceData.ReadInt32(25916)
 		Dim myCounter As Integer = ResourceData.ReadInt32(25920)
 
@@ -875,7 +875,7 @@ Partial Public NotInheritable Class CorrelationModelForm
 		' Changes made
 		'
 		If e Then
-			Me.btnD2887X4SaveChanges.BackColor = AppContext.AppContext.BQ.PV
+			Me.btnD2887X4SaveChanges.BackColor = AppContext.AppContext.AnalysisForm.SeriesColorBlank
 			HasPendingChanges = ResourceData.ReadInt32(26116) <> 0
 		End If
 
@@ -884,7 +884,7 @@ Partial Public NotInheritable Class CorrelationModelForm
 			'
 			' No changes
 			'
-			Me.btnD2887X4SaveChanges.BackColor = AppContext.AppContext.BQ.JV
+			Me.btnD2887X4SaveChanges.BackColor = AppContext.AppContext.AnalysisForm.ButtonBackColor
 			HasPendingChanges = ResourceData.ReadInt32(26124) <> 0
 		End If
 
@@ -898,17 +898,17 @@ Partial Public NotInheritable Class CorrelationModelForm
 		'
 		' Does ini file exist?
 		'
-		If (If(File.Exists(AppContext.AppContext.BQ.bs), 1, 0) = ResourceData.ReadInt32(26128)) Then
+		If (If(File.Exists(AppContext.AppContext.AnalysisForm.OperatorName), 1, 0) = ResourceData.ReadInt32(26128)) Then
 			Dim myResult As DialogResult =
 				MessageBox.Show(ResourceStrings.GetString(59752),
-				                AppContext.AppContext.BQ.HT,
+				                AppContext.AppContext.AnalysisForm.ApplicationTitle,
 				                CType(ResourceData.ReadInt32(26132), MessageBoxButtons),
 				                CType(ResourceData.ReadInt32(26136), MessageBoxIcon))
 			' When the file is missing, nothing is written and the timestamp is left unchanged.
 			Exit Sub
 		End If
 
-		Dim myIniFile As New IniFile(AppContext.AppContext.BQ.bs)
+		Dim myIniFile As New IniFile(AppContext.AppContext.AnalysisForm.OperatorName)
 		Dim myPersistent As Boolean = ResourceData.ReadInt32(26140) <> 0
 		Dim myExists As Boolean = ResourceData.ReadInt32(26144) <> 0
 		Dim myNewRowToWrite As Integer = ResourceData.ReadInt32(26148)

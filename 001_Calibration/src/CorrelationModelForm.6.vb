@@ -1,10 +1,8 @@
 Option Compare Text
 Imports System.IO
 Imports System.ComponentModel
-Imports DragonSimdisFileLib
 Imports System.Windows.Forms.DataVisualization.Charting
 Imports System.Reflection
-Imports DragonSimdisProcLib
 Imports DragonBaseLib
 Imports Microsoft.Reporting.WinForms
 
@@ -197,10 +195,10 @@ Partial Public NotInheritable Class CorrelationModelForm
         ' This function saves the Temp Cut points to the D2887.txt file
 
         ' Delete the File if it exists
-        If System.IO.File.Exists(AppContext.AppContext.Current.D2887File) Then
+        If System.IO.File.Exists(AppContext.AppContext.AnalysisForm.OperatorName) Then
             ' FileMode.CreateNew below throws an IOException when the file already exists, so the
             ' old file has to be deleted first.
-            System.IO.File.Delete(AppContext.AppContext.Current.D2887File)
+            System.IO.File.Delete(AppContext.AppContext.AnalysisForm.OperatorName)
         End If
 
         With gridD2887X4
@@ -212,7 +210,7 @@ Partial Public NotInheritable Class CorrelationModelForm
             Dim strTempBPT_USC As String = Nothing
 
             ' Create a file to write to.
-            Using sw As StreamWriter = New StreamWriter(System.IO.File.Open(AppContext.AppContext.Current.D2887File, FileMode.CreateNew))
+            Using sw As StreamWriter = New StreamWriter(System.IO.File.Open(AppContext.AppContext.AnalysisForm.OperatorName, FileMode.CreateNew))
                 ' Now write the data to the file
                 For iRow = 0 To .Rows.Count - 1
 
@@ -342,11 +340,11 @@ Partial Public NotInheritable Class CorrelationModelForm
 
         ' Look up the stored values that belong to the given cut point temperature
 
-        If System.IO.File.Exists(AppContext.AppContext.Current.D2887File) = BooleanValues.False Then
+        If System.IO.File.Exists(AppContext.AppContext.AnalysisForm.OperatorName) = BooleanValues.False Then
             ' Nothing means either no file or no usable section; callers can't tell which.
             Return Nothing
         Else
-            Dim iniReader As IniFile = New IniFile(AppContext.AppContext.Current.D2887File)
+            Dim iniReader As IniFile = New IniFile(AppContext.AppContext.AnalysisForm.OperatorName)
             Dim iSection As Integer = 0
             Dim iValueCount As Integer = 0
             ' Four elements, indexes 0 to 3, one per stored value.
@@ -531,7 +529,7 @@ Partial Public NotInheritable Class CorrelationModelForm
 
         If gridISO3924CutPointTemps.SelectedRows.Count = RowCountEMPTY Then
             ' No rows are selected. Notify the user.
-            Dim dr As DialogResult = MessageBox.Show(NoRowSelectedMsg, AppContext.AppContext.Current.AppTitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
+            Dim dr As DialogResult = MessageBox.Show(NoRowSelectedMsg, AppContext.AppContext.AnalysisForm.ApplicationTitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
         End If
         ' Delete selected rows
         Dim row As DataGridViewRow
@@ -577,7 +575,7 @@ Partial Public NotInheritable Class CorrelationModelForm
         ' ValidateRows leaves the message Nothing when the grid is empty, so an empty grid passes
         ' and an empty list is written.
         If IsNothing(strErrMsg) = BooleanValues.False Then
-            Dim dResult As DialogResult = MessageBox.Show(strErrMsg, AppContext.AppContext.Current.AppTitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
+            Dim dResult As DialogResult = MessageBox.Show(strErrMsg, AppContext.AppContext.AnalysisForm.ApplicationTitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
             Return
         End If
 
@@ -601,7 +599,7 @@ Partial Public NotInheritable Class CorrelationModelForm
             strErrMsg = SavedChangeMsg
         End If
 
-        MessageBox.Show(strErrMsg, AppContext.AppContext.Current.AppTitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
+        MessageBox.Show(strErrMsg, AppContext.AppContext.AnalysisForm.ApplicationTitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
 
     End Sub
 

@@ -271,7 +271,7 @@ Partial Public NotInheritable Class CorrelationModelForm
                 ' The temperature group stays disabled while VerifyTableValues returns a message.
                 If IsNothing(msg) = False Then
                     Dim dialog As DialogResult = _
-                        MessageBox.Show(msg, AppContext.MainForm.MessageCaption, _
+                        MessageBox.Show(msg, AppContext.AppContext.AnalysisForm.ApplicationTitle, _
                         MessageBoxButtons.OK, MessageBoxIcon.Stop)
                     grpTemperatureUnits.Enabled = False
                 Else
@@ -307,7 +307,7 @@ Partial Public NotInheritable Class CorrelationModelForm
         If gridCustomModel.SelectedRows.Count = 0 Then
             ' No rows selected just return
             Dim result5 As DialogResult = _
-                MessageBox.Show(My.Resources.CountSelectedRows, AppContext.MainForm.MessageCaption, _
+                MessageBox.Show(My.Resources.CountSelectedRows, AppContext.AppContext.AnalysisForm.ApplicationTitle, _
                                 MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             Exit Sub
         End If
@@ -413,7 +413,7 @@ Partial Public NotInheritable Class CorrelationModelForm
         If IsCustomModelSelected Then
             Dim result As DialogResult = _
                 MessageBox.Show("The current model has unsaved changes. Continue anyway?", _
-                                AppContext.MainForm.MessageCaption, _
+                                AppContext.AppContext.AnalysisForm.ApplicationTitle, _
                                 MessageBoxButtons.YesNo, MessageBoxIcon.Question)
             If result = DialogResult.No Then Exit Sub
         End If
@@ -437,13 +437,13 @@ Partial Public NotInheritable Class CorrelationModelForm
         msg = Nothing
         VerifyTableValues(msg)
         If IsNothing(msg) = False Then
-            MessageBox.Show(msg, AppContext.MainForm.MessageCaption, _
+            MessageBox.Show(msg, AppContext.AppContext.AnalysisForm.ApplicationTitle, _
                             MessageBoxButtons.OK, MessageBoxIcon.Stop)
         Else
             If AreRowsComplete() = False Then
                 Dim result As DialogResult = _
                     MessageBox.Show("Every row of the model table needs a value.", _
-                                    AppContext.MainForm.MessageCaption, _
+                                    AppContext.AppContext.AnalysisForm.ApplicationTitle, _
                                     MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             Else
                 ' Any earlier sample-name error is cleared first, so only the result of this
@@ -475,7 +475,7 @@ Partial Public NotInheritable Class CorrelationModelForm
                     ApplyModeControls(FormState.Viewing)
                 End If
                 _currentFilePath = modelPath
-                btnSaveModel.BackColor = AppContext.MainForm.SaveButtonColor
+                btnSaveModel.BackColor = AppContext.AppContext.AnalysisForm.ButtonBackColor
                 ' This flag is cleared on a successful save. ConfirmNewModel uses it to decide
                 ' whether to ask before clearing.
                 IsCustomModelSelected = False
@@ -507,7 +507,7 @@ Partial Public NotInheritable Class CorrelationModelForm
         If File.Exists(_currentFilePath) Then
             Dim result As DialogResult = _
                 MessageBox.Show("Delete the model " & Path.GetFileNameWithoutExtension(_currentFilePath) & "?", _
-                                AppContext.MainForm.MessageCaption, _
+                                AppContext.AppContext.AnalysisForm.ApplicationTitle, _
                                 MessageBoxButtons.YesNo, MessageBoxIcon.Question)
             If result = DialogResult.No Then Exit Sub
             File.Delete(_currentFilePath)
@@ -519,7 +519,7 @@ Partial Public NotInheritable Class CorrelationModelForm
 
     Private Sub PromptOpenModelFile(ByRef fileName As String, ByRef fileOk As Boolean)
         Dim result As DialogResult = DialogResult.None
-        Dim folder As String = AppContext.MainForm.ModelFolder
+        Dim folder As String = AppContext.AppContext.AnalysisForm.ProcedureModifiedDate
         fileName = ""
         OpenFileDialog1.Filter = "D86 Models (*.D86)|*.D86|D1160 Models (*.D1160)|*.D1160"
         OpenFileDialog1.FileName = ""
@@ -547,7 +547,7 @@ Partial Public NotInheritable Class CorrelationModelForm
 
     Private Sub PromptSaveModelFile(ByRef fileName As String, ByRef fileOk As Boolean)
         Dim result As DialogResult
-        Dim folder As String = AppContext.MainForm.ModelFolder
+        Dim folder As String = AppContext.AppContext.AnalysisForm.ProcedureModifiedDate
         fileName = ""
         SaveFileDialog1.Filter = "D86 Models (*.D86)|*.D86|D1160 Models (*.D1160)|*.D1160"
         SaveFileDialog1.FileName = ""

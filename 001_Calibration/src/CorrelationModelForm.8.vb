@@ -12,7 +12,7 @@ Partial Public NotInheritable Class CorrelationModelForm
     ''' after every value of every row was written. On any failed write the temporary file is
     ''' deleted, filePath is left as it was, and saved stays False.
     ''' </summary>
-    Private Sub SaveCustomModel(ByVal filePath As String, ByRef saved As Boolean)
+    Private Sub WriteModelFile(ByVal filePath As String, ByRef saved As Boolean)
         saved = False
         ' The temporary file name is filePath with a fixed suffix appended.
         Dim tempPath As String = (filePath & ResourceStrings.GetString(52456))
@@ -144,7 +144,7 @@ Partial Public NotInheritable Class CorrelationModelForm
     ''' <summary>
     ''' The four row-editing buttons are always switched together.
     ''' </summary>
-    Private Sub SetCustomRowButtonsEnabled(ByVal enabled As Boolean)
+    Private Sub SetEditState(ByVal enabled As Boolean)
 
         If enabled = True Then
             btnCustomAddRow.Enabled = True
@@ -164,13 +164,13 @@ Partial Public NotInheritable Class CorrelationModelForm
     ''' IsCustomModelSelected follows the changed flag. Only the unchanged state resets the
     ''' sample-name box to white and black. A change keeps whatever colours the box has.
     ''' </summary>
-    Private Sub SetModelChanged(ByVal changed As Boolean)
+    Private Sub ModelDirty(ByVal changed As Boolean)
         'Color control for save button and if needed, saved change textbox colors. 
         If changed Then
-            btnSaveModel.BackColor = AppContext.AppContext.Globals.ChangedColor
+            btnSaveModel.BackColor = AppContext.AppContext.AnalysisForm.SeriesColorBlank
             IsCustomModelSelected = True
         ElseIf changed = False Then
-            btnSaveModel.BackColor = AppContext.AppContext.Globals.UnchangedColor
+            btnSaveModel.BackColor = AppContext.AppContext.AnalysisForm.ButtonBackColor
             txtCustomModelSampleNames.BackColor = Color.White
             txtCustomModelSampleNames.ForeColor = Color.Black
             IsCustomModelSelected = False
@@ -179,19 +179,19 @@ Partial Public NotInheritable Class CorrelationModelForm
     ''' <summary>
     ''' IsCorrelationValid is set from the same flag as the button colour.
     ''' </summary>
-    Private Sub SetTempChanged(ByVal changed As Boolean)
+    Private Sub SetD2887FTAMFlag(ByVal changed As Boolean)
         'Change color of save button
         If changed Then
-            btnISO3924CutTempSaveChanges.BackColor = AppContext.AppContext.Globals.ChangedColor
+            btnISO3924CutTempSaveChanges.BackColor = AppContext.AppContext.AnalysisForm.SeriesColorBlank
             IsCorrelationValid = True
         Else
-            btnISO3924CutTempSaveChanges.BackColor = AppContext.AppContext.Globals.UnchangedColor
+            btnISO3924CutTempSaveChanges.BackColor = AppContext.AppContext.AnalysisForm.ButtonBackColor
             IsCorrelationValid = False
         End If
     End Sub
 
     'Marks each row of the custom model grid as valid or invalid.
-    Private Sub CheckCustomModelRows(ByRef message As String)
+    Private Sub VerifyTableValues(ByRef message As String)
         Dim errorCount As Integer = 0
 
         ' The last grid row is left out here as well, so it is never coloured.
@@ -214,7 +214,7 @@ Partial Public NotInheritable Class CorrelationModelForm
     End Sub
 
     'Deals will the paste in the grid.  Checks and also handles errors.
-    Private Sub PasteIntoGrid(ByVal wholeMultipleLines As Boolean, ByRef pasted As Boolean)
+    Private Sub InsertGridRow(ByVal wholeMultipleLines As Boolean, ByRef pasted As Boolean)
         pasted = False
         'bool: wholeMultipleLines
         ' True = Assumes the data is copied as a whole set of lines and columns
@@ -474,11 +474,11 @@ Partial Public NotInheritable Class CorrelationModelForm
     ''' the protocol file doesn't exist, an empty one is created and no check is made, and the error
     ''' marker is left as it was.
     ''' </summary>
-    Private Sub CheckSampleNames()
+    Private Sub ValidateSampleNames()
         'Check if available xml file for protocol exists
-        If System.IO.File.Exists(AppContext.AppContext.Globals.ProtocolFilePath) = False Then
+        If System.IO.File.Exists(AppContext.AppContext.AnalysisForm.ReportFooter) = False Then
             Dim tmpFile As System.IO.FileStream
-            tmpFile = System.IO.File.Create(AppContext.AppContext.Globals.ProtocolFilePath)
+            tmpFile = System.IO.File.Create(AppContext.AppContext.AnalysisForm.ReportFooter)
             tmpFile.Close()
             'xml file does not exist
             Exit Sub
@@ -505,25 +505,25 @@ Partial Public NotInheritable Class CorrelationModelForm
             noMatchSamples = cm1
             For Each cm2 In cm
 
-                If IsNothing(cm2.SampleNames) Then Continue For
+                If IsNothing(cm2.Tags) Then Continue For
 
-                If cm2.SampleNames.Count = 0 Then Continue For
+                If cm2.Tags.Count = 0 Then Continue For
 
                 ' Stored names are comma-separated and are not trimmed, so a space after a comma
                 ' becomes part of the name. Matching ignores case only.
-                Dim cms() As String = cm2.SampleNames.Split(",")
+                Dim cms() As String = cm2.Tags.Split(",")
 
                 For Each cm3 As String In cms
                     If cm1.ToUpper = cm3.ToUpper Then
                         ' A match in the model file currently being edited is not a conflict.
-                        If filename.ToUpper <> cm2.FileName.ToUpper Then
+                        If filename.ToUpper <> cm2.Name.ToUpper Then
                             ' fs makes the sample name appear only before its first conflict.
                             ' Further conflicts for the same name list just the model and file.
                             If fs = False Then
-                                no_match = no_match & cm2.ModelName & ResourceStrings.GetString(62633) & cm2.FileName & ResourceStrings.GetString(62650)
+                                no_match = no_match & cm2.ModelClass & ResourceStrings.GetString(62633) & cm2.Name & ResourceStrings.GetString(62650)
                             Else
-                                no_match = no_match & ResourceStrings.GetString(62655) & noMatchSamples & ResourceStrings.GetString(62674) & cm2.ModelName &
-                                    ResourceStrings.GetString(62633) & cm2.FileName & ResourceStrings.GetString(62650)
+                                no_match = no_match & ResourceStrings.GetString(62655) & noMatchSamples & ResourceStrings.GetString(62674) & cm2.ModelClass &
+                                    ResourceStrings.GetString(62633) & cm2.Name & ResourceStrings.GetString(62650)
                                 fs = False
                             End If
                         End If
@@ -536,7 +536,7 @@ Partial Public NotInheritable Class CorrelationModelForm
         If no_match.Length > 0 Then
             Dim msg As String = ResourceStrings.GetString(62757) & no_match & ResourceStrings.GetString(62650)
             msg = msg & ResourceStrings.GetString(62899)
-            Dim result As DialogResult = System.Windows.Forms.MessageBox.Show(msg, AppContext.AppContext.Globals.AppTitle, MessageBoxButtons.YesNo, MessageBoxIcon.Warning)
+            Dim result As DialogResult = System.Windows.Forms.MessageBox.Show(msg, AppContext.AppContext.AnalysisForm.ApplicationTitle, MessageBoxButtons.YesNo, MessageBoxIcon.Warning)
             ' Answering No sets can_bypass, which puts the error marker on the sample-name box.
             ' Yes leaves the box unmarked.
             If result = System.Windows.Forms.DialogResult.No Then

@@ -21,15 +21,15 @@ Partial Public NotInheritable Class CorrelationModelForm
         'verify that the file exists.  then open it and update the section that has the 
         'group name.
 
-        If File.Exists(AppContext.AppContext.BQ.FV) = False Then
+        If File.Exists(AppContext.AppContext.AnalysisForm.ReportFooter) = False Then
             ' An empty file is created so that ReadAllLines below has something to read.
-            Dim fs As FileStream = File.Create(AppContext.AppContext.BQ.FV)
+            Dim fs As FileStream = File.Create(AppContext.AppContext.AnalysisForm.ReportFooter)
             fs.Close()
         End If
 
         Dim geoFile() As String
         Try
-            geoFile = File.ReadAllLines(AppContext.AppContext.BQ.FV)
+            geoFile = File.ReadAllLines(AppContext.AppContext.AnalysisForm.ReportFooter)
         Catch ex As Exception
             ' If the file cannot be read, it is left untouched and no error is shown.
             Exit Sub
@@ -80,7 +80,7 @@ Partial Public NotInheritable Class CorrelationModelForm
                 End If
                 'write out new file.
 
-                File.WriteAllLines(AppContext.AppContext.BQ.FV, geoFile)
+                File.WriteAllLines(AppContext.AppContext.AnalysisForm.ReportFooter, geoFile)
 
             Case FormState.DELETE
                 'update the file.
@@ -119,7 +119,7 @@ Partial Public NotInheritable Class CorrelationModelForm
                 Next
                 'write out new file.
                 If fillIndex > 0 Then
-                    File.WriteAllLines(AppContext.AppContext.BQ.FV, tempGeoFile)
+                    File.WriteAllLines(AppContext.AppContext.AnalysisForm.ReportFooter, tempGeoFile)
                 End If
         End Select
 
@@ -236,7 +236,7 @@ Partial Public NotInheritable Class CorrelationModelForm
 
         ' The labels were cleared above, so they stay empty when the fit fails.
         If errorOccured = True Then
-            MessageBox.Show("Can't create boresight.  Add two or more poitions.", AppContext.AppContext.BQ.HT, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            MessageBox.Show("Can't create boresight.  Add two or more poitions.", AppContext.AppContext.AnalysisForm.ApplicationTitle, MessageBoxButtons.OK, MessageBoxIcon.Error)
             Exit Sub
         End If
 
@@ -309,7 +309,7 @@ Partial Public NotInheritable Class CorrelationModelForm
 
 
         If errorOccured = True Then
-            Dim b As DialogResult = MessageBox.Show("Can't create boresight.  Add two or more positions.", AppContext.AppContext.BQ.HT, _
+            Dim b As DialogResult = MessageBox.Show("Can't create boresight.  Add two or more positions.", AppContext.AppContext.AnalysisForm.ApplicationTitle, _
                         MessageBoxButtons.OK, MessageBoxIcon.Error)
             Exit Sub
         End If
@@ -365,7 +365,7 @@ Partial Public NotInheritable Class CorrelationModelForm
         Dim errorOccurred As Boolean = False
         Call ComputeLinearFit(m, b, errorOccurred)
         If errorOccurred = True Then
-            Dim r2 As DialogResult = MessageBox.Show("Can't create boresight.  Add two or more positions.", AppContext.AppContext.BQ.HT, _
+            Dim r2 As DialogResult = MessageBox.Show("Can't create boresight.  Add two or more positions.", AppContext.AppContext.AnalysisForm.ApplicationTitle, _
                         MessageBoxButtons.OK, MessageBoxIcon.Error)
             Exit Sub
         End If
@@ -409,12 +409,12 @@ Partial Public NotInheritable Class CorrelationModelForm
 
         Dim lm As String = Nothing
         ' Save is allowed only when CheckModel returns no message.
-        Call CheckModel(lm)
+        Call VerifyTableValues(lm)
         Call ActivateUseFlag(True)
         Call ActivateReplaceFlag(True)
 
         If IsNothing(lm) = False Then
-            Dim bl As DialogResult = MessageBox.Show(lm, AppContext.AppContext.BQ.HT, MessageBoxButtons.OK, MessageBoxIcon.Information)
+            Dim bl As DialogResult = MessageBox.Show(lm, AppContext.AppContext.AnalysisForm.ApplicationTitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
             btnSaveModel.Enabled = False
         Else
             btnSaveModel.Enabled = True
@@ -540,7 +540,7 @@ Partial Public NotInheritable Class CorrelationModelForm
                 File.Delete(filePath)
             Catch ex As Exception
                 Dim msg As String = ResourceStrings.GetString(64083) & filePath
-                MessageBox.Show(msg, AppContext.AppContext.BQ.HT, MessageBoxButtons.OK, MessageBoxIcon.Error)
+                MessageBox.Show(msg, AppContext.AppContext.AnalysisForm.ApplicationTitle, MessageBoxButtons.OK, MessageBoxIcon.Error)
                 If fs IsNot Nothing Then fs.Close()
                 Exit Sub
             End Try
@@ -553,10 +553,10 @@ Partial Public NotInheritable Class CorrelationModelForm
             writer.WriteLine("")
             For Each record As CalibrationRecord In records
                 writer.WriteLine("")
-                writer.WriteLine(ResourceStrings.GetString(64265) & record.F)
-                writer.WriteLine(ResourceStrings.GetString(64280) & record.V)
-                writer.WriteLine(ResourceStrings.GetString(64299) & record.T)
-                writer.WriteLine(ResourceStrings.GetString(64344) & record.G)
+                writer.WriteLine(ResourceStrings.GetString(64265) & record.Name)
+                writer.WriteLine(ResourceStrings.GetString(64280) & record.ModelClass)
+                writer.WriteLine(ResourceStrings.GetString(64299) & record.EnabledText)
+                writer.WriteLine(ResourceStrings.GetString(64344) & record.Tags)
                 writer.WriteLine("")
                 Dim report As StringBuilder = FormatReport(record)
                 writer.Write(report.ToString())

@@ -24,7 +24,7 @@ Partial Public Module CurveCalculations
 
         ' With BQ.Q not set, only two actions do anything: one clears and then re-initialises
         ' state, the other only clears it. Every other action returns with message still Nothing.
-        If IsNothing(AppContext.AppContext.BQ.Q) Then
+        If IsNothing(AppContext.AppContext.AnalysisForm.Host) Then
             ' These Case values are matched against the raw action number. The main Select below
             ' subtracts a stored offset first, so the same action appears under different numbers
             ' in the two places.
@@ -47,7 +47,7 @@ Partial Public Module CurveCalculations
                 ' Boolean results throughout are turned into 1 or 0 and compared with a stored
                 ' value. Which outcome takes the branch depends on that stored value, not on the
                 ' call alone.
-                If If(AppContext.AppContext.BQ.LLQ(), 1, 0) = ResourceData.ReadInt32(63864) Then
+                If If(AppContext.AppContext.AnalysisForm.HasSampleFile(), 1, 0) = ResourceData.ReadInt32(63864) Then
                     InitializeState()
                     ClearState()
                     ResetDisplayOptions()
@@ -96,21 +96,21 @@ Partial Public Module CurveCalculations
                     ' The sample weight stored on BQ.F is used first. It is only looked up from
                     ' the file when it fails the stored threshold. Not (x <= t) is also true when
                     ' x is NaN, so an unset NaN weight is looked up too.
-                    Limits.Window = AppContext.AppContext.BQ.F.SampleWeight
+                    Limits.Window = AppContext.AppContext.AnalysisForm.ProcedureFile.SampleWeight
 
                     If If(Not (Limits.Window <= ResourceData.ReadDouble(63912)), 1, 0) = ResourceData.ReadInt32(63920) Then
                         ' ComputeQValue writes straight into message and hasError, so its error
                         ' text is what the caller sees when the branch exits.
-                        Limits.Window = ComputeQValue(AppContext.AppContext.BQ.F.FileName, message, hasError)
+                        Limits.Window = ComputeQValue(AppContext.AppContext.AnalysisForm.ProcedureFile.FileName, message, hasError)
                         If If(hasError, 1, 0) = ResourceData.ReadInt32(63924) Then Exit Sub
                     End If
 
                     ' Limits.Window is already overwritten at this point. An exit on the solvent
                     ' lookup leaves Limits half updated.
-                    Limits.Shift = AppContext.AppContext.BQ.F.SolventWeight
+                    Limits.Shift = AppContext.AppContext.AnalysisForm.ProcedureFile.SolventWeight
 
                     If If(Not (Limits.Shift <= ResourceData.ReadDouble(63928)), 1, 0) = ResourceData.ReadInt32(63936) Then
-                        Limits.Shift = ComputeFValue(AppContext.AppContext.BQ.F.FileName, message, hasError)
+                        Limits.Shift = ComputeFValue(AppContext.AppContext.AnalysisForm.ProcedureFile.FileName, message, hasError)
                         If If(hasError, 1, 0) = ResourceData.ReadInt32(63940) Then Exit Sub
                     End If
 
@@ -174,7 +174,7 @@ Partial Public Module CurveCalculations
                 ' VB And and Or evaluate every operand, so both IsNothing tests always run. The
                 ' parentheses make the O/L test a single condition joined to the source check.
                 If Operators.CompareString(AppSettings.ActiveOptions.SourceName, ResourceStrings.GetString(5550), ResourceData.ReadInt32(64024) <> 0) = ResourceData.ReadInt32(64028) And
-                    (If(IsNothing(AppContext.AppContext.BQ.O), 1, 0) = ResourceData.ReadInt32(64032) Or If(IsNothing(AppContext.AppContext.BQ.L), 1, 0) = ResourceData.ReadInt32(64036)) Then
+                    (If(IsNothing(AppContext.AppContext.AnalysisForm.OutputFile), 1, 0) = ResourceData.ReadInt32(64032) Or If(IsNothing(AppContext.AppContext.AnalysisForm.LogFile), 1, 0) = ResourceData.ReadInt32(64036)) Then
 
                     If If(CheckRange(message), 1, 0) = ResourceData.ReadInt32(64040) Then Exit Sub
                     If If(CheckBounds(message), 1, 0) = ResourceData.ReadInt32(64044) Then Exit Sub
@@ -194,17 +194,17 @@ Partial Public Module CurveCalculations
                     ' Case 5 runs the same weight lookup as case 3. Range and bounds are checked
                     ' before the thresholds are solved, and count and match after. Moving these
                     ' steps changes which message wins when several checks fail.
-                    Limits.Window = AppContext.AppContext.BQ.F.SampleWeight
+                    Limits.Window = AppContext.AppContext.AnalysisForm.ProcedureFile.SampleWeight
 
                     If If(Not (Limits.Window <= ResourceData.ReadDouble(64064)), 1, 0) = ResourceData.ReadInt32(64072) Then
-                        Limits.Window = ComputeQValue(AppContext.AppContext.BQ.F.FileName, message, hasError)
+                        Limits.Window = ComputeQValue(AppContext.AppContext.AnalysisForm.ProcedureFile.FileName, message, hasError)
                         If If(hasError, 1, 0) = ResourceData.ReadInt32(64076) Then Exit Sub
                     End If
 
-                    Limits.Shift = AppContext.AppContext.BQ.F.SolventWeight
+                    Limits.Shift = AppContext.AppContext.AnalysisForm.ProcedureFile.SolventWeight
 
                     If If(Not (Limits.Shift <= ResourceData.ReadDouble(64080)), 1, 0) = ResourceData.ReadInt32(64088) Then
-                        Limits.Shift = ComputeFValue(AppContext.AppContext.BQ.F.FileName, message, hasError)
+                        Limits.Shift = ComputeFValue(AppContext.AppContext.AnalysisForm.ProcedureFile.FileName, message, hasError)
                         If If(hasError, 1, 0) = ResourceData.ReadInt32(64092) Then Exit Sub
                     End If
 
@@ -262,17 +262,17 @@ Partial Public Module CurveCalculations
                     ResetFlags()
                     ClearState()
 
-                    Limits.Window = AppContext.AppContext.BQ.F.SampleWeight
+                    Limits.Window = AppContext.AppContext.AnalysisForm.ProcedureFile.SampleWeight
 
                     If If(Not (Limits.Window <= ResourceData.ReadDouble(64184)), 1, 0) = ResourceData.ReadInt32(64192) Then
-                        Limits.Window = ComputeQValue(AppContext.AppContext.BQ.F.FileName, message, hasError)
+                        Limits.Window = ComputeQValue(AppContext.AppContext.AnalysisForm.ProcedureFile.FileName, message, hasError)
                         If If(hasError, 1, 0) = ResourceData.ReadInt32(64196) Then Exit Sub
                     End If
 
-                    Limits.Shift = AppContext.AppContext.BQ.F.SolventWeight
+                    Limits.Shift = AppContext.AppContext.AnalysisForm.ProcedureFile.SolventWeight
 
                     If If(Not (Limits.Shift <= ResourceData.ReadDouble(64200)), 1, 0) = ResourceData.ReadInt32(64208) Then
-                        Limits.Shift = ComputeFValue(AppContext.AppContext.BQ.F.FileName, message, hasError)
+                        Limits.Shift = ComputeFValue(AppContext.AppContext.AnalysisForm.ProcedureFile.FileName, message, hasError)
                         If If(hasError, 1, 0) = ResourceData.ReadInt32(64212) Then Exit Sub
                     End If
 
@@ -314,17 +314,17 @@ Partial Public Module CurveCalculations
                     ResetFlags()
                     ClearState()
 
-                    Limits.Window = AppContext.AppContext.BQ.F.SampleWeight
+                    Limits.Window = AppContext.AppContext.AnalysisForm.ProcedureFile.SampleWeight
 
                     If If(Not (Limits.Window <= ResourceData.ReadDouble(64272)), 1, 0) = ResourceData.ReadInt32(64280) Then
-                        Limits.Window = ComputeQValue(AppContext.AppContext.BQ.F.FileName, message, hasError)
+                        Limits.Window = ComputeQValue(AppContext.AppContext.AnalysisForm.ProcedureFile.FileName, message, hasError)
                         If If(hasError, 1, 0) = ResourceData.ReadInt32(64284) Then Exit Sub
                     End If
 
-                    Limits.Shift = AppContext.AppContext.BQ.F.SolventWeight
+                    Limits.Shift = AppContext.AppContext.AnalysisForm.ProcedureFile.SolventWeight
 
                     If If(Not (Limits.Shift <= ResourceData.ReadDouble(64288)), 1, 0) = ResourceData.ReadInt32(64296) Then
-                        Limits.Shift = ComputeFValue(AppContext.AppContext.BQ.F.FileName, message, hasError)
+                        Limits.Shift = ComputeFValue(AppContext.AppContext.AnalysisForm.ProcedureFile.FileName, message, hasError)
                         If If(hasError, 1, 0) = ResourceData.ReadInt32(64300) Then Exit Sub
                     End If
 
@@ -363,17 +363,17 @@ Partial Public Module CurveCalculations
                     ResetFlags()
                     ClearState()
 
-                    Limits.Window = AppContext.AppContext.BQ.F.SampleWeight
+                    Limits.Window = AppContext.AppContext.AnalysisForm.ProcedureFile.SampleWeight
 
                     If If(Not (Limits.Window <= ResourceData.ReadDouble(64360)), 1, 0) = ResourceData.ReadInt32(64368) Then
-                        Limits.Window = ComputeQValue(AppContext.AppContext.BQ.F.FileName, message, hasError)
+                        Limits.Window = ComputeQValue(AppContext.AppContext.AnalysisForm.ProcedureFile.FileName, message, hasError)
                         If If(hasError, 1, 0) = ResourceData.ReadInt32(64372) Then Exit Sub
                     End If
 
-                    Limits.Shift = AppContext.AppContext.BQ.F.SolventWeight
+                    Limits.Shift = AppContext.AppContext.AnalysisForm.ProcedureFile.SolventWeight
 
                     If If(Not (Limits.Shift <= ResourceData.ReadDouble(64376)), 1, 0) = ResourceData.ReadInt32(64384) Then
-                        Limits.Shift = ComputeFValue(AppContext.AppContext.BQ.F.FileName, message, hasError)
+                        Limits.Shift = ComputeFValue(AppContext.AppContext.AnalysisForm.ProcedureFile.FileName, message, hasError)
                         If If(hasError, 1, 0) = ResourceData.ReadInt32(64388) Then Exit Sub
                     End If
 
@@ -422,17 +422,17 @@ Partial Public Module CurveCalculations
                     ResetFlags()
                     ClearState()
 
-                    Limits.Window = AppContext.AppContext.BQ.F.SampleWeight
+                    Limits.Window = AppContext.AppContext.AnalysisForm.ProcedureFile.SampleWeight
 
                     If If(Not (Limits.Window <= ResourceData.ReadDouble(64456)), 1, 0) = ResourceData.ReadInt32(64464) Then
-                        Limits.Window = ComputeQValue(AppContext.AppContext.BQ.F.FileName, message, hasError)
+                        Limits.Window = ComputeQValue(AppContext.AppContext.AnalysisForm.ProcedureFile.FileName, message, hasError)
                         If If(hasError, 1, 0) = ResourceData.ReadInt32(64468) Then Exit Sub
                     End If
 
-                    Limits.Shift = AppContext.AppContext.BQ.F.SolventWeight
+                    Limits.Shift = AppContext.AppContext.AnalysisForm.ProcedureFile.SolventWeight
 
                     If If(Not (Limits.Shift <= ResourceData.ReadDouble(64472)), 1, 0) = ResourceData.ReadInt32(64480) Then
-                        Limits.Shift = ComputeFValue(AppContext.AppContext.BQ.F.FileName, message, hasError)
+                        Limits.Shift = ComputeFValue(AppContext.AppContext.AnalysisForm.ProcedureFile.FileName, message, hasError)
                         If If(hasError, 1, 0) = ResourceData.ReadInt32(64484) Then Exit Sub
                     End If
 
@@ -476,17 +476,17 @@ Partial Public Module CurveCalculations
                     ResetFlags()
                     ClearState()
 
-                    Limits.Window = AppContext.AppContext.BQ.F.SampleWeight
+                    Limits.Window = AppContext.AppContext.AnalysisForm.ProcedureFile.SampleWeight
 
                     If If(Not (Limits.Window <= ResourceData.ReadDouble(64504)), 1, 0) = ResourceData.ReadInt32(64512) Then
-                        Limits.Window = ComputeQValue(AppContext.AppContext.BQ.F.FileName, message, hasError)
+                        Limits.Window = ComputeQValue(AppContext.AppContext.AnalysisForm.ProcedureFile.FileName, message, hasError)
                         If If(hasError, 1, 0) = ResourceData.ReadInt32(64516) Then Exit Sub
                     End If
 
-                    Limits.Shift = AppContext.AppContext.BQ.F.SolventWeight
+                    Limits.Shift = AppContext.AppContext.AnalysisForm.ProcedureFile.SolventWeight
 
                     If If(Not (Limits.Shift <= ResourceData.ReadDouble(64520)), 1, 0) = ResourceData.ReadInt32(64528) Then
-                        Limits.Shift = ComputeFValue(AppContext.AppContext.BQ.F.FileName, message, hasError)
+                        Limits.Shift = ComputeFValue(AppContext.AppContext.AnalysisForm.ProcedureFile.FileName, message, hasError)
                         If If(hasError, 1, 0) = ResourceData.ReadInt32(64532) Then Exit Sub
                     End If
 
@@ -527,19 +527,19 @@ Partial Public Module CurveCalculations
                 Dim sampleMissing As Boolean = ResourceData.ReadInt32(64552) <> 0
                 Dim solventMissing As Boolean = ResourceData.ReadInt32(64556) <> 0
 
-                Limits.Window = AppContext.AppContext.BQ.F.SampleWeight
+                Limits.Window = AppContext.AppContext.AnalysisForm.ProcedureFile.SampleWeight
 
                 If If(Not (Limits.Window <= ResourceData.ReadDouble(64560)), 1, 0) = ResourceData.ReadInt32(64568) Then
-                    Limits.Window = ComputeQValue(AppContext.AppContext.BQ.F.FileName, message, hasError)
+                    Limits.Window = ComputeQValue(AppContext.AppContext.AnalysisForm.ProcedureFile.FileName, message, hasError)
                     ' hasError is overwritten by the solvent lookup below. These flags keep each
                     ' lookup's own result.
                     sampleMissing = hasError
                 End If
 
-                Limits.Shift = AppContext.AppContext.BQ.F.SolventWeight
+                Limits.Shift = AppContext.AppContext.AnalysisForm.ProcedureFile.SolventWeight
 
                 If If(Not (Limits.Shift <= ResourceData.ReadDouble(64572)), 1, 0) = ResourceData.ReadInt32(64580) Then
-                    Limits.Shift = ComputeFValue(AppContext.AppContext.BQ.F.FileName, message, hasError)
+                    Limits.Shift = ComputeFValue(AppContext.AppContext.AnalysisForm.ProcedureFile.FileName, message, hasError)
                     solventMissing = hasError
                 End If
 
@@ -562,10 +562,10 @@ Partial Public Module CurveCalculations
                         ' Accepted weights are stored on BQ.F and written to the result log. A
                         ' later step on the same file can then take them from BQ.F without asking
                         ' again.
-                        AppContext.AppContext.BQ.F.SampleWeight = Limits.Window
-                        AppContext.AppContext.BQ.F.SolventWeight = Limits.Shift
+                        AppContext.AppContext.AnalysisForm.ProcedureFile.SampleWeight = Limits.Window
+                        AppContext.AppContext.AnalysisForm.ProcedureFile.SolventWeight = Limits.Shift
 
-                        ResultFileIO.WriteResultLog(AppContext.AppContext.BQ.F.FileName, Limits.Window, Limits.Shift)
+                        ResultFileIO.WriteResultLog(AppContext.AppContext.AnalysisForm.ProcedureFile.FileName, Limits.Window, Limits.Shift)
 
                         hasError = ResourceData.ReadInt32(64600) <> 0
 
@@ -594,17 +594,17 @@ Partial Public Module CurveCalculations
                 Dim sampleWeightMissing As Boolean = ResourceData.ReadInt32(64624) <> 0
                 Dim solventWeightMissing As Boolean = ResourceData.ReadInt32(64628) <> 0
 
-                Limits.Window = AppContext.AppContext.BQ.F.SampleWeight
+                Limits.Window = AppContext.AppContext.AnalysisForm.ProcedureFile.SampleWeight
 
                 If If(Not (Limits.Window <= ResourceData.ReadDouble(64632)), 1, 0) = ResourceData.ReadInt32(64640) Then
-                    Limits.Window = ComputeQValue(AppContext.AppContext.BQ.F.FileName, message, hasError)
+                    Limits.Window = ComputeQValue(AppContext.AppContext.AnalysisForm.ProcedureFile.FileName, message, hasError)
                     sampleWeightMissing = hasError
                 End If
 
-                Limits.Shift = AppContext.AppContext.BQ.F.SolventWeight
+                Limits.Shift = AppContext.AppContext.AnalysisForm.ProcedureFile.SolventWeight
 
                 If If(Not (Limits.Shift <= ResourceData.ReadDouble(64644)), 1, 0) = ResourceData.ReadInt32(64652) Then
-                    Limits.Shift = ComputeFValue(AppContext.AppContext.BQ.F.FileName, message, hasError)
+                    Limits.Shift = ComputeFValue(AppContext.AppContext.AnalysisForm.ProcedureFile.FileName, message, hasError)
                     solventWeightMissing = hasError
                 End If
 
@@ -620,10 +620,10 @@ Partial Public Module CurveCalculations
 
                     If rangeAccepted Then
 
-                        AppContext.AppContext.BQ.F.SampleWeight = Limits.Window
-                        AppContext.AppContext.BQ.F.SolventWeight = Limits.Shift
+                        AppContext.AppContext.AnalysisForm.ProcedureFile.SampleWeight = Limits.Window
+                        AppContext.AppContext.AnalysisForm.ProcedureFile.SolventWeight = Limits.Shift
 
-                        ResultFileIO.WriteResultLog(AppContext.AppContext.BQ.F.FileName, Limits.Window, Limits.Shift)
+                        ResultFileIO.WriteResultLog(AppContext.AppContext.AnalysisForm.ProcedureFile.FileName, Limits.Window, Limits.Shift)
 
                         hasError = ResourceData.ReadInt32(64672) <> 0
 
@@ -711,7 +711,7 @@ Partial Public Module CurveCalculations
                 ResetSeries()
 
                 ' The Update flag depends only on whether BQ.L is set.
-                If IsNothing(AppContext.AppContext.BQ.L) Then
+                If IsNothing(AppContext.AppContext.AnalysisForm.LogFile) Then
                     Update(ResourceData.ReadInt32(64780) <> 0)
                 Else
                     Update(ResourceData.ReadInt32(64784) <> 0)
@@ -723,11 +723,11 @@ Partial Public Module CurveCalculations
                 ' Each edge search runs only under one combination of BQ.L and the lock box. The
                 ' two lines cover the BQ.L-set and BQ.L-unset cases with separate stored
                 ' comparands.
-                If IsNothing(AppContext.AppContext.BQ.L) And If(AppContext.AppContext.BQ.chkESTDLockSOM.Checked, 1, 0) = ResourceData.ReadInt32(64796) Then FindLeftEdge(ResourceData.ReadInt32(64800) <> 0)
-                If If(IsNothing(AppContext.AppContext.BQ.L), 1, 0) = ResourceData.ReadInt32(64804) And If(AppContext.AppContext.BQ.chkESTDLockSOM.Checked, 1, 0) = ResourceData.ReadInt32(64808) Then FindLeftEdge(ResourceData.ReadInt32(64812) <> 0)
+                If IsNothing(AppContext.AppContext.AnalysisForm.LogFile) And If(AppContext.AppContext.AnalysisForm.chkESTDLockSOM.Checked, 1, 0) = ResourceData.ReadInt32(64796) Then FindLeftEdge(ResourceData.ReadInt32(64800) <> 0)
+                If If(IsNothing(AppContext.AppContext.AnalysisForm.LogFile), 1, 0) = ResourceData.ReadInt32(64804) And If(AppContext.AppContext.AnalysisForm.chkESTDLockSOM.Checked, 1, 0) = ResourceData.ReadInt32(64808) Then FindLeftEdge(ResourceData.ReadInt32(64812) <> 0)
 
-                If IsNothing(AppContext.AppContext.BQ.L) And If(AppContext.AppContext.BQ.chkESTDLockEOM.Checked, 1, 0) = ResourceData.ReadInt32(64816) Then FindRightEdge(ResourceData.ReadInt32(64820) <> 0)
-                If If(IsNothing(AppContext.AppContext.BQ.L), 1, 0) = ResourceData.ReadInt32(64824) And If(AppContext.AppContext.BQ.chkESTDLockEOM.Checked, 1, 0) = ResourceData.ReadInt32(64828) Then FindRightEdge(ResourceData.ReadInt32(64832) <> 0)
+                If IsNothing(AppContext.AppContext.AnalysisForm.LogFile) And If(AppContext.AppContext.AnalysisForm.chkESTDLockEOM.Checked, 1, 0) = ResourceData.ReadInt32(64816) Then FindRightEdge(ResourceData.ReadInt32(64820) <> 0)
+                If If(IsNothing(AppContext.AppContext.AnalysisForm.LogFile), 1, 0) = ResourceData.ReadInt32(64824) And If(AppContext.AppContext.AnalysisForm.chkESTDLockEOM.Checked, 1, 0) = ResourceData.ReadInt32(64828) Then FindRightEdge(ResourceData.ReadInt32(64832) <> 0)
 
                 ' Keeps LinearTerm at a stored distance past Intercept when the two edges come out
                 ' in the wrong order, before the area between them is integrated.
@@ -765,13 +765,13 @@ Partial Public Module CurveCalculations
 
                 ' A checked lock box takes the edge from ReportTarget. An unchecked one searches
                 ' the curve.
-                If AppContext.AppContext.BQ.chkESTDLockSOM.Checked Then
+                If AppContext.AppContext.AnalysisForm.chkESTDLockSOM.Checked Then
                     Coefficients.Intercept = AppSettings.ReportTarget.L
                 Else
                     FindLeftEdge(ResourceData.ReadInt32(64928) <> 0)
                 End If
 
-                If AppContext.AppContext.BQ.chkESTDLockEOM.Checked Then
+                If AppContext.AppContext.AnalysisForm.chkESTDLockEOM.Checked Then
                     Coefficients.LinearTerm = AppSettings.ReportTarget.F
                 Else
                     FindRightEdge(ResourceData.ReadInt32(64932) <> 0)
@@ -789,10 +789,10 @@ Partial Public Module CurveCalculations
                 ' BQ.L.FileName is read without a Nothing test, so BQ.L must be set for this
                 ' action. readFailed is reused for both reads, and each flag is taken right after
                 ' its own read.
-                Coefficients.Scale = ResultFileIO.ReadFirstValueFromFile(AppContext.AppContext.BQ.L.FileName, readFailed)
+                Coefficients.Scale = ResultFileIO.ReadFirstValueFromFile(AppContext.AppContext.AnalysisForm.LogFile.FileName, readFailed)
                 If readFailed Then firstMissing = ResourceData.ReadInt32(64964) <> 0
 
-                Coefficients.Bias = ResultFileIO.ReadSecondValueFromFile(AppContext.AppContext.BQ.L.FileName, readFailed)
+                Coefficients.Bias = ResultFileIO.ReadSecondValueFromFile(AppContext.AppContext.AnalysisForm.LogFile.FileName, readFailed)
                 If readFailed Then secondMissing = ResourceData.ReadInt32(64968) <> 0
 
                 ' Values count as missing only when both reads failed. One failed read keeps that
@@ -877,8 +877,8 @@ Partial Public Module CurveCalculations
                 End If
 
                 ' Neither call stops the step. hasError is set below whatever ZV returns.
-                If AppSettings.ZV(Coefficients.Intercept) Then AppContext.AppContext.BQ.WK(ResourceStrings.GetString(118048), CType(ResourceData.ReadInt32(65100), MessageBoxButtons), CType(ResourceData.ReadInt32(65104), MessageBoxIcon))
-                If AppSettings.ZV(Coefficients.LinearTerm) Then AppContext.AppContext.BQ.WK(ResourceStrings.GetString(118131), CType(ResourceData.ReadInt32(65108), MessageBoxButtons), CType(ResourceData.ReadInt32(65112), MessageBoxIcon))
+                If AppSettings.ZV(Coefficients.Intercept) Then AppContext.AppContext.AnalysisForm.ShowMessage(ResourceStrings.GetString(118048), CType(ResourceData.ReadInt32(65100), MessageBoxButtons), CType(ResourceData.ReadInt32(65104), MessageBoxIcon))
+                If AppSettings.ZV(Coefficients.LinearTerm) Then AppContext.AppContext.AnalysisForm.ShowMessage(ResourceStrings.GetString(118131), CType(ResourceData.ReadInt32(65108), MessageBoxButtons), CType(ResourceData.ReadInt32(65112), MessageBoxIcon))
 
                 hasError = ResourceData.ReadInt32(65116) <> 0
 

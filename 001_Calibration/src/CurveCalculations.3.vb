@@ -23,25 +23,25 @@ Partial Public Module CurveCalculations
         InitializeState()
         ' With no reference at all, Series keeps the defaults from InitializeState and Primary and
         ' Secondary stay Nothing.
-        If IsNothing(AppContext.AppContext.Signals.UpperReference) And IsNothing(AppContext.AppContext.Signals.LowerReference) Then
+        If IsNothing(AppContext.AppContext.AnalysisForm.ReferenceFile) And IsNothing(AppContext.AppContext.AnalysisForm.TargetFile) Then
             Return
         End If
         ' VB applies = before And, so this reads as e And (IsNothing(...) = flag). And also
         ' evaluates both sides, so IsNothing runs even when e is False.
-        If (e And IsNothing(AppContext.AppContext.Signals.UpperReference) = CBool(ResourceData.ReadInt32(65460))) Then
-            Series.Threshold = Math.Round(AppContext.AppContext.Signals.UpperReference.SampleRate, ResourceData.ReadInt32(65464))
-            Series.Length = AppContext.AppContext.Signals.UpperReference.PointCount - ResourceData.ReadInt32(65468)
-            Dim t = CType(AppContext.AppContext.Signals.UpperReference.RawTimes, IEnumerable(Of [Double]))
-            Dim y = CType(AppContext.AppContext.Signals.UpperReference.RawPoints, IEnumerable(Of [Double]))
+        If (e And IsNothing(AppContext.AppContext.AnalysisForm.ReferenceFile) = CBool(ResourceData.ReadInt32(65460))) Then
+            Series.Threshold = Math.Round(AppContext.AppContext.AnalysisForm.ReferenceFile.SampleRate, ResourceData.ReadInt32(65464))
+            Series.Length = AppContext.AppContext.AnalysisForm.ReferenceFile.PointCount - ResourceData.ReadInt32(65468)
+            Dim t = CType(AppContext.AppContext.AnalysisForm.ReferenceFile.RawTimes, IEnumerable(Of [Double]))
+            Dim y = CType(AppContext.AppContext.AnalysisForm.ReferenceFile.RawPoints, IEnumerable(Of [Double]))
             Series.Primary = TakeFirst(t, Series.Length)
             Series.Secondary = TakeFirst(y, Series.Length)
         End If
 
-        If (e = CBool(ResourceData.ReadInt32(65472)) And IsNothing(AppContext.AppContext.Signals.LowerReference) = CBool(ResourceData.ReadInt32(65476))) Then
-            Series.Threshold = Math.Round(AppContext.AppContext.Signals.LowerReference.SampleRate, ResourceData.ReadInt32(65480))
-            Series.Length = AppContext.AppContext.Signals.LowerReference.PointCount - ResourceData.ReadInt32(65484)
-            Dim t = CType(AppContext.AppContext.Signals.LowerReference.RawTimes, IEnumerable(Of [Double]))
-            Dim y = CType(AppContext.AppContext.Signals.LowerReference.RawPoints, IEnumerable(Of [Double]))
+        If (e = CBool(ResourceData.ReadInt32(65472)) And IsNothing(AppContext.AppContext.AnalysisForm.TargetFile) = CBool(ResourceData.ReadInt32(65476))) Then
+            Series.Threshold = Math.Round(AppContext.AppContext.AnalysisForm.TargetFile.SampleRate, ResourceData.ReadInt32(65480))
+            Series.Length = AppContext.AppContext.AnalysisForm.TargetFile.PointCount - ResourceData.ReadInt32(65484)
+            Dim t = CType(AppContext.AppContext.AnalysisForm.TargetFile.RawTimes, IEnumerable(Of [Double]))
+            Dim y = CType(AppContext.AppContext.AnalysisForm.TargetFile.RawPoints, IEnumerable(Of [Double]))
             Series.Primary = TakeFirst(t, Series.Length)
             Series.Secondary = TakeFirst(y, Series.Length)
         End If
@@ -70,45 +70,45 @@ Partial Public Module CurveCalculations
         Dim r As [Double]
         Select Case AppSettings.ActiveOptions.SourceName
             Case ResourceStrings.GetString(5550)
-                If (IsNothing(AppContext.AppContext.Signals.UpperReference) And IsNothing(AppContext.AppContext.Signals.LowerReference)) Then
+                If (IsNothing(AppContext.AppContext.AnalysisForm.ReferenceFile) And IsNothing(AppContext.AppContext.AnalysisForm.TargetFile)) Then
                     r = ResourceData.ReadDouble(65516)
                     Return r
                 End If
                 Dim v As [Double] = ResourceData.ReadDouble(65524)
                 Dim x As New List(Of [Double])
                 Dim b As Integer = ResourceData.ReadInt32(65532)
-                If (e And IsNothing(AppContext.AppContext.Signals.UpperReference) = CBool(ResourceData.ReadInt32(65536))) Then
+                If (e And IsNothing(AppContext.AppContext.AnalysisForm.ReferenceFile) = CBool(ResourceData.ReadInt32(65536))) Then
                     b = ResourceData.ReadInt32(65540)
                     ' Do ... Loop While runs the body once before testing, so x is never empty
                     ' when averaged.
                     Do
-                        x.Add(AppContext.AppContext.Signals.UpperReference.RawPoints(b))
+                        x.Add(AppContext.AppContext.AnalysisForm.ReferenceFile.RawPoints(b))
                         b += ResourceData.ReadInt32(65552)
                     Loop While b <= ResourceData.ReadInt32(65556)
                     r = x.Average()
                     Return r
                 End If
-                If (e = CBool(ResourceData.ReadInt32(65560)) And IsNothing(AppContext.AppContext.Signals.LowerReference) = CBool(ResourceData.ReadInt32(65564))) Then
+                If (e = CBool(ResourceData.ReadInt32(65560)) And IsNothing(AppContext.AppContext.AnalysisForm.TargetFile) = CBool(ResourceData.ReadInt32(65564))) Then
                     b = ResourceData.ReadInt32(65568)
                     Do
-                        x.Add(AppContext.AppContext.Signals.LowerReference.RawPoints(b))
+                        x.Add(AppContext.AppContext.AnalysisForm.TargetFile.RawPoints(b))
                         b += ResourceData.ReadInt32(65580)
                     Loop While b <= ResourceData.ReadInt32(65584)
                     r = x.Average()
                     Return r
                 End If
             Case ResourceStrings.GetString(6194), ResourceStrings.GetString(5539)
-                If (IsNothing(AppContext.AppContext.Signals.UpperReference) And IsNothing(AppContext.AppContext.Signals.LowerReference)) Then
+                If (IsNothing(AppContext.AppContext.AnalysisForm.ReferenceFile) And IsNothing(AppContext.AppContext.AnalysisForm.TargetFile)) Then
                     r = ResourceData.ReadDouble(65588)
                     Return r
                 End If
                 Dim v As [Double] = ResourceData.ReadDouble(65596)
                 Dim x As New List(Of [Double])
                 Dim b As Integer = ResourceData.ReadInt32(65604)
-                If (e And IsNothing(AppContext.AppContext.Signals.UpperReference) = CBool(ResourceData.ReadInt32(65608))) Then
+                If (e And IsNothing(AppContext.AppContext.AnalysisForm.ReferenceFile) = CBool(ResourceData.ReadInt32(65608))) Then
                     b = ResourceData.ReadInt32(65612)
                     Do
-                        x.Add(AppContext.AppContext.Signals.UpperReference.RawPoints(b))
+                        x.Add(AppContext.AppContext.AnalysisForm.ReferenceFile.RawPoints(b))
                         b += ResourceData.ReadInt32(65624)
                     Loop While b <= ResourceData.ReadInt32(65628)
                     ' Points outside the mean plus or minus one standard deviation are dropped
@@ -120,18 +120,18 @@ Partial Public Module CurveCalculations
                     Dim xF = New List(Of [Double])()
                     b = ResourceData.ReadInt32(65632)
                     Do
-                        If (AppContext.AppContext.Signals.UpperReference.RawPoints(b) >= (avg - idv) And AppContext.AppContext.Signals.UpperReference.RawPoints(b) <= (avg + idv)) Then
-                            xF.Add(AppContext.AppContext.Signals.UpperReference.RawPoints(b))
+                        If (AppContext.AppContext.AnalysisForm.ReferenceFile.RawPoints(b) >= (avg - idv) And AppContext.AppContext.AnalysisForm.ReferenceFile.RawPoints(b) <= (avg + idv)) Then
+                            xF.Add(AppContext.AppContext.AnalysisForm.ReferenceFile.RawPoints(b))
                         End If
                         b += ResourceData.ReadInt32(65668)
                     Loop While b <= ResourceData.ReadInt32(65672)
                     r = xF.Average()
                     Return r
                 End If
-                If (e = CBool(ResourceData.ReadInt32(65676)) And IsNothing(AppContext.AppContext.Signals.LowerReference) = CBool(ResourceData.ReadInt32(65680))) Then
+                If (e = CBool(ResourceData.ReadInt32(65676)) And IsNothing(AppContext.AppContext.AnalysisForm.TargetFile) = CBool(ResourceData.ReadInt32(65680))) Then
                     b = ResourceData.ReadInt32(65684)
                     Do
-                        x.Add(AppContext.AppContext.Signals.LowerReference.RawPoints(b))
+                        x.Add(AppContext.AppContext.AnalysisForm.TargetFile.RawPoints(b))
                         b += ResourceData.ReadInt32(65696)
                     Loop While b <= ResourceData.ReadInt32(65700)
                     Dim avg As [Double] = x.Average()
@@ -139,8 +139,8 @@ Partial Public Module CurveCalculations
                     Dim xF = New List(Of [Double])()
                     b = ResourceData.ReadInt32(65704)
                     Do
-                        If (AppContext.AppContext.Signals.LowerReference.RawPoints(b) >= (avg - idv) And AppContext.AppContext.Signals.LowerReference.RawPoints(b) <= (avg + idv)) Then
-                            xF.Add(AppContext.AppContext.Signals.LowerReference.RawPoints(b))
+                        If (AppContext.AppContext.AnalysisForm.TargetFile.RawPoints(b) >= (avg - idv) And AppContext.AppContext.AnalysisForm.TargetFile.RawPoints(b) <= (avg + idv)) Then
+                            xF.Add(AppContext.AppContext.AnalysisForm.TargetFile.RawPoints(b))
                         End If
                         b += ResourceData.ReadInt32(65740)
                     Loop While b <= ResourceData.ReadInt32(65744)
@@ -148,7 +148,7 @@ Partial Public Module CurveCalculations
                     Return r
                 End If
             Case Else
-                If (IsNothing(AppContext.AppContext.Signals.UpperReference) And IsNothing(AppContext.AppContext.Signals.LowerReference)) Then
+                If (IsNothing(AppContext.AppContext.AnalysisForm.ReferenceFile) And IsNothing(AppContext.AppContext.AnalysisForm.TargetFile)) Then
                     r = ResourceData.ReadDouble(65748)
                     Return r
                 End If
@@ -156,45 +156,45 @@ Partial Public Module CurveCalculations
                 Dim sTime As [Double] = ResourceData.ReadDouble(65760)
                 Dim x As New List(Of [Double])
                 Dim b As Integer = ResourceData.ReadInt32(65768)
-                If (e And IsNothing(AppContext.AppContext.Signals.UpperReference) = CBool(ResourceData.ReadInt32(65772))) Then
+                If (e And IsNothing(AppContext.AppContext.AnalysisForm.ReferenceFile) = CBool(ResourceData.ReadInt32(65772))) Then
                     ' The window's last index follows the sample rate, so the window spans a fixed
                     ' stretch of time rather than a fixed count. For ... To includes its end
                     ' value, so RawPoints needs at least sRate + 1 entries. CInt rounds to the
                     ' nearest integer, with halves going to the even one.
-                    If (AppContext.AppContext.Signals.UpperReference.SampleRate > ResourceData.ReadDouble(65776)) Then
-                        sRate = CInt(AppContext.AppContext.Signals.UpperReference.SampleRate)
+                    If (AppContext.AppContext.AnalysisForm.ReferenceFile.SampleRate > ResourceData.ReadDouble(65776)) Then
+                        sRate = CInt(AppContext.AppContext.AnalysisForm.ReferenceFile.SampleRate)
                     Else
                         sRate = ResourceData.ReadInt32(65784)
                     End If
                     For b = ResourceData.ReadInt32(65788) To sRate Step ResourceData.ReadInt32(65800)
-                        x.Add(AppContext.AppContext.Signals.UpperReference.RawPoints(b))
+                        x.Add(AppContext.AppContext.AnalysisForm.ReferenceFile.RawPoints(b))
                     Next
                     Dim avg As [Double] = x.Average()
                     Dim idv As [Double] = StandardDeviation(x)
                     Dim xF = New List(Of [Double])()
                     For b = ResourceData.ReadInt32(65804) To sRate Step ResourceData.ReadInt32(65840)
-                        If (AppContext.AppContext.Signals.UpperReference.RawPoints(b) >= (avg - idv) And AppContext.AppContext.Signals.UpperReference.RawPoints(b) <= (avg + idv)) Then
-                            xF.Add(AppContext.AppContext.Signals.UpperReference.RawPoints(b))
+                        If (AppContext.AppContext.AnalysisForm.ReferenceFile.RawPoints(b) >= (avg - idv) And AppContext.AppContext.AnalysisForm.ReferenceFile.RawPoints(b) <= (avg + idv)) Then
+                            xF.Add(AppContext.AppContext.AnalysisForm.ReferenceFile.RawPoints(b))
                         End If
                     Next
                     r = xF.Average()
                     Return r
                 End If
-                If (e = CBool(ResourceData.ReadInt32(65844)) And IsNothing(AppContext.AppContext.Signals.LowerReference) = CBool(ResourceData.ReadInt32(65848))) Then
-                    If (AppContext.AppContext.Signals.LowerReference.SampleRate > ResourceData.ReadDouble(65852)) Then
-                        sRate = CInt(AppContext.AppContext.Signals.LowerReference.SampleRate)
+                If (e = CBool(ResourceData.ReadInt32(65844)) And IsNothing(AppContext.AppContext.AnalysisForm.TargetFile) = CBool(ResourceData.ReadInt32(65848))) Then
+                    If (AppContext.AppContext.AnalysisForm.TargetFile.SampleRate > ResourceData.ReadDouble(65852)) Then
+                        sRate = CInt(AppContext.AppContext.AnalysisForm.TargetFile.SampleRate)
                     Else
                         sRate = ResourceData.ReadInt32(65860)
                     End If
                     For b = ResourceData.ReadInt32(65864) To sRate Step ResourceData.ReadInt32(65876)
-                        x.Add(AppContext.AppContext.Signals.LowerReference.RawPoints(b))
+                        x.Add(AppContext.AppContext.AnalysisForm.TargetFile.RawPoints(b))
                     Next
                     Dim avg As [Double] = x.Average()
                     Dim idv As [Double] = StandardDeviation(x)
                     Dim xF = New List(Of [Double])()
                     For b = ResourceData.ReadInt32(65880) To sRate Step ResourceData.ReadInt32(65916)
-                        If (AppContext.AppContext.Signals.LowerReference.RawPoints(b) >= (avg - idv) And AppContext.AppContext.Signals.LowerReference.RawPoints(b) <= (avg + idv)) Then
-                            xF.Add(AppContext.AppContext.Signals.LowerReference.RawPoints(b))
+                        If (AppContext.AppContext.AnalysisForm.TargetFile.RawPoints(b) >= (avg - idv) And AppContext.AppContext.AnalysisForm.TargetFile.RawPoints(b) <= (avg + idv)) Then
+                            xF.Add(AppContext.AppContext.AnalysisForm.TargetFile.RawPoints(b))
                         End If
                     Next
                     r = xF.Average()
@@ -211,24 +211,24 @@ Partial Public Module CurveCalculations
     ''' </summary>
     Public Function ComputeMean(ByVal e As [Boolean]) As [Double]
         Dim r As [Double]
-        If (IsNothing(AppContext.AppContext.Signals.UpperAuxiliary) And IsNothing(AppContext.AppContext.Signals.LowerAuxiliary)) Then
+        If (IsNothing(AppContext.AppContext.AnalysisForm.OutputFile) And IsNothing(AppContext.AppContext.AnalysisForm.LogFile)) Then
             r = ResourceData.ReadDouble(65920)
             Return r
         End If
         Dim x As New List(Of [Double])
-        If (e And IsNothing(AppContext.AppContext.Signals.UpperAuxiliary) = CBool(ResourceData.ReadInt32(65928))) Then
+        If (e And IsNothing(AppContext.AppContext.AnalysisForm.OutputFile) = CBool(ResourceData.ReadInt32(65928))) Then
             Dim b As Integer = ResourceData.ReadInt32(65932)
             Do
-                x.Add(AppContext.AppContext.Signals.UpperAuxiliary.RawPoints(b))
+                x.Add(AppContext.AppContext.AnalysisForm.OutputFile.RawPoints(b))
                 b += ResourceData.ReadInt32(65944)
             Loop While b <= ResourceData.ReadInt32(65948)
             r = x.Average()
             Return r
         End If
-        If (e = CBool(ResourceData.ReadInt32(65952)) And IsNothing(AppContext.AppContext.Signals.LowerAuxiliary) = CBool(ResourceData.ReadInt32(65956))) Then
+        If (e = CBool(ResourceData.ReadInt32(65952)) And IsNothing(AppContext.AppContext.AnalysisForm.LogFile) = CBool(ResourceData.ReadInt32(65956))) Then
             Dim b As Integer = ResourceData.ReadInt32(65960)
             Do
-                x.Add(AppContext.AppContext.Signals.LowerAuxiliary.RawPoints(b))
+                x.Add(AppContext.AppContext.AnalysisForm.LogFile.RawPoints(b))
                 b += ResourceData.ReadInt32(65972)
             Loop While b <= ResourceData.ReadInt32(65976)
             r = x.Average()
@@ -283,14 +283,14 @@ Partial Public Module CurveCalculations
     ''' </summary>
     Public Sub ProcessPrimary()
         ResetValues()
-        If IsNothing(AppContext.AppContext.Signals.Measured) Then
+        If IsNothing(AppContext.AppContext.AnalysisForm.ProcedureFile) Then
             Return
         End If
         ' ComputeSlopes2 divides by Tolerance, so it must be set before slopes are computed.
-        Series.Tolerance = Math.Round(AppContext.AppContext.Signals.Measured.SampleRate, ResourceData.ReadInt32(66068))
-        Dim t = CType(AppContext.AppContext.Signals.Measured.RawTimes, IEnumerable(Of [Double]))
-        Dim v = CType(AppContext.AppContext.Signals.Measured.RawPoints, IEnumerable(Of [Double]))
-        Series.Index = AppContext.AppContext.Signals.Measured.PointCount - ResourceData.ReadInt32(66072)
+        Series.Tolerance = Math.Round(AppContext.AppContext.AnalysisForm.ProcedureFile.SampleRate, ResourceData.ReadInt32(66068))
+        Dim t = CType(AppContext.AppContext.AnalysisForm.ProcedureFile.RawTimes, IEnumerable(Of [Double]))
+        Dim v = CType(AppContext.AppContext.AnalysisForm.ProcedureFile.RawPoints, IEnumerable(Of [Double]))
+        Series.Index = AppContext.AppContext.AnalysisForm.ProcedureFile.PointCount - ResourceData.ReadInt32(66072)
         Series.Baselines = TakeFirst(t, Series.Index)
         Series.Margins = TakeFirst(v, Series.Index)
         t = Nothing
@@ -329,13 +329,13 @@ Partial Public Module CurveCalculations
     ''' </summary>
     Public Sub ProcessSecondary()
         ResetValues()
-        If IsNothing(AppContext.AppContext.Signals.Measured) Then
+        If IsNothing(AppContext.AppContext.AnalysisForm.ProcedureFile) Then
             Return
         End If
-        Series.Tolerance = Math.Round(AppContext.AppContext.Signals.Measured.SampleRate, ResourceData.ReadInt32(66096))
-        Dim t = CType(AppContext.AppContext.Signals.Measured.RawTimes, IEnumerable(Of [Double]))
-        Dim v = CType(AppContext.AppContext.Signals.Measured.RawPoints, IEnumerable(Of [Double]))
-        Series.Index = AppContext.AppContext.Signals.Measured.PointCount - ResourceData.ReadInt32(66100)
+        Series.Tolerance = Math.Round(AppContext.AppContext.AnalysisForm.ProcedureFile.SampleRate, ResourceData.ReadInt32(66096))
+        Dim t = CType(AppContext.AppContext.AnalysisForm.ProcedureFile.RawTimes, IEnumerable(Of [Double]))
+        Dim v = CType(AppContext.AppContext.AnalysisForm.ProcedureFile.RawPoints, IEnumerable(Of [Double]))
+        Series.Index = AppContext.AppContext.AnalysisForm.ProcedureFile.PointCount - ResourceData.ReadInt32(66100)
         Series.Baselines = TakeFirst(t, Series.Index)
         Series.Margins = TakeFirst(v, Series.Index)
         t = Nothing

@@ -1,4 +1,3 @@
-Imports DragonSimdisProcLib
 
 Partial Public Module CurveCalculations
 #Region "Multiple Level Data Structures (DS)"
@@ -20,7 +19,7 @@ Partial Public Module CurveCalculations
         ' Largest usable time: PointCount / (SampleRate * 0.5). For example, 60000 points at
         ' rate 100 gives 60000 / 50 = 1200. Every candidate boundary is checked against this
         ' value.
-        Dim maxTime As Double = AppContext.AppContext.MainForm.Data.PointCount / (AppContext.AppContext.MainForm.Data.SampleRate * .5)
+        Dim maxTime As Double = AppContext.AppContext.AnalysisForm.ProcedureFile.PointCount / (AppContext.AppContext.AnalysisForm.ProcedureFile.SampleRate * .5)
         Limits.Lower = 0.0#
         If AppSettings.UseIbpTime() Then
             Limits.Lower = AppSettings.ActiveOptions.IbpValue
@@ -28,7 +27,7 @@ Partial Public Module CurveCalculations
             ' the later sources. Limits.Lower keeps the rejected value unless a later source
             ' replaces it.
             If Limits.Lower > maxTime Then
-                AppContext.AppContext.MainForm.ShowMessage("Invalid Test Time Expected Operating Pressure! The nozzle total impulse is not calculated!", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                AppContext.AppContext.AnalysisForm.ShowMessage("Invalid Test Time Expected Operating Pressure! The nozzle total impulse is not calculated!", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Else
                 found = True
             End If
@@ -39,7 +38,7 @@ Partial Public Module CurveCalculations
             Dim ibpTemperature As Double = Math.Round(AppSettings.ActiveOptions.IbpValue, 3)
             Limits.Lower = InterpolateTime(ibpTemperature, AppSettings.ActiveOptions.TemperatureFlag)
             If Limits.Lower > maxTime Then
-                AppContext.AppContext.MainForm.ShowMessage("Invalid (Test Time Expected Operating Pressure & Epsilon) Combination! Check this nozzle geometry. The nozzle total impulse is not calculated!", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                AppContext.AppContext.AnalysisForm.ShowMessage("Invalid (Test Time Expected Operating Pressure & Epsilon) Combination! Check this nozzle geometry. The nozzle total impulse is not calculated!", MessageBoxButtons.OK, MessageBoxIcon.Warning)
             Else
                 found = True
             End If
@@ -65,8 +64,8 @@ Partial Public Module CurveCalculations
             Dim ibpWindow As Double = 1.0#
             ' TryParse writes 0 on failure, so a blank or unreadable box gives 0 for that
             ' value, not the initial 1.0 for the window.
-            Double.TryParse(AppContext.AppContext.MainForm.txtAnalysisBaselineExpectedIBP.Text, expectedIbp)
-            Dim windowParsed As Boolean = Double.TryParse(AppContext.AppContext.MainForm.txtAnalysisBaselineIBPWindow.Text, ibpWindow)
+            Double.TryParse(AppContext.AppContext.AnalysisForm.txtAnalysisBaselineExpectedIBP.Text, expectedIbp)
+            Dim windowParsed As Boolean = Double.TryParse(AppContext.AppContext.AnalysisForm.txtAnalysisBaselineIBPWindow.Text, ibpWindow)
             Dim windowStart As Double = 0.0#
             Dim windowEnd As Double = 0.0#
             ' The window spans the expected IBP to the expected IBP plus the window width.
@@ -76,7 +75,7 @@ Partial Public Module CurveCalculations
             ' If the window end reaches maxTime, a message is shown, the window scan is
             ' skipped, and the lower-limit scan below runs instead.
             If (windowEnd < maxTime) = False Then
-                AppContext.AppContext.MainForm.ShowMessage("Invalid (Expected IBP  & Window) Combination!", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                AppContext.AppContext.AnalysisForm.ShowMessage("Invalid (Expected IBP  & Window) Combination!", MessageBoxButtons.OK, MessageBoxIcon.Error)
             End If
             If windowEnd < maxTime Then
                 Dim endIndex As Integer = 0
@@ -116,7 +115,7 @@ Partial Public Module CurveCalculations
             lowerLimit = AppSettings.ActiveOptions.LowerLimit
             If lowerLimit > maxTime Then
                 lowerLimit = 200.0#
-                AppContext.AppContext.MainForm.ShowMessage("Invalid Operating Pressure Window Lower Limit! The default value 200 (psia) is set!", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                AppContext.AppContext.AnalysisForm.ShowMessage("Invalid Operating Pressure Window Lower Limit! The default value 200 (psia) is set!", MessageBoxButtons.OK, MessageBoxIcon.Warning)
             End If
         End If
         Dim lowerTemperature As Double = 0.98
@@ -127,7 +126,7 @@ Partial Public Module CurveCalculations
             lowerLimit = InterpolateTime(lowerTemperature, AppSettings.ActiveOptions.TemperatureFlag)
             If lowerLimit > maxTime Then
                 lowerLimit = 200.0#
-                AppContext.AppContext.MainForm.ShowMessage("Invalid (Operating Pressure Window Lower Limit & Epsilon) Combination! The default value 200 (psia) is set instead!", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                AppContext.AppContext.AnalysisForm.ShowMessage("Invalid (Operating Pressure Window Lower Limit & Epsilon) Combination! The default value 200 (psia) is set instead!", MessageBoxButtons.OK, MessageBoxIcon.Warning)
             End If
         End If
         ' Scanning starts at the first point whose Amount is at or past lowerLimit.
@@ -179,7 +178,7 @@ Partial Public Module CurveCalculations
             Return
         End If
         Limits.Upper = .5
-        Dim maxTime As Double = AppContext.AppContext.MainForm.Data.PointCount / (AppContext.AppContext.MainForm.Data.SampleRate * .5)
+        Dim maxTime As Double = AppContext.AppContext.AnalysisForm.ProcedureFile.PointCount / (AppContext.AppContext.AnalysisForm.ProcedureFile.SampleRate * .5)
         ' Limits.Upper defaults to maxTime. The assignment just above is always overwritten.
         Limits.Upper = maxTime
         If AppSettings.UseFbpTime() Then
@@ -221,8 +220,8 @@ Partial Public Module CurveCalculations
         If AppSettings.UseFbpWindow() Then
             Dim expectedFbp As Double = 0.0#
             Dim fbpWindow As Double = 1.0#
-            Double.TryParse(AppContext.AppContext.MainForm.txtAnalysisBaselineExpectedFBP.Text, expectedFbp)
-            Double.TryParse(AppContext.AppContext.MainForm.txtAnalysisBaselineFBPWindow.Text, fbpWindow)
+            Double.TryParse(AppContext.AppContext.AnalysisForm.txtAnalysisBaselineExpectedFBP.Text, expectedFbp)
+            Double.TryParse(AppContext.AppContext.AnalysisForm.txtAnalysisBaselineFBPWindow.Text, fbpWindow)
             Dim windowStart As Double = 0.0#
             Dim windowEnd As Double = 0.0#
             ' This window runs from the expected FBP minus the window width up to the expected
@@ -230,7 +229,7 @@ Partial Public Module CurveCalculations
             windowStart = InterpolateTime(expectedFbp - fbpWindow, AppSettings.ActiveOptions.TemperatureFlag)
             windowEnd = InterpolateTime(expectedFbp, AppSettings.ActiveOptions.TemperatureFlag)
             If (windowEnd < maxTime) = False Then
-                AppContext.AppContext.MainForm.ShowMessage("Invalid (Expected IBP  & Window) Combination!", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                AppContext.AppContext.AnalysisForm.ShowMessage("Invalid (Expected IBP  & Window) Combination!", MessageBoxButtons.OK, MessageBoxIcon.Error)
             End If
             If windowEnd < maxTime Then
                 Dim endIndex As Integer = 0
@@ -268,7 +267,7 @@ Partial Public Module CurveCalculations
             upperLimit = AppSettings.ActiveOptions.UpperLimit
             If upperLimit > maxTime Then
                 upperLimit = maxTime
-                AppContext.AppContext.MainForm.ShowMessage("Invalid Operating Pressure Window Uppder Limit! The default value is set!", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                AppContext.AppContext.AnalysisForm.ShowMessage("Invalid Operating Pressure Window Uppder Limit! The default value is set!", MessageBoxButtons.OK, MessageBoxIcon.Warning)
             End If
         End If
         Dim upperTemperature As Double = 2000.0#
@@ -277,7 +276,7 @@ Partial Public Module CurveCalculations
             upperLimit = InterpolateTime(upperTemperature, AppSettings.ActiveOptions.TemperatureFlag)
             If upperLimit > maxTime Then
                 upperLimit = maxTime
-                AppContext.AppContext.MainForm.ShowMessage("Invalid (Operating Pressure Window Uppder Limit  & Epsilon) Combination! The default value is set instead!", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                AppContext.AppContext.AnalysisForm.ShowMessage("Invalid (Operating Pressure Window Uppder Limit  & Epsilon) Combination! The default value is set instead!", MessageBoxButtons.OK, MessageBoxIcon.Warning)
             End If
         End If
         ' Finds the last point with a positive Amount that is not beyond upperLimit. Points
@@ -412,13 +411,13 @@ Partial Public Module CurveCalculations
         ' is below BalanceLimit. With the box unchecked, or with no external standard, Enabled
         ' is always True.
         If (AppSettings.ReportTarget.UseExternalStandard = True) Then
-            If (AppContext.AppContext.MainForm.chkESTDForceTo100IfMatBalGreaterThan.Checked And Limits.Span < AppSettings.ReportTarget.BalanceLimit) Then
+            If (AppContext.AppContext.AnalysisForm.chkESTDForceTo100IfMatBalGreaterThan.Checked And Limits.Span < AppSettings.ReportTarget.BalanceLimit) Then
                 Limits.Enabled = True
             End If
-            If ((AppContext.AppContext.MainForm.chkESTDForceTo100IfMatBalGreaterThan.Checked) And Limits.Span >= AppSettings.ReportTarget.BalanceLimit) Then
+            If ((AppContext.AppContext.AnalysisForm.chkESTDForceTo100IfMatBalGreaterThan.Checked) And Limits.Span >= AppSettings.ReportTarget.BalanceLimit) Then
                 Limits.Enabled = False
             End If
-            If AppContext.AppContext.MainForm.chkESTDForceTo100IfMatBalGreaterThan.Checked = False Then
+            If AppContext.AppContext.AnalysisForm.chkESTDForceTo100IfMatBalGreaterThan.Checked = False Then
                 Limits.Enabled = True
             End If
         End If

@@ -1,20 +1,19 @@
 Imports DragonBaseLib
-Imports DragonSimdisProcLib
 Imports SDFileLib
 
 Partial Public Module CurveCalculations
 
     Private Function FindFirstPeakStart(ByRef found As Boolean) As Double
         found = 0
-        If IsNothing(AppContext.AppContext.BQ.F) Then
+        If IsNothing(AppContext.AppContext.AnalysisForm.ProcedureFile) Then
             Return 0
-        ElseIf AppContext.AppContext.BQ.F.PeakCount = 0 Then
+        ElseIf AppContext.AppContext.AnalysisForm.ProcedureFile.PeakCount = 0 Then
             Return 0
         Else
-            Dim lastIndex As Integer = AppContext.AppContext.BQ.F.PeakCount
+            Dim lastIndex As Integer = AppContext.AppContext.AnalysisForm.ProcedureFile.PeakCount
             If AppSettings.ActiveOptions.TQ = 0 And AppSettings.ActiveOptions.VQ = 0 Then
                 Dim peak As New SDFileLib.PeakItem
-                peak = AppContext.AppContext.BQ.F.Peaks(0)
+                peak = AppContext.AppContext.AnalysisForm.ProcedureFile.Peaks(0)
                 If Double.IsNaN(peak.Time) Then
                     Return 0
                 ElseIf peak.Time > 0 Then
@@ -30,7 +29,7 @@ Partial Public Module CurveCalculations
                 ' a NaN start are skipped.
                 For index = 0 To lastIndex
                     Dim peak As New SDFileLib.PeakItem
-                    peak = AppContext.AppContext.BQ.F.Peaks(index)
+                    peak = AppContext.AppContext.AnalysisForm.ProcedureFile.Peaks(index)
                     If Double.IsNaN(peak.PeakStart) Then
                         Continue For
                     End If
@@ -43,7 +42,7 @@ Partial Public Module CurveCalculations
             ElseIf AppSettings.ActiveOptions.VQ Then
                 For index = 0 To lastIndex
                     Dim peak As New SDFileLib.PeakItem
-                    peak = AppContext.AppContext.BQ.F.Peaks(index)
+                    peak = AppContext.AppContext.AnalysisForm.ProcedureFile.Peaks(index)
                     If Double.IsNaN(peak.PeakStart) Then
                         Continue For
                     End If
@@ -76,15 +75,15 @@ Partial Public Module CurveCalculations
 
     Private Function FindLastPeakEnd(ByRef found As Boolean) As Double
         found = 0
-        If IsNothing(AppContext.AppContext.BQ.F) Then
+        If IsNothing(AppContext.AppContext.AnalysisForm.ProcedureFile) Then
             Return 0
-        ElseIf AppContext.AppContext.BQ.F.PeakCount = 0 Then
+        ElseIf AppContext.AppContext.AnalysisForm.ProcedureFile.PeakCount = 0 Then
             Return 0
         Else
-            Dim lastIndex As Integer = AppContext.AppContext.BQ.F.PeakCount
+            Dim lastIndex As Integer = AppContext.AppContext.AnalysisForm.ProcedureFile.PeakCount
             If AppSettings.ActiveOptions.O = 0 And AppSettings.ActiveOptions.R = 0 Then
                 Dim peak As New SDFileLib.PeakItem
-                peak = AppContext.AppContext.BQ.F.Peaks(lastIndex)
+                peak = AppContext.AppContext.AnalysisForm.ProcedureFile.Peaks(lastIndex)
                 If Double.IsNaN(peak.Time) Then
                     Return 0
                 ElseIf peak.Time > 0 Then
@@ -99,7 +98,7 @@ Partial Public Module CurveCalculations
                 If AppSettings.ActiveOptions.O Then
                     For index = lastIndex To 0 Step -1
                         Dim peak As New SDFileLib.PeakItem
-                        peak = AppContext.AppContext.BQ.F.Peaks(index)
+                        peak = AppContext.AppContext.AnalysisForm.ProcedureFile.Peaks(index)
                         If Double.IsNaN(peak.PeakEnd) Then
                             Continue For
                         End If
@@ -113,7 +112,7 @@ Partial Public Module CurveCalculations
                 If AppSettings.ActiveOptions.R Then
                     For index = lastIndex To 0 Step -1
                         Dim peak As New SDFileLib.PeakItem
-                        peak = AppContext.AppContext.BQ.F.Peaks(index)
+                        peak = AppContext.AppContext.AnalysisForm.ProcedureFile.Peaks(index)
                         If Double.IsNaN(peak.PeakEnd) Then
                             Continue For
                         End If
@@ -134,7 +133,7 @@ Partial Public Module CurveCalculations
     End Function
 
     Private Function ComputeAverageRawPoints() As Double
-        If IsNothing(AppContext.AppContext.BQ.F) Then
+        If IsNothing(AppContext.AppContext.AnalysisForm.ProcedureFile) Then
             Return 0
         Else
             Dim values As New List(Of Double)
@@ -143,20 +142,20 @@ Partial Public Module CurveCalculations
                 Case "Average"
                     ' Only the first four raw points (indices 0 to 3) are used.
                     For index = 0 To 3
-                        values.Add(AppContext.AppContext.BQ.F.RawPoints(index))
+                        values.Add(AppContext.AppContext.AnalysisForm.ProcedureFile.RawPoints(index))
                     Next
                     Return values.Average
                 Case "Rolling Average", "Standard Deviation"
                     For index = 0 To 3
-                        values.Add(AppContext.AppContext.BQ.F.RawPoints(index))
+                        values.Add(AppContext.AppContext.AnalysisForm.ProcedureFile.RawPoints(index))
                     Next
                     Dim mean As Double = values.Average, deviation As Double = StandardDeviation(values)
                     Dim filtered As New List(Of Double)
                     For index = 0 To 3
                         ' Keeps points within one standard deviation of the mean, bounds
                         ' inclusive. Identical points give a deviation of 0 and are all kept.
-                        If AppContext.AppContext.BQ.F.RawPoints(index) >= mean - deviation And AppContext.AppContext.BQ.F.RawPoints(index) <= mean + deviation Then
-                            filtered.Add(AppContext.AppContext.BQ.F.RawPoints(index))
+                        If AppContext.AppContext.AnalysisForm.ProcedureFile.RawPoints(index) >= mean - deviation And AppContext.AppContext.AnalysisForm.ProcedureFile.RawPoints(index) <= mean + deviation Then
+                            filtered.Add(AppContext.AppContext.AnalysisForm.ProcedureFile.RawPoints(index))
                         End If
                     Next
                     Return filtered.Average
@@ -165,22 +164,22 @@ Partial Public Module CurveCalculations
                     ' The loops run 0 To pointCount inclusive, so SampleRate 10 uses 11 points.
                     ' The fallback of 3 uses four points, matching the other branches. CInt rounds
                     ' halves to even.
-                    If AppContext.AppContext.BQ.F.SampleRate > 0 Then
-                        pointCount = CInt(AppContext.AppContext.BQ.F.SampleRate)
+                    If AppContext.AppContext.AnalysisForm.ProcedureFile.SampleRate > 0 Then
+                        pointCount = CInt(AppContext.AppContext.AnalysisForm.ProcedureFile.SampleRate)
                     Else
                         pointCount = 3
                     End If
                     Dim mean As Double, deviation As Double
                     Dim filtered As List(Of Double)
                     For index = 0 To pointCount
-                        values.Add(AppContext.AppContext.BQ.F.RawPoints(index))
+                        values.Add(AppContext.AppContext.AnalysisForm.ProcedureFile.RawPoints(index))
                     Next
                     mean = values.Average
                     deviation = StandardDeviation(values)
                     filtered = New List(Of Double)
                     For index = 0 To pointCount
-                        If AppContext.AppContext.BQ.F.RawPoints(index) >= mean - deviation And AppContext.AppContext.BQ.F.RawPoints(index) <= mean + deviation Then
-                            filtered.Add(AppContext.AppContext.BQ.F.RawPoints(index))
+                        If AppContext.AppContext.AnalysisForm.ProcedureFile.RawPoints(index) >= mean - deviation And AppContext.AppContext.AnalysisForm.ProcedureFile.RawPoints(index) <= mean + deviation Then
+                            filtered.Add(AppContext.AppContext.AnalysisForm.ProcedureFile.RawPoints(index))
                         End If
                     Next
                     Return filtered.Average
@@ -424,7 +423,7 @@ Partial Public Module CurveCalculations
         success = 0
         Dim value As Double = 0
         message = Nothing
-        If IsNothing(AppContext.AppContext.BQ.F) Then
+        If IsNothing(AppContext.AppContext.AnalysisForm.ProcedureFile) Then
             message = "No integration Active."
             Return value
         Else
@@ -448,7 +447,7 @@ Partial Public Module CurveCalculations
         success = 0
         Dim value As Double = 0
         message = Nothing
-        If IsNothing(AppContext.AppContext.BQ.F) Then
+        If IsNothing(AppContext.AppContext.AnalysisForm.ProcedureFile) Then
             message = "No integration Active."
             Return value
         Else

@@ -3,25 +3,25 @@ Partial Public Module CurveCalculations
 #Region "Startup Funcs"
     Public Sub Update(ByVal useFirst As Boolean)
         ResetSeries()
-        If IsNothing(AppContext.AppContext.BQ.O) And IsNothing(AppContext.AppContext.BQ.L) Then Exit Sub
+        If IsNothing(AppContext.AppContext.AnalysisForm.OutputFile) And IsNothing(AppContext.AppContext.AnalysisForm.LogFile) Then Exit Sub
         ' Comparing a Boolean with Nothing tests for False. This branch runs only when
         ' useFirst is set and O is not Nothing. The branch below runs only when useFirst is
         ' False and L is set.
-        If useFirst And IsNothing(AppContext.AppContext.BQ.O) = Nothing Then
-            Series.Cutoff = Math.Round(AppContext.AppContext.BQ.O.SampleRate, 0)
+        If useFirst And IsNothing(AppContext.AppContext.AnalysisForm.OutputFile) = Nothing Then
+            Series.Cutoff = Math.Round(AppContext.AppContext.AnalysisForm.OutputFile.SampleRate, 0)
             ' Rank is the last index, not a count. TakeFirst reads 0 To Rank inclusive, so it
             ' keeps PointCount values.
-            Series.Rank = AppContext.AppContext.BQ.O.PointCount - 1
-            Dim times As IEnumerable(Of Double) = AppContext.AppContext.BQ.O.RawTimes
-            Dim points As IEnumerable(Of Double) = AppContext.AppContext.BQ.O.RawPoints
+            Series.Rank = AppContext.AppContext.AnalysisForm.OutputFile.PointCount - 1
+            Dim times As IEnumerable(Of Double) = AppContext.AppContext.AnalysisForm.OutputFile.RawTimes
+            Dim points As IEnumerable(Of Double) = AppContext.AppContext.AnalysisForm.OutputFile.RawPoints
             Series.Intervals = TakeFirst(times, Series.Rank)
             Series.Deltas = TakeFirst(points, Series.Rank)
         End If
-        If useFirst = Nothing And IsNothing(AppContext.AppContext.BQ.L) = Nothing Then
-            Series.Cutoff = Math.Round(AppContext.AppContext.BQ.L.SampleRate, 0)
-            Series.Rank = AppContext.AppContext.BQ.L.PointCount - 1
-            Dim times As IEnumerable(Of Double) = AppContext.AppContext.BQ.L.RawTimes
-            Dim points As IEnumerable(Of Double) = AppContext.AppContext.BQ.L.RawPoints
+        If useFirst = Nothing And IsNothing(AppContext.AppContext.AnalysisForm.LogFile) = Nothing Then
+            Series.Cutoff = Math.Round(AppContext.AppContext.AnalysisForm.LogFile.SampleRate, 0)
+            Series.Rank = AppContext.AppContext.AnalysisForm.LogFile.PointCount - 1
+            Dim times As IEnumerable(Of Double) = AppContext.AppContext.AnalysisForm.LogFile.RawTimes
+            Dim points As IEnumerable(Of Double) = AppContext.AppContext.AnalysisForm.LogFile.RawPoints
             Series.Intervals = TakeFirst(times, Series.Rank)
             Series.Deltas = TakeFirst(points, Series.Rank)
         End If
@@ -76,16 +76,16 @@ Partial Public Module CurveCalculations
     Private Sub FindLeftEdge(ByVal useFirst As Boolean)
         Coefficients.Intercept = 100
         If IsNothing(AppSettings.ActiveOptions) Then Exit Sub
-        If IsNothing(AppContext.AppContext.BQ.O) And useFirst Then Exit Sub
-        If IsNothing(AppContext.AppContext.BQ.L) And useFirst = Nothing Then Exit Sub
+        If IsNothing(AppContext.AppContext.AnalysisForm.OutputFile) And useFirst Then Exit Sub
+        If IsNothing(AppContext.AppContext.AnalysisForm.LogFile) And useFirst = Nothing Then Exit Sub
         Coefficients.Intercept = AppSettings.ReportTarget.V
         Dim duration As Double
         If useFirst = True Then
             ' The O source divides by twice the sample rate and the L source by half of it.
             ' For 6000 points at rate 10 this gives 300 for O and 1200 for L.
-            duration = AppContext.AppContext.BQ.O.PointCount / (AppContext.AppContext.BQ.O.SampleRate * 2)
+            duration = AppContext.AppContext.AnalysisForm.OutputFile.PointCount / (AppContext.AppContext.AnalysisForm.OutputFile.SampleRate * 2)
         Else
-            duration = AppContext.AppContext.BQ.L.PointCount / (AppContext.AppContext.BQ.L.SampleRate * 0.5)
+            duration = AppContext.AppContext.AnalysisForm.LogFile.PointCount / (AppContext.AppContext.AnalysisForm.LogFile.SampleRate * 0.5)
         End If
         ' The slope threshold is a percentage of the total filtered signal. A sum of 1000 with
         ' C = 5 gives 50.
@@ -105,13 +105,13 @@ Partial Public Module CurveCalculations
     Private Sub FindRightEdge(ByVal useFirst As Boolean)
         Coefficients.LinearTerm = 100
         If IsNothing(AppSettings.ActiveOptions) Then Exit Sub
-        If IsNothing(AppContext.AppContext.BQ.O) And useFirst Then Exit Sub
-        If IsNothing(AppContext.AppContext.BQ.L) And useFirst = Nothing Then Exit Sub
+        If IsNothing(AppContext.AppContext.AnalysisForm.OutputFile) And useFirst Then Exit Sub
+        If IsNothing(AppContext.AppContext.AnalysisForm.LogFile) And useFirst = Nothing Then Exit Sub
         Dim duration As Double
         If useFirst = True Then
-            duration = AppContext.AppContext.BQ.O.PointCount / (AppContext.AppContext.BQ.O.SampleRate * 2)
+            duration = AppContext.AppContext.AnalysisForm.OutputFile.PointCount / (AppContext.AppContext.AnalysisForm.OutputFile.SampleRate * 2)
         Else
-            duration = AppContext.AppContext.BQ.L.PointCount / (AppContext.AppContext.BQ.L.SampleRate * 0.5)
+            duration = AppContext.AppContext.AnalysisForm.LogFile.PointCount / (AppContext.AppContext.AnalysisForm.LogFile.SampleRate * 0.5)
         End If
         Dim threshold As Double = Series.Valleys.Sum * AppSettings.ActiveOptions.W / 100
         ' This is the fallback right edge, 15 before the computed duration, used when no slope
@@ -136,7 +136,7 @@ Partial Public Module CurveCalculations
     End Sub
     Private Sub ComputeWeight()
         If Coefficients.Residual <= 0 Then
-            AppContext.AppContext.BQ.WK("Invalid time interval", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            AppContext.AppContext.AnalysisForm.ShowMessage("Invalid time interval", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Exit Sub
         End If
         ' For Scale 3, Bias 1 and Residual 30 this gives 0.75 × 2 × 126 = 189. A Residual of
@@ -144,20 +144,20 @@ Partial Public Module CurveCalculations
         Coefficients.QuadraticTerm = (Coefficients.Scale / (Coefficients.Scale + Coefficients.Bias)) * (60 / Coefficients.Residual) * 126
     End Sub
     Public Function AverageBaseline(ByVal useFirst As Boolean) As Double
-        If IsNothing(AppContext.AppContext.BQ.O) And IsNothing(AppContext.AppContext.BQ.L) Then Return 0
+        If IsNothing(AppContext.AppContext.AnalysisForm.OutputFile) And IsNothing(AppContext.AppContext.AnalysisForm.LogFile) Then Return 0
 
         Dim values As New List(Of Double)
         Dim index As Integer = 0
-        If useFirst And IsNothing(AppContext.AppContext.BQ.O) = Nothing Then
+        If useFirst And IsNothing(AppContext.AppContext.AnalysisForm.OutputFile) = Nothing Then
             ' This averages readings 0 through 300 inclusive, which is 301 values. RawPoints
             ' must hold at least that many.
             For index = 0 To 300
-                values.Add(AppContext.AppContext.BQ.O.RawPoints(index))
+                values.Add(AppContext.AppContext.AnalysisForm.OutputFile.RawPoints(index))
             Next
             Return values.Average
-        ElseIf useFirst = Nothing And IsNothing(AppContext.AppContext.BQ.L) = Nothing Then
+        ElseIf useFirst = Nothing And IsNothing(AppContext.AppContext.AnalysisForm.LogFile) = Nothing Then
             For index = 0 To 300
-                values.Add(AppContext.AppContext.BQ.L.RawPoints(index))
+                values.Add(AppContext.AppContext.AnalysisForm.LogFile.RawPoints(index))
             Next
             Return values.Average
         End If

@@ -372,17 +372,17 @@ Partial Module CurveCalculations
     ''' factor, and rounds the result.
     ''' </summary>
     Public Function ComputeRoundedWeightedSum() As Double
-        If AppContext.AppContext.MainDocument.IsEmpty() Then
+        If IsNothing(AppContext.AppContext.AnalysisForm.Host) Then
             Return ResourceData.ReadDouble(71892)
         End If
         Dim points(ResourceData.ReadInt32(71900) - 1) As BoundsRecord
         ' A factor at or below the stored threshold returns the stored fallback without summing,
         ' because a non-positive factor would zero or flip the total.
-        If AppContext.AppContext.MainDocument.Data.CurrProc.NOACKFactor <= ResourceData.ReadDouble(71904) Then
+        If AppContext.AppContext.AnalysisForm.Host.CurrProc.NOACKFactor <= ResourceData.ReadDouble(71904) Then
             Return ResourceData.ReadDouble(71916)
         End If
 
-        Dim factor As Double = AppContext.AppContext.MainDocument.Data.CurrProc.NOACKFactor
+        Dim factor As Double = AppContext.AppContext.AnalysisForm.Host.CurrProc.NOACKFactor
 
         Dim lower, upper As Double
 
@@ -615,15 +615,15 @@ Partial Module CurveCalculations
     ''' from separate stored values, so edits must be made in both places to keep the two in step.
     ''' </summary>
     Public Function ComputeWeightedSum() As Double
-        If AppContext.AppContext.MainDocument.IsEmpty() Then
+        If IsNothing(AppContext.AppContext.AnalysisForm.Host) Then
             Return ResourceData.ReadDouble(72584)
         End If
         Dim points(ResourceData.ReadInt32(72592) - 1) As BoundsRecord
-        If AppContext.AppContext.MainDocument.Data.CurrProc.NOACKFactor <= ResourceData.ReadDouble(72596) Then
+        If AppContext.AppContext.AnalysisForm.Host.CurrProc.NOACKFactor <= ResourceData.ReadDouble(72596) Then
             Return ResourceData.ReadDouble(72608)
         End If
 
-        Dim factor As Double = AppContext.AppContext.MainDocument.Data.CurrProc.NOACKFactor
+        Dim factor As Double = AppContext.AppContext.AnalysisForm.Host.CurrProc.NOACKFactor
 
         Dim lower, upper As Double
 

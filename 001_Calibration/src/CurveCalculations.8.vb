@@ -151,7 +151,7 @@ Partial Public Module CurveCalculations
     ''' ends. The order matters: each search leaves foundIndex where it stopped.
     ''' </summary>
     Private Sub BuildPrimaryCurve(ByVal endTime As Double)
-        AppContext.AppContext.MainForm.ShowBusy(ResourceData.ReadInt32(73732) <> 0, ChartTextResources.GetLabel9())
+        AppContext.AppContext.AnalysisForm.SetBusyStateTimed(ResourceData.ReadInt32(73732) <> 0, ChartTextResources.GetLabel9())
         If LogWriter.LogLevel = ResourceData.ReadInt32(73736) Then LogWriter.WriteDebugLog(ResourceStrings.GetString(123717), ResourceData.ReadInt32(73740) <> 0)
         CurrentSample = New CurveResult()
         Dim value As Double = ResourceData.ReadDouble(73744)
@@ -210,7 +210,7 @@ Partial Public Module CurveCalculations
         times = Nothing
         bpfValues = Nothing
         bpcValues = Nothing
-        AppContext.AppContext.MainForm.ShowBusy(ResourceData.ReadInt32(73888) <> 0, Nothing)
+        AppContext.AppContext.AnalysisForm.SetBusyStateTimed(ResourceData.ReadInt32(73888) <> 0, Nothing)
         If LogWriter.LogLevel = ResourceData.ReadInt32(73892) Then LogWriter.WriteDebugLog(ResourceStrings.GetString(124160), ResourceData.ReadInt32(73896) <> 0)
     End Sub
 
@@ -219,7 +219,7 @@ Partial Public Module CurveCalculations
     ''' or the time limit. Range is not searched on this path.
     ''' </summary>
     Private Sub BuildSecondaryCurve(ByVal endTime As Double)
-        AppContext.AppContext.MainForm.ShowBusy(ResourceData.ReadInt32(73900) <> 0, ChartTextResources.GetLabel9())
+        AppContext.AppContext.AnalysisForm.SetBusyStateTimed(ResourceData.ReadInt32(73900) <> 0, ChartTextResources.GetLabel9())
         If LogWriter.LogLevel = ResourceData.ReadInt32(73904) Then LogWriter.WriteDebugLog(ResourceStrings.GetString(124249), ResourceData.ReadInt32(73908) <> 0)
         CurrentSample = New CurveResult()
         Dim value As Double = ResourceData.ReadDouble(73912)
@@ -286,7 +286,7 @@ Partial Public Module CurveCalculations
         times = Nothing
         bpfValues = Nothing
         bpcValues = Nothing
-        AppContext.AppContext.MainForm.ShowBusy(ResourceData.ReadInt32(74080) <> 0, Nothing)
+        AppContext.AppContext.AnalysisForm.SetBusyStateTimed(ResourceData.ReadInt32(74080) <> 0, Nothing)
         If LogWriter.LogLevel = ResourceData.ReadInt32(74084) Then LogWriter.WriteDebugLog(ResourceStrings.GetString(124350), ResourceData.ReadInt32(74088) <> 0)
     End Sub
 
@@ -588,6 +588,8 @@ Partial Public Module CurveCalculations
         Dim Scale As Double
         Dim Bias As Double
         Dim Residual As Double
+        Dim EndOfMaterial, F, Factor, Lower, Q, ResponseFactor, SampleWeight, SolventWeight As Double
+        Dim StartOfMaterial, TotalArea, Upper, Value As Double
     End Structure
 
     ''' <summary>
@@ -611,6 +613,13 @@ Partial Public Module CurveCalculations
         Dim Times As List(Of Double)
         Dim Lows As List(Of Double)
         Dim Highs As List(Of Double)
+        Dim AlternateValues, CorrectedValues, Percents, Points, PrimaryValues, RawValues, S As List(Of Double)
+        Dim SecondaryValues, X, Y As List(Of Double)
+        Dim AltFbpCelsius, AltFbpFahrenheit, AltFbpTime, CutoffTime, CutPercent, EndTime, F, FbpCelsius As Double
+        Dim FbpFahrenheit, FbpTime, FinalPoint, FinalPointAlt, G, IbpCelsius, IbpFahrenheit, IbpTime As Double
+        Dim InitialPoint, InitialPointAlt, L, M, N, O, Offset, PeakValue, PrimaryFinal, PrimaryInitial, Q As Double
+        Dim R, Reading, SecondaryFinal, SecondaryInitial, StartPercent, StartTime, T, U, V As Double
+        Dim CutPoints As List(Of String)
     End Structure
 
     Public Structure SeriesData
@@ -647,6 +656,9 @@ Partial Public Module CurveCalculations
         Dim Factor As Double
         Dim [Shadows] As IEnumerable(Of Double)
         Dim Echoes As IEnumerable(Of Double)
+        Dim D, EndValue, J, PeakValue, StartValue, X As Double
+        Dim H, L, M, Markers, R, S, TQ, W, XValues, YValues, Z, ZValues As List(Of Double)
+        Dim PointCount, U As Integer
     End Structure
 
     Public Structure LimitSettings
@@ -662,6 +674,9 @@ Partial Public Module CurveCalculations
         Dim Span As Double
         Dim Margin As Double
         Dim Enabled As Boolean
+        Dim Bearing, EndTime, EomTime, EomValue, Expected, F, L, LowerBound, LowerLimit, LValue, M, Mean As Double
+        Dim O, Observed, Offset, OValue, Q, SomTime, SomValue, Spread, StartTime, T, U, UpperBound As Double
+        Dim UpperLimit As Double
     End Structure
 
     Public Structure AuxiliaryProfileData
@@ -669,6 +684,8 @@ Partial Public Module CurveCalculations
         Dim Secondary As Boolean
         Dim Tertiary As Boolean
         Dim Active As Boolean
+        Dim CutPointsValid, F, Q, T, V As Boolean
+        Dim IncludePeak, IncludeRoundedPair, IncludeUnitValue, IncludeLimit As Boolean
     End Structure
 
     ''' <summary>
@@ -711,6 +728,14 @@ Partial Public Module CurveCalculations
         ESTDMaterialLineAdjusted = 32
         ESTDOpened = 33
         ESTDCalculateRFRequested = 34
+        Blank
+        BlankWC
+        WholeCell
+        ' Names of the exclusion and quench steps, each run without or with a blank.
+        Input = ExclusionSettingsAppliedNoBlank
+        Output = ExclusionSettingsAppliedWithBlank
+        UserInput = QuenchSettingsAppliedNoBlank
+        Raw = QuenchSettingsAppliedWithBlank
     End Enum
 
 End Module

@@ -30,7 +30,7 @@ Public Module CutPointProcessor
         ' The written byte is one of two configured values, chosen by enabled.
         Dim value As Byte = CByte(ResourceData.ReadInt32(139636))
         If enabled Then value = CByte(ResourceData.ReadInt32(139640))
-        SettingsStore.AppContext(section, key, value, settingsFile)
+        SettingsStore.SetByteByName(section, key, value, settingsFile)
     End Sub
 
     Public Sub SaveChannelTwo(enabled As Boolean)
@@ -39,7 +39,7 @@ Public Module CutPointProcessor
         Dim key As String = CType(ResourceData.ReadInt32(139644), SettingsStore.CutPointSetting).ToString()
         Dim value As Byte = CByte(ResourceData.ReadInt32(139648))
         If enabled Then value = CByte(ResourceData.ReadInt32(139652))
-        SettingsStore.AppContext(section, key, value, settingsFile)
+        SettingsStore.SetByteByName(section, key, value, settingsFile)
     End Sub
 
     Public Sub SaveChannelThree(enabled As Boolean)
@@ -48,7 +48,7 @@ Public Module CutPointProcessor
         Dim key As String = CType(ResourceData.ReadInt32(139656), SettingsStore.CutPointSetting).ToString()
         Dim value As Byte = CByte(ResourceData.ReadInt32(139660))
         If enabled Then value = CByte(ResourceData.ReadInt32(139664))
-        SettingsStore.AppContext(section, key, value, settingsFile)
+        SettingsStore.SetByteByName(section, key, value, settingsFile)
     End Sub
 
     Public Sub SaveChannelFour(enabled As Boolean)
@@ -57,7 +57,7 @@ Public Module CutPointProcessor
         Dim key As String = CType(ResourceData.ReadInt32(139668), SettingsStore.CutPointSetting).ToString()
         Dim value As Byte = CByte(ResourceData.ReadInt32(139672))
         If enabled Then value = CByte(ResourceData.ReadInt32(139676))
-        SettingsStore.AppContext(section, key, value, settingsFile)
+        SettingsStore.SetByteByName(section, key, value, settingsFile)
     End Sub
 
     Public Sub SaveChannelFive(enabled As Boolean)
@@ -66,7 +66,7 @@ Public Module CutPointProcessor
         Dim key As String = CType(ResourceData.ReadInt32(139680), SettingsStore.CutPointSetting).ToString()
         Dim value As Byte = CByte(ResourceData.ReadInt32(139684))
         If enabled Then value = CByte(ResourceData.ReadInt32(139688))
-        SettingsStore.AppContext(section, key, value, settingsFile)
+        SettingsStore.SetByteByName(section, key, value, settingsFile)
     End Sub
 
     Public Sub SaveChannelSix(enabled As Boolean)
@@ -75,7 +75,7 @@ Public Module CutPointProcessor
         Dim key As String = CType(ResourceData.ReadInt32(139692), SettingsStore.CutPointSetting).ToString()
         Dim value As Byte = CByte(ResourceData.ReadInt32(139696))
         If enabled Then value = CByte(ResourceData.ReadInt32(139700))
-        SettingsStore.AppContext(section, key, value, settingsFile)
+        SettingsStore.SetByteByName(section, key, value, settingsFile)
     End Sub
 
     Public Sub SaveIndexSetting(index As Integer)

@@ -2,6 +2,13 @@ Imports System.IO
 
 Public Module EntryFileEditor
 
+    ' Markers of the entry file: [section] headers and a first line naming the temperature scale.
+    Private Const DICT_CONTROL_OPENBRACKET As String = "["
+    Private Const DICT_CONTROL_CLOSEBRACKET As String = "]"
+    Private Const DICT_ENTRY_START As String = "UNITS="
+    Private Const ERROR_TEXT_EXE As String = "UNITS=DEG F"
+    Private Const NORMAL_TEXT_EXE As String = "UNITS=DEG C"
+
     ''' <summary>
     ''' Verify file exists and check the text of its first line.
     ''' </summary>
@@ -76,18 +83,18 @@ Public Module EntryFileEditor
         End If
 
         ' An empty path returns before any file check.
-        If MainForm.EntryFilePath.Length = 0 Then
+        If AnalysisForm.ReportFooter.Length = 0 Then
             Return
         End If
 
         ' Unlike RemoveEntry, a missing or unreadable file returns silently.
-        If File.Exists(MainForm.EntryFilePath) = False Then
+        If File.Exists(AnalysisForm.ReportFooter) = False Then
             Return
         End If
 
         Dim inputArray() As String
         Try
-            inputArray = File.ReadAllLines(MainForm.EntryFilePath)
+            inputArray = File.ReadAllLines(AnalysisForm.ReportFooter)
         Catch ex As Exception
             Return
         End Try
@@ -120,7 +127,7 @@ Public Module EntryFileEditor
 
         ' If no line is left, the file is left unchanged.
         If total > 0 Then
-            File.WriteAllLines(MainForm.EntryFilePath, resultsArray)
+            File.WriteAllLines(AnalysisForm.ReportFooter, resultsArray)
         End If
 
         '

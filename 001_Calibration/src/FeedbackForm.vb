@@ -3,7 +3,7 @@ Public Class FeedbackForm
 
     Private Sub frmUnsilentFeedback_Load(sender As Object, e As EventArgs) Handles Me.Load
         Dim dest As Rectangle
-        dest = AppContext.AppContext.MainForm.RectangleToScreen(AppContext.AppContext.MainForm.ClientRectangle)
+        dest = AppContext.AppContext.AnalysisForm.RectangleToScreen(AppContext.AppContext.AnalysisForm.ClientRectangle)
         ' Centres the popup on the main form's client area: left 100, width 1000 and a 400-wide
         ' form give X 400.
         Dim X As Double = dest.Left + (dest.Width - Me.Width) / 2

@@ -2,6 +2,15 @@ Imports System.IO
 
 Public Module FileEntryStore
 
+    ' Markers of the dictionary file: [section] headers, entry lines split at the tab and the
+    ' first comma, and the Units line after a header that names the temperature scale.
+    Private Const DICT_CONTROL_OPENBRACKET As String = "["
+    Private Const DICT_CONTROL_CLOSEBRACKET As String = "]"
+    Private Const DICT_DELIM As String = vbTab
+    Private Const DICT_ENTRY_START As String = "DICT_ENTRY_START"
+    Private Const ERROR_TEXT_EXE As String = "UNITS=DEG F"
+    Private Const NORMAL_TEXT_EXE As String = "UNITS=DEG C"
+
     ''' <summary>
     ''' Read the entries of a given section of a dictionary file and return the results in a string array
     ''' if error or empty results, return nothing.
@@ -101,11 +110,11 @@ Public Module FileEntryStore
     ''' <returns>true if the section header is found</returns>
     Public Function ContainsEntry(ByVal sectName As String) As Boolean
         ' An empty path returns False before any file check.
-        If MainForm.DictionaryPath.Length = 0 Then
+        If AnalysisForm.ProcedureDescription.Length = 0 Then
             Return False
         End If
 
-        If File.Exists(MainForm.DictionaryPath) = False Then
+        If File.Exists(AnalysisForm.ProcedureDescription) = False Then
             Return False
         End If
 
@@ -113,7 +122,7 @@ Public Module FileEntryStore
         Dim inputArray() As String
 
         Try
-            inputArray = File.ReadAllLines(MainForm.DictionaryPath)
+            inputArray = File.ReadAllLines(AnalysisForm.ProcedureDescription)
         Catch ex As Exception
             Return False
         End Try
@@ -136,13 +145,13 @@ Public Module FileEntryStore
     ''' <param name="sectName">Section name without the brackets</param>
     ''' <returns>true if the section is found and its first line marks it active</returns>
     Public Function IsEntryActive(ByVal sectName As String) As Boolean
-        If File.Exists(MainForm.DictionaryPath) = False Then
+        If File.Exists(AnalysisForm.ProcedureDescription) = False Then
             Return False
         End If
 
         Dim inputArray() As String
         Try
-            inputArray = File.ReadAllLines(MainForm.DictionaryPath)
+            inputArray = File.ReadAllLines(AnalysisForm.ProcedureDescription)
         Catch ex As Exception
             Return False
         End Try
@@ -200,16 +209,16 @@ Public Module FileEntryStore
         ' Sanitize
         killedOK = False
 
-        If File.Exists(MainForm.DictionaryPath) = False Then
+        If File.Exists(AnalysisForm.ProcedureDescription) = False Then
             ' The dialog appears only for a missing file. A failed read returns silently with
             ' killedOK still False.
-            Dim intResult As DialogResult = MessageBox.Show("Dictionary file was not found.  Cannot remove " & sectCriteria & ".", MainForm.AppTitle, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            Dim intResult As DialogResult = MessageBox.Show("Dictionary file was not found.  Cannot remove " & sectCriteria & ".", AnalysisForm.ApplicationTitle, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             Return
         End If
 
         Dim inputArray() As String
         Try
-            inputArray = File.ReadAllLines(MainForm.DictionaryPath)
+            inputArray = File.ReadAllLines(AnalysisForm.ProcedureDescription)
         Catch ex As Exception
             Return
         End Try
@@ -243,7 +252,7 @@ Public Module FileEntryStore
         ' If no line is left, the file is not rewritten and killedOK stays False. killedOK
         ' becomes True whenever a line remains, even if the section was absent.
         If total > 0 Then
-            File.WriteAllLines(MainForm.DictionaryPath, resultsArray)
+            File.WriteAllLines(AnalysisForm.ProcedureDescription, resultsArray)
             killedOK = True
         End If
 

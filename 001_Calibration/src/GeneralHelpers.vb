@@ -4,6 +4,17 @@ Imports System.Drawing.Printing
 
 Friend Module GeneralHelpers
 
+    ' Pieces of paths and file names, and the registry keys that the checks below open.
+    Public ReadOnly SL As String = Path.DirectorySeparatorChar
+    Public Const DOT As String = "."
+    Public Const CSV_EXTENSION As String = "csv"
+    Public Const AMPERSAND As String = "&"
+    Public Const PARENTHESIS_OPEN As String = "("
+    Public Const PARENTHESIS_CLOSE As String = ")"
+    Public ReadOnly PROGRAM_FILES_PATH As String = Environment.GetFolderPath(Environment.SpecialFolder.ProgramFiles)
+    Public Const PROGRAM_CURRENTVERSIONAPPPATHS_MSACCESSEXE As String = "Software\Microsoft\Windows\CurrentVersion\App Paths\MSACCESS.EXE"
+    Public Const CLASSES_ROOT_LOCALSETTINGS_MUICACHE_28_52C64B7E As String = "Local Settings\MuiCache\28\52C64B7E"
+
     ' Show a dialog window in the center of the parent form
     Public Sub CenterFormOver(ByVal Form_Parent As Form, ByVal Form_Dialog As Form, ByVal WindowStartPosition As FormStartPosition)
         Dim X As Long
@@ -84,7 +95,7 @@ Friend Module GeneralHelpers
             Process.Start("notepad.exe", """" & S & """")
         Catch ex As Exception
             Dim msg As String = "Failed : " & ex.Message
-            AppContext.AppContext.BQ.WK(msg, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            AppContext.AppContext.AnalysisForm.ShowMessage(msg, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 
@@ -101,7 +112,7 @@ Friend Module GeneralHelpers
             Process.Start("iexplore.exe", FilePath)
         Catch ex As Exception
             Dim msg As String = "Failed : " & ex.Message
-            AppContext.AppContext.BQ.WK(msg, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            AppContext.AppContext.AnalysisForm.ShowMessage(msg, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 
@@ -374,21 +385,21 @@ Friend Module GeneralHelpers
 
     ' Check if the current file is a DAT.
     Public Function HasMatchingProcFileSuffix() As Boolean
-        If (IsNothing(AppContext.AppContext.BQ.Q) = True) Then
+        If (IsNothing(AppContext.AppContext.AnalysisForm.Host) = True) Then
             Return False
         End If
-        If (IsNothing(AppContext.AppContext.BQ.Q.CurrProc) = True) Then
+        If (IsNothing(AppContext.AppContext.AnalysisForm.Host.CurrProc) = True) Then
             Return False
         End If
-        If (IsNothing(AppContext.AppContext.BQ.Q.CurrProc.FileName) = True) Then
+        If (IsNothing(AppContext.AppContext.AnalysisForm.Host.CurrProc.FileName) = True) Then
             Return False
         End If
-        If (AppContext.AppContext.BQ.Q.CurrProc.FileName.Length = 0) Then
+        If (AppContext.AppContext.AnalysisForm.Host.CurrProc.FileName.Length = 0) Then
             Return False
         End If
         ' A name of four characters or fewer, such as ".DAT" alone, returns False.
-        If (AppContext.AppContext.BQ.Q.CurrProc.FileName.Length > 4) Then
-            If (AppContext.AppContext.BQ.Q.CurrProc.FileName.Substring(AppContext.AppContext.BQ.Q.CurrProc.FileName.Length - 4).ToUpper = ".DAT") Then
+        If (AppContext.AppContext.AnalysisForm.Host.CurrProc.FileName.Length > 4) Then
+            If (AppContext.AppContext.AnalysisForm.Host.CurrProc.FileName.Substring(AppContext.AppContext.AnalysisForm.Host.CurrProc.FileName.Length - 4).ToUpper = ".DAT") Then
                 Return True
             Else
                 Return False
@@ -401,16 +412,16 @@ Friend Module GeneralHelpers
     Public Function GetCurrentProcDescription() As String
         ' Each link of the chain is checked, so a missing context or proc yields an empty string
         ' rather than an exception.
-        If (IsNothing(AppContext.AppContext.BQ.Q) = True) Then
+        If (IsNothing(AppContext.AppContext.AnalysisForm.Host) = True) Then
             Return String.Empty
         End If
-        If (IsNothing(AppContext.AppContext.BQ.Q.CurrProc) = True) Then
+        If (IsNothing(AppContext.AppContext.AnalysisForm.Host.CurrProc) = True) Then
             Return String.Empty
         End If
-        If (String.IsNullOrEmpty(AppContext.AppContext.BQ.Q.CurrProc.Description) = True) Then
+        If (String.IsNullOrEmpty(AppContext.AppContext.AnalysisForm.Host.CurrProc.Description) = True) Then
             Return String.Empty
         End If
-        Return AppContext.AppContext.BQ.Q.CurrProc.Description
+        Return AppContext.AppContext.AnalysisForm.Host.CurrProc.Description
     End Function
 
     Public Function PrependUtf8Preamble(ByVal str As String) As String
@@ -463,16 +474,16 @@ Friend Module GeneralHelpers
             ' Tries (0), (1), ... (1000) in that order and bumps only the first marker found, e.g.
             ' "run(2).csv" becomes "run(3).csv". The file system is not consulted, so the result
             ' may already exist.
-            indexOfOccurrence = InStr(1, fname, PARENTHESIS_OPEN & sequenceNumber & PARENTHESIS_CLOSE, CompareMethod.Text)
+            indexOfOccurrence = InStr(1, fname, PARENTHESIS_OPEN & sequenceNumber & PARENTHESIS_CLOSE, Microsoft.VisualBasic.CompareMethod.Text)
             If indexOfOccurrence > 0 Then
-                out = Replace(fname, PARENTHESIS_OPEN & sequenceNumber & PARENTHESIS_CLOSE, PARENTHESIS_OPEN & (sequenceNumber + 1) & PARENTHESIS_CLOSE, 1, 1, CompareMethod.Text)
+                out = Replace(fname, PARENTHESIS_OPEN & sequenceNumber & PARENTHESIS_CLOSE, PARENTHESIS_OPEN & (sequenceNumber + 1) & PARENTHESIS_CLOSE, 1, 1, Microsoft.VisualBasic.CompareMethod.Text)
                 Return dirPath & SL & out
             End If
             sequenceNumber += 1
         Loop While sequenceNumber <= 1000
         ' With no marker, "(1)" is put before the first DOT & CSV_EXTENSION, matched without
         ' regard to case. A name without that extension comes back unchanged.
-        out = Replace(fname, DOT & CSV_EXTENSION, DOT & PARENTHESIS_OPEN & 1 & PARENTHESIS_CLOSE & DOT & CSV_EXTENSION, 1, 1, CompareMethod.Text)
+        out = Replace(fname, DOT & CSV_EXTENSION, DOT & PARENTHESIS_OPEN & 1 & PARENTHESIS_CLOSE & DOT & CSV_EXTENSION, 1, 1, Microsoft.VisualBasic.CompareMethod.Text)
         Return dirPath & SL & out
     End Function
 

@@ -12,44 +12,44 @@ Partial Friend Module ReportWriter
         LogWriter.WriteDebugLog(ResourceStrings.GetString(222370), ResourceData.ReadInt32(160876) <> 0)
         ' Series and ActiveProject are dereferenced without further checks below.
         If IsNothing(CurveCalculations.Series) Then Exit Sub
-        If IsNothing(MainForm.ActiveProject) Then Exit Sub
+        If IsNothing(AnalysisForm.Host) Then Exit Sub
         Dim ProcessInfo As New Text.StringBuilder
 
         Dim Interval As Integer
         ' Each file yields exactly one line, with a placeholder text when nothing is loaded. This
         ' keeps the line positions the same from report to report.
-        If IsNothing(MainForm.ActiveProject.CurrProc) = False Then
-            ProcessInfo.Append(ResourceStrings.GetString(220444) & MainForm.ActiveProject.CurrProc.FileName)
+        If IsNothing(AnalysisForm.Host.CurrProc) = False Then
+            ProcessInfo.Append(ResourceStrings.GetString(220444) & AnalysisForm.Host.CurrProc.FileName)
         Else
             ProcessInfo.Append(ResourceStrings.GetString(220467))
         End If
         ProcessInfo.AppendLine()
-        If IsNothing(MainForm.PrimaryFile) = False Then
-            ProcessInfo.Append(ResourceStrings.GetString(220488) & MainForm.PrimaryFile.FileName)
+        If IsNothing(AnalysisForm.ActiveRTMixFile) = False Then
+            ProcessInfo.Append(ResourceStrings.GetString(220488) & AnalysisForm.ActiveRTMixFile.FileName)
         Else
             ProcessInfo.Append(ResourceStrings.GetString(220527))
         End If
         ProcessInfo.AppendLine()
-        If IsNothing(MainForm.SecondaryFile) = False Then
-            ProcessInfo.Append(ResourceStrings.GetString(220564) & MainForm.SecondaryFile.FileName)
+        If IsNothing(AnalysisForm.NewRTMixFile) = False Then
+            ProcessInfo.Append(ResourceStrings.GetString(220564) & AnalysisForm.NewRTMixFile.FileName)
         Else
             ProcessInfo.Append(ResourceStrings.GetString(220597))
         End If
         ProcessInfo.AppendLine()
-        If IsNothing(MainForm.ConfigFile) = False Then
-            ProcessInfo.Append(ResourceStrings.GetString(220628) & MainForm.ConfigFile.FileName)
+        If IsNothing(AnalysisForm.ProcedureFile) = False Then
+            ProcessInfo.Append(ResourceStrings.GetString(220628) & AnalysisForm.ProcedureFile.FileName)
         Else
             ProcessInfo.Append(ResourceStrings.GetString(220655))
         End If
         ProcessInfo.AppendLine()
-        If IsNothing(MainForm.PrimaryRunFile) = False Then
-            ProcessInfo.Append(ResourceStrings.GetString(222435) & MainForm.PrimaryRunFile.FileName)
+        If IsNothing(AnalysisForm.OutputFile) = False Then
+            ProcessInfo.Append(ResourceStrings.GetString(222435) & AnalysisForm.OutputFile.FileName)
         Else
             ProcessInfo.Append(ResourceStrings.GetString(222472))
         End If
         ProcessInfo.AppendLine("")
-        If IsNothing(MainForm.SecondaryRunFile) = False Then
-            ProcessInfo.Append(ResourceStrings.GetString(222507) & MainForm.SecondaryRunFile.FileName)
+        If IsNothing(AnalysisForm.LogFile) = False Then
+            ProcessInfo.Append(ResourceStrings.GetString(222507) & AnalysisForm.LogFile.FileName)
         Else
             ProcessInfo.Append(ResourceStrings.GetString(222538))
         End If
@@ -147,8 +147,8 @@ Partial Friend Module ReportWriter
         ' is loaded. With both loaded, or neither, the default is used.
         Dim sampleRate As Double
         sampleRate = ResourceData.ReadDouble(161008)
-        If IsNothing(MainForm.SecondaryFile) And IsNothing(MainForm.PrimaryFile) = False Then sampleRate = MainForm.PrimaryFile.SampleRate
-        If IsNothing(MainForm.SecondaryFile) = False And IsNothing(MainForm.PrimaryFile) Then sampleRate = MainForm.SecondaryFile.SampleRate
+        If IsNothing(AnalysisForm.NewRTMixFile) And IsNothing(AnalysisForm.ActiveRTMixFile) = False Then sampleRate = AnalysisForm.ActiveRTMixFile.SampleRate
+        If IsNothing(AnalysisForm.NewRTMixFile) = False And IsNothing(AnalysisForm.ActiveRTMixFile) Then sampleRate = AnalysisForm.NewRTMixFile.SampleRate
         If IsNothing(CurveCalculations.Series.Secondary) = False Then
             ' Only Secondary is checked, so Primary must be set whenever Secondary is.
             ' ElementAtOrDefault returns the type's default past the end, so the loop may run
@@ -171,10 +171,10 @@ Partial Friend Module ReportWriter
         ' The value read here is always replaced by one of the two branches. When no secondary run
         ' file is loaded, PrimaryRunFile must not be Nothing.
         sampleRate = ResourceData.ReadDouble(161036)
-        If IsNothing(MainForm.SecondaryRunFile) = False Then
-            sampleRate = MainForm.SecondaryRunFile.SampleRate
+        If IsNothing(AnalysisForm.LogFile) = False Then
+            sampleRate = AnalysisForm.LogFile.SampleRate
         Else
-            sampleRate = MainForm.PrimaryRunFile.SampleRate
+            sampleRate = AnalysisForm.OutputFile.SampleRate
         End If
         ' Intervals and Deltas are used without a Nothing check.
         For j As Integer = ResourceData.ReadInt32(161048) To CInt(sampleRate) Step ResourceData.ReadInt32(161052)
@@ -249,6 +249,8 @@ Partial Friend Module ReportWriter
         Public Level As Double
         Public Value As Double
         Public Position As Double
+        Public Q As Double
+        Public V As Double
     End Structure
 
     Private Structure Sample2
@@ -301,6 +303,17 @@ Partial Friend Module ReportWriter
         Public Column36 As String
         Public Column37 As String
         Public Column38 As String
+        Public AcquisitionLine, BaselineNote, CalibrationCountLine, CalibrationHeader, CalibrationLine As String
+        Public CalibrationTable, CutPointLine, DataFileLine, EndTimeLine, EndTimeNote As String
+        Public ExternalStandardLine, FactorLine, FinalPointLine, FirmwareLine, InitialPointLine As String
+        Public InstrumentLine, IntegrationNote, Line01, Line02, Line03, Line04, Line05, Line06, Line07 As String
+        Public Line08, Line09, Line10, Line11, Line12, Line13, Line14, Line15, Line16, Line17, Line18 As String
+        Public Line19, Line20, Line21, Line22, Line23, Line24, Line25, Line26, Line27, Line28, Line29 As String
+        Public Line30, Line31, Line32, Line33, Line34, Line35, Line36, Line37, Line38, LowerLimitLine As String
+        Public MethodLine, MethodNote, OperatorLine, OptionalValueLine, PointCountLine, PrimaryValueLine As String
+        Public ProcessingNote, ReferenceFileLine, RunTimeLine, SampleIntervalLine, SampleLine As String
+        Public SampleRateLine, SecondaryValueLine, SeriesEndLine, SeriesStartLine, SourceLine As String
+        Public StartTimeLine, StartTimeNote, Title, UpperLimitLine As String
     End Structure
 
     Public Structure Candidate
@@ -314,6 +327,7 @@ Partial Friend Module ReportWriter
         Public Value3 As Double
         Public Value4 As Double
         Public Value5 As Double
+        Public F, G, Q, T, V As Double
     End Structure
 
     Public Structure ReportData
@@ -346,6 +360,14 @@ Partial Friend Module ReportWriter
         Public Column27 As String
         Public Column28 As String
         Public Column29 As String
+        Public AcquiredLine, AcquisitionLine, AQ, C, CalibrationLine, Caption, CutPointLine, D As String
+        Public DataFileLine, E, EndTimeLine, F, FactorLine, FbpLine, FirmwareLine, FQ, FqLine, G, H, I As String
+        Public IbpLine, InitialPointLine, InstrumentLine, J, K, L, Line01, Line02, Line03, Line04, Line05 As String
+        Public Line06, Line07, Line08, Line09, Line10, Line11, Line12, Line13, Line14, Line15, Line16 As String
+        Public Line17, Line18, Line19, Line20, Line21, LowerLimitLine, M, MethodLine, ModeLine, N, O As String
+        Public OperatorLine, P, PrimaryValueLine, Q, QQ, R, RangeLine, ReferenceFileLine, S, SampleLine As String
+        Public SeriesEndLine, SeriesStartLine, SourceLine, StartTimeLine, T, ThresholdLine, U, UnitsLine As String
+        Public UpperLimitLine, V, VQ, W, X, Y, Z As String
     End Structure
 End Module
 
@@ -353,7 +375,7 @@ Friend Module ProjectSetup
     Public Sub Initialize()
         ' As with the report path, no separator is inserted between the startup path and the
         ' settings name. LoadDebugLogEnabled runs after SettingsPath is assigned.
-        MainForm.SettingsPath = (System.Windows.Forms.Application.StartupPath) & ResourceStrings.GetString(223112)
+        AnalysisForm.ActiveTitle = (System.Windows.Forms.Application.StartupPath) & ResourceStrings.GetString(223112)
         LogWriter.LoadDebugLogEnabled()
     End Sub
 End Module
@@ -390,7 +412,7 @@ Friend Module HelpManager
         CompleteCHMAddress = HelpAddress1 & ResourceStrings.GetString(64726) & CHMAddress
 
         If GeneralHelpers.IsBaseDirectoryMatch() Then
-            Dim SP As New IniFile(MainForm.SettingsPath)
+            Dim SP As New IniFile(AnalysisForm.ActiveTitle)
             CompleteHelpAddress = SettingsStore.GetDefaultStringOrNone(ResourceStrings.GetString(223145), SP)
             ' GetDefaultStringOrNone may return an empty value, and File.Exists returns False for
             ' it, which leads to the fallback.
@@ -416,37 +438,37 @@ Friend Module HelpManager
         If File.Exists(CompleteHelpAddress) = False Then Exit Sub
 
         Select Case FormName
-            Case MainForm.Name
+            Case AnalysisForm.Name
 
                 ' HelpActive is checked before the dashboard tab, so it takes precedence over the
                 ' visible tab.
-                If MainForm.HelpActive = True Then
-                    ShowHelp(MainForm, LookupTopic(SettingsStore.ScreenId.MainFormHelp))
-                ElseIf MainForm.tabDashboard.Visible = True Then
+                If AnalysisForm.HelpActive = True Then
+                    ShowHelp(AnalysisForm, LookupTopic(SettingsStore.ScreenId.MainFormHelp))
+                ElseIf AnalysisForm.tabDashboard.Visible = True Then
                     Dim TabNumbers As String = DashboardTabs.MapDashboardTab()
-                    ShowHelp(MainForm, TabNumbers)
-                ElseIf MainForm.tabDashboard.Visible = False Then
-                    ShowHelp(MainForm, LookupTopic(SettingsStore.ScreenId.MainForm))
+                    ShowHelp(AnalysisForm, TabNumbers)
+                ElseIf AnalysisForm.tabDashboard.Visible = False Then
+                    ShowHelp(AnalysisForm, LookupTopic(SettingsStore.ScreenId.MainForm))
                 End If
             Case OptionsForm.Name
                 Dim TabNumbers As String = OptionsTabs.MapOptionsTab()
                 ShowHelp(OptionsForm, TabNumbers)
-            Case ProcessingForm.Name
-                ShowHelp(ProcessingForm, LookupTopic(SettingsStore.ScreenId.Processing))
-            Case ResultsForm.Name
-                ShowHelp(ProcessingForm, LookupTopic(SettingsStore.ScreenId.Results))
+            Case AnalysisForm.Name
+                ShowHelp(AnalysisForm, LookupTopic(SettingsStore.ScreenId.Processing))
+            Case QcReportForm.Name
+                ShowHelp(AnalysisForm, LookupTopic(SettingsStore.ScreenId.Results))
             Case ChartForm.Name
                 ShowHelp(ChartForm, LookupTopic(SettingsStore.ScreenId.Chart))
             Case ReportForm.Name
-                ShowHelp(ProcessingForm, LookupTopic(SettingsStore.ScreenId.Report))
-            Case SettingsForm.Name
-                ShowHelp(ProcessingForm, LookupTopic(SettingsStore.ScreenId.Settings))
-            Case SampleForm.Name
-                ShowHelp(ProcessingForm, LookupTopic(SettingsStore.ScreenId.Sample))
-            Case MethodForm.Name
-                ShowHelp(ProcessingForm, LookupTopic(SettingsStore.ScreenId.Method))
-            Case ExportForm.Name
-                ShowHelp(ProcessingForm, LookupTopic(SettingsStore.ScreenId.Export))
+                ShowHelp(AnalysisForm, LookupTopic(SettingsStore.ScreenId.Report))
+            Case OptionsForm.Name
+                ShowHelp(AnalysisForm, LookupTopic(SettingsStore.ScreenId.Settings))
+            Case SampleTypeForm.Name
+                ShowHelp(AnalysisForm, LookupTopic(SettingsStore.ScreenId.Sample))
+            Case MethodPickerDialog.Name
+                ShowHelp(AnalysisForm, LookupTopic(SettingsStore.ScreenId.Method))
+            Case CorrelationModelForm.Name
+                ShowHelp(AnalysisForm, LookupTopic(SettingsStore.ScreenId.Export))
         End Select
     End Sub
     Public Sub ShowFormHelp(ByVal frm As System.Windows.Forms.Form, ByVal HelpTopic As String)

@@ -3,6 +3,13 @@ Imports SDFileLib
 Module LogWriter
     Private gDebugLog_Allowed As Byte
     ''' <summary>
+    ''' Levels and switches that callers test before extra log lines; nothing sets them, so they
+    ''' stay 0. The b fields take the Options dialog's logging check states, and the
+    ''' g_Connection fields hold the ones it shows (above 0 is on).
+    ''' </summary>
+    Public R, DebugLevel, LogLevel, TraceLevel, DebugMode, DebugWriteSimFlag, gDebug, Mode As Integer
+    Public bMessageLogging, bTraceLogging, bErrorLogging, g_Connection_Message_Logging, g_Connection_Trace_Logging, g_Connection_Error_Logging As Byte
+    ''' <summary>
     ''' These paths are built once, when the module is first used. A later change to the
     ''' application directory is not picked up.
     ''' </summary>
@@ -14,20 +21,20 @@ Module LogWriter
     ''' Each get and set opens the settings file anew. Nothing is cached, so a change made
     ''' elsewhere takes effect on the next call.
     ''' </summary>
-    Public Property sgErrLogAllowed() As Byte
+    Public Property ErrorLogLevel() As Byte
         Get
-            Dim e As New IniFile(AppContext.AppContext.Information.YF)
+            Dim e As New IniFile(AppContext.AppContext.AnalysisForm.ActiveTitle)
             Return SettingsStore.GetLogByte(CType(ResourceData.ReadInt32(146316), SettingsStore.LogSetting), e)
         End Get
         Set(ByVal value As Byte)
-            Dim o As New IniFile(AppContext.AppContext.Information.YF)
+            Dim o As New IniFile(AppContext.AppContext.AnalysisForm.ActiveTitle)
             SettingsStore.SetLogValue(CType(ResourceData.ReadInt32(146320), SettingsStore.LogSetting), CStr(value), o)
             o = Nothing
         End Set
     End Property
     Private ReadOnly Property gMaxErrLogSize() As Long
         Get
-            Dim e As New IniFile(AppContext.AppContext.Information.YF)
+            Dim e As New IniFile(AppContext.AppContext.AnalysisForm.ActiveTitle)
             Return SettingsStore.GetLogLong(CType(ResourceData.ReadInt32(146324), SettingsStore.LogSetting), e)
         End Get
     End Property
@@ -36,36 +43,36 @@ Module LogWriter
     ''' read the settings file on every entry. The setter writes only the settings file. The
     ''' value returned here changes only after LoadDebugLogEnabled runs again.
     ''' </summary>
-    Public Property sgDebugLogAllowed() As Byte
+    Public Property DebugLogLevel() As Byte
         Get
             Return gDebugLog_Allowed
         End Get
         Set(ByVal value As Byte)
-            Dim o As New IniFile(AppContext.AppContext.Information.YF)
+            Dim o As New IniFile(AppContext.AppContext.AnalysisForm.ActiveTitle)
             SettingsStore.SetLogValue(CType(ResourceData.ReadInt32(146328), SettingsStore.LogSetting), CStr(value), o)
             o = Nothing
         End Set
     End Property
     Private ReadOnly Property gMaxDebugLogSize() As Long
         Get
-            Dim e As New IniFile(AppContext.AppContext.Information.YF)
+            Dim e As New IniFile(AppContext.AppContext.AnalysisForm.ActiveTitle)
             Return SettingsStore.GetLogLong(CType(ResourceData.ReadInt32(146332), SettingsStore.LogSetting), e)
         End Get
     End Property
-    Public Property sgTraceLogAllowed() As Byte
+    Public Property TraceLogLevel() As Byte
         Get
-            Dim e As New IniFile(AppContext.AppContext.Information.YF)
+            Dim e As New IniFile(AppContext.AppContext.AnalysisForm.ActiveTitle)
             Return SettingsStore.GetLogByte(CType(ResourceData.ReadInt32(146336), SettingsStore.LogSetting), e)
         End Get
         Set(ByVal value As Byte)
-            Dim o As New IniFile(AppContext.AppContext.Information.YF)
+            Dim o As New IniFile(AppContext.AppContext.AnalysisForm.ActiveTitle)
             SettingsStore.SetLogValue(CType(ResourceData.ReadInt32(146340), SettingsStore.LogSetting), CStr(value), o)
             o = Nothing
         End Set
     End Property
     Private ReadOnly Property gMaxTraceLogSize() As Long
         Get
-            Dim e As New IniFile(AppContext.AppContext.Information.YF)
+            Dim e As New IniFile(AppContext.AppContext.AnalysisForm.ActiveTitle)
             Return SettingsStore.GetLogLong(CType(ResourceData.ReadInt32(146344), SettingsStore.LogSetting), e)
         End Get
     End Property
@@ -75,7 +82,7 @@ Module LogWriter
     ''' is touched.
     ''' </summary>
     Public Sub WriteCrashReport(ByVal str As String, Optional ByVal e As UnhandledExceptionEventArgs = Nothing)
-        If sgErrLogAllowed = ResourceData.ReadInt32(146348) Then
+        If ErrorLogLevel = ResourceData.ReadInt32(146348) Then
             Exit Sub
         End If
         Dim dir As String = System.IO.Path.GetDirectoryName(ErrLogPath)
@@ -252,9 +259,9 @@ Module LogWriter
             End If
             ' The sample name is appended only when both the F object and its name pass the
             ' checks. Otherwise the label is written alone, as for the files above.
-            If If(IsNothing(AppContext.AppContext.Information.F), 1, 0) = ResourceData.ReadInt32(146372) Then
-                If If(IsNothing(AppContext.AppContext.Information.F.SampleName), 1, 0) = ResourceData.ReadInt32(146376) Then
-                    log.AppendLine(ResourceStrings.GetString(196085) + AppContext.AppContext.Information.F.SampleName)
+            If If(IsNothing(AppContext.AppContext.AnalysisForm.ProcedureFile), 1, 0) = ResourceData.ReadInt32(146372) Then
+                If If(IsNothing(AppContext.AppContext.AnalysisForm.ProcedureFile.SampleName), 1, 0) = ResourceData.ReadInt32(146376) Then
+                    log.AppendLine(ResourceStrings.GetString(196085) + AppContext.AppContext.AnalysisForm.ProcedureFile.SampleName)
                 Else
                     log.AppendLine(ResourceStrings.GetString(196085))
                 End If
@@ -278,7 +285,7 @@ Module LogWriter
         Catch ex As Exception
             ' A failure to write the crash report is shown to the user instead of being
             ' logged. Logging it would call back into this same writer.
-            AppContext.AppContext.Information.Information_Box(ResourceStrings.GetString(196147) + ErrLogPath, CType(ResourceData.ReadInt32(146380), MessageBoxButtons), CType(ResourceData.ReadInt32(146384), MessageBoxIcon))
+            AppContext.AppContext.AnalysisForm.ShowMessage(ResourceStrings.GetString(196147) + ErrLogPath, CType(ResourceData.ReadInt32(146380), MessageBoxButtons), CType(ResourceData.ReadInt32(146384), MessageBoxIcon))
         Finally
 
         End Try
@@ -290,11 +297,11 @@ Module LogWriter
     ''' follow the same pattern.
     ''' </summary>
     Private Function GetMainXFile() As String
-        If If(IsNothing(AppContext.AppContext.Information), 1, 0) = ResourceData.ReadInt32(146388) Then
-            If If(IsNothing(AppContext.AppContext.Information.Q), 1, 0) = ResourceData.ReadInt32(146392) Then
-                If If(IsNothing(AppContext.AppContext.Information.Q.CurrProc), 1, 0) = ResourceData.ReadInt32(146396) Then
-                    If If(IsNothing(AppContext.AppContext.Information.Q.CurrProc.FileName), 1, 0) = ResourceData.ReadInt32(146400) Then
-                        Return AppContext.AppContext.Information.Q.CurrProc.FileName
+        If If(IsNothing(AppContext.AppContext.AnalysisForm), 1, 0) = ResourceData.ReadInt32(146388) Then
+            If If(IsNothing(AppContext.AppContext.AnalysisForm.Host), 1, 0) = ResourceData.ReadInt32(146392) Then
+                If If(IsNothing(AppContext.AppContext.AnalysisForm.Host.CurrProc), 1, 0) = ResourceData.ReadInt32(146396) Then
+                    If If(IsNothing(AppContext.AppContext.AnalysisForm.Host.CurrProc.FileName), 1, 0) = ResourceData.ReadInt32(146400) Then
+                        Return AppContext.AppContext.AnalysisForm.Host.CurrProc.FileName
                     End If
                 End If
             End If
@@ -303,12 +310,12 @@ Module LogWriter
     End Function
 
     Private Function GetBlankMainXFile() As String
-        If If(IsNothing(AppContext.AppContext.Information), 1, 0) = ResourceData.ReadInt32(146404) Then
-            If If(IsNothing(AppContext.AppContext.Information.Q), 1, 0) = ResourceData.ReadInt32(146408) Then
-                If If(IsNothing(AppContext.AppContext.Information.Q.CurrProc), 1, 0) = ResourceData.ReadInt32(146412) Then
-                    If If(IsNothing(AppContext.AppContext.Information.Q.CurrProc.BlankObj), 1, 0) = ResourceData.ReadInt32(146416) Then
-                        If If(IsNothing(AppContext.AppContext.Information.Q.CurrProc.BlankObj.FileName), 1, 0) = ResourceData.ReadInt32(146420) Then
-                            Return AppContext.AppContext.Information.Q.CurrProc.BlankObj.FileName
+        If If(IsNothing(AppContext.AppContext.AnalysisForm), 1, 0) = ResourceData.ReadInt32(146404) Then
+            If If(IsNothing(AppContext.AppContext.AnalysisForm.Host), 1, 0) = ResourceData.ReadInt32(146408) Then
+                If If(IsNothing(AppContext.AppContext.AnalysisForm.Host.CurrProc), 1, 0) = ResourceData.ReadInt32(146412) Then
+                    If If(IsNothing(AppContext.AppContext.AnalysisForm.Host.CurrProc.BlankObj), 1, 0) = ResourceData.ReadInt32(146416) Then
+                        If If(IsNothing(AppContext.AppContext.AnalysisForm.Host.CurrProc.BlankObj.FileName), 1, 0) = ResourceData.ReadInt32(146420) Then
+                            Return AppContext.AppContext.AnalysisForm.Host.CurrProc.BlankObj.FileName
                         End If
                     End If
                 End If
@@ -318,10 +325,10 @@ Module LogWriter
     End Function
 
     Private Function GetMainTXFile() As String
-        If If(IsNothing(AppContext.AppContext.Information), 1, 0) = ResourceData.ReadInt32(146424) Then
-            If If(IsNothing(AppContext.AppContext.Information.V), 1, 0) = ResourceData.ReadInt32(146428) Then
-                If If(IsNothing(AppContext.AppContext.Information.V.FileName), 1, 0) = ResourceData.ReadInt32(146432) Then
-                    Return AppContext.AppContext.Information.V.FileName
+        If If(IsNothing(AppContext.AppContext.AnalysisForm), 1, 0) = ResourceData.ReadInt32(146424) Then
+            If If(IsNothing(AppContext.AppContext.AnalysisForm.ReferenceFile), 1, 0) = ResourceData.ReadInt32(146428) Then
+                If If(IsNothing(AppContext.AppContext.AnalysisForm.ReferenceFile.FileName), 1, 0) = ResourceData.ReadInt32(146432) Then
+                    Return AppContext.AppContext.AnalysisForm.ReferenceFile.FileName
                 End If
             End If
         End If
@@ -329,10 +336,10 @@ Module LogWriter
     End Function
 
     Private Function GetSpectraFile() As String
-        If If(IsNothing(AppContext.AppContext.Information), 1, 0) = ResourceData.ReadInt32(146436) Then
-            If If(IsNothing(AppContext.AppContext.Information.T), 1, 0) = ResourceData.ReadInt32(146440) Then
-                If If(IsNothing(AppContext.AppContext.Information.T.FileName), 1, 0) = ResourceData.ReadInt32(146444) Then
-                    Return AppContext.AppContext.Information.T.FileName
+        If If(IsNothing(AppContext.AppContext.AnalysisForm), 1, 0) = ResourceData.ReadInt32(146436) Then
+            If If(IsNothing(AppContext.AppContext.AnalysisForm.TargetFile), 1, 0) = ResourceData.ReadInt32(146440) Then
+                If If(IsNothing(AppContext.AppContext.AnalysisForm.TargetFile.FileName), 1, 0) = ResourceData.ReadInt32(146444) Then
+                    Return AppContext.AppContext.AnalysisForm.TargetFile.FileName
                 End If
             End If
         End If
@@ -340,10 +347,10 @@ Module LogWriter
     End Function
 
     Private Function GetMainFFile() As String
-        If If(IsNothing(AppContext.AppContext.Information), 1, 0) = ResourceData.ReadInt32(146448) Then
-            If If(IsNothing(AppContext.AppContext.Information.F), 1, 0) = ResourceData.ReadInt32(146452) Then
-                If If(IsNothing(AppContext.AppContext.Information.F.FileName), 1, 0) = ResourceData.ReadInt32(146456) Then
-                    Return AppContext.AppContext.Information.F.FileName
+        If If(IsNothing(AppContext.AppContext.AnalysisForm), 1, 0) = ResourceData.ReadInt32(146448) Then
+            If If(IsNothing(AppContext.AppContext.AnalysisForm.ProcedureFile), 1, 0) = ResourceData.ReadInt32(146452) Then
+                If If(IsNothing(AppContext.AppContext.AnalysisForm.ProcedureFile.FileName), 1, 0) = ResourceData.ReadInt32(146456) Then
+                    Return AppContext.AppContext.AnalysisForm.ProcedureFile.FileName
                 End If
             End If
         End If
@@ -351,15 +358,15 @@ Module LogWriter
     End Function
 
     Private Function GetRawF1File() As String
-        If If(IsNothing(AppContext.AppContext.Information), 1, 0) = ResourceData.ReadInt32(146460) Then
-            If If(IsNothing(AppContext.AppContext.Information.Q), 1, 0) = ResourceData.ReadInt32(146464) Then
-                If If(IsNothing(AppContext.AppContext.Information.Q.CurrProc), 1, 0) = ResourceData.ReadInt32(146468) Then
+        If If(IsNothing(AppContext.AppContext.AnalysisForm), 1, 0) = ResourceData.ReadInt32(146460) Then
+            If If(IsNothing(AppContext.AppContext.AnalysisForm.Host), 1, 0) = ResourceData.ReadInt32(146464) Then
+                If If(IsNothing(AppContext.AppContext.AnalysisForm.Host.CurrProc), 1, 0) = ResourceData.ReadInt32(146468) Then
                     ' The mix list is indexed only after RTMixCount passes this check.
-                    If AppContext.AppContext.Information.Q.CurrProc.RTMixCount > ResourceData.ReadInt32(146472) Then
+                    If AppContext.AppContext.AnalysisForm.Host.CurrProc.RTMixCount > ResourceData.ReadInt32(146472) Then
                         ' CType throws InvalidCastException if the item is not a FileObj. The
                         ' Try in WriteCrashReport catches that, and the whole report is then
                         ' replaced by the message box.
-                        Dim F1 As FileObj = CType(AppContext.AppContext.Information.Q.CurrProc.RTMixFiles.Get_Item(ResourceData.ReadInt32(146476)), FileObj)
+                        Dim F1 As FileObj = CType(AppContext.AppContext.AnalysisForm.Host.CurrProc.RTMixFiles.Get_Item(ResourceData.ReadInt32(146476)), FileObj)
                         If If(IsNothing(F1), 1, 0) = ResourceData.ReadInt32(146480) Then
                             If If(IsNothing(F1.FileName), 1, 0) = ResourceData.ReadInt32(146484) Then
                                 Dim fileName As String = F1.FileName
@@ -377,10 +384,10 @@ Module LogWriter
     End Function
 
     Private Function GetPercentileFile() As String
-        If If(IsNothing(AppContext.AppContext.Information), 1, 0) = ResourceData.ReadInt32(146488) Then
-            If If(IsNothing(AppContext.AppContext.Information.G), 1, 0) = ResourceData.ReadInt32(146492) Then
-                If If(IsNothing(AppContext.AppContext.Information.G.FileName), 1, 0) = ResourceData.ReadInt32(146496) Then
-                    Return AppContext.AppContext.Information.G.FileName
+        If If(IsNothing(AppContext.AppContext.AnalysisForm), 1, 0) = ResourceData.ReadInt32(146488) Then
+            If If(IsNothing(AppContext.AppContext.AnalysisForm.ActiveRTMixFile), 1, 0) = ResourceData.ReadInt32(146492) Then
+                If If(IsNothing(AppContext.AppContext.AnalysisForm.ActiveRTMixFile.FileName), 1, 0) = ResourceData.ReadInt32(146496) Then
+                    Return AppContext.AppContext.AnalysisForm.ActiveRTMixFile.FileName
                 End If
             End If
         End If
@@ -388,10 +395,10 @@ Module LogWriter
     End Function
 
     Private Function GetProcessingDefinitionFile() As String
-        If If(IsNothing(AppContext.AppContext.Information), 1, 0) = ResourceData.ReadInt32(146500) Then
-            If If(IsNothing(AppContext.AppContext.Information.N), 1, 0) = ResourceData.ReadInt32(146504) Then
-                If If(IsNothing(AppContext.AppContext.Information.N.FileName), 1, 0) = ResourceData.ReadInt32(146508) Then
-                    Return AppContext.AppContext.Information.N.FileName
+        If If(IsNothing(AppContext.AppContext.AnalysisForm), 1, 0) = ResourceData.ReadInt32(146500) Then
+            If If(IsNothing(AppContext.AppContext.AnalysisForm.NewRTMixFile), 1, 0) = ResourceData.ReadInt32(146504) Then
+                If If(IsNothing(AppContext.AppContext.AnalysisForm.NewRTMixFile.FileName), 1, 0) = ResourceData.ReadInt32(146508) Then
+                    Return AppContext.AppContext.AnalysisForm.NewRTMixFile.FileName
                 End If
             End If
         End If
@@ -399,10 +406,10 @@ Module LogWriter
     End Function
 
     Private Function GetRawMatFile() As String
-        If If(IsNothing(AppContext.AppContext.Information), 1, 0) = ResourceData.ReadInt32(146512) Then
-            If If(IsNothing(AppContext.AppContext.Information.R), 1, 0) = ResourceData.ReadInt32(146516) Then
-                If If(IsNothing(AppContext.AppContext.Information.R.FileName), 1, 0) = ResourceData.ReadInt32(146520) Then
-                    Return AppContext.AppContext.Information.R.FileName
+        If If(IsNothing(AppContext.AppContext.AnalysisForm), 1, 0) = ResourceData.ReadInt32(146512) Then
+            If If(IsNothing(AppContext.AppContext.AnalysisForm.ResultFile), 1, 0) = ResourceData.ReadInt32(146516) Then
+                If If(IsNothing(AppContext.AppContext.AnalysisForm.ResultFile.FileName), 1, 0) = ResourceData.ReadInt32(146520) Then
+                    Return AppContext.AppContext.AnalysisForm.ResultFile.FileName
                 End If
             End If
         End If
@@ -410,12 +417,12 @@ Module LogWriter
     End Function
 
     Private Function GetESTDFile() As String
-        If If(IsNothing(AppContext.AppContext.Information), 1, 0) = ResourceData.ReadInt32(146524) Then
-            If If(IsNothing(AppContext.AppContext.Information.Q), 1, 0) = ResourceData.ReadInt32(146528) Then
-                If If(IsNothing(AppContext.AppContext.Information.Q.CurrProc), 1, 0) = ResourceData.ReadInt32(146532) Then
-                    If If(IsNothing(AppContext.AppContext.Information.Q.CurrProc.ESTDObj), 1, 0) = ResourceData.ReadInt32(146536) Then
-                        If If(IsNothing(AppContext.AppContext.Information.Q.CurrProc.ESTDObj.FileName), 1, 0) = ResourceData.ReadInt32(146540) Then
-                            Return AppContext.AppContext.Information.Q.CurrProc.ESTDObj.FileName
+        If If(IsNothing(AppContext.AppContext.AnalysisForm), 1, 0) = ResourceData.ReadInt32(146524) Then
+            If If(IsNothing(AppContext.AppContext.AnalysisForm.Host), 1, 0) = ResourceData.ReadInt32(146528) Then
+                If If(IsNothing(AppContext.AppContext.AnalysisForm.Host.CurrProc), 1, 0) = ResourceData.ReadInt32(146532) Then
+                    If If(IsNothing(AppContext.AppContext.AnalysisForm.Host.CurrProc.ESTDObj), 1, 0) = ResourceData.ReadInt32(146536) Then
+                        If If(IsNothing(AppContext.AppContext.AnalysisForm.Host.CurrProc.ESTDObj.FileName), 1, 0) = ResourceData.ReadInt32(146540) Then
+                            Return AppContext.AppContext.AnalysisForm.Host.CurrProc.ESTDObj.FileName
                         End If
                     End If
                 End If
@@ -425,10 +432,10 @@ Module LogWriter
     End Function
 
     Private Function GetCalFile() As String
-        If If(IsNothing(AppContext.AppContext.Information), 1, 0) = ResourceData.ReadInt32(146544) Then
-            If If(IsNothing(AppContext.AppContext.Information.O), 1, 0) = ResourceData.ReadInt32(146548) Then
-                If If(IsNothing(AppContext.AppContext.Information.O.FileName), 1, 0) = ResourceData.ReadInt32(146552) Then
-                    Return AppContext.AppContext.Information.O.FileName
+        If If(IsNothing(AppContext.AppContext.AnalysisForm), 1, 0) = ResourceData.ReadInt32(146544) Then
+            If If(IsNothing(AppContext.AppContext.AnalysisForm.OutputFile), 1, 0) = ResourceData.ReadInt32(146548) Then
+                If If(IsNothing(AppContext.AppContext.AnalysisForm.OutputFile.FileName), 1, 0) = ResourceData.ReadInt32(146552) Then
+                    Return AppContext.AppContext.AnalysisForm.OutputFile.FileName
                 End If
             End If
         End If
@@ -436,10 +443,10 @@ Module LogWriter
     End Function
 
     Private Function GetMainQFile() As String
-        If If(IsNothing(AppContext.AppContext.Information), 1, 0) = ResourceData.ReadInt32(146556) Then
-            If If(IsNothing(AppContext.AppContext.Information.L), 1, 0) = ResourceData.ReadInt32(146560) Then
-                If If(IsNothing(AppContext.AppContext.Information.L.FileName), 1, 0) = ResourceData.ReadInt32(146564) Then
-                    Return AppContext.AppContext.Information.L.FileName
+        If If(IsNothing(AppContext.AppContext.AnalysisForm), 1, 0) = ResourceData.ReadInt32(146556) Then
+            If If(IsNothing(AppContext.AppContext.AnalysisForm.LogFile), 1, 0) = ResourceData.ReadInt32(146560) Then
+                If If(IsNothing(AppContext.AppContext.AnalysisForm.LogFile.FileName), 1, 0) = ResourceData.ReadInt32(146564) Then
+                    Return AppContext.AppContext.AnalysisForm.LogFile.FileName
                 End If
             End If
         End If
@@ -451,7 +458,7 @@ Module LogWriter
     ''' entries always put the time on a line of its own.
     ''' </summary>
     Public Sub WriteDebugLog(ByVal str As String, ByVal Timestamp As Boolean)
-        If sgDebugLogAllowed = ResourceData.ReadInt32(146568) Then
+        If DebugLogLevel = ResourceData.ReadInt32(146568) Then
             Exit Sub
         End If
         Dim dir As String = System.IO.Path.GetDirectoryName(DebugLogPath)
@@ -495,7 +502,7 @@ Module LogWriter
     ''' holds the Byte default of zero.
     ''' </summary>
     Public Sub LoadDebugLogEnabled()
-        Dim e As New IniFile(AppContext.AppContext.Information.YF)
+        Dim e As New IniFile(AppContext.AppContext.AnalysisForm.ActiveTitle)
         gDebugLog_Allowed = SettingsStore.GetLogByte(CType(ResourceData.ReadInt32(146584), SettingsStore.LogSetting), e)
         e = Nothing
     End Sub
@@ -505,7 +512,7 @@ Module LogWriter
     ''' out the time.
     ''' </summary>
     Public Sub WriteTraceLog(ByVal str As String)
-        If sgTraceLogAllowed = ResourceData.ReadInt32(146588) Then
+        If TraceLogLevel = ResourceData.ReadInt32(146588) Then
             Exit Sub
         End If
         Dim dir As String = System.IO.Path.GetDirectoryName(TraceLogPath)

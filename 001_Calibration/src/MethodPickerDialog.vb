@@ -31,7 +31,7 @@ Public NotInheritable Class MethodPickerDialog
     ' on the Experiment Objective
     Private Sub cboMethodDescriptionOptions_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboMethodDescriptionOptions.SelectedIndexChanged
         ' Values are reread for the current mission each time the option set changes.
-        Dim otraobj As New IniFile(AppContext.AppContext.obe_TrajObjective.sMissionID)
+        Dim otraobj As New IniFile(AppContext.AppContext.AnalysisForm.ActiveTitle)
         Select Case cboMethodDescriptionOptions.SelectedIndex
             Case 0
                 rdoD7096.Text = "DS(" & AppSettings.SF(otraobj) & Chr(128) & ")"

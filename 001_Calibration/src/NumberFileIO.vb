@@ -3,6 +3,14 @@ Imports System.Text
 
 Public Module NumberFileIO
 
+    ' The header line of the numbers file ends in the unit code: C for the scaled (Celsius)
+    ' numbers, F for the plain (Fahrenheit) ones.
+    Private Const NUMBERS_FILE_HEADER As String = "ISO 3924 CUT POINTS DEG "
+    Private Const UNIT_CODE_SCALED As String = "C"
+    Private Const UNIT_CODE_PLAIN As String = "F"
+    Private Const NUMBERS_HEADER_SCALED As String = NUMBERS_FILE_HEADER & UNIT_CODE_SCALED
+    Private Const NUMBERS_HEADER_PLAIN As String = NUMBERS_FILE_HEADER & UNIT_CODE_PLAIN
+
     ''' <summary>
     ''' Read the list of numbers from the numbers file, converting them when the unit code of the file differs from the requested one
     ''' </summary>
@@ -12,7 +20,7 @@ Public Module NumberFileIO
     Public Function ReadNumbers(ByRef readOK As Boolean, ByVal scaled As Boolean) As List(Of Double)
         readOK = False
         Dim values As New List(Of Double)
-        Dim filename As String = MainForm.NumbersFilePath
+        Dim filename As String = AnalysisForm.ReportSubtitle
         If File.Exists(filename) = False Then
             Return values
         End If
@@ -74,7 +82,7 @@ Public Module NumberFileIO
         ' The default of False cannot be told apart from a plain-unit file, so callers must
         ' check readOK.
         Dim scaled As Boolean = False
-        Dim filename As String = MainForm.NumbersFilePath
+        Dim filename As String = AnalysisForm.ReportSubtitle
         If File.Exists(filename) = False Then
             Return scaled
         End If
@@ -118,7 +126,7 @@ Public Module NumberFileIO
             Return
         End If
 
-        Dim filename As String = MainForm.NumbersFilePath
+        Dim filename As String = AnalysisForm.ReportSubtitle
         Dim sbuilder As StringBuilder
         Try
             ' The old file is deleted first, so the append below writes a new file. If

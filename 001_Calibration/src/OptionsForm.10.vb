@@ -8,7 +8,7 @@ Partial Public NotInheritable Class OptionsForm
     ''' not hold the expected string leaves its setting untouched.
     ''' </summary>
     Private Sub ReadReportingOptions()
-        With ReportSettingsCache.ActiveFilter
+        With ReportSettingsCache.SavedSettings
             'Printing Options
             If Me.numReportingPrintCopies.Tag = "PrintCopies" Then .NumCopies = CInt(Me.numReportingPrintCopies.Value)
             'Percent Off Options
@@ -67,14 +67,14 @@ Partial Public NotInheritable Class OptionsForm
         End With
         ' The saved custom boiling points are replaced only when the percent-off dialog reports a
         ' change; otherwise the previous list stays.
-        If My.Forms.PercentOffsetDialog.SelectionChanged Then
+        If My.Forms.PercentOffsetDialog.DocumentChanged Then
             ReportSettingsCache.SavedCustomBps = Nothing
             ReportSettingsCache.SavedCustomBps = My.Forms.PercentOffsetDialog.GetSelectedItems()
         End If
         ' Unlike the TryParse lines, CDbl throws on blank or non-numeric text, so this combo must
         ' always hold a number.
-        If Me.cboReportingOutputPercentOffResolution.Tag = "OutputPercentOffResolution" Then ReportSettingsCache.ActiveFilter.OutputFilePctOffResolution = CDbl(Me.cboReportingOutputPercentOffResolution.Text)
-        If Me.chkReportingOutputSaveReversePercentOffsToDetailedCSV.Tag = "OutputSaveReversePercentOffsToDetailedCSV" Then Byte.TryParse(CStr(Me.chkReportingOutputSaveReversePercentOffsToDetailedCSV.CheckState), ReportSettingsCache.ActiveFilter.OutputFileSaveReversePctOffs)
+        If Me.cboReportingOutputPercentOffResolution.Tag = "OutputPercentOffResolution" Then ReportSettingsCache.SavedSettings.OutputFilePctOffResolution = CDbl(Me.cboReportingOutputPercentOffResolution.Text)
+        If Me.chkReportingOutputSaveReversePercentOffsToDetailedCSV.Tag = "OutputSaveReversePercentOffsToDetailedCSV" Then Byte.TryParse(CStr(Me.chkReportingOutputSaveReversePercentOffsToDetailedCSV.CheckState), ReportSettingsCache.SavedSettings.OutputFileSaveReversePctOffs)
         ' This setting goes to the settings file named by the active analysis title, not into
         ' ActiveFilter.
         If Me.cboReportingLegacyOutputFormat.Tag = "LegacyOutputFormat" Then ReportSettingsCache.OutputFormatMethod(New IniFile(My.Forms.AnalysisForm.ActiveTitle)) = Me.cboReportingLegacyOutputFormat.Text

@@ -5,7 +5,6 @@ Imports System.Net.Mime.MediaTypeNames
 Imports System.Windows.Forms.VisualStyles.VisualStyleElement.ToolBar
 Imports System.Windows.Forms.VisualStyles.VisualStyleElement.Window
 Imports System.Xml
-Imports DragonBaseLib.DataDictionaryBaseLib
 
 Partial Public NotInheritable Class OptionsForm
 
@@ -33,16 +32,16 @@ Partial Public NotInheritable Class OptionsForm
     Private Sub ApplyColorsToTab()
         For Each tsControl As Control In tabOptions.TabPages("TabPageVersion").Controls
             If TypeOf tsControl Is TextBox And tsControl.Name.ToUpper.StartsWith("LABEL") Then
-                tsControl.ForeColor = AppContext.AppContext.TypePrivateOptions.ReadOnlyForeColor
-                tsControl.BackColor = AppContext.AppContext.TypePrivateOptions.ReadOnlyBackColor
+                tsControl.ForeColor = AppContext.AppContext.AnalysisForm.ValidForeColor
+                tsControl.BackColor = AppContext.AppContext.AnalysisForm.ValidBackColor
             End If
         Next
         For Each tsControl As Control In tabOptions.TabPages("TabPageVersion").Controls
             If TypeOf tsControl Is GroupBox Then
                 For Each tsControlTextBox As Control In tsControl.Controls
                     If TypeOf tsControlTextBox Is TextBox And tsControlTextBox.Name.ToUpper.StartsWith("LABEL") Then
-                        tsControlTextBox.ForeColor = AppContext.AppContext.TypePrivateOptions.ReadOnlyForeColor
-                        tsControlTextBox.BackColor = AppContext.AppContext.TypePrivateOptions.ReadOnlyBackColor
+                        tsControlTextBox.ForeColor = AppContext.AppContext.AnalysisForm.ValidForeColor
+                        tsControlTextBox.BackColor = AppContext.AppContext.AnalysisForm.ValidBackColor
                     End If
                 Next
             End If
@@ -60,13 +59,13 @@ Partial Public NotInheritable Class OptionsForm
         "Public Const DragonIISDVersion As String = ""8.0""",
         "Public Const DBChangeDate As String = ""07/09/2021""", "Public Const LibChangeDate As String = ""06/02/2021"""}
 
-        If File.Exists(AppContext.AppContext.TypePrivateOptions.VersionSimdis) = False Then
+        If File.Exists(AppContext.AppContext.AnalysisForm.FourthLabel) = False Then
             Return tsDefault
         End If
 
         Dim tsString() As String
         Try
-            tsString = File.ReadAllLines(AppContext.AppContext.TypePrivateOptions.VersionSimdis)
+            tsString = File.ReadAllLines(AppContext.AppContext.AnalysisForm.FourthLabel)
         Catch ex As Exception
             Return tsDefault
         End Try
@@ -99,13 +98,13 @@ Partial Public NotInheritable Class OptionsForm
     Private Function LoadDefaultApplications() As String()
         Dim tsDefault() As String = New String(0) {"Version.vb"}
 
-        If File.Exists(AppContext.AppContext.TypePrivateOptions.VersionSimdis) = False Then
+        If File.Exists(AppContext.AppContext.AnalysisForm.FourthLabel) = False Then
             Return tsDefault
         End If
 
         Dim tsString() As String
         Try
-            tsString = File.ReadAllLines(AppContext.AppContext.TypePrivateOptions.VersionSimdis)
+            tsString = File.ReadAllLines(AppContext.AppContext.AnalysisForm.FourthLabel)
         Catch ex As Exception
             Return tsDefault
         End Try
@@ -155,7 +154,7 @@ Partial Public NotInheritable Class OptionsForm
         TagControls()
         ApplyTextColors()
         UpdateButtonCaptions()
-        AppContext.AppContext.TypePrivateOptions.LoadDataDictionaryFromDisk()
+        RecordStore.LoadRecords()
     End Sub
 
     Private Sub OnAutoSwitchChanged(sender As Object, e As EventArgs) Handles btnUserApplicationsApplyChanges.Click

@@ -1,7 +1,6 @@
 Option Compare Text
 
 Imports DragonBaseLib
-Imports DragonSimdisFileLib
 
 Partial Public NotInheritable Class OptionsForm
     Inherits Form
@@ -418,17 +417,17 @@ Partial Public NotInheritable Class OptionsForm
                     Select Case True
                         ' The upper-cased name goes through the case-sensitive String.StartsWith,
                         ' so the prefix constants must be upper case to match anything.
-                        Case TypeOf TextControl Is TextBox And (TextControl.Name.ToUpper.StartsWith(STR_CTRL_PREFIX_TXTBOX))
+                        Case TypeOf TextControl Is TextBox And (TextControl.Name.ToUpper.StartsWith(My.Resources.ResourceUISD_Setup.SQL_Prefix_Textbox))
                             Dim tbControl As TextBox = CType(TextControl, TextBox)
                             ' Dictionary.Add throws if the Name is already present, so every
                             ' control reached by this walk needs a distinct Name.
                             _reportLabels.Add(tbControl.Name, tbControl.Text)
                             tbControl = Nothing
-                        Case TypeOf TextControl Is CheckBox And (TextControl.Name.ToUpper.StartsWith(STR_CTRL_PREFIX_CHKBOX))
+                        Case TypeOf TextControl Is CheckBox And (TextControl.Name.ToUpper.StartsWith(My.Resources.ResourceUISD_Setup.SQL_Prefix_Checkbox))
                             Dim chkBox As CheckBox = CType(TextControl, CheckBox)
                             _reportLabels.Add(chkBox.Name, chkBox.Checked.ToString)
                             chkBox = Nothing
-                        Case TypeOf TextControl Is RadioButton And (TextControl.Name.ToUpper.StartsWith(STR_CTRL_PREFIX_RDOBUTTON))
+                        Case TypeOf TextControl Is RadioButton And (TextControl.Name.ToUpper.StartsWith(My.Resources.ResourceUISD_Setup.SQL_Prefix_RadioButton))
                             Dim rdoButton As RadioButton = CType(TextControl, RadioButton)
                             _reportLabels.Add(rdoButton.Name, rdoButton.Checked.ToString)
                         Case TypeOf TextControl Is TabControl And (TextControl.Name.ToUpper.StartsWith(STR_CTRL_PREFIX_TABCONTROL))

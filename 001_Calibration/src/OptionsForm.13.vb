@@ -165,7 +165,7 @@ Partial Public NotInheritable Class OptionsForm
 
     ''' <summary>
     ''' Writes the form's user application fields to entry _retryCount, both in
-    ''' RecordStore.PrimaryRecords and in the settings file at AppContext.BQ.YF. _retryCount is the
+    ''' RecordStore.PrimaryRecords and in the settings file at AppContext.AppContext.AnalysisForm.ActiveTitle. _retryCount is the
     ''' record index and, as text, the settings key, so PrimaryRecords must have an element at that
     ''' index.
     ''' </summary>
@@ -178,7 +178,7 @@ Partial Public NotInheritable Class OptionsForm
 
       Dim SVar As String = Nothing
       Dim AReboot As Boolean = CBool(ResourceData.ReadInt32(59084))
-      Dim R As New IniFile(AppContext.BQ.YF)
+      Dim R As New IniFile(AppContext.AppContext.AnalysisForm.ActiveTitle)
 
       ' CStr of a CheckState gives its number as text: Checked gives "1", which CByte turns into
       ' 1, and Indeterminate gives "2".
@@ -512,8 +512,8 @@ Partial Public NotInheritable Class OptionsForm
           For Each GC As Control In GB.Controls
 
             If TypeOf GC Is TextBox And GC.Name.ToUpper.StartsWith(ResourceStrings.GetString(112479)) Then
-              GC.ForeColor = AppContext.BQ.WV
-              GC.BackColor = AppContext.BQ.CV
+              GC.ForeColor = AppContext.AppContext.AnalysisForm.ValidForeColor
+              GC.BackColor = AppContext.AppContext.AnalysisForm.ValidBackColor
             End If
 
 
@@ -534,8 +534,8 @@ Partial Public NotInheritable Class OptionsForm
 
                       If TypeOf GC2 Is TextBox Then
 
-                        GC2.ForeColor = AppContext.BQ.WV
-                        GC2.BackColor = AppContext.BQ.CV
+                        GC2.ForeColor = AppContext.AppContext.AnalysisForm.ValidForeColor
+                        GC2.BackColor = AppContext.AppContext.AnalysisForm.ValidBackColor
                       End If
 
                     Next
@@ -557,7 +557,7 @@ Partial Public NotInheritable Class OptionsForm
 
     ''' <summary>
     ''' Deletes entry _retryCount. When _isDirty, it clears the PrimaryRecords element and the key
-    ''' in the file at AppContext.BQ.YF. Otherwise it removes the key from the file given by
+    ''' in the file at AppContext.AppContext.AnalysisForm.ActiveTitle. Otherwise it removes the key from the file given by
     ''' AppSettings.MV().
     ''' </summary>
     Private Sub WriteUserApplicationEntry()
@@ -571,7 +571,7 @@ Partial Public NotInheritable Class OptionsForm
           If IsNothing(RecordStore.PrimaryRecords) Then Return
 
           RecordStore.PrimaryRecords(_retryCount) = Nothing
-          Dim Ini As New IniFile(AppContext.BQ.YF)
+          Dim Ini As New IniFile(AppContext.AppContext.AnalysisForm.ActiveTitle)
           Dim AReboot As Boolean = CBool(ResourceData.ReadInt32(59364))
           ' The key is a resource-string prefix followed by the index, e.g. the prefix plus "3"
           ' for entry 3.

@@ -144,7 +144,7 @@ Partial Public NotInheritable Class OptionsForm
                     Return True
                 ElseIf Me.chkReportingQCPrintESTD.Tag = "OLD" Then
                     Return True
-                ElseIf AppContext.AppContext.Settings.ReportingQCIncludeReportSettings Then
+                ElseIf AppContext.AppContext.PercentOffsetDialog.DocumentChanged Then
                     Return True
                 End If
                 Return False

@@ -47,6 +47,8 @@ Partial Public NotInheritable Class OptionsForm
         Folders = 2
         UserApplications = 3
         Reporting = 4
+        Analysis2
+        Reports
     End Enum
 
     ''' <summary>
@@ -268,7 +270,7 @@ End Sub
 ''' result returns False.
 ''' </summary>
 Private Function ConfirmProcedureSave() As Boolean
-Dim settingsFile As New IniFile(AppContext.AppContext.BQ.YF)
+Dim settingsFile As New IniFile(AppContext.AppContext.AnalysisForm.ActiveTitle)
 Dim value As String = SettingsStore.GetProcedureValue("Color Monochrome", SettingsStore.ProcedureSetting.Simple, settingsFile)
 settingsFile = Nothing
         If IsNothing(value) Then Return True

@@ -57,7 +57,7 @@ Partial Public NotInheritable Class OptionsForm
 
 #Region "Public Methods"
 
-    Private Sub OnFormLoad(sender As Object, e As EventArgs)
+    Private Sub OnFormLoad(sender As Object, e As EventArgs) Handles MyBase.Load
 
         ' The loading flag is assigned from stored values before the controls are filled and again
         ' at the end, so every step between them runs under its first value.
@@ -95,7 +95,7 @@ Partial Public NotInheritable Class OptionsForm
 
     End Sub
 
-    Private Sub OnKeyPress(sender As Object, e As KeyPressEventArgs)
+    Private Sub OnKeyPress(sender As Object, e As KeyPressEventArgs) Handles MyBase.KeyPress
 
         ' When the typed character matches the stored code, a replacement key sequence is sent
         ' through SendKeys and e.Handled is set from a stored flag.
@@ -106,7 +106,7 @@ Partial Public NotInheritable Class OptionsForm
 
     End Sub
 
-    Private Sub OnKeyDown(sender As Object, e As KeyEventArgs)
+    Private Sub OnKeyDown(sender As Object, e As KeyEventArgs) Handles MyBase.KeyDown
         ' Help is looked up by this form's Name, so renaming the form changes which help entry
         ' opens.
         If CInt(e.KeyCode) = ResourceData.ReadInt32(52936) Then HelpManager.ShowHelpForTab(Me.Name)
@@ -124,7 +124,7 @@ Partial Public NotInheritable Class OptionsForm
             If CInt(userChoice) = ResourceData.ReadInt32(52952) Then Exit Sub
         End If
         ' ApplyDefaultSettings runs only when CheckLimits is on, and always before Close.
-        If AppContext.AppContext.ProcessingSettings.CheckLimits Then ApplyDefaultSettings()
+        If ReportSettingsCache.HasSavedSettings Then ApplyDefaultSettings()
         Me.Close()
 
     End Sub
@@ -141,7 +141,7 @@ Partial Public NotInheritable Class OptionsForm
             userChoice = MessageBox.Show(ResourceStrings.GetString(105245), _messageCaption, CType(ResourceData.ReadInt32(52960), MessageBoxButtons), CType(ResourceData.ReadInt32(52964), MessageBoxIcon))
             If CInt(userChoice) = ResourceData.ReadInt32(52968) Then Exit Sub
         End If
-        If AppContext.AppContext.ProcessingSettings.CheckLimits Then ApplyDefaultSettings()
+        If ReportSettingsCache.HasSavedSettings Then ApplyDefaultSettings()
         Me.Close()
 
     End Sub

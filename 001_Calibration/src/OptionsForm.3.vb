@@ -252,8 +252,8 @@ Partial Public NotInheritable Class OptionsForm
             Dim tstrer1 As DialogResult = MessageBox.Show(tStr1, _messageCaption, MessageBoxButtons.OK, MessageBoxIcon.Asterisk)
             Exit Sub
         End If
-        Call ReloadSQL()
-        AppContext.AppContext.MainForm.RefreshSettings()
+        Call SaveAnalysisSettings()
+        AppContext.AppContext.AnalysisForm.LoadSettingsToForm()
         ' Set while the controls are reloaded so their TextChanged and CheckedChanged handlers
         ' skip validation and highlighting; it must be cleared again after the tags are reset.
         _isLoading = CBool(True)
@@ -268,7 +268,7 @@ Partial Public NotInheritable Class OptionsForm
         Call UpdateFeedbackLabel()
         ' The calculate button is only marked pending when both a sample and a procedure are
         ' loaded.
-        If ((AppContext.AppContext.MainForm.IsSampleLoaded() And AppContext.AppContext.MainForm.IsProcedureLoaded()) = CBool(True)) Then AppContext.AppContext.MainForm.btnCalculateSampleResults.BackColor = AppContext.AppContext.MainForm.PendingColor
+        If ((AppContext.AppContext.AnalysisForm.HasSampleFile() And AppContext.AppContext.AnalysisForm.HasProcedureFile()) = CBool(True)) Then AppContext.AppContext.AnalysisForm.btnCalculateSampleResults.BackColor = AppContext.AppContext.AnalysisForm.SeriesColorBlank
     End Sub
 
 End Class

@@ -172,7 +172,7 @@ Partial Public NotInheritable Class OptionsForm
     '   Read the UICONFIG Database and assign the correct visual value
     Private Sub LoadSettingsIntoControls()
         ' Each load opens the UI config file afresh.
-        Dim ini As IniFile = New IniFile(AppContext.AppContext.Current.UiConfigPath)
+        Dim ini As IniFile = New IniFile(AppContext.AppContext.AnalysisForm.ActiveTitle)
 
         Me.txtAnalysislnitialDefaultProcedureFilePath.Text = AppSettings.DefaultProcedureFilePath(ini)
         Me.chkAnalysisAutoLoadDefaultProcedure.CheckState = AppSettings.AutoLoadDefaultProcedure(ini)
@@ -222,7 +222,7 @@ Partial Public NotInheritable Class OptionsForm
     End Sub
     '   Save the UICONFIG database
     Private Sub SaveAnalysisSettings()
-        Dim ini As IniFile = New IniFile(AppContext.AppContext.Current.UiConfigPath)
+        Dim ini As IniFile = New IniFile(AppContext.AppContext.AnalysisForm.ActiveTitle)
 
         ' Only controls tagged as modified are written back. Keys for unchanged controls stay as
         ' they are in the file.
@@ -290,8 +290,8 @@ Partial Public NotInheritable Class OptionsForm
                 For Each ctlC As Control In ctl.Controls
                     ' Colours are applied only to the same prefixed textboxes that are baselined.
                     If TypeOf ctlC Is TextBox And ctlC.Name.ToUpper.StartsWith(ResourceStrings.GetString(107585)) Then
-                        ctlC.ForeColor = CType(AppContext.AppContext.Current.TextBoxForeColor, Color)
-                        ctlC.BackColor = CType(AppContext.AppContext.Current.TextBoxBackColor, Color)
+                        ctlC.ForeColor = CType(AppContext.AppContext.AnalysisForm.DefaultForeColor, Color)
+                        ctlC.BackColor = CType(AppContext.AppContext.AnalysisForm.DefaultBackColor, Color)
                     End If
 
                 Next

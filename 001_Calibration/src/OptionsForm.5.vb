@@ -24,8 +24,8 @@ Partial Public NotInheritable Class OptionsForm
         ' controls are reloaded from it, so these calls see the newly saved values.
         ColorSettings.XQ()
 
-        AppContext.AppContext.BQ.IVQ()
-        AppContext.AppContext.BQ.ZVQ()
+        AppContext.AppContext.AnalysisForm.ResetChartStyle()
+        AppContext.AppContext.AnalysisForm.RefreshSeriesColors()
 
         _isLoading = CBool(ResourceData.ReadInt32(53992))
 
@@ -65,7 +65,7 @@ Partial Public NotInheritable Class OptionsForm
 
         'Variable initiialization----------------------------------------------------------------------------------------------------
         'Set "blank" variable from settings -----------------------------------------------------------------------------------------
-        Dim blank = New IniFile(AppContext.AppContext.BQ.YF)
+        Dim blank = New IniFile(AppContext.AppContext.AnalysisForm.ActiveTitle)
 
         'Get/set default chart colors------------------------------------------------------------------------------------------------
         lblChartsBlankLineColor.BackColor = ColorTranslator.FromWin32(CInt(ColorSettings.F(blank)))
@@ -272,7 +272,7 @@ Partial Public NotInheritable Class OptionsForm
 
         ' Only controls whose Tag equals the marker are written; every other setting keeps the
         ' value already in the file. A Tag that is Nothing compares as 0 here.
-        Dim chartDefaults = New IniFile(AppContext.AppContext.BQ.YF)
+        Dim chartDefaults = New IniFile(AppContext.AppContext.AnalysisForm.ActiveTitle)
 
         If lblChartsBlankLineColor.Tag = ResourceData.ReadInt32(54144) Then ColorSettings.F(chartDefaults) = ColorTranslator.ToWin32(lblChartsBlankLineColor.BackColor)
         If lblChartsActiveRTMixLineColor.Tag = ResourceData.ReadInt32(54152) Then ColorSettings.V(chartDefaults) = ColorTranslator.ToWin32(lblChartsActiveRTMixLineColor.BackColor)

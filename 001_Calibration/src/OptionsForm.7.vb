@@ -292,15 +292,15 @@ Partial Public NotInheritable Class OptionsForm
 #Region "Reporting  --  events"
 
   Private Sub OpenSettingsDialog(sender As Object, e As EventArgs) Handles btnReportingSetCustomPercentOff.Click
-    frmCustomPercentOffs.StartPosition = FormStartPosition.CenterScreen
+    PercentOffsetDialog.StartPosition = FormStartPosition.CenterScreen
     Dim dr As DialogResult
     dr = DialogResult.None
-    dr = frmCustomPercentOffs.ShowDialog()
+    dr = PercentOffsetDialog.ShowDialog()
 
     ' Cancelling, or pressing OK without editing anything, leaves the status and the Apply state
     ' unchanged.
     If dr = DialogResult.OK Then
-      If frmCustomPercentOffs.DocumentChanged = True Then
+      If PercentOffsetDialog.DocumentChanged = True Then
         RefreshCustomPercentOffStatus()
         UpdateApplyButton(AnalysisScope.Reporting, True)
       End If
@@ -313,18 +313,18 @@ Partial Public NotInheritable Class OptionsForm
   ''' reset before the status refresh so the refresh shows the cleared values.
   ''' </summary>
   Private Sub DiscardSettingsChanges(sender As Object, e As EventArgs) Handles btnReportingClearCustomPercentOffs.Click
-    frmCustomPercentOffs.ResetValues()
-    frmCustomPercentOffs.DocumentChanged = False
+    PercentOffsetDialog.ResetValues()
+    PercentOffsetDialog.DocumentChanged = False
     UpdateApplyButton(AnalysisScope.Reporting, True)
     RefreshCustomPercentOffStatus()
   End Sub
 
   Private Sub OpenSecondaryDialog(sender As Object, e As EventArgs) Handles btnReportingCarbonNumberCutPoints.Click
-    frmReportingCutByCarbonNumber.StartPosition = FormStartPosition.CenterScreen
+    CutPointsByCANumber.StartPosition = FormStartPosition.CenterScreen
 
     Dim dr As DialogResult
     dr = DialogResult.None
-    dr = frmReportingCutByCarbonNumber.ShowDialog()
+    dr = CutPointsByCANumber.ShowDialog()
   End Sub
 
 #End Region

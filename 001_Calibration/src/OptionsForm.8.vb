@@ -202,7 +202,7 @@ Partial Public NotInheritable Class OptionsForm
             ReadReportingOptions()
             ReportSettingsCache.HasSavedSettings = ResourceData.ReadInt32(56364) <> 0
             ReportSettingsCache.HasPendingRestore = ResourceData.ReadInt32(56368) <> 0
-            AppContext.AppContext.MainForm.ApplyReportSettings()
+            AppContext.AppContext.AnalysisForm.ApplyReportSettings()
             ' Reloading the check boxes raises change events. _isLoading keeps those handlers from
             ' re-marking controls.
             _isLoading = True
@@ -217,7 +217,7 @@ Partial Public NotInheritable Class OptionsForm
             UpdateFeedbackLabel()
             ' Both conditions must hold before the calculate button on the main window is
             ' highlighted.
-            If AppContext.AppContext.MainForm.IsResultsUpdateEnabled() And AppContext.AppContext.MainForm.IsResultsEditMode() Then AppContext.AppContext.MainForm.btnCalculateSampleResults.BackColor = AppContext.AppContext.MainForm.HighlightColor
+            If AppContext.AppContext.AnalysisForm.HasSampleFile() And AppContext.AppContext.AnalysisForm.HasProcedureFile() Then AppContext.AppContext.AnalysisForm.btnCalculateSampleResults.BackColor = AppContext.AppContext.AnalysisForm.SeriesColorBlank
             If LogWriter.LogLevel = ResourceData.ReadInt32(56380) Then LogWriter.WriteDebugLog(ResourceStrings.GetString(111389), ResourceData.ReadInt32(56384) <> 0)
         End If
     End Sub

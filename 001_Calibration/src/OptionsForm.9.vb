@@ -11,7 +11,7 @@ Partial Public NotInheritable Class OptionsForm
         Dim bLIMSMode As Boolean
 
         ' Could just use Enabled = False, but hiding the tab is cleaner.
-        bLIMSMode = AppContext.Settings.IsLIMSMode()
+        bLIMSMode = Not String.IsNullOrEmpty(ReportSettingsCache.ActiveFilter.LimsExportFolder)
 
         If bLIMSMode = False And tabOptions.TabCount = 5 Then
             ' Index 3 is assumed to be the QC page whenever five tabs exist.
@@ -20,13 +20,13 @@ Partial Public NotInheritable Class OptionsForm
             If bLIMSMode And tabOptions.TabCount = 4 Then
                 ' Add appends, so the re-added page becomes the last tab rather than returning to
                 ' index 3.
-                tabOptions.TabPages.Add(AppContext.Settings.QCWorkingTab)
+                tabOptions.TabPages.Add(AppContext.AppContext.AnalysisForm.OptionsTabs("pgeUserApplicationsSettings"))
             End If
 
             ' This runs on every call in LIMS mode, not only when the tab has just been re-added,
             ' so the toggle and the reload repeat each time.
             If bLIMSMode Then
-                AppContext.Processing.MonitorProcessingQCMode_Toggle()
+                ReportSettingsCache.ApplySavedSettings()
                 LoadReportingCheckBoxes()
             End If
         End If
@@ -181,7 +181,7 @@ Partial Public NotInheritable Class OptionsForm
         cboReportingLegacyOutputFormat.Items.AddRange(s)
 
         ' The format is read from the INI file on each load, not from ActiveFilter.
-        sFileType = ReportSettingsCache.LegacyOutputFormat(New IniFile(AppContext.Settings.IniPath))
+        sFileType = ReportSettingsCache.LegacyOutputFormat(New IniFile(AppContext.AppContext.AnalysisForm.ActiveTitle))
 
         For i = 0 To cboReportingLegacyOutputFormat.Items.Count - 1
             If cboReportingLegacyOutputFormat.Items.Item(i) = sFileType Then
@@ -196,7 +196,7 @@ Partial Public NotInheritable Class OptionsForm
     Private Sub LoadDownloadFormat()
         Dim bLegacyDownloadType As Byte
 
-        bLegacyDownloadType = ReportSettingsCache.LegacyDownloadType(New IniFile(AppContext.Settings.IniPath))
+        bLegacyDownloadType = ReportSettingsCache.LegacyDownloadType(New IniFile(AppContext.AppContext.AnalysisForm.ActiveTitle))
 
         If bLegacyDownloadType = SDProcLib.eLegacyDownloadFilesTypes.DownloadFileTypeCSV Then
             rdoReportingDownloadCSVtoLIMS.Checked = True
@@ -222,7 +222,7 @@ Partial Public NotInheritable Class OptionsForm
         ' passes through unchanged.
         If dResolution < 0 Or dResolution > 2 Then
             dResolution = 0
-            ReportSettingsCache.ActiveFilter.OutputFilePctOffResolution = 0
+            ReportSettingsCache.SavedSettings.OutputFilePctOffResolution = 0
         End If
 
         For i = 0 To cboReportingOutputPercentOffResolution.Items.Count - 1
@@ -529,9 +529,9 @@ Partial Public NotInheritable Class OptionsForm
     End Sub
 
     Private Sub ApplyDefaultSettings()
-        AppContext.Processing.MonitorProcessingQCMode_Toggle()
+        ReportSettingsCache.ApplySavedSettings()
         ' Setting IsModified marks processing state as changed after the QC mode toggle.
-        AppContext.Processing.IsModified = True
+        AppContext.AppContext.AnalysisForm.IsDirty = True
     End Sub
 
     ''' <summary>
@@ -558,7 +558,7 @@ Partial Public NotInheritable Class OptionsForm
         End If
 
         If _isLoading = False Then
-            u = AppContext.Processing.GetCustomBPItems()
+            u = ReportSettingsCache.ReadCustomBpItems()
             If IsNothing(u) Then
                 lblReportingCustomPercentOffsApplied.Text = "No custom intervals applied"
                 lblReportingCustomPercentOffsApplied.BackColor = tabOptions.TabPages.Item(0).BackColor

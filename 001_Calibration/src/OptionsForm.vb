@@ -62,7 +62,6 @@ Partial Public NotInheritable Class OptionsForm
     ''' </summary>
     Friend WithEvents _colorDialog As System.Windows.Forms.ColorDialog
     Friend WithEvents _chartsAnnotationOptionsGroup As System.Windows.Forms.GroupBox
-    Friend WithEvents _label6 As System.Windows.Forms.Label
     ''' <summary>
     ''' NumericUpDown.Value is Decimal. With Option Strict On, assigning it to an Integer or Double
     ''' needs an explicit conversion. Setting Value outside Minimum..Maximum throws
@@ -96,14 +95,10 @@ Partial Public NotInheritable Class OptionsForm
     Friend WithEvents _chartsCutPointsLabel As System.Windows.Forms.Label
     Friend WithEvents _chartsQuenchFactorAreaFillColorLabel As System.Windows.Forms.Label
     Friend WithEvents _chartsQuenchLabel As System.Windows.Forms.Label
-    Friend WithEvents _label17 As System.Windows.Forms.Label
-    Friend WithEvents _label8 As System.Windows.Forms.Label
-    Friend WithEvents _label18 As System.Windows.Forms.Label
     Friend WithEvents _analysisApplyChangesButton As System.Windows.Forms.Button
     Friend WithEvents _chartsApplyChangesButton As System.Windows.Forms.Button
     Friend WithEvents _foldersLocationsGroup As System.Windows.Forms.GroupBox
     Friend WithEvents _foldersLocationsListBox As System.Windows.Forms.ListBox
-    Friend WithEvents _label22 As System.Windows.Forms.Label
     Friend WithEvents _chartsTitleOptionsGroup As System.Windows.Forms.GroupBox
     Friend WithEvents _chartsShowCdfPathCheck As System.Windows.Forms.CheckBox
     Friend WithEvents _chartsShowCdfPathOnBlankCheckBox As System.Windows.Forms.CheckBox
@@ -111,13 +106,10 @@ Partial Public NotInheritable Class OptionsForm
     Friend WithEvents _foldersApplyChangesButton As System.Windows.Forms.Button
     Friend WithEvents _foldersResultsLocationButton As System.Windows.Forms.Button
     Friend WithEvents _foldersResultsLocationTextBox As System.Windows.Forms.TextBox
-    Friend WithEvents _label26 As System.Windows.Forms.Label
     Friend WithEvents _foldersReportsLocationButton As System.Windows.Forms.Button
     Friend WithEvents _foldersReportsLocationTextBox As System.Windows.Forms.TextBox
-    Friend WithEvents _label25 As System.Windows.Forms.Label
     Friend WithEvents _foldersProceduresLocationButton As System.Windows.Forms.Button
     Friend WithEvents _foldersProceduresLocationTextBox As System.Windows.Forms.TextBox
-    Friend WithEvents _label24 As System.Windows.Forms.Label
     Friend WithEvents _fileNameOptionsGroup As System.Windows.Forms.GroupBox
     ''' <summary>
     ''' RadioButtons uncheck each other only among siblings in the same parent container. Moving one
@@ -144,8 +136,6 @@ Partial Public NotInheritable Class OptionsForm
     ''' </summary>
     Friend WithEvents _folderBrowserDialog As System.Windows.Forms.FolderBrowserDialog
     Friend WithEvents _errorProvider As System.Windows.Forms.ErrorProvider
-    Friend WithEvents _label28 As System.Windows.Forms.Label
-    Friend WithEvents _label27 As System.Windows.Forms.Label
     Friend WithEvents _createResultAndReportSubFoldersCheckBox As System.Windows.Forms.CheckBox
     Friend WithEvents _renameLocationButton As System.Windows.Forms.Button
     Friend WithEvents _closeButton As System.Windows.Forms.Button
@@ -156,15 +146,10 @@ Partial Public NotInheritable Class OptionsForm
     Friend WithEvents _parameter3Page As System.Windows.Forms.TabPage
     Friend WithEvents _parameter4Page As System.Windows.Forms.TabPage
     Friend WithEvents _uniqueIdNameTextBox As System.Windows.Forms.TextBox
-    Friend WithEvents _label31 As System.Windows.Forms.Label
     Friend WithEvents _menuItemTextBox As System.Windows.Forms.TextBox
-    Friend WithEvents _label30 As System.Windows.Forms.Label
     Friend WithEvents _userApplicationsFileNameButton As System.Windows.Forms.Button
-    Friend WithEvents _label29 As System.Windows.Forms.Label
     Friend WithEvents _userApplicationsFileNameTextBox As System.Windows.Forms.TextBox
     Friend WithEvents _parameter1NewFileExtensionTextBox As System.Windows.Forms.TextBox
-    Friend WithEvents _label33 As System.Windows.Forms.Label
-    Friend WithEvents _label32 As System.Windows.Forms.Label
     Friend WithEvents _parameter1FormatGroup As System.Windows.Forms.GroupBox
     Friend WithEvents _parameter1OtherTextBox As System.Windows.Forms.TextBox
     ''' <summary>
@@ -178,7 +163,6 @@ Partial Public NotInheritable Class OptionsForm
     Friend WithEvents _parameter1SampleFileNameRadio As System.Windows.Forms.RadioButton
     Friend WithEvents _parameter1NoParameterRadio As System.Windows.Forms.RadioButton
     Friend WithEvents _userApplicationsApplyChangesButton As System.Windows.Forms.Button
-    Friend WithEvents _label34 As System.Windows.Forms.Label
     Friend WithEvents _commandLinePreviewTextBox As System.Windows.Forms.TextBox
     Friend WithEvents _saveSimdisPdfReportCheckBox As System.Windows.Forms.CheckBox
     Friend WithEvents _userApplications6Button As System.Windows.Forms.Button
@@ -195,7 +179,6 @@ Partial Public NotInheritable Class OptionsForm
     ''' culture-specific decimal input without throwing.
     ''' </summary>
     Friend WithEvents _reverseTempIntervalTextBox As System.Windows.Forms.TextBox
-    Friend WithEvents _label35 As System.Windows.Forms.Label
     Friend WithEvents _showTempValuesBelowFirstCompTempCheckBox As System.Windows.Forms.CheckBox
     ''' <summary>
     ''' When nothing is selected, SelectedIndex is -1 and SelectedItem is Nothing. Check for this
@@ -219,9 +202,7 @@ Partial Public NotInheritable Class OptionsForm
     ''' non-numeric text.
     ''' </summary>
     Friend WithEvents _reverseFinalPercentTextBox As System.Windows.Forms.TextBox
-    Friend WithEvents _label38 As System.Windows.Forms.Label
     Friend WithEvents _reverseInitialPercentTextBox As System.Windows.Forms.TextBox
-    Friend WithEvents _label37 As System.Windows.Forms.Label
     Friend WithEvents _bpVsPercentOffCheckBox As System.Windows.Forms.CheckBox
     Friend WithEvents _percentOffVsBpCheckBox As System.Windows.Forms.CheckBox
     ''' <summary>
@@ -249,37 +230,20 @@ Partial Public NotInheritable Class OptionsForm
     ''' throws when assigned, so clamp it first.
     ''' </summary>
     Friend WithEvents _foldersMruLimitNumeric As System.Windows.Forms.NumericUpDown
-    Friend WithEvents _label46 As System.Windows.Forms.Label
-    Friend WithEvents _label48 As System.Windows.Forms.Label
     Friend WithEvents _chartsPeakAreaFillColorLabel As System.Windows.Forms.Label
-    Friend WithEvents _label3 As System.Windows.Forms.Label
     Friend WithEvents _cdfLocationButton As System.Windows.Forms.Button
     Friend WithEvents _cdfLocationBox As System.Windows.Forms.TextBox
-    Friend WithEvents _label4 As System.Windows.Forms.Label
-    Friend WithEvents _label47 As System.Windows.Forms.Label
-    Friend WithEvents _label36 As System.Windows.Forms.Label
     ''' <summary>
     ''' This is a free-form string, so parsing must tolerate blank and non-numeric text.
     ''' </summary>
     Friend WithEvents _percentOffIncrementTextBox As System.Windows.Forms.TextBox
-    Friend WithEvents _label49 As System.Windows.Forms.Label
-    Friend WithEvents _label43 As System.Windows.Forms.Label
-    Friend WithEvents _label42 As System.Windows.Forms.Label
-    Friend WithEvents _label41 As System.Windows.Forms.Label
     Friend WithEvents _customPercentOffsAppliedLabel As System.Windows.Forms.Label
     Friend WithEvents _clearCustomPercentOffsButton As System.Windows.Forms.Button
-    Friend WithEvents _label55 As System.Windows.Forms.Label
     ''' <summary>
     ''' Reading SelectedItem without checking SelectedIndex against -1 can produce Nothing.
     ''' </summary>
     Friend WithEvents _percentOffResolutionComboBox As System.Windows.Forms.ComboBox
-    Friend WithEvents _label57 As System.Windows.Forms.Label
     Friend WithEvents _saveReversePercentOffsDetailedCsvCheckBox As System.Windows.Forms.CheckBox
-    Friend WithEvents _label56 As System.Windows.Forms.Label
-    Friend WithEvents _label40 As System.Windows.Forms.Label
-    Friend WithEvents _label58 As System.Windows.Forms.Label
-    Friend WithEvents _label39 As System.Windows.Forms.Label
-    Friend WithEvents _label59 As System.Windows.Forms.Label
     ''' <summary>
     ''' Value is Decimal and is range-checked on assignment, like the other numeric controls. Its
     ''' DecimalPlaces setting only affects display, not the value that is read back.
@@ -292,9 +256,7 @@ Partial Public NotInheritable Class OptionsForm
     Friend WithEvents _chartsFbpLabel As System.Windows.Forms.Label
     Friend WithEvents _parameter1FileExtensionGroup As System.Windows.Forms.GroupBox
     Friend WithEvents _parameter2FileExtensionGroup As System.Windows.Forms.GroupBox
-    Friend WithEvents _label12 As System.Windows.Forms.Label
     Friend WithEvents _parameter2NewFileExtensionTextBox As System.Windows.Forms.TextBox
-    Friend WithEvents _label62 As System.Windows.Forms.Label
     Friend WithEvents _parameter2FormatGroup As System.Windows.Forms.GroupBox
     Friend WithEvents _parameter2OtherTextBox As System.Windows.Forms.TextBox
     Friend WithEvents _parameter2OtherRadio As System.Windows.Forms.RadioButton
@@ -304,9 +266,7 @@ Partial Public NotInheritable Class OptionsForm
     Friend WithEvents _parameter2SampleFileNameRadio As System.Windows.Forms.RadioButton
     Friend WithEvents _parameter2NoParameterRadio As System.Windows.Forms.RadioButton
     Friend WithEvents _parameter3FileExtensionGroup As System.Windows.Forms.GroupBox
-    Friend WithEvents _label63 As System.Windows.Forms.Label
     Friend WithEvents _parameter3NewFileExtensionTextBox As System.Windows.Forms.TextBox
-    Friend WithEvents _label64 As System.Windows.Forms.Label
     Friend WithEvents _parameter3FormatGroup As System.Windows.Forms.GroupBox
     Friend WithEvents _parameter3OtherTextBox As System.Windows.Forms.TextBox
     Friend WithEvents _parameter3OtherRadio As System.Windows.Forms.RadioButton
@@ -316,9 +276,7 @@ Partial Public NotInheritable Class OptionsForm
     Friend WithEvents _parameter3SampleFileNameRadio As System.Windows.Forms.RadioButton
     Friend WithEvents _parameter3NoParameterRadio As System.Windows.Forms.RadioButton
     Friend WithEvents _parameter4FileExtensionGroup As System.Windows.Forms.GroupBox
-    Friend WithEvents _label65 As System.Windows.Forms.Label
     Friend WithEvents _parameter4NewFileExtensionTextBox As System.Windows.Forms.TextBox
-    Friend WithEvents _label66 As System.Windows.Forms.Label
     Friend WithEvents _parameter4FormatGroup As System.Windows.Forms.GroupBox
     Friend WithEvents _parameter4OtherTextBox As System.Windows.Forms.TextBox
     Friend WithEvents _parameter4OtherRadio As System.Windows.Forms.RadioButton
@@ -327,7 +285,6 @@ Partial Public NotInheritable Class OptionsForm
     Friend WithEvents _parameter4ResultFileNameRadio As System.Windows.Forms.RadioButton
     Friend WithEvents _parameter4SampleFileNameRadio As System.Windows.Forms.RadioButton
     Friend WithEvents _parameter4NoParameterRadio As System.Windows.Forms.RadioButton
-    Friend WithEvents _groupBox1 As System.Windows.Forms.GroupBox
     ''' <summary>
     ''' This pair of radios excludes each other only while both sit in the same container.
     ''' </summary>
@@ -352,7 +309,6 @@ Partial Public NotInheritable Class OptionsForm
     Friend WithEvents _d93FlashCalculationCheckBox As System.Windows.Forms.CheckBox
     Friend WithEvents _d56FlashCalculationCheckBox As System.Windows.Forms.CheckBox
     Friend WithEvents _movCalculationCheckBox As System.Windows.Forms.CheckBox
-    Friend WithEvents _label23 As System.Windows.Forms.Label
     Friend WithEvents _analysisCodesGroup As System.Windows.Forms.GroupBox
     Friend WithEvents _automationCodesInfoLabel As System.Windows.Forms.Label
     Friend WithEvents _estdCodesLabel As System.Windows.Forms.Label

@@ -2,6 +2,12 @@ Imports System.IO
 
 Public Module PathBuilder
 
+    ' The folder for the program's files under the application folder, the standard file in it,
+    ' and the extension of a data file copy.
+    Private Const DIR_SIMDIS_FILES As String = "\SimDisFiles"
+    Private Const FILENAME_CLASS As String = DIR_SIMDIS_FILES & "\SimDisFile.cdf"
+    Private Const FILENAME_EXT_CLASS As String = ".cdf"
+
     ''' <summary>
     ''' Reserved for a file name built from a base name; returns Nothing
     ''' </summary>

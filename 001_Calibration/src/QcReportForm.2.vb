@@ -5,7 +5,6 @@ Partial Public NotInheritable Class QcReportForm
 
     Friend WithEvents _tabResolution As System.Windows.Forms.TabPage
     Friend WithEvents _tabSkew As System.Windows.Forms.TabPage
-    Friend WithEvents _btnShowQcReport As System.Windows.Forms.Button
     Friend WithEvents _lblMethodInfo2 As System.Windows.Forms.Label
 
     'Show reports for this combination.
@@ -18,7 +17,7 @@ Partial Public NotInheritable Class QcReportForm
         Me.SkewFilePath = AppContext.AppInfo.Info.DirectoryPath & "Skew.ini"
 
         'Draw the form layout here.
-        Me.DrawForm()
+        Me.InitializeComponent()
     End Sub
 
     <System.Diagnostics.DebuggerNonUserCode()>

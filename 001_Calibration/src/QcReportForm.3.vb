@@ -4,7 +4,7 @@ Partial Public NotInheritable Class QcReportForm
     Private Sub OnFormLoad(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         HelpLauncher.OpenHelp(Me)
-        AppContext.AppContext.MainWindow.SetWaitState(ResourceData.ReadInt32(6548) <> 0, ChartTextResources.GetLabel7())
+        AppContext.AppContext.AnalysisForm.SetBusyStateTimed(ResourceData.ReadInt32(6548) <> 0, ChartTextResources.GetLabel7())
 
         If LogWriter.TraceLevel = ResourceData.ReadInt32(6552) Then LogWriter.WriteDebugLog(ResourceStrings.GetString(14120), ResourceData.ReadInt32(6556) <> 0)
 
@@ -108,7 +108,7 @@ Partial Public NotInheritable Class QcReportForm
         FormHelper.SetFormIcon(Me)
         ' This pairs with the SetWaitState call at the start of the load. An exception thrown
         ' earlier in this method skips it.
-        AppContext.AppContext.MainWindow.SetWaitState(ResourceData.ReadInt32(6776) <> 0, Nothing)
+        AppContext.AppContext.AnalysisForm.SetBusyStateTimed(ResourceData.ReadInt32(6776) <> 0, Nothing)
     End Sub
 
     ''' <summary>
@@ -159,11 +159,11 @@ Partial Public NotInheritable Class QcReportForm
         GeneralHelpers.SaveChartImage(Chart2, SkewFilePath)
 
         ''Create and show the chart form
-        AppContext.AppContext.ChartViewer.StartPosition = CType(ResourceData.ReadInt32(6800), FormStartPosition)
-        AppContext.AppContext.ChartViewer.ShowDialog()
+        AppContext.AppContext.ReportForm.StartPosition = CType(ResourceData.ReadInt32(6800), FormStartPosition)
+        AppContext.AppContext.ReportForm.ShowDialog()
         ' Cleared once the modal dialog returns, so this form keeps no reference to the closed
         ' viewer.
-        AppContext.AppContext.ChartViewer = Nothing
+        AppContext.AppContext.ReportForm = Nothing
         ReportSettingsCache.CurrentSlot = CType(ResourceData.ReadInt32(6804), ReportSettingsCache.SettingSlot)
         Me.Cursor = Cursors.Default
     End Sub
@@ -179,14 +179,14 @@ Partial Public NotInheritable Class QcReportForm
         If IsNumeric(txtBaselineThreshold.Text) = (ResourceData.ReadInt32(6808) <> 0) Then
             Dim sMsg As String
             sMsg = ResourceStrings.GetString(16174)
-            MessageBox.Show(sMsg, AppContext.AppContext.MainWindow.AppTitle, CType(ResourceData.ReadInt32(6812), MessageBoxButtons), CType(ResourceData.ReadInt32(6816), MessageBoxIcon))
+            MessageBox.Show(sMsg, AppContext.AppContext.AnalysisForm.ApplicationTitle, CType(ResourceData.ReadInt32(6812), MessageBoxButtons), CType(ResourceData.ReadInt32(6816), MessageBoxIcon))
         Else
             If IsNumeric(txtBaselineThreshold.Text) Then
                 ' CDbl is reached only after IsNumeric has accepted the text.
                 If (Not (CDbl(txtBaselineThreshold.Text) <= ResourceData.ReadDouble(6820))) = (ResourceData.ReadInt32(6828) <> 0) Then
                     Dim sMsg As String
                     sMsg = ResourceStrings.GetString(16291)
-                    MessageBox.Show(sMsg, AppContext.AppContext.MainWindow.AppTitle, CType(ResourceData.ReadInt32(6832), MessageBoxButtons), CType(ResourceData.ReadInt32(6836), MessageBoxIcon))
+                    MessageBox.Show(sMsg, AppContext.AppContext.AnalysisForm.ApplicationTitle, CType(ResourceData.ReadInt32(6832), MessageBoxButtons), CType(ResourceData.ReadInt32(6836), MessageBoxIcon))
                     Return
                 End If
 
@@ -255,14 +255,14 @@ Partial Public NotInheritable Class QcReportForm
             grpPeak1.Text = peak1Name
             Me.cboPeak1.SelectedItem = peak1Name
 
-            dblPk1MaxSignal = CalibrationCalculator.GetChartValue(AppContext.AppContext.MainWindow.ActiveData, peak1Name)
+            dblPk1MaxSignal = CalibrationCalculator.GetChartValue(AppContext.AppContext.AnalysisForm.CurrentMode, peak1Name)
             If Double.IsNaN(dblPk1MaxSignal) = (ResourceData.ReadInt32(6936) <> 0) Then
                 txtMaxSignal1.Text = dblPk1MaxSignal.ToString(ResourceStrings.GetString(16511))
             Else
                 Me.txtMaxSignal1.Text = ""
             End If
 
-            dblPk1RTAtMaxSignal = CalibrationCalculator.GetPeakValue(AppContext.AppContext.MainWindow.ActiveData, peak1Name)
+            dblPk1RTAtMaxSignal = CalibrationCalculator.GetPeakValue(AppContext.AppContext.AnalysisForm.CurrentMode, peak1Name)
             If Double.IsNaN(dblPk1RTAtMaxSignal) = (ResourceData.ReadInt32(6940) <> 0) Then
                 txtRTatMaxSignal1.Text = dblPk1RTAtMaxSignal.ToString(ResourceStrings.GetString(16516))
             Else
@@ -272,7 +272,7 @@ Partial Public NotInheritable Class QcReportForm
             Dim dblRTa As Double = ResourceData.ReadDouble(6944)
             Dim dblRTb As Double = ResourceData.ReadDouble(6952)
 
-            Call CalibrationCalculator.InterpolateRange(AppContext.AppContext.MainWindow.ActiveData, peak1Name, dblHeightFraction, dblResolutionLimit, dblRTa, dblRTb)
+            Call CalibrationCalculator.InterpolateRange(AppContext.AppContext.AnalysisForm.CurrentMode, peak1Name, dblHeightFraction, dblResolutionLimit, dblRTa, dblRTb)
 
             If Double.IsNaN(dblRTa) = (ResourceData.ReadInt32(6960) <> 0) Then
                 txtRTa1.Text = dblRTa.ToString(ResourceStrings.GetString(16516))
@@ -307,14 +307,14 @@ Partial Public NotInheritable Class QcReportForm
             grpPeak2.Text = peak2Name
             Me.cboPeak2.SelectedItem = peak2Name
 
-            dblPk2MaxSignal = CalibrationCalculator.GetChartValue(AppContext.AppContext.MainWindow.ActiveData, peak2Name)
+            dblPk2MaxSignal = CalibrationCalculator.GetChartValue(AppContext.AppContext.AnalysisForm.CurrentMode, peak2Name)
             If Double.IsNaN(dblPk2MaxSignal) = (ResourceData.ReadInt32(6976) <> 0) Then
                 txtMaxSignal2.Text = dblPk2MaxSignal.ToString(ResourceStrings.GetString(16511))
             Else
                 txtMaxSignal2.Text = ""
             End If
 
-            dblPk2RTAtMaxSignal = CalibrationCalculator.GetPeakValue(AppContext.AppContext.MainWindow.ActiveData, peak2Name)
+            dblPk2RTAtMaxSignal = CalibrationCalculator.GetPeakValue(AppContext.AppContext.AnalysisForm.CurrentMode, peak2Name)
             If Double.IsNaN(dblPk2RTAtMaxSignal) = (ResourceData.ReadInt32(6980) <> 0) Then
                 txtRTatMaxSignal2.Text = dblPk2RTAtMaxSignal.ToString(ResourceStrings.GetString(16516))
             Else
@@ -324,7 +324,7 @@ Partial Public NotInheritable Class QcReportForm
             Dim dblRTa2 As Double = ResourceData.ReadDouble(6984)
             Dim dblRTb2 As Double = ResourceData.ReadDouble(6992)
 
-            Call CalibrationCalculator.InterpolateRange(AppContext.AppContext.MainWindow.ActiveData, peak2Name, dblHeightFraction, dblResolutionLimit, dblRTa2, dblRTb2)
+            Call CalibrationCalculator.InterpolateRange(AppContext.AppContext.AnalysisForm.CurrentMode, peak2Name, dblHeightFraction, dblResolutionLimit, dblRTa2, dblRTb2)
 
             If Double.IsNaN(dblRTa2) = (ResourceData.ReadInt32(7000) <> 0) Then
                 txtRTa2.Text = dblRTa2.ToString(ResourceStrings.GetString(16516))
@@ -479,7 +479,7 @@ Partial Public NotInheritable Class QcReportForm
         Dim calPoint As CalibrationCalculator.CalibrationPoint
         cboPeak1.Items.Clear()
         cboPeak2.Items.Clear()
-        Dim lastRow As Integer = AppContext.AppContext.MainWindow.gridCalibrationTable.Rows.Count - ResourceData.ReadInt32(7160)
+        Dim lastRow As Integer = AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows.Count - ResourceData.ReadInt32(7160)
         For rowIndex As Integer = ResourceData.ReadInt32(7164) To lastRow Step ResourceData.ReadInt32(7168)
             calPoint = CalibrationCalculator.ReadRow(rowIndex)
             cboPeak1.Items.Add(calPoint.Name)

@@ -281,9 +281,9 @@ Partial Public Class QcReportForm
 
             Else
 
-                For calibrationPointRow As Integer = ResourceData.ReadInt32(8616) To AppContext.AppContext.BQ.gridCalibrationTable.Rows.Count - ResourceData.ReadInt32(8612) Step ResourceData.ReadInt32(8636)
-                    Dim rvNgSerial As String = CType(AppContext.AppContext.BQ.gridCalibrationTable.Rows(calibrationPointRow).Cells(ResourceData.ReadInt32(8620)).Value, String)
-                    Dim rvNgModel As String = CType(AppContext.AppContext.BQ.gridCalibrationTable.Rows(calibrationPointRow).Cells(ResourceData.ReadInt32(8624)).Value, String)
+                For calibrationPointRow As Integer = ResourceData.ReadInt32(8616) To AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows.Count - ResourceData.ReadInt32(8612) Step ResourceData.ReadInt32(8636)
+                    Dim rvNgSerial As String = CType(AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows(calibrationPointRow).Cells(ResourceData.ReadInt32(8620)).Value, String)
+                    Dim rvNgModel As String = CType(AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows(calibrationPointRow).Cells(ResourceData.ReadInt32(8624)).Value, String)
                     Dim rvNgRowAdded As Integer = gridRVRF.Rows.Add
                     gridRVRF.Rows(calibrationPointRow).Cells(ResourceData.ReadInt32(8628)).Value = rvNgSerial
                     gridRVRF.Rows(calibrationPointRow).Cells(ResourceData.ReadInt32(8632)).Value = rvNgModel
@@ -372,7 +372,7 @@ Partial Public Class QcReportForm
         Dim withLipsync As Boolean = ResourceData.ReadInt32(8740) <> 0
         Dim correspondRFC3 As CalibrationCalculator.CalibrationRow
 
-        For X As Integer = ResourceData.ReadInt32(8748) To AppContext.AppContext.BQ.gridCalibrationTable.Rows.Count - ResourceData.ReadInt32(8744) Step ResourceData.ReadInt32(8796)
+        For X As Integer = ResourceData.ReadInt32(8748) To AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows.Count - ResourceData.ReadInt32(8744) Step ResourceData.ReadInt32(8796)
 
             thisRFC3 = New CalibrationCalculator.CalibrationPoint
             thisRFC3 = CalibrationCalculator.ReadRow(X)
@@ -547,12 +547,12 @@ Partial Public Class QcReportForm
     ''' </summary>
     Private Sub LoadRelativeRfGrid()
 
-        For RModel As Integer = ResourceData.ReadInt32(8952) To AppContext.AppContext.BQ.gridCalibrationTable.Rows.Count - ResourceData.ReadInt32(8948) Step ResourceData.ReadInt32(9072)
+        For RModel As Integer = ResourceData.ReadInt32(8952) To AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows.Count - ResourceData.ReadInt32(8948) Step ResourceData.ReadInt32(9072)
 
             grid2887RelativeRFValidation.Rows.Add()
 
-            Dim nameSN As String = CType(AppContext.AppContext.BQ.gridCalibrationTable.Rows(RModel).Cells(ResourceData.ReadInt32(8956)).Value, String)
-            Dim okInstrument As Boolean = CType(AppContext.AppContext.BQ.gridCalibrationTable.Rows(RModel).Cells(ResourceData.ReadInt32(8960)).Value, Boolean)
+            Dim nameSN As String = CType(AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows(RModel).Cells(ResourceData.ReadInt32(8956)).Value, String)
+            Dim okInstrument As Boolean = CType(AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows(RModel).Cells(ResourceData.ReadInt32(8960)).Value, Boolean)
             Dim mAbsoluteNG As Double
             Dim mAbsoluteDB As Double
             Dim qAbsoluteNG As Double
@@ -563,11 +563,11 @@ Partial Public Class QcReportForm
 
             If okInstrument Then
 
-                mAbsoluteNG = CType(AppContext.AppContext.BQ.gridCalibrationTable.Rows(RModel).Cells(ResourceData.ReadInt32(8968)).Value, Double)
-                mAbsoluteDB = CType(AppContext.AppContext.BQ.gridCalibrationTable.Rows(RModel).Cells(ResourceData.ReadInt32(8972)).Value, Double)
-                qAbsoluteNG = CType(AppContext.AppContext.BQ.gridCalibrationTable.Rows(RModel).Cells(ResourceData.ReadInt32(8976)).Value, Double)
-                qAbsoluteDB = CType(AppContext.AppContext.BQ.gridCalibrationTable.Rows(RModel).Cells(ResourceData.ReadInt32(8980)).Value, Double)
-                expectedReflectedResistance = CType(AppContext.AppContext.BQ.gridCalibrationTable.Rows(RModel).Cells(ResourceData.ReadInt32(8984)).Value, Double)
+                mAbsoluteNG = CType(AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows(RModel).Cells(ResourceData.ReadInt32(8968)).Value, Double)
+                mAbsoluteDB = CType(AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows(RModel).Cells(ResourceData.ReadInt32(8972)).Value, Double)
+                qAbsoluteNG = CType(AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows(RModel).Cells(ResourceData.ReadInt32(8976)).Value, Double)
+                qAbsoluteDB = CType(AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows(RModel).Cells(ResourceData.ReadInt32(8980)).Value, Double)
+                expectedReflectedResistance = CType(AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows(RModel).Cells(ResourceData.ReadInt32(8984)).Value, Double)
 
                 ' Values are stored as formatted text. Later steps that parse these cells see only
                 ' the precision of the format string, and the columns use two different formats.

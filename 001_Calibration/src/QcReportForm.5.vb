@@ -179,11 +179,11 @@ Partial Public Class QcReportForm
         Dim signalSeries As Series = Chart1.Series.Add(ResourceStrings.GetString(9181))
         With Chart1.Series(ResourceStrings.GetString(9181))
             .ChartType = CType(ResourceData.ReadInt32(9544), SeriesChartType)
-            ' The colour is copied from the matching series on AppContext.BQ.Chart1 only when BQ.M
+            ' The colour is copied from the matching series on AppContext.AppContext.AnalysisForm.Chart1 only when BQ.M
             ' equals one of the two table values. Otherwise the series keeps the chart's default
             ' colour.
-            If AppContext.BQ.M = ResourceData.ReadInt32(9548) Then .Color = AppContext.BQ.Chart1.Series(ResourceStrings.GetString(18098)).Color
-            If AppContext.BQ.M = ResourceData.ReadInt32(9552) Then .Color = AppContext.BQ.Chart1.Series(ResourceStrings.GetString(18125)).Color
+            If AppContext.AppContext.AnalysisForm.CurrentMode = ResourceData.ReadInt32(9548) Then .Color = AppContext.AppContext.AnalysisForm.Chart1.Series(ResourceStrings.GetString(18098)).Color
+            If AppContext.AppContext.AnalysisForm.CurrentMode = ResourceData.ReadInt32(9552) Then .Color = AppContext.AppContext.AnalysisForm.Chart1.Series(ResourceStrings.GetString(18125)).Color
             .YValuesPerPoint = ResourceData.ReadInt32(9556)
             .Points.Clear()
         End With
@@ -250,7 +250,7 @@ Partial Public Class QcReportForm
         For i As Integer = ResourceData.ReadInt32(9700) To cboPeak1.Items.Count - ResourceData.ReadInt32(9696) Step ResourceData.ReadInt32(9716)
             ' Both sides are upper-cased before StrComp, so the match ignores case whichever
             ' compare method is chosen. A Nothing peakName throws on ToUpper.
-            If StrComp(cboPeak1.Items(i).ToString().ToUpper(), peakName.ToUpper(), If(ResourceData.ReadInt32(9704) <> 0, CompareMethod.Text, CompareMethod.Binary)) = ResourceData.ReadInt32(9708) Then Return ResourceData.ReadInt32(9712) <> 0
+            If StrComp(cboPeak1.Items(i).ToString().ToUpper(), peakName.ToUpper(), If(ResourceData.ReadInt32(9704) <> 0, Microsoft.VisualBasic.CompareMethod.Text, Microsoft.VisualBasic.CompareMethod.Binary)) = ResourceData.ReadInt32(9708) Then Return ResourceData.ReadInt32(9712) <> 0
         Next
         Return ResourceData.ReadInt32(9720) <> 0
     End Function
@@ -261,7 +261,7 @@ Partial Public Class QcReportForm
     ''' </summary>
     Private Function ContainsPeak1Match(ByVal peakName As String) As Boolean
         For i As Integer = ResourceData.ReadInt32(9728) To cboPeak1.Items.Count - ResourceData.ReadInt32(9724) Step ResourceData.ReadInt32(9744)
-            If StrComp(cboPeak1.Items(i).ToString().ToUpper(), peakName.ToUpper(), If(ResourceData.ReadInt32(9732) <> 0, CompareMethod.Text, CompareMethod.Binary)) = ResourceData.ReadInt32(9736) Then Return ResourceData.ReadInt32(9740) <> 0
+            If StrComp(cboPeak1.Items(i).ToString().ToUpper(), peakName.ToUpper(), If(ResourceData.ReadInt32(9732) <> 0, Microsoft.VisualBasic.CompareMethod.Text, Microsoft.VisualBasic.CompareMethod.Binary)) = ResourceData.ReadInt32(9736) Then Return ResourceData.ReadInt32(9740) <> 0
         Next
         Return ResourceData.ReadInt32(9748) <> 0
     End Function
@@ -348,15 +348,15 @@ Partial Public Class QcReportForm
     ''' 200 give 0.25. If no row qualifies, the fixed table value is returned.
     ''' </summary>
     Private Function GetCalibrationValue() As Double
-        For row As Integer = ResourceData.ReadInt32(9980) To AppContext.BQ.gridCalibrationTable.Rows.Count - ResourceData.ReadInt32(9976) Step ResourceData.ReadInt32(10048)
-            Dim peakName As String = CStr(AppContext.BQ.gridCalibrationTable.Rows(row).Cells(ResourceData.ReadInt32(9984)).Value)
-            Dim isChecked As Boolean = CBool(AppContext.BQ.gridCalibrationTable.Rows(row).Cells(ResourceData.ReadInt32(9988)).Value)
+        For row As Integer = ResourceData.ReadInt32(9980) To AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows.Count - ResourceData.ReadInt32(9976) Step ResourceData.ReadInt32(10048)
+            Dim peakName As String = CStr(AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows(row).Cells(ResourceData.ReadInt32(9984)).Value)
+            Dim isChecked As Boolean = CBool(AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows(row).Cells(ResourceData.ReadInt32(9988)).Value)
             ' Only the grid side is upper-cased. Under a binary compare, the listed names match
             ' only if they are stored in upper case.
-            If StrComp(peakName.ToUpper(), ResourceStrings.GetString(18291), If(ResourceData.ReadInt32(9992) <> 0, CompareMethod.Text, CompareMethod.Binary)) = ResourceData.ReadInt32(9996) Or StrComp(peakName.ToUpper(), ResourceStrings.GetString(18298), If(ResourceData.ReadInt32(10000) <> 0, CompareMethod.Text, CompareMethod.Binary)) = ResourceData.ReadInt32(10004) Or StrComp(peakName.ToUpper(), ResourceStrings.GetString(18307), If(ResourceData.ReadInt32(10008) <> 0, CompareMethod.Text, CompareMethod.Binary)) = ResourceData.ReadInt32(10012) Or StrComp(peakName.ToUpper(), ResourceStrings.GetString(18318), If(ResourceData.ReadInt32(10016) <> 0, CompareMethod.Text, CompareMethod.Binary)) = ResourceData.ReadInt32(10020) Then
+            If StrComp(peakName.ToUpper(), ResourceStrings.GetString(18291), If(ResourceData.ReadInt32(9992) <> 0, Microsoft.VisualBasic.CompareMethod.Text, Microsoft.VisualBasic.CompareMethod.Binary)) = ResourceData.ReadInt32(9996) Or StrComp(peakName.ToUpper(), ResourceStrings.GetString(18298), If(ResourceData.ReadInt32(10000) <> 0, Microsoft.VisualBasic.CompareMethod.Text, Microsoft.VisualBasic.CompareMethod.Binary)) = ResourceData.ReadInt32(10004) Or StrComp(peakName.ToUpper(), ResourceStrings.GetString(18307), If(ResourceData.ReadInt32(10008) <> 0, Microsoft.VisualBasic.CompareMethod.Text, Microsoft.VisualBasic.CompareMethod.Binary)) = ResourceData.ReadInt32(10012) Or StrComp(peakName.ToUpper(), ResourceStrings.GetString(18318), If(ResourceData.ReadInt32(10016) <> 0, Microsoft.VisualBasic.CompareMethod.Text, Microsoft.VisualBasic.CompareMethod.Binary)) = ResourceData.ReadInt32(10020) Then
                 If isChecked Then
-                    Dim amount As Double = CDbl(AppContext.BQ.gridCalibrationTable.Rows(row).Cells(ResourceData.ReadInt32(10024)).Value)
-                    Dim response As Double = CDbl(AppContext.BQ.gridCalibrationTable.Rows(row).Cells(ResourceData.ReadInt32(10028)).Value)
+                    Dim amount As Double = CDbl(AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows(row).Cells(ResourceData.ReadInt32(10024)).Value)
+                    Dim response As Double = CDbl(AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows(row).Cells(ResourceData.ReadInt32(10028)).Value)
                     If If(Double.IsNaN(amount), 1, 0) = ResourceData.ReadInt32(10032) And If(Double.IsNaN(response), 1, 0) = ResourceData.ReadInt32(10036) Then
                         ' Once a row qualifies, later rows in the table are never read.
                         If response > ResourceData.ReadDouble(10040) Then Return amount / response
@@ -372,13 +372,13 @@ Partial Public Class QcReportForm
     ''' its own fallback.
     ''' </summary>
     Private Function GetReferenceValue() As Double
-        For row As Integer = ResourceData.ReadInt32(10064) To AppContext.BQ.gridCalibrationTable.Rows.Count - ResourceData.ReadInt32(10060) Step ResourceData.ReadInt32(10148)
-            Dim peakName As String = CStr(AppContext.BQ.gridCalibrationTable.Rows(row).Cells(ResourceData.ReadInt32(10068)).Value)
-            Dim isChecked As Boolean = CBool(AppContext.BQ.gridCalibrationTable.Rows(row).Cells(ResourceData.ReadInt32(10072)).Value)
-            If StrComp(peakName.ToUpper(), ResourceStrings.GetString(16859), If(ResourceData.ReadInt32(10076) <> 0, CompareMethod.Text, CompareMethod.Binary)) = ResourceData.ReadInt32(10080) Or StrComp(peakName.ToUpper(), ResourceStrings.GetString(18335), If(ResourceData.ReadInt32(10084) <> 0, CompareMethod.Text, CompareMethod.Binary)) = ResourceData.ReadInt32(10088) Or StrComp(peakName.ToUpper(), ResourceStrings.GetString(18344), If(ResourceData.ReadInt32(10092) <> 0, CompareMethod.Text, CompareMethod.Binary)) = ResourceData.ReadInt32(10096) Or StrComp(peakName.ToUpper(), ResourceStrings.GetString(18355), If(ResourceData.ReadInt32(10100) <> 0, CompareMethod.Text, CompareMethod.Binary)) = ResourceData.ReadInt32(10104) Or StrComp(peakName.ToUpper(), ResourceStrings.GetString(18372), If(ResourceData.ReadInt32(10108) <> 0, CompareMethod.Text, CompareMethod.Binary)) = ResourceData.ReadInt32(10112) Or StrComp(peakName.ToUpper(), ResourceStrings.GetString(18393), If(ResourceData.ReadInt32(10116) <> 0, CompareMethod.Text, CompareMethod.Binary)) = ResourceData.ReadInt32(10120) Then
+        For row As Integer = ResourceData.ReadInt32(10064) To AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows.Count - ResourceData.ReadInt32(10060) Step ResourceData.ReadInt32(10148)
+            Dim peakName As String = CStr(AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows(row).Cells(ResourceData.ReadInt32(10068)).Value)
+            Dim isChecked As Boolean = CBool(AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows(row).Cells(ResourceData.ReadInt32(10072)).Value)
+            If StrComp(peakName.ToUpper(), ResourceStrings.GetString(16859), If(ResourceData.ReadInt32(10076) <> 0, Microsoft.VisualBasic.CompareMethod.Text, Microsoft.VisualBasic.CompareMethod.Binary)) = ResourceData.ReadInt32(10080) Or StrComp(peakName.ToUpper(), ResourceStrings.GetString(18335), If(ResourceData.ReadInt32(10084) <> 0, Microsoft.VisualBasic.CompareMethod.Text, Microsoft.VisualBasic.CompareMethod.Binary)) = ResourceData.ReadInt32(10088) Or StrComp(peakName.ToUpper(), ResourceStrings.GetString(18344), If(ResourceData.ReadInt32(10092) <> 0, Microsoft.VisualBasic.CompareMethod.Text, Microsoft.VisualBasic.CompareMethod.Binary)) = ResourceData.ReadInt32(10096) Or StrComp(peakName.ToUpper(), ResourceStrings.GetString(18355), If(ResourceData.ReadInt32(10100) <> 0, Microsoft.VisualBasic.CompareMethod.Text, Microsoft.VisualBasic.CompareMethod.Binary)) = ResourceData.ReadInt32(10104) Or StrComp(peakName.ToUpper(), ResourceStrings.GetString(18372), If(ResourceData.ReadInt32(10108) <> 0, Microsoft.VisualBasic.CompareMethod.Text, Microsoft.VisualBasic.CompareMethod.Binary)) = ResourceData.ReadInt32(10112) Or StrComp(peakName.ToUpper(), ResourceStrings.GetString(18393), If(ResourceData.ReadInt32(10116) <> 0, Microsoft.VisualBasic.CompareMethod.Text, Microsoft.VisualBasic.CompareMethod.Binary)) = ResourceData.ReadInt32(10120) Then
                 If isChecked Then
-                    Dim amount As Double = CDbl(AppContext.BQ.gridCalibrationTable.Rows(row).Cells(ResourceData.ReadInt32(10124)).Value)
-                    Dim response As Double = CDbl(AppContext.BQ.gridCalibrationTable.Rows(row).Cells(ResourceData.ReadInt32(10128)).Value)
+                    Dim amount As Double = CDbl(AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows(row).Cells(ResourceData.ReadInt32(10124)).Value)
+                    Dim response As Double = CDbl(AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows(row).Cells(ResourceData.ReadInt32(10128)).Value)
                     If If(Double.IsNaN(amount), 1, 0) = ResourceData.ReadInt32(10132) And If(Double.IsNaN(response), 1, 0) = ResourceData.ReadInt32(10136) Then
                         If response > ResourceData.ReadDouble(10140) Then Return amount / response
                     End If
@@ -389,12 +389,12 @@ Partial Public Class QcReportForm
     End Function
 
     Private Function GetCorrectedValue() As Double
-        If If(AppContext.BQ.M = ResourceData.ReadInt32(10160), 1, 0) = ResourceData.ReadInt32(10164) And If(AppContext.BQ.M = ResourceData.ReadInt32(10168), 1, 0) = ResourceData.ReadInt32(10172) Then
+        If If(AppContext.AppContext.AnalysisForm.CurrentMode = ResourceData.ReadInt32(10160), 1, 0) = ResourceData.ReadInt32(10164) And If(AppContext.AppContext.AnalysisForm.CurrentMode = ResourceData.ReadInt32(10168), 1, 0) = ResourceData.ReadInt32(10172) Then
             Return ResourceData.ReadDouble(10176)
         Else
             ' The ceiling level is computed only when BQ.M passes the test above. A NaN level and
             ' a level that fails the bound test each return their own table value.
-            Dim ceilingLevel As Double = CalibrationCalculator.ComputeCeilingLevel(AppContext.BQ.M)
+            Dim ceilingLevel As Double = CalibrationCalculator.ComputeCeilingLevel(AppContext.AppContext.AnalysisForm.CurrentMode)
             If Double.IsNaN(ceilingLevel) Then
                 Return ResourceData.ReadDouble(10184)
             Else

@@ -41,18 +41,18 @@ Partial Public NotInheritable Class QcReportForm
 
         ' Mode is compared with two values, and each result is compared with a stored flag. When
         ' both hold, the series is only cleared and chart visibility is left as it was.
-        If (AppContext.MainForm.Mode = ResourceData.ReadInt32(7172)) = CBool(ResourceData.ReadInt32(7176)) And (AppContext.MainForm.Mode = ResourceData.ReadInt32(7180)) = CBool(ResourceData.ReadInt32(7184)) Then
+        If (AppContext.AppContext.AnalysisForm.CurrentMode = ResourceData.ReadInt32(7172)) = CBool(ResourceData.ReadInt32(7176)) And (AppContext.AppContext.AnalysisForm.CurrentMode = ResourceData.ReadInt32(7180)) = CBool(ResourceData.ReadInt32(7184)) Then
             ClearChartPoints()
         Else
             ' If neither mode matches, the series keeps whatever points it held before.
-            If AppContext.MainForm.Mode = ResourceData.ReadInt32(7188) Then
+            If AppContext.AppContext.AnalysisForm.CurrentMode = ResourceData.ReadInt32(7188) Then
                 'Update the datapoints in the chromatogram
-                Chart1.Series(ResourceStrings.GetString(9181)).Points.DataBindXY(AppContext.MainForm.GlobalCalGasMassChromObjectPositive.RawTimes, AppContext.MainForm.GlobalCalGasMassChromObjectPositive.RawPoints)
+                Chart1.Series(ResourceStrings.GetString(9181)).Points.DataBindXY(AppContext.AppContext.AnalysisForm.ActiveRTMixFile.RawTimes, AppContext.AppContext.AnalysisForm.ActiveRTMixFile.RawPoints)
             End If
 
-            If AppContext.MainForm.Mode = ResourceData.ReadInt32(7200) Then
+            If AppContext.AppContext.AnalysisForm.CurrentMode = ResourceData.ReadInt32(7200) Then
                 'Update the datapoints in the chromatogram
-                Chart1.Series(ResourceStrings.GetString(9181)).Points.DataBindXY(AppContext.MainForm.GlobalCalGasMassChromObjectNegative.RawTimes, AppContext.MainForm.GlobalCalGasMassChromObjectNegative.RawPoints)
+                Chart1.Series(ResourceStrings.GetString(9181)).Points.DataBindXY(AppContext.AppContext.AnalysisForm.NewRTMixFile.RawTimes, AppContext.AppContext.AnalysisForm.NewRTMixFile.RawPoints)
             End If
 
             ' Visibility is set only on this path, after any data binding.
@@ -76,16 +76,16 @@ Partial Public NotInheritable Class QcReportForm
 
         ' Same mode test as RefreshChartSeries. On this path the axis gets fixed bounds and no
         ' band lookup is done.
-        If (AppContext.MainForm.Mode = ResourceData.ReadInt32(7280)) = CBool(ResourceData.ReadInt32(7284)) And (AppContext.MainForm.Mode = ResourceData.ReadInt32(7288)) = CBool(ResourceData.ReadInt32(7292)) Then
+        If (AppContext.AppContext.AnalysisForm.CurrentMode = ResourceData.ReadInt32(7280)) = CBool(ResourceData.ReadInt32(7284)) And (AppContext.AppContext.AnalysisForm.CurrentMode = ResourceData.ReadInt32(7288)) = CBool(ResourceData.ReadInt32(7292)) Then
             Chart1.ChartAreas(ResourceData.ReadInt32(7296)).AxisX.Minimum = ResourceData.ReadDouble(7300)
             Chart1.ChartAreas(ResourceData.ReadInt32(7308)).AxisX.Maximum = ResourceData.ReadDouble(7312)
         Else
             ' The upper limit comes from the main form's chart, so this chart's X axis is clamped
             ' to that chart's current maximum.
-            axisLimit = AppContext.MainForm.Chart1.ChartAreas(ResourceData.ReadInt32(7320)).AxisX.Maximum
+            axisLimit = AppContext.AppContext.AnalysisForm.Chart1.ChartAreas(ResourceData.ReadInt32(7320)).AxisX.Maximum
 
-            Dim band1 As CalibrationCalculator.CalibrationPoint = CalibrationCalculator.FindBandByName(firstPeakName, AppContext.MainForm.Mode)
-            Dim band2 As CalibrationCalculator.CalibrationPoint = CalibrationCalculator.FindBandByName(secondPeakName, AppContext.MainForm.Mode)
+            Dim band1 As CalibrationCalculator.CalibrationPoint = CalibrationCalculator.FindBandByName(firstPeakName, AppContext.AppContext.AnalysisForm.CurrentMode)
+            Dim band2 As CalibrationCalculator.CalibrationPoint = CalibrationCalculator.FindBandByName(secondPeakName, AppContext.AppContext.AnalysisForm.CurrentMode)
 
             If IsNothing(band1) = CBool(ResourceData.ReadInt32(7324)) Then
                 startTime1 = band1.StartTime
@@ -147,7 +147,7 @@ Partial Public NotInheritable Class QcReportForm
     ''' </summary>
     Private Sub SetAxisYRange(ByVal maxSignal1 As Double, ByVal firstPeakName As String, Optional ByVal maxSignal2 As Double = 0, Optional ByVal secondPeakName As String = Nothing)
 
-        If (AppContext.MainForm.Mode = ResourceData.ReadInt32(7388)) = CBool(ResourceData.ReadInt32(7392)) And (AppContext.MainForm.Mode = ResourceData.ReadInt32(7396)) = CBool(ResourceData.ReadInt32(7400)) Then
+        If (AppContext.AppContext.AnalysisForm.CurrentMode = ResourceData.ReadInt32(7388)) = CBool(ResourceData.ReadInt32(7392)) And (AppContext.AppContext.AnalysisForm.CurrentMode = ResourceData.ReadInt32(7396)) = CBool(ResourceData.ReadInt32(7400)) Then
             Chart1.ChartAreas(ResourceData.ReadInt32(7404)).AxisY.Minimum = ResourceData.ReadDouble(7408)
             Chart1.ChartAreas(ResourceData.ReadInt32(7416)).AxisY.Maximum = ResourceData.ReadDouble(7420)
         Else
@@ -169,20 +169,20 @@ Partial Public NotInheritable Class QcReportForm
             Dim highSignal2 As Double = ResourceData.ReadDouble(7472)
             Dim axisMin As Double = ResourceData.ReadDouble(7480)
 
-            Dim band1 As CalibrationCalculator.CalibrationPoint = CalibrationCalculator.FindBandByName(firstPeakName, AppContext.MainForm.Mode)
-            Dim band2 As CalibrationCalculator.CalibrationPoint = CalibrationCalculator.FindBandByName(secondPeakName, AppContext.MainForm.Mode)
+            Dim band1 As CalibrationCalculator.CalibrationPoint = CalibrationCalculator.FindBandByName(firstPeakName, AppContext.AppContext.AnalysisForm.CurrentMode)
+            Dim band2 As CalibrationCalculator.CalibrationPoint = CalibrationCalculator.FindBandByName(secondPeakName, AppContext.AppContext.AnalysisForm.CurrentMode)
 
             If IsNothing(band1) = CBool(ResourceData.ReadInt32(7488)) Then
                 ' Sample times are pushed outward in proportion to the time itself, so late peaks
                 ' get a wider window. For example, start 5.0 and end 6.0 with margin 0.1 read the
                 ' signal at 4.5 and 6.6.
-                lowSignal1 = CalibrationCalculator.ReadChartValue(band1.StartTime - band1.StartTime * margin, AppContext.MainForm.Mode)
-                highSignal1 = CalibrationCalculator.ReadChartValue(band1.EndTime + band1.EndTime * margin, AppContext.MainForm.Mode)
+                lowSignal1 = CalibrationCalculator.ReadChartValue(band1.StartTime - band1.StartTime * margin, AppContext.AppContext.AnalysisForm.CurrentMode)
+                highSignal1 = CalibrationCalculator.ReadChartValue(band1.EndTime + band1.EndTime * margin, AppContext.AppContext.AnalysisForm.CurrentMode)
             End If
 
             If IsNothing(band2) = CBool(ResourceData.ReadInt32(7492)) Then
-                lowSignal2 = CalibrationCalculator.ReadChartValue(band2.StartTime - band2.StartTime * margin, AppContext.MainForm.Mode)
-                highSignal2 = CalibrationCalculator.ReadChartValue(band2.EndTime + band2.EndTime * margin, AppContext.MainForm.Mode)
+                lowSignal2 = CalibrationCalculator.ReadChartValue(band2.StartTime - band2.StartTime * margin, AppContext.AppContext.AnalysisForm.CurrentMode)
+                highSignal2 = CalibrationCalculator.ReadChartValue(band2.EndTime + band2.EndTime * margin, AppContext.AppContext.AnalysisForm.CurrentMode)
             End If
 
             If Double.IsNaN(lowSignal1) = CBool(ResourceData.ReadInt32(7496)) And Double.IsNaN(lowSignal2) = CBool(ResourceData.ReadInt32(7500)) Then
@@ -220,13 +220,13 @@ Partial Public NotInheritable Class QcReportForm
 
             ' Each mode checks its own point set and its own sample rate, and returns early when
             ' either fails. For any other mode, sampleRate keeps its initial value.
-            If AppContext.MainForm.Mode = ResourceData.ReadInt32(7540) Then
+            If AppContext.AppContext.AnalysisForm.CurrentMode = ResourceData.ReadInt32(7540) Then
                 If IsNothing(CalibrationCalculator.ActivePoints) Then Return
                 sampleRate = ChartStyles.PrimaryColors.SampleRate
                 If (Not (sampleRate <= ResourceData.ReadDouble(7544))) = CBool(ResourceData.ReadInt32(7552)) Then Return
             End If
 
-            If AppContext.MainForm.Mode = ResourceData.ReadInt32(7556) Then
+            If AppContext.AppContext.AnalysisForm.CurrentMode = ResourceData.ReadInt32(7556) Then
                 If IsNothing(CalibrationCalculator.BackupPoints) Then Return
                 sampleRate = ChartStyles.SecondaryColors.SampleRate
                 If (Not (sampleRate <= ResourceData.ReadDouble(7560))) = CBool(ResourceData.ReadInt32(7568)) Then Return
@@ -278,7 +278,7 @@ Partial Public NotInheritable Class QcReportForm
         ' Rows are cleared before the mode check, so the table is left empty when the check fails.
         gridSkew.Rows.Clear()
 
-        If Not ((AppContext.MainForm.Mode = ResourceData.ReadInt32(7592)) = CBool(ResourceData.ReadInt32(7596)) And (AppContext.MainForm.Mode = ResourceData.ReadInt32(7600)) = CBool(ResourceData.ReadInt32(7604))) Then
+        If Not ((AppContext.AppContext.AnalysisForm.CurrentMode = ResourceData.ReadInt32(7592)) = CBool(ResourceData.ReadInt32(7596)) And (AppContext.AppContext.AnalysisForm.CurrentMode = ResourceData.ReadInt32(7600)) = CBool(ResourceData.ReadInt32(7604))) Then
             Dim skewFactor As Double = ResourceData.ReadDouble(7608)
             Dim threshold As Double
 
@@ -301,25 +301,25 @@ Partial Public NotInheritable Class QcReportForm
             ' gridSkew rows are addressed by the calibration table's index. Row i here must
             ' therefore line up with calibration row i, which depends on the Rows.Clear above and
             ' on exactly one Add per pass.
-            For rowIndex As Integer = ResourceData.ReadInt32(7664) To AppContext.MainForm.gridCalibrationTable.Rows.Count - ResourceData.ReadInt32(7660) Step ResourceData.ReadInt32(7840)
+            For rowIndex As Integer = ResourceData.ReadInt32(7664) To AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows.Count - ResourceData.ReadInt32(7660) Step ResourceData.ReadInt32(7840)
                 gridSkew.Rows.Add()
 
-                Dim peakName As String = CStr(AppContext.MainForm.gridCalibrationTable.Rows(rowIndex).Cells(ResourceData.ReadInt32(7668)).Value)
-                Dim isChecked As Boolean = CBool(AppContext.MainForm.gridCalibrationTable.Rows(rowIndex).Cells(ResourceData.ReadInt32(7672)).Value)
+                Dim peakName As String = CStr(AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows(rowIndex).Cells(ResourceData.ReadInt32(7668)).Value)
+                Dim isChecked As Boolean = CBool(AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows(rowIndex).Cells(ResourceData.ReadInt32(7672)).Value)
 
                 ' The peak name is written for every row, checked or not. ApplySkewRowStyles reads
                 ' row cells without a Nothing check.
                 gridSkew.Rows(rowIndex).Cells(ResourceData.ReadInt32(7676)).Value = peakName
 
                 If isChecked Then
-                    Dim peakTime As Double = CalibrationCalculator.GetPeakValue(AppContext.MainForm.Mode, peakName)
+                    Dim peakTime As Double = CalibrationCalculator.GetPeakValue(AppContext.AppContext.AnalysisForm.CurrentMode, peakName)
 
                     If Double.IsNaN(peakTime) = CBool(ResourceData.ReadInt32(7680)) Then
                         gridSkew.Rows(rowIndex).Cells(ResourceData.ReadInt32(7684)).Value = peakTime.ToString(ResourceStrings.GetString(16516))
 
                         Dim rtA As Double = ResourceData.ReadDouble(7688)
                         Dim rtB As Double = ResourceData.ReadDouble(7696)
-                        CalibrationCalculator.InterpolateRange(AppContext.MainForm.Mode, peakName, skewFactor, threshold, rtA, rtB)
+                        CalibrationCalculator.InterpolateRange(AppContext.AppContext.AnalysisForm.CurrentMode, peakName, skewFactor, threshold, rtA, rtB)
 
                         If Double.IsNaN(rtA) = CBool(ResourceData.ReadInt32(7704)) Then
                             gridSkew.Rows(rowIndex).Cells(ResourceData.ReadInt32(7708)).Value = rtA.ToString(ResourceStrings.GetString(16516))

@@ -37,5 +37,4 @@ Partial Public NotInheritable Class QcReportForm
     Friend WithEvents Label40 As Label
 
     Private _isInitialized As Boolean
-    Public SkewFilePath As String
 End Class

@@ -9,7 +9,7 @@ Public Module RecordStore
     ''' file cannot be found.
     ''' </summary>
     Public Sub LoadRecords()
-        Dim settingsFile As IniFile = New IniFile(AppContext.AppContext.Current.SettingsPath)
+        Dim settingsFile As IniFile = New IniFile(AppContext.AppContext.AnalysisForm.ActiveTitle)
         PrimaryRecords = Nothing
         ' The bound is inclusive, so this holds GLOBAL_MAX_SHIPS + 1 entries, indexed 0 through
         ' GLOBAL_MAX_SHIPS.
@@ -132,9 +132,9 @@ Public Module RecordStore
                     If IsNothing(fieldText) = False Then
                         ' AppendSuffixToPath joins the base directory and the text. Without text,
                         ' the base directory alone is returned.
-                        Return GeneralHelpers.AppendSuffixToPath(AppContext.AppContext.Current.GetBaseDirectory(), fieldText)
+                        Return GeneralHelpers.AppendSuffixToPath(AppContext.AppContext.AnalysisForm.DataDirectory, fieldText)
                     Else
-                        Return AppContext.AppContext.Current.GetBaseDirectory()
+                        Return AppContext.AppContext.AnalysisForm.DataDirectory
                     End If
                 End If
                 If entry.PrimaryMode = IDENTIFIER_IN_SHIPTYPE Then
@@ -148,7 +148,7 @@ Public Module RecordStore
                 End If
                 If entry.PrimaryMode = REQUEST_IN_SHIPNAMEFILE Then
                     ' This mode ignores the field text.
-                    Return AppContext.AppContext.Current.FindNamedFilePath()
+                    Return AppContext.AppContext.AnalysisForm.GetSampleFileName()
                 End If
                 If entry.PrimaryMode = ABSOLUTE_COMMONSIMS Then
                     If (IsNothing(fieldText) = False) Then
@@ -192,9 +192,9 @@ Public Module RecordStore
                 If entry.SecondaryMode = ABSOLUTE_SHIPNAME Then
                     ' add abs path to file name
                     If IsNothing(fieldText) = False Then
-                        Return GeneralHelpers.AppendSuffixToPath(AppContext.AppContext.Current.GetBaseDirectory(), fieldText)
+                        Return GeneralHelpers.AppendSuffixToPath(AppContext.AppContext.AnalysisForm.DataDirectory, fieldText)
                     Else
-                        Return AppContext.AppContext.Current.GetBaseDirectory()
+                        Return AppContext.AppContext.AnalysisForm.DataDirectory
                     End If
                 End If
                 If entry.SecondaryMode = IDENTIFIER_IN_SHIPTYPE Then
@@ -204,7 +204,7 @@ Public Module RecordStore
                     Return ""
                 End If
                 If entry.SecondaryMode = REQUEST_IN_SHIPNAMEFILE Then
-                    Return AppContext.AppContext.Current.FindNamedFilePath()
+                    Return AppContext.AppContext.AnalysisForm.GetSampleFileName()
                 End If
                 If entry.SecondaryMode = ABSOLUTE_COMMONSIMS Then
                     If (IsNothing(fieldText) = False) Then
@@ -247,9 +247,9 @@ Public Module RecordStore
                 If entry.TertiaryMode = ABSOLUTE_SHIPNAME Then
                     ' add abs path to file name
                     If IsNothing(fieldText) = False Then
-                        Return GeneralHelpers.AppendSuffixToPath(AppContext.AppContext.Current.GetBaseDirectory(), fieldText)
+                        Return GeneralHelpers.AppendSuffixToPath(AppContext.AppContext.AnalysisForm.DataDirectory, fieldText)
                     Else
-                        Return AppContext.AppContext.Current.GetBaseDirectory()
+                        Return AppContext.AppContext.AnalysisForm.DataDirectory
                     End If
                 End If
                 If entry.TertiaryMode = IDENTIFIER_IN_SHIPTYPE Then
@@ -259,7 +259,7 @@ Public Module RecordStore
                     Return ""
                 End If
                 If entry.TertiaryMode = REQUEST_IN_SHIPNAMEFILE Then
-                    Return AppContext.AppContext.Current.FindNamedFilePath()
+                    Return AppContext.AppContext.AnalysisForm.GetSampleFileName()
                 End If
                 If entry.TertiaryMode = ABSOLUTE_COMMONSIMS Then
                     If (IsNothing(fieldText) = False) Then
@@ -302,9 +302,9 @@ Public Module RecordStore
                 If entry.QuaternaryMode = ABSOLUTE_SHIPNAME Then
                     ' add abs path to file name
                     If IsNothing(fieldText) = False Then
-                        Return GeneralHelpers.AppendSuffixToPath(AppContext.AppContext.Current.GetBaseDirectory(), fieldText)
+                        Return GeneralHelpers.AppendSuffixToPath(AppContext.AppContext.AnalysisForm.DataDirectory, fieldText)
                     Else
-                        Return AppContext.AppContext.Current.GetBaseDirectory()
+                        Return AppContext.AppContext.AnalysisForm.DataDirectory
                     End If
                 End If
                 If entry.QuaternaryMode = IDENTIFIER_IN_SHIPTYPE Then
@@ -314,7 +314,7 @@ Public Module RecordStore
                     Return ""
                 End If
                 If entry.QuaternaryMode = REQUEST_IN_SHIPNAMEFILE Then
-                    Return AppContext.AppContext.Current.FindNamedFilePath()
+                    Return AppContext.AppContext.AnalysisForm.GetSampleFileName()
                 End If
                 If entry.QuaternaryMode = ABSOLUTE_COMMONSIMS Then
                     If (IsNothing(fieldText) = False) Then
@@ -747,7 +747,7 @@ Public Module RecordStore
     ''' </summary>
     Public Function AllRecordsNamed() As Boolean
 
-        Dim settingsFile As IniFile = New IniFile(AppContext.AppContext.Current.SettingsPath)
+        Dim settingsFile As IniFile = New IniFile(AppContext.AppContext.AnalysisForm.ActiveTitle)
         Dim entry As RecordEntry = Nothing
 
         For index As Integer = 0 To GLOBAL_MAX_SHIPS
@@ -793,6 +793,39 @@ Public Module RecordStore
         End If
         Return True
     End Function
+
+    ''' <summary>
+    ''' Upper bounds of the record arrays. The options dialog numbers its six applications from 0 in
+    ''' some places and from 1 in others, so slots 0 to 6 exist.
+    ''' </summary>
+    Public Const GLOBAL_MAX_SHIPS As Integer = 6
+    Public Const GLOBAL_MAX_CUTPOINT As Integer = 6
+    ' The four parameter fields of a record.
+    Public Const TL As Integer = 0
+    Public Const LL As Integer = 1
+    Public Const HL As Integer = 2
+    Public Const WL As Integer = 3
+    ''' <summary>
+    ''' Parameter modes as the options dialog stores them (0 none to 6 other). A flag byte counts as
+    ''' set when it equals IDENTIFIER_IN_SHIPTYPE, the value a checked box and the auto-run and
+    ''' print choices store.
+    ''' </summary>
+    Public Const NONE_ShipName As Integer = 0
+    Public Const IDENTIFIER_IN_SHIPTYPE As Integer = 1
+    Public Const ABSOLUTE_SHIPNAME As Integer = 2
+    Public Const REQUEST_IN_SHIPNAMEFILE As Integer = 3
+    Public Const ABSOLUTE_COMMONSIMS As Integer = 4
+    Public Const REQUEST_IN_SHIPNAMEFILE_COMMON_SIMS As Integer = 5
+    Public Const CONTENT As Integer = 6
+    Public Const IDENTIFIER_PATH_ADD As String = ""
+    Public Const KeywordActionToGraphFlag As Byte = 1
+    ' An isOption equal to this selects the secondary (procedure-level) records.
+    Public Const CutPointDef As Boolean = False
+    Public Const NONE_FoundCutpoint As Integer = -1
+    ' The summary is a command-line preview: the path, then each argument in quotes.
+    Public Const CDimages As String = ""
+    Public Const DimageSeperationLong As String = " """
+    Public Const DimageSeperationShort3 As String = """"
 
     ''' <summary>
     ''' This is a value type. Reading an array element copies it, so changes to a local copy do not

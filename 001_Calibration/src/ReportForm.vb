@@ -217,9 +217,9 @@ Public Class ReportForm
 
             ReportWriter.ExportReport(True)
 
-            AppContext.AppContext.BQ.FKQ(True)
+            AppContext.AppContext.AnalysisForm.SetBusyStateTimed(True)
 
-            AppContext.AppContext.BQ.FKQ(False)
+            AppContext.AppContext.AnalysisForm.SetBusyStateTimed(False)
         End If
 
     End Sub

@@ -10,13 +10,24 @@ Module ReportSettingsCache
     Public SavedSettings As ReportSettingsSnapshot
     Public SavedCustomBps As SDProcLib.CustomBPItem()
 
+    ''' <summary>
+    ''' The report settings that the options dialog and the reports work on: the saved snapshot
+    ''' itself, which ApplySavedSettings writes to the procedure. A copy is returned, so writes go
+    ''' to SavedSettings.
+    ''' </summary>
+    Public ReadOnly Property ActiveFilter As ReportSettingsSnapshot
+        Get
+            Return SavedSettings
+        End Get
+    End Property
+
 
     ''' <summary>
     ''' Returns without touching the snapshot when no procedure is loaded, so any earlier snapshot
     ''' stays in place.
     ''' </summary>
     Public Sub SaveSettings()
-        If IsNothing(AppContext.AppContext.MainForm.SimDis.CurrProc) Then Return
+        If IsNothing(AppContext.AppContext.AnalysisForm.Host.CurrProc) Then Return
 
         SavedCustomBps = Nothing
         SavedCustomBps = ReadCustomBpItems()
@@ -24,7 +35,7 @@ Module ReportSettingsCache
         ' (False, 0, Nothing) before the copy below.
         SavedSettings = Nothing
 
-        With AppContext.AppContext.MainForm.SimDis.CurrProc.ReportSettings
+        With AppContext.AppContext.AnalysisForm.Host.CurrProc.ReportSettings
             SavedSettings.BlankQc = .BlankQC
             SavedSettings.CutPointsReport = .CutPointsReport
             SavedSettings.D1160Report = .D1160Report
@@ -75,7 +86,7 @@ Module ReportSettingsCache
             SavedSettings.OutputFileSaveReversePctOffs = .OutputFileSaveReversePctOffs
             SavedSettings.ReportTempFandC = .ReportTempFandC 'Report Temps in F&C - Gas Processing Report ONLY
         End With
-        SavedSettings.ShowTempsBelowCal = AppContext.AppContext.MainForm.SimDis.CurrProc.ShowTempsBelowCal
+        SavedSettings.ShowTempsBelowCal = AppContext.AppContext.AnalysisForm.Host.CurrProc.ShowTempsBelowCal
     End Sub
 
     ''' <summary>
@@ -83,9 +94,9 @@ Module ReportSettingsCache
     ''' positions map directly to array indices.
     ''' </summary>
     Public Function ReadCustomBpItems() As SDProcLib.CustomBPItem()
-        If IsNothing(AppContext.AppContext.MainForm.SimDis) Then Return Nothing
+        If IsNothing(AppContext.AppContext.AnalysisForm.Host) Then Return Nothing
         Dim count As Int32 = 0
-        count = AppContext.AppContext.MainForm.SimDis.CurrProc.ReportSettings.CustomBPList.Get_Count
+        count = AppContext.AppContext.AnalysisForm.Host.CurrProc.ReportSettings.CustomBPList.Get_Count
         Dim items As SDProcLib.CustomBPItem() = Nothing
         If count > 0 Then
             ' Upper bound count + 4 gives count + 5 slots. For example, 3 items give an array of 8
@@ -95,7 +106,7 @@ Module ReportSettingsCache
             Dim item As SDProcLib.CustomBPItem = Nothing
 
             For index As Int32 = 1 To count
-                item = CType(AppContext.AppContext.MainForm.SimDis.CurrProc.ReportSettings.CustomBPList.Get_Item(index), SDProcLib.CustomBPItem)
+                item = CType(AppContext.AppContext.AnalysisForm.Host.CurrProc.ReportSettings.CustomBPList.Get_Item(index), SDProcLib.CustomBPItem)
                 items(index) = item
             Next index
             item = Nothing
@@ -109,27 +120,27 @@ Module ReportSettingsCache
     ''' bound, including the slots ReadCustomBpItems left as Nothing.
     ''' </summary>
     Public Sub RestoreCustomBps()
-        If IsNothing(AppContext.AppContext.MainForm.SimDis.CurrProc) Then Return
+        If IsNothing(AppContext.AppContext.AnalysisForm.Host.CurrProc) Then Return
 
         ClearCustomBpList()
         If IsNothing(SavedCustomBps) = False Then
             For index As Int32 = 0 To SavedCustomBps.GetUpperBound(0)
                 Dim item As SDProcLib.CustomBPItem = SavedCustomBps(index)
-                AppContext.AppContext.MainForm.SimDis.CurrProc.ReportSettings.CustomBPList.Add(item)
+                AppContext.AppContext.AnalysisForm.Host.CurrProc.ReportSettings.CustomBPList.Add(item)
             Next index
         End If
     End Sub
 
     Private Sub ClearCustomBpList()
-        If IsNothing(AppContext.AppContext.MainForm.SimDis.CurrProc) Then Return
+        If IsNothing(AppContext.AppContext.AnalysisForm.Host.CurrProc) Then Return
 
         ' Only an entry at position 1 that is Nothing gets removed, and removal never takes the
         ' count below 1.
-        Do While AppContext.AppContext.MainForm.SimDis.CurrProc.ReportSettings.CustomBPList.Get_Count > 1
-            Dim item As SDProcLib.CustomBPItem = CType(AppContext.AppContext.MainForm.SimDis.CurrProc.ReportSettings.CustomBPList.Get_Item(1), SDProcLib.CustomBPItem)
+        Do While AppContext.AppContext.AnalysisForm.Host.CurrProc.ReportSettings.CustomBPList.Get_Count > 1
+            Dim item As SDProcLib.CustomBPItem = CType(AppContext.AppContext.AnalysisForm.Host.CurrProc.ReportSettings.CustomBPList.Get_Item(1), SDProcLib.CustomBPItem)
             If IsNothing(item) = True Then
                 item = Nothing
-                AppContext.AppContext.MainForm.SimDis.CurrProc.ReportSettings.CustomBPList.Remove(1)
+                AppContext.AppContext.AnalysisForm.Host.CurrProc.ReportSettings.CustomBPList.Remove(1)
             End If
         Loop
     End Sub
@@ -139,10 +150,10 @@ Module ReportSettingsCache
     ''' defaults (False, 0, Nothing), and those are what get written.
     ''' </summary>
     Public Sub ApplySavedSettings()
-        If IsNothing(AppContext.AppContext.MainForm.SimDis.CurrProc) Then Return
+        If IsNothing(AppContext.AppContext.AnalysisForm.Host.CurrProc) Then Return
         RestoreCustomBps()
 
-        With AppContext.AppContext.MainForm.SimDis.CurrProc.ReportSettings
+        With AppContext.AppContext.AnalysisForm.Host.CurrProc.ReportSettings
             .BlankQC = SavedSettings.BlankQc
             .CutPointsReport = SavedSettings.CutPointsReport
             .D1160Report = SavedSettings.D1160Report
@@ -187,7 +198,7 @@ Module ReportSettingsCache
             .OutputFilePctOffResolution = SavedSettings.OutputFilePctOffResolution
 
         End With
-        AppContext.AppContext.MainForm.SimDis.CurrProc.ShowTempsBelowCal = SavedSettings.ShowTempsBelowCal
+        AppContext.AppContext.AnalysisForm.Host.CurrProc.ShowTempsBelowCal = SavedSettings.ShowTempsBelowCal
     End Sub
 
     ''' <summary>
@@ -214,6 +225,59 @@ Module ReportSettingsCache
             SettingsStore.SetOutputFormatValue(SettingsStore.OutputSetting.OwnerIndex, CStr(value), succeeded, settingsFile)
         End Set
     End Property
+
+    ''' <summary>
+    ''' The model name of the exports, read as OwnerLabel.
+    ''' </summary>
+    Public Function ModelName(ByVal settingsFile As IniFile) As String
+        Return OwnerLabel(settingsFile)
+    End Function
+
+    Public Function NumberLength(ByVal settingsFile As IniFile) As Byte
+        Return OwnerIndex(settingsFile)
+    End Function
+
+    ''' <summary>
+    ''' The format of the legacy output file, one of the names GetOutputFormat accepts.
+    ''' </summary>
+    Public Function LegacyOutputFormat(ByVal settingsFile As IniFile) As String
+        Return SettingsStore.GetOutputFormat(SettingsStore.OutputSetting.LegacyOutputFileFormat, settingsFile)
+    End Function
+
+    Public WriteOnly Property OutputFormatMethod(ByVal settingsFile As IniFile) As String
+        Set(ByVal value As String)
+            Dim succeeded As Boolean
+            SettingsStore.SetOutputFormat(SettingsStore.OutputSetting.LegacyOutputFileFormat, value, succeeded, settingsFile)
+        End Set
+    End Property
+
+    ''' <summary>
+    ''' The format of the files downloaded to LIMS: SetBit.On (DownloadFileTypeCSV) for CSV.
+    ''' </summary>
+    Public Function LegacyDownloadType(ByVal settingsFile As IniFile) As Byte
+        Return SettingsStore.GetOutputByte(SettingsStore.OutputSetting.DownloadCSVtoLIMS, settingsFile)
+    End Function
+
+    Public WriteOnly Property DownloadCsvFormat(ByVal settingsFile As IniFile) As Byte
+        Set(ByVal value As Byte)
+            Dim succeeded As Boolean
+            SettingsStore.SetOutputFormatValue(SettingsStore.OutputSetting.DownloadCSVtoLIMS, CStr(value), succeeded, settingsFile)
+        End Set
+    End Property
+
+    ''' <summary>
+    ''' When a report is copied to the backup folder.
+    ''' </summary>
+    Public Function BackupMode(ByVal settingsFile As IniFile) As Byte
+        Return SettingsStore.GetOutputByte(SettingsStore.OutputSetting.BackupMode, settingsFile)
+    End Function
+
+    ''' <summary>
+    ''' The ReportKind whose reports are copied to the export folder.
+    ''' </summary>
+    Public Function D(ByVal settingsFile As IniFile) As Byte
+        Return SettingsStore.GetOutputByte(SettingsStore.OutputSetting.D, settingsFile)
+    End Function
 
     ''' <summary>
     ''' Members after the first take consecutive values 1 through 10, so inserting or reordering a
@@ -282,6 +346,21 @@ Module ReportSettingsCache
         Public RevInit As Double
         Public RevInterval As Double
         Public OutputFilePctOffResolution As Double
+        ' Read through ActiveFilter by the reports and the main window.
+        Public AuditEnabled, AutoSave, IsEnabled, UseEdCheckSet, UseIonCheckSet As Boolean
+        Public IncludeCharts, IncludeCutPointReport, IncludeCutPoints, IncludeImages, IncludeLimitCheck As Boolean
+        Public IncludeModelHigh, IncludeModelMax, IncludeModelSlope, IncludeRangeCheck, IncludeResults As Boolean
+        Public IncludeSecondaryReport, IncludeShortResults As Boolean
+        Public F, GQ, H, I, L, M, N, NQ, O, R, RQ, T, U, V, X As Boolean
+        Public BackupNumber, CopyCount, DQ, DecimalPlaces, HQ, LabelWidth, LogNumber, SeriesIndex, XQ As Integer
+        Public LimitValue, SQ As Double
+        Public BackupDirectory, LQ, ResultsSource, ShortResultsSource, UQ As String
+        ' Read through SavedSettings by the reports.
+        Public AQ, AutoCalculateWithDefault, ExportCalibration, ExportDetailed, ExportSummary, HasSavedSettings, IncludeCurve As Boolean
+        Public NormalizeTime, P, QQ, ReloadCurves, ShowBaseline, ShowOverlay, ShowReference, Y As Boolean
+        Public AmountDecimals, DecimalColumn, Decimals, TimeDecimals As Integer
+        Public BQ, PQ, StartValue, YQ As Double
+        Public ExportPrefix, MQ As String
     End Structure
 
     Public Enum SettingSlot

@@ -30,7 +30,7 @@ Partial Module ReportWriter
         Dim ActivateHideHigh As Boolean = CBool(ResourceData.ReadInt32(156776))
         Dim ActivateHideConv As Boolean = CBool(ResourceData.ReadInt32(156780))
 
-        strTemp = AppSettings.ActiveOptions.SourceName & ResourceStrings.GetString(206831) & frmMain.Builder.SampleName
+        strTemp = AppSettings.ActiveOptions.SourceName & ResourceStrings.GetString(206831) & AnalysisForm.ProcedureFile.SampleName
         param.Add(New Microsoft.Reporting.WinForms.ReportParameter(ResourceStrings.GetString(206872), strTemp))
 
         'set up for other strings and values
@@ -149,7 +149,7 @@ Partial Module ReportWriter
         If ReportSettingsCache.ActiveFilter.IsEnabled Then
             param.Add(New Microsoft.Reporting.WinForms.ReportParameter(ResourceStrings.GetString(208676), ResourceStrings.GetString(61353)))
             param.Add(New Microsoft.Reporting.WinForms.ReportParameter(ResourceStrings.GetString(208717), ResourceStrings.GetString(61353)))
-            param.Add(New Microsoft.Reporting.WinForms.ReportParameter(ResourceStrings.GetString(208746), ResourceStrings.GetString(208795) & frmMain.PrimaryImagePath))
+            param.Add(New Microsoft.Reporting.WinForms.ReportParameter(ResourceStrings.GetString(208746), ResourceStrings.GetString(208795) & AnalysisForm.EstdStatus))
         End If
         If ReportSettingsCache.ActiveFilter.IsEnabled = CBool(ResourceData.ReadInt32(156792)) Then
             param.Add(New Microsoft.Reporting.WinForms.ReportParameter(ResourceStrings.GetString(208676), ResourceStrings.GetString(61344)))
@@ -723,7 +723,7 @@ Partial Module ReportWriter
             ' The secondary image path is supplied only when image pages are included. The
             ' visibility of the three sub-pages then follows the flags computed earlier.
             param.Add(New Microsoft.Reporting.WinForms.ReportParameter(ResourceStrings.GetString(211277), ResourceStrings.GetString(61353)))
-            param.Add(New Microsoft.Reporting.WinForms.ReportParameter(ResourceStrings.GetString(211645), ResourceStrings.GetString(208795) & frmMain.SecondaryImagePath))
+            param.Add(New Microsoft.Reporting.WinForms.ReportParameter(ResourceStrings.GetString(211645), ResourceStrings.GetString(208795) & AnalysisForm.ExtraValueText))
 
             ' The three page flags were settled by the chart listing, results and
             ' short-results sections above. This block must stay after all of them, or it

@@ -25,7 +25,7 @@ Partial Module ReportWriter
         Dim lb_rldInYards As Boolean = ResourceData.ReadInt32(157612) <> 0
 
         ' Add the SampleName
-        lvs_thisValue = AppSettings.ActiveOptions.SourceName & ResourceStrings.GetString(206831) & AppContext.AppContext.BQ.F.SampleName
+        lvs_thisValue = AppSettings.ActiveOptions.SourceName & ResourceStrings.GetString(206831) & AppContext.AppContext.AnalysisForm.ProcedureFile.SampleName
         lrpc_listofRPC.Add(New ReportParameter(ResourceStrings.GetString(206872), lvs_thisValue))
         lvs_thisValue = vbNullString
 
@@ -143,7 +143,7 @@ Partial Module ReportWriter
         If ReportSettingsCache.ActiveFilter.IsEnabled Then
             lrpc_listofRPC.Add(New ReportParameter(ResourceStrings.GetString(208676), ResourceStrings.GetString(61353)))
             lrpc_listofRPC.Add(New ReportParameter(ResourceStrings.GetString(208717), ResourceStrings.GetString(61353)))
-            lrpc_listofRPC.Add(New ReportParameter(ResourceStrings.GetString(208746), ResourceStrings.GetString(208795) & AppContext.AppContext.BQ.HV))
+            lrpc_listofRPC.Add(New ReportParameter(ResourceStrings.GetString(208746), ResourceStrings.GetString(208795) & AppContext.AppContext.AnalysisForm.EstdStatus))
         End If
 
         If If(ReportSettingsCache.ActiveFilter.IsEnabled, 1, 0) = ResourceData.ReadInt32(157624) Then
@@ -639,7 +639,7 @@ Partial Module ReportWriter
         ' this point.
         If ReportSettingsCache.ActiveFilter.GQ Then
             lrpc_listofRPC.Add(New ReportParameter(ResourceStrings.GetString(211277), ResourceStrings.GetString(61353)))
-            lrpc_listofRPC.Add(New ReportParameter(ResourceStrings.GetString(211645), ResourceStrings.GetString(208795) & AppContext.AppContext.BQ.YV))
+            lrpc_listofRPC.Add(New ReportParameter(ResourceStrings.GetString(211645), ResourceStrings.GetString(208795) & AppContext.AppContext.AnalysisForm.ExtraValueText))
 
             If lb_lldInYards Then
                 lrpc_listofRPC.Add(New ReportParameter(ResourceStrings.GetString(211344), ResourceStrings.GetString(61353)))

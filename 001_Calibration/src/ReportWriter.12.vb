@@ -81,7 +81,7 @@ Partial Module ReportWriter
         If ReportSettingsCache.ActiveFilter.IsEnabled Then
             parameters.Add(New ReportParameter(ResourceStrings.GetString(208676), ResourceStrings.GetString(61353)))
             parameters.Add(New ReportParameter(ResourceStrings.GetString(208717), ResourceStrings.GetString(61353)))
-            parameters.Add(New ReportParameter(ResourceStrings.GetString(208746), ResourceStrings.GetString(208795) & AppContext.AppContext.BQ.HV))
+            parameters.Add(New ReportParameter(ResourceStrings.GetString(208746), ResourceStrings.GetString(208795) & AppContext.AppContext.AnalysisForm.EstdStatus))
         End If
 
         If ReportSettingsCache.ActiveFilter.IsEnabled = False Then
@@ -162,15 +162,15 @@ Partial Module ReportWriter
         ' When BQ.U.Q is False, 212937 depends only on whether BQ.T is set. 213075 is added
         ' only in the set case. The two Ifs below are complementary, so exactly one of them
         ' adds 212937.
-        If AppContext.AppContext.BQ.U.Q = False Then
-            If IsNothing(AppContext.AppContext.BQ.T) = False Then
+        If AppContext.AppContext.AnalysisForm.BaselineView.Q = False Then
+            If IsNothing(AppContext.AppContext.AnalysisForm.ReferenceFile) = False Then
                 parameters.Add(New ReportParameter(ResourceStrings.GetString(212937), ResourceStrings.GetString(61353)))
                 text = ResourceStrings.GetString(213004) & timeStamp
                 parameters.Add(New ReportParameter(ResourceStrings.GetString(213075), text))
                 text = Nothing
             End If
 
-            If IsNothing(AppContext.AppContext.BQ.T) Then
+            If IsNothing(AppContext.AppContext.AnalysisForm.ReferenceFile) Then
                 parameters.Add(New ReportParameter(ResourceStrings.GetString(212937), ResourceStrings.GetString(61344)))
             End If
 
@@ -179,7 +179,7 @@ Partial Module ReportWriter
 
         ' When BQ.U.Q is True, 212937 always gets 61353, and 213075 takes the prefix chosen
         ' from the display options instead of the fixed 213004 label.
-        If AppContext.AppContext.BQ.U.Q Then
+        If AppContext.AppContext.AnalysisForm.BaselineView.Q Then
             Dim exportedDataName As String = BuildFilterPrefix(timeStamp)
             parameters.Add(New ReportParameter(ResourceStrings.GetString(212937), ResourceStrings.GetString(61353)))
             text = exportedDataName
@@ -213,7 +213,7 @@ Partial Module ReportWriter
 
         ' Prefix 208795 is also put in front of BQ.HV and BQ.BV, so these three value lines
         ' share one label.
-        parameters.Add(New ReportParameter(ResourceStrings.GetString(213587), ResourceStrings.GetString(208795) & AppContext.AppContext.BQ.SV))
+        parameters.Add(New ReportParameter(ResourceStrings.GetString(213587), ResourceStrings.GetString(208795) & AppContext.AppContext.AnalysisForm.SecondRtMixStatus))
         ' Page size and margins are sent as strings formatted by ToString with the current
         ' culture.
         parameters.Add(New ReportParameter(ResourceStrings.GetString(213634), AppSettings.DisplayOptions.PageWidth.ToString))
@@ -290,27 +290,27 @@ Partial Module ReportWriter
         text = Nothing
 
         ' LastCalUpdate is turned into a string with the current culture's default format.
-        parameters.Add(New ReportParameter(ResourceStrings.GetString(214696), ResourceStrings.GetString(214741) & AppContext.AppContext.BQ.Q.CurrProc.LastCalUpdate.ToString))
+        parameters.Add(New ReportParameter(ResourceStrings.GetString(214696), ResourceStrings.GetString(214741) & AppContext.AppContext.AnalysisForm.Host.CurrProc.LastCalUpdate.ToString))
         text = Nothing
 
         ' When BQ.U.Q is False, 214796 is set to 61344 and 214843 follows whether BQ.N is set.
         ' The timestamp text 214979 is only added when BQ.N is set.
-        If AppContext.AppContext.BQ.U.Q = False Then
+        If AppContext.AppContext.AnalysisForm.BaselineView.Q = False Then
             parameters.Add(New ReportParameter(ResourceStrings.GetString(214796), ResourceStrings.GetString(61344)))
-            If IsNothing(AppContext.AppContext.BQ.N) = False Then
+            If IsNothing(AppContext.AppContext.AnalysisForm.TargetFile) = False Then
                 parameters.Add(New ReportParameter(ResourceStrings.GetString(214843), ResourceStrings.GetString(61353)))
                 text = ResourceStrings.GetString(214910) & Now.ToLongTimeString.ToUpper & ResourceStrings.GetString(212928) & Now.ToLongDateString.ToUpper
                 parameters.Add(New ReportParameter(ResourceStrings.GetString(214979), text))
                 text = Nothing
             End If
-            If IsNothing(AppContext.AppContext.BQ.N) Then
+            If IsNothing(AppContext.AppContext.AnalysisForm.TargetFile) Then
                 parameters.Add(New ReportParameter(ResourceStrings.GetString(214843), ResourceStrings.GetString(61344)))
             End If
         End If
 
         ' When BQ.U.Q is True, both flags get 61353 and the timestamp line is always added,
         ' with a different leading label, 215036.
-        If AppContext.AppContext.BQ.U.Q Then
+        If AppContext.AppContext.AnalysisForm.BaselineView.Q Then
             parameters.Add(New ReportParameter(ResourceStrings.GetString(214796), ResourceStrings.GetString(61353)))
             parameters.Add(New ReportParameter(ResourceStrings.GetString(214843), ResourceStrings.GetString(61353)))
             text = ResourceStrings.GetString(215036) & Now.ToLongTimeString.ToUpper & ResourceStrings.GetString(212928) & Now.ToLongDateString.ToUpper
@@ -329,14 +329,14 @@ Partial Module ReportWriter
         ' This starts as True, so if YXQ leaves the flag unchanged, the 215320 parameter is
         ' still added.
         Dim hasBackground As Boolean = True
-        AppContext.AppContext.BQ.YXQ(hasBackground)
+        AppContext.AppContext.AnalysisForm.PlotBackPressureCurve(hasBackground)
         If hasBackground Then
-            parameters.Add(New ReportParameter(ResourceStrings.GetString(215320), ResourceStrings.GetString(208795) & AppContext.AppContext.BQ.BV))
+            parameters.Add(New ReportParameter(ResourceStrings.GetString(215320), ResourceStrings.GetString(208795) & AppContext.AppContext.AnalysisForm.CalibrationName))
         End If
 
         ' Only one of this If and the next can add 215389, because they test opposite values
         ' of BQ.U.Q.
-        If AppContext.AppContext.BQ.U.Q = False Then
+        If AppContext.AppContext.AnalysisForm.BaselineView.Q = False Then
             text = BuildCalibrationKeys(Nothing)
             parameters.Add(New ReportParameter(ResourceStrings.GetString(215389), text))
             text = Nothing
@@ -345,7 +345,7 @@ Partial Module ReportWriter
         ' When BQ.U.Q is True and values is Nothing, 215389 is never added. The key list is
         ' only filled from values on this path. The BQ.U.Q False path always builds it from
         ' Nothing instead.
-        If AppContext.AppContext.BQ.U.Q And IsNothing(values) = False Then
+        If AppContext.AppContext.AnalysisForm.BaselineView.Q And IsNothing(values) = False Then
             text = BuildCalibrationKeys(values)
             parameters.Add(New ReportParameter(ResourceStrings.GetString(215389), text))
             text = Nothing

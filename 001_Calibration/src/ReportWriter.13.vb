@@ -21,75 +21,75 @@ Partial Module ReportWriter
 
         ' Form text is passed as shown, without parsing, so the report prints exactly what the
         ' user sees, including any partial or non-numeric entry.
-        value = AppContext.AppContext.ResolutionForm.cboPeak1.Text
+        value = AppContext.AppContext.QcReportForm.cboPeak1.Text
         parameters.Add(New ReportParameter(ResourceStrings.GetString(215736), ResourceStrings.GetString(215765) & value))
         value = Nothing
 
-        value = AppContext.AppContext.ResolutionForm.txtMaxSignal1.Text
+        value = AppContext.AppContext.QcReportForm.txtMaxSignal1.Text
         parameters.Add(New ReportParameter(ResourceStrings.GetString(215782), value))
         value = Nothing
 
-        value = AppContext.AppContext.ResolutionForm.txtRTatMaxSignal1.Text
+        value = AppContext.AppContext.QcReportForm.txtRTatMaxSignal1.Text
         parameters.Add(New ReportParameter(ResourceStrings.GetString(215821), value))
         value = Nothing
 
-        value = AppContext.AppContext.ResolutionForm.txtRTa1.Text
+        value = AppContext.AppContext.QcReportForm.txtRTa1.Text
         parameters.Add(New ReportParameter(ResourceStrings.GetString(215868), value))
         value = Nothing
 
-        value = AppContext.AppContext.ResolutionForm.txtRTb1.Text
+        value = AppContext.AppContext.QcReportForm.txtRTb1.Text
         parameters.Add(New ReportParameter(ResourceStrings.GetString(215895), value))
         value = Nothing
 
-        value = AppContext.AppContext.ResolutionForm.txtWidth1.Text
+        value = AppContext.AppContext.QcReportForm.txtWidth1.Text
         parameters.Add(New ReportParameter(ResourceStrings.GetString(215922), value))
         value = Nothing
 
-        value = AppContext.AppContext.ResolutionForm.cboPeak2.Text
+        value = AppContext.AppContext.QcReportForm.cboPeak2.Text
         parameters.Add(New ReportParameter(ResourceStrings.GetString(215953), ResourceStrings.GetString(215982) & value))
         value = Nothing
 
-        value = AppContext.AppContext.ResolutionForm.txtMaxSignal2.Text
+        value = AppContext.AppContext.QcReportForm.txtMaxSignal2.Text
         parameters.Add(New ReportParameter(ResourceStrings.GetString(215999), value))
         value = Nothing
 
-        value = AppContext.AppContext.ResolutionForm.txtRTatMaxSignal2.Text
+        value = AppContext.AppContext.QcReportForm.txtRTatMaxSignal2.Text
         parameters.Add(New ReportParameter(ResourceStrings.GetString(216038), value))
         value = Nothing
 
-        value = AppContext.AppContext.ResolutionForm.txtRTa2.Text
+        value = AppContext.AppContext.QcReportForm.txtRTa2.Text
         parameters.Add(New ReportParameter(ResourceStrings.GetString(216085), value))
         value = Nothing
 
-        value = AppContext.AppContext.ResolutionForm.txtRTb2.Text
+        value = AppContext.AppContext.QcReportForm.txtRTb2.Text
         parameters.Add(New ReportParameter(ResourceStrings.GetString(216112), value))
         value = Nothing
 
-        value = AppContext.AppContext.ResolutionForm.txtWidth2.Text
+        value = AppContext.AppContext.QcReportForm.txtWidth2.Text
         parameters.Add(New ReportParameter(ResourceStrings.GetString(216139), value))
         value = Nothing
 
         ' VB's & treats Nothing as an empty string, so a null ResolutionNote still yields the
         ' prefix alone.
-        parameters.Add(New ReportParameter(ResourceStrings.GetString(216170), ResourceStrings.GetString(208795) & AppContext.AppContext.ResolutionForm.ResolutionNote))
+        parameters.Add(New ReportParameter(ResourceStrings.GetString(216170), ResourceStrings.GetString(208795) & AppContext.AppContext.QcReportForm.ResolutionFilePath))
 
-        value = AppContext.AppContext.ResolutionForm.txtResolutionValue.Text
+        value = AppContext.AppContext.QcReportForm.txtResolutionValue.Text
         parameters.Add(New ReportParameter(ResourceStrings.GetString(216235), value))
         value = Nothing
 
-        value = AppContext.AppContext.ResolutionForm.txtResolutionLowLimit.Text
+        value = AppContext.AppContext.QcReportForm.txtResolutionLowLimit.Text
         parameters.Add(New ReportParameter(ResourceStrings.GetString(216274), value))
         value = Nothing
 
-        value = AppContext.AppContext.ResolutionForm.txtResolutionHighLimit.Text
+        value = AppContext.AppContext.QcReportForm.txtResolutionHighLimit.Text
         parameters.Add(New ReportParameter(ResourceStrings.GetString(216321), value))
         value = Nothing
 
-        value = AppContext.AppContext.ResolutionForm.txtResolutionInCompliance.Text
+        value = AppContext.AppContext.QcReportForm.txtResolutionInCompliance.Text
         parameters.Add(New ReportParameter(ResourceStrings.GetString(216370), value))
         value = Nothing
 
-        value = AppContext.AppContext.ResolutionForm.txtSkewInCompliance.Text
+        value = AppContext.AppContext.QcReportForm.txtSkewInCompliance.Text
         parameters.Add(New ReportParameter(ResourceStrings.GetString(216425), value))
 
         ' Only value is upper-cased, so this matches only if the resource string is itself upper
@@ -143,23 +143,23 @@ Partial Module ReportWriter
         If AppSettings.ActiveOptions.SourceName = ResourceStrings.GetString(5539) Then
             parameters.Add(New ReportParameter(ResourceStrings.GetString(216874), ResourceStrings.GetString(61353)))
 
-            value = AppContext.AppContext.ResolutionForm.txt7096C3InCompliance.Text
+            value = AppContext.AppContext.QcReportForm.txt7096C3InCompliance.Text
             parameters.Add(New ReportParameter(ResourceStrings.GetString(216939), value))
             value = Nothing
 
-            value = AppContext.AppContext.ResolutionForm.txt7096PercentDiffsInCompliance.Text
+            value = AppContext.AppContext.QcReportForm.txt7096PercentDiffsInCompliance.Text
             parameters.Add(New ReportParameter(ResourceStrings.GetString(216992), value))
             value = Nothing
 
-            value = AppContext.AppContext.ResolutionForm.txt7096LeastSquaresFitInCompliance.Text
+            value = AppContext.AppContext.QcReportForm.txt7096LeastSquaresFitInCompliance.Text
             parameters.Add(New ReportParameter(ResourceStrings.GetString(217055), value))
             value = Nothing
 
-            value = AppContext.AppContext.ResolutionForm.txt7096C3RT.Text
+            value = AppContext.AppContext.QcReportForm.txt7096C3RT.Text
             parameters.Add(New ReportParameter(ResourceStrings.GetString(217116), value))
             value = Nothing
 
-            value = AppContext.AppContext.ResolutionForm.txt7096C3LowLimit.Text
+            value = AppContext.AppContext.QcReportForm.C3LowLimitTextBox.Text
             parameters.Add(New ReportParameter(ResourceStrings.GetString(217145), value))
             value = Nothing
 
@@ -187,11 +187,11 @@ Partial Module ReportWriter
             parameters.Add(New ReportParameter(ResourceStrings.GetString(217467), value))
             value = Nothing
 
-            value = AppContext.AppContext.ResolutionForm.txtLeastSquaresFit.Text
+            value = AppContext.AppContext.QcReportForm.txtLeastSquaresFit.Text
             parameters.Add(New ReportParameter(ResourceStrings.GetString(217516), value))
             value = Nothing
 
-            parameters.Add(New ReportParameter(ResourceStrings.GetString(217563), ResourceStrings.GetString(208795) & AppContext.AppContext.ResolutionForm.FitNote))
+            parameters.Add(New ReportParameter(ResourceStrings.GetString(217563), ResourceStrings.GetString(208795) & AppContext.AppContext.QcReportForm.SkewFilePath))
         Else
             parameters.Add(New ReportParameter(ResourceStrings.GetString(216874), ResourceStrings.GetString(61344)))
         End If
@@ -201,7 +201,7 @@ Partial Module ReportWriter
         If AppSettings.ActiveOptions.SourceName = ResourceStrings.GetString(5506) Or AppSettings.ActiveOptions.SourceName = ResourceStrings.GetString(5517) Then
             parameters.Add(New ReportParameter(ResourceStrings.GetString(217614), ResourceStrings.GetString(61353)))
 
-            value = AppContext.AppContext.ResolutionForm.txt2887PercentDiffsInCompliance.Text
+            value = AppContext.AppContext.QcReportForm.txt2887PercentDiffsInCompliance.Text
             parameters.Add(New ReportParameter(ResourceStrings.GetString(217693), value))
             value = Nothing
 
@@ -278,11 +278,11 @@ Partial Module ReportWriter
         parameters.Add(New ReportParameter(ResourceStrings.GetString(212348), ResourceStrings.GetString(212395) & value))
         value = Nothing
 
-        parameters.Add(New ReportParameter(ResourceStrings.GetString(217855), ResourceStrings.GetString(208795) & AppContext.AppContext.MainForm.SummaryNote))
+        parameters.Add(New ReportParameter(ResourceStrings.GetString(217855), ResourceStrings.GetString(208795) & AppContext.AppContext.AnalysisForm.ActiveRtMixStatus))
 
         ' The parameter is added either way; hiding the timestamp sends an empty string instead of
         ' leaving the parameter out.
-        If AppContext.AppContext.MainForm.PrintOptions.HideTimestamp Then
+        If AppContext.AppContext.AnalysisForm.BaselineView.Q Then
             value = String.Empty
         Else
             ' Long time and date strings follow the current culture, and Now is read once for each
@@ -551,7 +551,7 @@ Partial Module ReportWriter
         If CurveCalculations.SectionFlags.IncludePeak Then text &= GetPeakSection()
         If CurveCalculations.SectionFlags.IncludeRoundedPair Then text &= FormatRoundedPair()
         If CurveCalculations.SectionFlags.IncludeUnitValue Then text &= FormatUnitValue()
-        If AppContext.AppContext.MainForm.gridCutPointsTable.Rows.Count > 0 Then
+        If AppContext.AppContext.AnalysisForm.gridCutPointsTable.Rows.Count > 0 Then
             ' The limit section needs rows in the cut-point grid, the IncludeLimit flag and a
             ' non-null GetLimitSection result. And does not short-circuit, so GetLimitSection is
             ' called here even when the flag is off, and again below when it passes.
@@ -579,7 +579,7 @@ Partial Module ReportWriter
 
     Public Function GetRowCountNote() As String
         ' The note depends only on whether the cut-point grid has any rows.
-        If AppContext.AppContext.MainForm.gridCutPointsTable.Rows.Count > 0 Then Return ResourceStrings.GetString(218529)
+        If AppContext.AppContext.AnalysisForm.gridCutPointsTable.Rows.Count > 0 Then Return ResourceStrings.GetString(218529)
 
         Return ResourceStrings.GetString(16504)
     End Function

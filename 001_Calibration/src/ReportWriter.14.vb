@@ -151,7 +151,7 @@ Partial Module ReportWriter
         ElseIf AppSettings.IsIbpAbsolute() = False And AppSettings.IsIbpPercent() = True Then
             Return AppSettings.ActiveOptions.Ibp.ToString("P2") & " "
         ElseIf AppSettings.UseExpectedIbp() = True Then
-            Return "Minimum Expected ±" & AppContext.AppContext.MainForm.txtAnalysisBaselineExpectedIBP.Text & P
+            Return "Minimum Expected ±" & AppContext.AppContext.AnalysisForm.txtAnalysisBaselineExpectedIBP.Text & P
         ElseIf AppSettings.IsIbpAbsolute() = False And AppSettings.IsIbpPercent() = False Then
             Return "*** - n/a"
         End If
@@ -180,7 +180,7 @@ Partial Module ReportWriter
         ' Unlike the IBP line, the expected-FBP setting is checked before the absolute and percent
         ' flags, so it wins whenever it is enabled.
         If AppSettings.UseExpectedFbp() = True Then
-            Return "Minimum Expected ±" & AppContext.AppContext.MainForm.txtAnalysisBaselineExpectedFBP.Text & P
+            Return "Minimum Expected ±" & AppContext.AppContext.AnalysisForm.txtAnalysisBaselineExpectedFBP.Text & P
         ElseIf AppSettings.IsFbpAbsolute() = True And AppSettings.IsFbpPercent() = False Then
             Return AppSettings.ActiveOptions.Fbp.ToString("N3") & P
         ElseIf AppSettings.IsFbpAbsolute() = False And AppSettings.IsFbpPercent() = True Then
@@ -231,15 +231,15 @@ Partial Module ReportWriter
     Private Function GetSelectedFileName() As String
         Dim T As String = Nothing
         Dim Q As String = Nothing
-        If IsNothing(AppContext.AppContext.MainForm.SourceFile) And IsNothing(AppContext.AppContext.MainForm.SourceDialog) = False Then
-            If IsNothing(AppContext.AppContext.MainForm.SourceDialog.FileName) = False Then
-                T = AppContext.AppContext.MainForm.SourceDialog.FileName
+        If IsNothing(AppContext.AppContext.AnalysisForm.ProcedureFile) And IsNothing(AppContext.AppContext.AnalysisForm.OpenFileDialog1) = False Then
+            If IsNothing(AppContext.AppContext.AnalysisForm.OpenFileDialog1.FileName) = False Then
+                T = AppContext.AppContext.AnalysisForm.OpenFileDialog1.FileName
             End If
         End If
         ' Runs after the dialog check, so a SourceFile name always overrides the dialog name.
-        If IsNothing(AppContext.AppContext.MainForm.SourceFile) = False Then
-            If IsNothing(AppContext.AppContext.MainForm.SourceFile.FileName) = False Then
-                T = AppContext.AppContext.MainForm.SourceFile.FileName
+        If IsNothing(AppContext.AppContext.AnalysisForm.ProcedureFile) = False Then
+            If IsNothing(AppContext.AppContext.AnalysisForm.ProcedureFile.FileName) = False Then
+                T = AppContext.AppContext.AnalysisForm.ProcedureFile.FileName
             End If
         End If
         ' When neither source holds a name, T stays Nothing and the function returns Nothing, not
@@ -249,7 +249,7 @@ Partial Module ReportWriter
         End If
         ' With ShowFullPath the full path is returned; otherwise only the file name part is
         ' returned.
-        If ReportSettingsCache.SavedSettings.ShowFullPath = True Then
+        If ReportSettingsCache.SavedSettings.ShowFullPathNames = True Then
             Return T
         Else
             Return Q
@@ -260,27 +260,27 @@ Partial Module ReportWriter
 
     Private Function GetFileNameOrEmpty() As String
         Dim T As String = ""
-        If IsNothing(AppContext.AppContext.MainForm.ReferenceFile) And IsNothing(AppContext.AppContext.MainForm.ReferenceDialog) Then
+        If IsNothing(AppContext.AppContext.AnalysisForm.ReferenceFile) And IsNothing(AppContext.AppContext.AnalysisForm.SaveFileDialog1) Then
             Return ""
         End If
 
-        If IsNothing(AppContext.AppContext.MainForm.ReferenceFile) = False Then
-            If IsNothing(AppContext.AppContext.MainForm.ReferenceFile.FileName) = False Then
-                T = AppContext.AppContext.MainForm.ReferenceFile.FileName
+        If IsNothing(AppContext.AppContext.AnalysisForm.ReferenceFile) = False Then
+            If IsNothing(AppContext.AppContext.AnalysisForm.ReferenceFile.FileName) = False Then
+                T = AppContext.AppContext.AnalysisForm.ReferenceFile.FileName
             End If
         End If
         ' Runs after the ReferenceFile check, so here the dialog name overrides the file name, the
         ' reverse of GetSelectedFileName.
-        If IsNothing(AppContext.AppContext.MainForm.ReferenceDialog) = False Then
-            If IsNothing(AppContext.AppContext.MainForm.ReferenceDialog.FileName) = False Then
-                T = AppContext.AppContext.MainForm.ReferenceDialog.FileName
+        If IsNothing(AppContext.AppContext.AnalysisForm.SaveFileDialog1) = False Then
+            If IsNothing(AppContext.AppContext.AnalysisForm.SaveFileDialog1.FileName) = False Then
+                T = AppContext.AppContext.AnalysisForm.SaveFileDialog1.FileName
             End If
         End If
         ' VB string equality treats Nothing as "", so a missing name also returns "".
         If T = "" = True Then
             Return ""
         Else
-            If ReportSettingsCache.SavedSettings.ShowFullPath = True Then
+            If ReportSettingsCache.SavedSettings.ShowFullPathNames = True Then
                 Return T
             Else
                 Return Path.GetFileName(T)
@@ -291,11 +291,11 @@ Partial Module ReportWriter
 
 
     Private Function GetCurrentProcFileName() As String
-        Dim T As String = AppContext.AppContext.MainForm.ProcessHost.CurrProc.FileName
+        Dim T As String = AppContext.AppContext.AnalysisForm.Host.CurrProc.FileName
 
         Dim S As String = Path.GetFileName(T)
 
-        If ReportSettingsCache.SavedSettings.ShowFullPath = True Then
+        If ReportSettingsCache.SavedSettings.ShowFullPathNames = True Then
             Return T
         Else
             Return S
@@ -304,11 +304,11 @@ Partial Module ReportWriter
     End Function
 
     Private Function GetFFileName() As String
-        Dim T As String = AppContext.AppContext.MainForm.OutputFile.FileName
+        Dim T As String = AppContext.AppContext.AnalysisForm.OutputFile.FileName
 
         Dim S As String = Path.GetFileName(T)
 
-        If ReportSettingsCache.SavedSettings.ShowFullPath = True Then
+        If ReportSettingsCache.SavedSettings.ShowFullPathNames = True Then
             Return T
         Else
             Return S
@@ -413,7 +413,7 @@ Partial Module ReportWriter
             If IsNothing(AppSettings.ReportTarget.SourcePath) = False Then
                 ' Same ShowFullPath rule as the other file name getters; a missing target or path
                 ' gives "".
-                If ReportSettingsCache.SavedSettings.ShowFullPath = True Then
+                If ReportSettingsCache.SavedSettings.ShowFullPathNames = True Then
                     Return AppSettings.ReportTarget.SourcePath
                 Else
                     Return Path.GetFileName(AppSettings.ReportTarget.SourcePath)
@@ -427,9 +427,9 @@ Partial Module ReportWriter
         ' Builds one line for column 0. It holds the header, then every item's text, each followed
         ' by ": ", trailing separator kept, e.g. "Header: A1: B2: ". SubItems(0) is the item's own
         ' text.
-        Dim g As String = AppContext.AppContext.MainForm.lstRGOResults.Columns(0).Text + ": "
+        Dim g As String = AppContext.AppContext.AnalysisForm.lstRGOResults.Columns(0).Text + ": "
         Dim r As ListViewItem
-        For Each r In AppContext.AppContext.MainForm.lstRGOResults.Items
+        For Each r In AppContext.AppContext.AnalysisForm.lstRGOResults.Items
             '' it's got more than 0 subitems, so append the rest
             If r.SubItems.Count >= 1 Then
                 g = g & r.SubItems(0).Text + ": "
@@ -443,9 +443,9 @@ Partial Module ReportWriter
 
     Private Function BuildResultsListB() As String
         ' Same layout as BuildResultsListA, for column 1.
-        Dim g As String = AppContext.AppContext.MainForm.lstRGOResults.Columns(1).Text + ": "
+        Dim g As String = AppContext.AppContext.AnalysisForm.lstRGOResults.Columns(1).Text + ": "
         Dim r As ListViewItem
-        For Each r In AppContext.AppContext.MainForm.lstRGOResults.Items
+        For Each r In AppContext.AppContext.AnalysisForm.lstRGOResults.Items
             '' it's got more than 0 subitems, so append the rest
             If r.SubItems.Count >= 1 Then
                 g = g & r.SubItems(1).Text + ": "
@@ -460,9 +460,9 @@ Partial Module ReportWriter
 
     Private Function BuildResultsListC() As String
         ' Same layout as BuildResultsListA, for column 2.
-        Dim g As String = AppContext.AppContext.MainForm.lstRGOResults.Columns(2).Text + ": "
+        Dim g As String = AppContext.AppContext.AnalysisForm.lstRGOResults.Columns(2).Text + ": "
         Dim r As ListViewItem
-        For Each r In AppContext.AppContext.MainForm.lstRGOResults.Items
+        For Each r In AppContext.AppContext.AnalysisForm.lstRGOResults.Items
             '' it's got more than 0 subitems, so append the rest
             If r.SubItems.Count >= 1 Then
                 g = g & r.SubItems(2).Text + ": "
@@ -477,9 +477,9 @@ Partial Module ReportWriter
 
     Private Function BuildResultsListD() As String
         ' Same layout as BuildResultsListA, for column 3.
-        Dim g As String = AppContext.AppContext.MainForm.lstRGOResults.Columns(3).Text + ": "
+        Dim g As String = AppContext.AppContext.AnalysisForm.lstRGOResults.Columns(3).Text + ": "
         Dim r As ListViewItem
-        For Each r In AppContext.AppContext.MainForm.lstRGOResults.Items
+        For Each r In AppContext.AppContext.AnalysisForm.lstRGOResults.Items
             '' it's got more than 0 subitems, so append the rest
             If r.SubItems.Count >= 1 Then
                 g = g & r.SubItems(3).Text + ": "
@@ -494,10 +494,10 @@ Partial Module ReportWriter
 
     Private Function BuildResultsListE() As String
         ' Same layout as BuildResultsListA, for column 4.
-        Dim g As String = AppContext.AppContext.MainForm.lstRGOResults.Columns(4).Text + ": "
+        Dim g As String = AppContext.AppContext.AnalysisForm.lstRGOResults.Columns(4).Text + ": "
         Dim r As ListViewItem
 
-        For Each r In AppContext.AppContext.MainForm.lstRGOResults.Items
+        For Each r In AppContext.AppContext.AnalysisForm.lstRGOResults.Items
             '' it's got more than 0 subitems, so append the rest
 
             If r.SubItems.Count >= 1 Then
@@ -513,10 +513,10 @@ Partial Module ReportWriter
 
     Private Function BuildResultsListF() As String
         ' Same layout as BuildResultsListA, for column 5.
-        Dim g As String = AppContext.AppContext.MainForm.lstRGOResults.Columns(5).Text + ": "
+        Dim g As String = AppContext.AppContext.AnalysisForm.lstRGOResults.Columns(5).Text + ": "
         Dim r As ListViewItem
 
-        For Each r In AppContext.AppContext.MainForm.lstRGOResults.Items
+        For Each r In AppContext.AppContext.AnalysisForm.lstRGOResults.Items
             '' it's got more than 0 subitems, so append the rest
 
             If r.SubItems.Count >= 1 Then
@@ -537,9 +537,9 @@ Partial Module ReportWriter
 
         Dim i As Integer
 
-        For i = 0 To AppContext.AppContext.MainForm.gridCalibrationTable.Rows.Count - 1
+        For i = 0 To AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows.Count - 1
 
-            Dim h As String = CStr(AppContext.AppContext.MainForm.gridCalibrationTable.Rows(i).Cells(0).Value)
+            Dim h As String = CStr(AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows(i).Cells(0).Value)
             If IsNothing(j) = False Then
                 If j.Contains(h) Then
                     h = "" & h
@@ -557,11 +557,11 @@ Partial Module ReportWriter
 
         Dim i As Integer
 
-        For i = 0 To AppContext.AppContext.MainForm.gridCalibrationTable.Rows.Count - 1
+        For i = 0 To AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows.Count - 1
             Dim h As Double
             ' Math.Round uses the round-half-to-even rule by default, so 0.125 becomes 0.12, not
             ' 0.13.
-            h = M.Round(AppContext.AppContext.MainForm.gridCalibrationTable.Rows(i).Cells(1).Value, 2)
+            h = M.Round(AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows(i).Cells(1).Value, 2)
             g = g & h.ToString("") & ": "
         Next i
 
@@ -573,9 +573,9 @@ Partial Module ReportWriter
 
         Dim i As Integer
 
-        For i = 0 To AppContext.AppContext.MainForm.gridCalibrationTable.Rows.Count - 1
+        For i = 0 To AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows.Count - 1
             Dim h As Double
-            h = M.Round(AppContext.AppContext.MainForm.gridCalibrationTable.Rows(i).Cells(2).Value, 2)
+            h = M.Round(AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows(i).Cells(2).Value, 2)
             g = g & h.ToString("") & ": "
         Next i
 
@@ -587,9 +587,9 @@ Partial Module ReportWriter
 
         Dim i As Integer
 
-        For i = 0 To AppContext.AppContext.MainForm.gridCalibrationTable.Rows.Count - 1
+        For i = 0 To AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows.Count - 1
             Dim h As Double
-            h = M.Round(AppContext.AppContext.MainForm.gridCalibrationTable.Rows(i).Cells(3).Value, 2)
+            h = M.Round(AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows(i).Cells(3).Value, 2)
             If h > 0 Then
                 g = g & h.ToString("") & ": "
             Else
@@ -605,9 +605,9 @@ Partial Module ReportWriter
 
         Dim i As Integer
 
-        For i = 0 To AppContext.AppContext.MainForm.gridCalibrationTable.Rows.Count - 1
+        For i = 0 To AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows.Count - 1
             Dim h As Double
-            h = M.Round(AppContext.AppContext.MainForm.gridCalibrationTable.Rows(i).Cells(4).Value, 2)
+            h = M.Round(AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows(i).Cells(4).Value, 2)
             If h > 0 Then
                 g = g & h.ToString("") & ": "
             Else
@@ -623,9 +623,9 @@ Partial Module ReportWriter
 
         Dim i As Integer
 
-        For i = 0 To AppContext.AppContext.MainForm.gridCalibrationTable.Rows.Count - 1
+        For i = 0 To AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows.Count - 1
             Dim h As Double
-            h = M.Round(AppContext.AppContext.MainForm.gridCalibrationTable.Rows(i).Cells(5).Value, 2)
+            h = M.Round(AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows(i).Cells(5).Value, 2)
             If h > 0 Then
                 g = g & h.ToString("") & ": "
             Else

@@ -11,9 +11,9 @@ Partial Friend Module ReportWriter
         ' Calibration rows come in groups of six; this takes row 0 of each group, column 11. The
         ' bound Count - 5 keeps a group only when at least its first five rows exist, e.g. 11 rows
         ' give groups at 0 and 6, while 10 rows give only 0.
-        For adx As Integer = 0 To AppContext.AppContext.MainForm.gridCalibrationTable.Rows.Count - 5 Step 6
+        For adx As Integer = 0 To AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows.Count - 5 Step 6
             ' 10 MHz Average
-            Dim result As Double = Math.Round(AppContext.AppContext.MainForm.gridCalibrationTable.Rows(adx).Cells(11).Value, ResourceData.ReadInt32(159696))
+            Dim result As Double = Math.Round(AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows(adx).Cells(11).Value, ResourceData.ReadInt32(159696))
             If result > 0 Then
                 ' Only the positive section of "+#; - #; " is reached here, so positive values get
                 ' a leading "+".
@@ -34,9 +34,9 @@ Partial Friend Module ReportWriter
 
         ' Same six-row groups as JoinCalibrationValues, taking row 1 of each, so entries line up
         ' by position with that list.
-        For adx As Integer = 1 To AppContext.AppContext.MainForm.gridCalibrationTable.Rows.Count - 5 Step 6
+        For adx As Integer = 1 To AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows.Count - 5 Step 6
             ' 10 MHz Avg
-            Dim result As Double = Math.Round(AppContext.AppContext.MainForm.gridCalibrationTable.Rows(adx).Cells(11).Value, ResourceData.ReadInt32(159756))
+            Dim result As Double = Math.Round(AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows(adx).Cells(11).Value, ResourceData.ReadInt32(159756))
             If result > 0 Then
                 currCalibrationResult = currCalibrationResult & result.ToString("+#; - #; ") & ","
             Else
@@ -51,9 +51,9 @@ Partial Friend Module ReportWriter
         Dim currCalibrationResult As String = Nothing
 
         ' Same six-row groups, taking row 2 of each.
-        For adx As Integer = 2 To AppContext.AppContext.MainForm.gridCalibrationTable.Rows.Count - 5 Step 6
+        For adx As Integer = 2 To AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows.Count - 5 Step 6
             ' 10 MHz AVG
-            Dim result As Double = Math.Round(AppContext.AppContext.MainForm.gridCalibrationTable.Rows(adx).Cells(11).Value, ResourceData.ReadInt32(159816))
+            Dim result As Double = Math.Round(AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows(adx).Cells(11).Value, ResourceData.ReadInt32(159816))
             If result > 0 Then
                 currCalibrationResult = currCalibrationResult & result.ToString("+#; - #; ") & ","
             Else
@@ -76,8 +76,8 @@ Partial Friend Module ReportWriter
 
         ' Skew rows come in groups of eight; each JoinSkew function reads one row offset (0 to 7)
         ' per group, so the n-th entries of all these lists belong to the same group.
-        For adx As Integer = 0 To AppContext.AppContext.ResultsForm.gridSkew.Rows.Count - 1 Step 8
-            Dim LDR As String = AppContext.AppContext.ResultsForm.gridSkew.Rows(adx).Cells(1).Value
+        For adx As Integer = 0 To AppContext.AppContext.QcReportForm.gridSkew.Rows.Count - 1 Step 8
+            Dim LDR As String = AppContext.AppContext.QcReportForm.gridSkew.Rows(adx).Cells(1).Value
 
             ' An empty cell still adds a comma, keeping one entry per group.
             currTuneString = currTuneString & LDR & ","
@@ -96,14 +96,14 @@ Partial Friend Module ReportWriter
         Dim LDRMin As String = Nothing
         Dim LDRMax As String = Nothing
 
-        For adx As Integer = 0 To AppContext.AppContext.ResultsForm.gridSkew.Rows.Count - 1 Step 8
+        For adx As Integer = 0 To AppContext.AppContext.QcReportForm.gridSkew.Rows.Count - 1 Step 8
             LDR = Nothing
             LDRMin = Nothing
             LDRMax = Nothing
 
-            LDR = AppContext.AppContext.ResultsForm.gridSkew.Rows(adx).Cells(2).Value
-            LDRMin = AppContext.AppContext.ResultsForm.gridSkew.Rows(adx).Cells(3).Value
-            LDRMax = AppContext.AppContext.ResultsForm.gridSkew.Rows(adx).Cells(4).Value
+            LDR = AppContext.AppContext.QcReportForm.gridSkew.Rows(adx).Cells(2).Value
+            LDRMin = AppContext.AppContext.QcReportForm.gridSkew.Rows(adx).Cells(3).Value
+            LDRMax = AppContext.AppContext.QcReportForm.gridSkew.Rows(adx).Cells(4).Value
 
             ' An empty value is written as a space before the comma, so the field is not blank.
             If String.IsNullOrEmpty(LDR) Then
@@ -144,8 +144,8 @@ Partial Friend Module ReportWriter
 
         ' Row 1 of each eight-row group; from here on the cell index is the row offset plus four,
         ' e.g. row 1 reads cell 5 and row 7 reads cell 11.
-        For adx As Integer = 1 To AppContext.AppContext.ResultsForm.gridSkew.Rows.Count - 1 Step 8
-            Dim LDR As String = AppContext.AppContext.ResultsForm.gridSkew.Rows(adx).Cells(5).Value
+        For adx As Integer = 1 To AppContext.AppContext.QcReportForm.gridSkew.Rows.Count - 1 Step 8
+            Dim LDR As String = AppContext.AppContext.QcReportForm.gridSkew.Rows(adx).Cells(5).Value
 
             ' A blank cell becomes a space followed by the comma, so every group still gives
             ' exactly one entry.
@@ -166,8 +166,8 @@ Partial Friend Module ReportWriter
     Private Function JoinSkewNames() As String
         Dim currTuneString As String = Nothing
 
-        For adx As Integer = 2 To AppContext.AppContext.ResultsForm.gridSkew.Rows.Count - 1 Step 8
-            Dim LDR As String = AppContext.AppContext.ResultsForm.gridSkew.Rows(adx).Cells(6).Value
+        For adx As Integer = 2 To AppContext.AppContext.QcReportForm.gridSkew.Rows.Count - 1 Step 8
+            Dim LDR As String = AppContext.AppContext.QcReportForm.gridSkew.Rows(adx).Cells(6).Value
 
             If String.IsNullOrEmpty(LDR) Then
                 currTuneString = currTuneString & " " & ","
@@ -186,8 +186,8 @@ Partial Friend Module ReportWriter
     Private Function JoinSkewUnits() As String
         Dim currTuneString As String = Nothing
 
-        For adx As Integer = 3 To AppContext.AppContext.ResultsForm.gridSkew.Rows.Count - 1 Step 8
-            Dim LDR As String = AppContext.AppContext.ResultsForm.gridSkew.Rows(adx).Cells(7).Value
+        For adx As Integer = 3 To AppContext.AppContext.QcReportForm.gridSkew.Rows.Count - 1 Step 8
+            Dim LDR As String = AppContext.AppContext.QcReportForm.gridSkew.Rows(adx).Cells(7).Value
 
             If String.IsNullOrEmpty(LDR) Then
                 currTuneString = currTuneString & " " & ","
@@ -206,8 +206,8 @@ Partial Friend Module ReportWriter
     Private Function JoinSkewNotes() As String
         Dim currTuneString As String = Nothing
 
-        For adx As Integer = 4 To AppContext.AppContext.ResultsForm.gridSkew.Rows.Count - 1 Step 8
-            Dim LDR As String = AppContext.AppContext.ResultsForm.gridSkew.Rows(adx).Cells(8).Value
+        For adx As Integer = 4 To AppContext.AppContext.QcReportForm.gridSkew.Rows.Count - 1 Step 8
+            Dim LDR As String = AppContext.AppContext.QcReportForm.gridSkew.Rows(adx).Cells(8).Value
 
             If String.IsNullOrEmpty(LDR) Then
                 currTuneString = currTuneString & " " & ","
@@ -226,8 +226,8 @@ Partial Friend Module ReportWriter
     Private Function JoinSkewCodes() As String
         Dim currTuneString As String = Nothing
 
-        For adx As Integer = 5 To AppContext.AppContext.ResultsForm.gridSkew.Rows.Count - 1 Step 8
-            Dim LDR As String = AppContext.AppContext.ResultsForm.gridSkew.Rows(adx).Cells(9).Value
+        For adx As Integer = 5 To AppContext.AppContext.QcReportForm.gridSkew.Rows.Count - 1 Step 8
+            Dim LDR As String = AppContext.AppContext.QcReportForm.gridSkew.Rows(adx).Cells(9).Value
 
             If String.IsNullOrEmpty(LDR) Then
                 currTuneString = currTuneString & " " & ","
@@ -246,8 +246,8 @@ Partial Friend Module ReportWriter
     Private Function JoinSkewRemarks() As String
         Dim currTuneString As String = Nothing
 
-        For adx As Integer = 6 To AppContext.AppContext.ResultsForm.gridSkew.Rows.Count - 1 Step 8
-            Dim LDR As String = AppContext.AppContext.ResultsForm.gridSkew.Rows(adx).Cells(10).Value
+        For adx As Integer = 6 To AppContext.AppContext.QcReportForm.gridSkew.Rows.Count - 1 Step 8
+            Dim LDR As String = AppContext.AppContext.QcReportForm.gridSkew.Rows(adx).Cells(10).Value
 
             If String.IsNullOrEmpty(LDR) Then
                 currTuneString = currTuneString & " " & ","
@@ -266,8 +266,8 @@ Partial Friend Module ReportWriter
     Private Function JoinSkewTags() As String
         Dim currTuneString As String = Nothing
 
-        For adx As Integer = 7 To AppContext.AppContext.ResultsForm.gridSkew.Rows.Count - 1 Step 8
-            Dim LDR As String = AppContext.AppContext.ResultsForm.gridSkew.Rows(adx).Cells(11).Value
+        For adx As Integer = 7 To AppContext.AppContext.QcReportForm.gridSkew.Rows.Count - 1 Step 8
+            Dim LDR As String = AppContext.AppContext.QcReportForm.gridSkew.Rows(adx).Cells(11).Value
 
             If String.IsNullOrEmpty(LDR) Then
                 currTuneString = currTuneString & " " & ","
@@ -290,8 +290,8 @@ Partial Friend Module ReportWriter
         Dim currRFValidationString As String = Nothing
 
         ' Validation rows come in groups of five; row k of a group is read from cell k + 1.
-        For adx As Integer = 0 To AppContext.AppContext.ResultsForm.gridRVRF.Rows.Count - 1 Step 5
-            Dim LDRPWR As String = AppContext.AppContext.ResultsForm.gridRVRF.Rows(adx).Cells(1).Value
+        For adx As Integer = 0 To AppContext.AppContext.QcReportForm.gridRVRF.Rows.Count - 1 Step 5
+            Dim LDRPWR As String = AppContext.AppContext.QcReportForm.gridRVRF.Rows(adx).Cells(1).Value
 
             currRFValidationString = currRFValidationString & LDRPWR & ","
         Next
@@ -306,8 +306,8 @@ Partial Friend Module ReportWriter
     Private Function JoinRvrfLabels() As String
         Dim currRFValidationString As String = Nothing
 
-        For adx As Integer = 1 To AppContext.AppContext.ResultsForm.gridRVRF.Rows.Count - 1 Step 5
-            Dim LDRPWR As String = AppContext.AppContext.ResultsForm.gridRVRF.Rows(adx).Cells(2).Value
+        For adx As Integer = 1 To AppContext.AppContext.QcReportForm.gridRVRF.Rows.Count - 1 Step 5
+            Dim LDRPWR As String = AppContext.AppContext.QcReportForm.gridRVRF.Rows(adx).Cells(2).Value
 
             ' A blank cell becomes a space followed by the comma, keeping the list aligned with
             ' the other validation lists.
@@ -328,8 +328,8 @@ Partial Friend Module ReportWriter
     Private Function JoinRvrfNames() As String
         Dim currRFValidationString As String = Nothing
 
-        For adx As Integer = 2 To AppContext.AppContext.ResultsForm.gridRVRF.Rows.Count - 1 Step 5
-            Dim LDRPWR As String = AppContext.AppContext.ResultsForm.gridRVRF.Rows(adx).Cells(3).Value
+        For adx As Integer = 2 To AppContext.AppContext.QcReportForm.gridRVRF.Rows.Count - 1 Step 5
+            Dim LDRPWR As String = AppContext.AppContext.QcReportForm.gridRVRF.Rows(adx).Cells(3).Value
 
             If String.IsNullOrEmpty(LDRPWR) Then
                 currRFValidationString = currRFValidationString & " " & ","
@@ -348,8 +348,8 @@ Partial Friend Module ReportWriter
     Private Function JoinRvrfUnits() As String
         Dim currRFValidationString As String = Nothing
 
-        For adx As Integer = 3 To AppContext.AppContext.ResultsForm.gridRVRF.Rows.Count - 1 Step 5
-            Dim LDRPWR As String = AppContext.AppContext.ResultsForm.gridRVRF.Rows(adx).Cells(4).Value
+        For adx As Integer = 3 To AppContext.AppContext.QcReportForm.gridRVRF.Rows.Count - 1 Step 5
+            Dim LDRPWR As String = AppContext.AppContext.QcReportForm.gridRVRF.Rows(adx).Cells(4).Value
 
             If String.IsNullOrEmpty(LDRPWR) Then
                 currRFValidationString = currRFValidationString & " " & ","
@@ -368,8 +368,8 @@ Partial Friend Module ReportWriter
     Private Function JoinRvrfCodes() As String
         Dim currRFValidationString As String = Nothing
 
-        For adx As Integer = 4 To AppContext.AppContext.ResultsForm.gridRVRF.Rows.Count - 1 Step 5
-            Dim LDRPWR As String = AppContext.AppContext.ResultsForm.gridRVRF.Rows(adx).Cells(5).Value
+        For adx As Integer = 4 To AppContext.AppContext.QcReportForm.gridRVRF.Rows.Count - 1 Step 5
+            Dim LDRPWR As String = AppContext.AppContext.QcReportForm.gridRVRF.Rows(adx).Cells(5).Value
 
             If String.IsNullOrEmpty(LDRPWR) Then
                 currRFValidationString = currRFValidationString & " " & ","
@@ -388,8 +388,8 @@ Partial Friend Module ReportWriter
     Private Function JoinRvrfRemarks() As String
         Dim currRFValidationString As String = Nothing
 
-        For adx As Integer = 5 To AppContext.AppContext.ResultsForm.gridRVRF.Rows.Count - 1 Step 5
-            Dim LDRPWR As String = AppContext.AppContext.ResultsForm.gridRVRF.Rows(adx).Cells(6).Value
+        For adx As Integer = 5 To AppContext.AppContext.QcReportForm.gridRVRF.Rows.Count - 1 Step 5
+            Dim LDRPWR As String = AppContext.AppContext.QcReportForm.gridRVRF.Rows(adx).Cells(6).Value
 
             If String.IsNullOrEmpty(LDRPWR) Then
                 currRFValidationString = currRFValidationString & " " & ","
@@ -408,8 +408,8 @@ Partial Friend Module ReportWriter
         Dim currFingerReplicaString As String = Nothing
 
         ' Relative RF rows come in groups of three; row k of a group is read from cell k + 3.
-        For adx As Integer = 0 To AppContext.AppContext.ResultsForm.grid2887RelativeRFValidation.Rows.Count - 1 Step 3
-            Dim fingerReplicaPesnt As String = AppContext.AppContext.ResultsForm.grid2887RelativeRFValidation.Rows(adx).Cells(3).Value
+        For adx As Integer = 0 To AppContext.AppContext.QcReportForm.grid2887RelativeRFValidation.Rows.Count - 1 Step 3
+            Dim fingerReplicaPesnt As String = AppContext.AppContext.QcReportForm.grid2887RelativeRFValidation.Rows(adx).Cells(3).Value
 
             ' An empty cell still adds a comma, so this list stays aligned by position with the
             ' other two.
@@ -422,8 +422,8 @@ Partial Friend Module ReportWriter
     Private Function JoinRelativeRfNames() As String
         Dim currFingerReplicaString As String = Nothing
 
-        For adx As Integer = 1 To AppContext.AppContext.ResultsForm.grid2887RelativeRFValidation.Rows.Count - 1 Step 3
-            Dim fingerReplicaPesnt As String = AppContext.AppContext.ResultsForm.grid2887RelativeRFValidation.Rows(adx).Cells(4).Value
+        For adx As Integer = 1 To AppContext.AppContext.QcReportForm.grid2887RelativeRFValidation.Rows.Count - 1 Step 3
+            Dim fingerReplicaPesnt As String = AppContext.AppContext.QcReportForm.grid2887RelativeRFValidation.Rows(adx).Cells(4).Value
 
             currFingerReplicaString = currFingerReplicaString & fingerReplicaPesnt & ","
         Next
@@ -434,8 +434,8 @@ Partial Friend Module ReportWriter
     Private Function JoinRelativeRfUnits() As String
         Dim currFingerReplicaString As String = Nothing
 
-        For adx As Integer = 2 To AppContext.AppContext.ResultsForm.grid2887RelativeRFValidation.Rows.Count - 1 Step 3
-            Dim fingerReplicaPesnt As String = AppContext.AppContext.ResultsForm.grid2887RelativeRFValidation.Rows(adx).Cells(5).Value
+        For adx As Integer = 2 To AppContext.AppContext.QcReportForm.grid2887RelativeRFValidation.Rows.Count - 1 Step 3
+            Dim fingerReplicaPesnt As String = AppContext.AppContext.QcReportForm.grid2887RelativeRFValidation.Rows(adx).Cells(5).Value
 
             currFingerReplicaString = currFingerReplicaString & fingerReplicaPesnt & ","
         Next
@@ -544,7 +544,7 @@ Partial Friend Module ReportWriter
         '
         ' Configure and run the report.  Automatically save the report to file
         '
-        If AppContext.AppContext.MainForm.Settings.QuietMode And String.IsNullOrEmpty(reportPath) Then Exit Sub
+        If AppContext.AppContext.AnalysisForm.BaselineView.IsBatchMode And String.IsNullOrEmpty(reportPath) Then Exit Sub
 
         Dim sourceRep As LocalReport = New LocalReport
         '
@@ -611,7 +611,7 @@ Partial Friend Module ReportWriter
         saveFileOpen.Close()
 
         ' The exported file is opened only when it exists after writing.
-        If File.Exists(reportPath) Then AppContext.AppContext.MainForm.OpenExportedFile(reportPath)
+        If File.Exists(reportPath) Then AppContext.AppContext.AnalysisForm.SaveResultsEntries(reportPath)
 
         sourceRep = Nothing
     End Sub
@@ -620,7 +620,7 @@ Partial Friend Module ReportWriter
         '
         ' Configure and run the report.  Automatically save the report to file
         '
-        If AppContext.AppContext.MainForm.Settings.QuietMode And String.IsNullOrEmpty(reportPath) Then Exit Sub
+        If AppContext.AppContext.AnalysisForm.BaselineView.IsBatchMode And String.IsNullOrEmpty(reportPath) Then Exit Sub
         ' A missing item list ends the export before anything is rendered.
         If IsNothing(items) Then Exit Sub
 
@@ -652,7 +652,7 @@ Partial Friend Module ReportWriter
         saveFileOpen.Write(reportBytes, 0, reportBytes.Length)
         saveFileOpen.Close()
 
-        If File.Exists(reportPath) Then AppContext.AppContext.MainForm.OpenExportedFile(reportPath)
+        If File.Exists(reportPath) Then AppContext.AppContext.AnalysisForm.SaveResultsEntries(reportPath)
 
         sourceRep = Nothing
     End Sub
@@ -661,7 +661,7 @@ Partial Friend Module ReportWriter
         '
         ' Configure and run the report.  Automatically save the report to file
         '
-        If AppContext.AppContext.MainForm.Settings.QuietMode And String.IsNullOrEmpty(reportPath) Then Exit Sub
+        If AppContext.AppContext.AnalysisForm.BaselineView.IsBatchMode And String.IsNullOrEmpty(reportPath) Then Exit Sub
 
         Dim sourceRep As LocalReport = New LocalReport
         '
@@ -691,7 +691,7 @@ Partial Friend Module ReportWriter
         saveFileOpen.Write(reportBytes, 0, reportBytes.Length)
         saveFileOpen.Close()
 
-        If File.Exists(reportPath) Then AppContext.AppContext.MainForm.OpenExportedFile(reportPath)
+        If File.Exists(reportPath) Then AppContext.AppContext.AnalysisForm.SaveResultsEntries(reportPath)
 
         sourceRep = Nothing
     End Sub
@@ -771,12 +771,12 @@ Partial Friend Module ReportWriter
         ' In quiet mode a printer read through ReportWriter2 for the current procedure file is
         ' used only when GeneralHelpers reports it installed; otherwise GetPrinterName supplies
         ' the name.
-        If AppContext.AppContext.MainForm.Settings.QuietMode Then
+        If AppContext.AppContext.AnalysisForm.BaselineView.IsBatchMode Then
             '
             ' Use new printer location utility
             '
             Dim pass As Boolean = CBool(ResourceData.ReadInt32(160320))
-            Dim pathIn As String = ReportWriter2.NormalizePath(AppContext.AppContext.MainForm.Processor.CurrProc.FileName, pass)
+            Dim pathIn As String = ReportWriter2.NormalizePath(AppContext.AppContext.AnalysisForm.Host.CurrProc.FileName, pass)
 
             If pass Then
                 Dim printerIn As String = Nothing
@@ -791,8 +791,8 @@ Partial Friend Module ReportWriter
             End If
 
             If IsNothing(printer) Then
-                If IsNothing(AppContext.AppContext.MainForm.Settings.DefaultPrinter) = CBool(ResourceData.ReadInt32(160328)) Then
-                    If GeneralHelpers.IsPrinterInstalled(AppContext.AppContext.MainForm.Settings.DefaultPrinter) = CBool(ResourceData.ReadInt32(160332)) Then
+                If IsNothing(AppContext.AppContext.AnalysisForm.BaselineView.BatchSource) = CBool(ResourceData.ReadInt32(160328)) Then
+                    If GeneralHelpers.IsPrinterInstalled(AppContext.AppContext.AnalysisForm.BaselineView.BatchSource) = CBool(ResourceData.ReadInt32(160332)) Then
                         printer = GetPrinterName()
                     End If
                 End If
@@ -805,9 +805,9 @@ Partial Friend Module ReportWriter
 
         ' This block can replace the printer chosen above, so the last assignment before
         ' PrintReportPages decides where the job goes.
-        If AppContext.AppContext.MainForm.Settings.QuietMode = CBool(ResourceData.ReadInt32(160336)) Then
+        If AppContext.AppContext.AnalysisForm.BaselineView.IsBatchMode = CBool(ResourceData.ReadInt32(160336)) Then
             Dim pass As Boolean = CBool(ResourceData.ReadInt32(160340))
-            Dim pathIn As String = ReportWriter2.NormalizePath(AppContext.AppContext.MainForm.Processor.CurrProc.FileName, pass)
+            Dim pathIn As String = ReportWriter2.NormalizePath(AppContext.AppContext.AnalysisForm.Host.CurrProc.FileName, pass)
 
             If pass Then
                 '

@@ -9,7 +9,7 @@ Partial Module ReportWriter
                                  ByVal encoding As System.Text.Encoding, ByVal description As String, ByVal overwrite As Boolean) As Stream
 
         ' The current procedure's name becomes the file-name prefix.
-        Dim procName As String = AppContext.AppContext.Documents.Project.CurrProc.Name
+        Dim procName As String = AppContext.AppContext.AnalysisForm.Host.CurrProc.Name
 
         If String.IsNullOrEmpty(procName) Then
             ' Without a procedure name, a timestamp to the second is used. Two calls within the
@@ -62,37 +62,37 @@ Partial Module ReportWriter
         If IsNothing(CurveCalculations.Series) Then
             Exit Sub
         Else
-            If IsNothing(AppContext.AppContext.Documents.Project) Then Exit Sub
+            If IsNothing(AppContext.AppContext.AnalysisForm.Host) Then Exit Sub
 
             Dim report As System.Text.StringBuilder = New System.Text.StringBuilder
             ' IsNothing returns a Boolean, and False converts to 0, so "= 0" holds when the object
             ' exists.
-            If IsNothing(AppContext.AppContext.Documents.Project.CurrProc) = 0 Then
-                report.Append(String.Concat("【Proc】", AppContext.AppContext.Documents.Project.CurrProc.FileName))
+            If IsNothing(AppContext.AppContext.AnalysisForm.Host.CurrProc) = 0 Then
+                report.Append(String.Concat("【Proc】", AppContext.AppContext.AnalysisForm.Host.CurrProc.FileName))
             Else
                 report.Append("【Proc】")
             End If
             report.AppendLine()
-            If IsNothing(AppContext.AppContext.Documents.Method) = 0 Then
-                report.Append(String.Concat("【Missile】", AppContext.AppContext.Documents.Method.FileName))
+            If IsNothing(AppContext.AppContext.AnalysisForm.ActiveRTMixFile) = 0 Then
+                report.Append(String.Concat("【Missile】", AppContext.AppContext.AnalysisForm.ActiveRTMixFile.FileName))
             Else
                 report.Append("【Missile】")
             End If
             report.AppendLine()
-            If IsNothing(AppContext.AppContext.Documents.Standard) = 0 Then
-                report.Append(String.Concat("【Ship】", AppContext.AppContext.Documents.Standard.FileName))
+            If IsNothing(AppContext.AppContext.AnalysisForm.OutputFile) = 0 Then
+                report.Append(String.Concat("【Ship】", AppContext.AppContext.AnalysisForm.OutputFile.FileName))
             Else
                 report.Append("【Ship】")
             End If
             report.AppendLine()
-            If IsNothing(AppContext.AppContext.Documents.Blank) = 0 Then
-                report.Append(String.Concat("【Submarine】", AppContext.AppContext.Documents.Blank.FileName))
+            If IsNothing(AppContext.AppContext.AnalysisForm.ReferenceFile) = 0 Then
+                report.Append(String.Concat("【Submarine】", AppContext.AppContext.AnalysisForm.ReferenceFile.FileName))
             Else
                 report.Append("【Submarine】")
             End If
             report.AppendLine()
-            If IsNothing(AppContext.AppContext.Documents.Reference) = 0 Then
-                report.Append(String.Concat(ResourceStrings.GetString(220680), AppContext.AppContext.Documents.Reference.FileName))
+            If IsNothing(AppContext.AppContext.AnalysisForm.ProcedureFile) = 0 Then
+                report.Append(String.Concat(ResourceStrings.GetString(220680), AppContext.AppContext.AnalysisForm.ProcedureFile.FileName))
             Else
                 report.Append(ResourceStrings.GetString(220707))
             End If

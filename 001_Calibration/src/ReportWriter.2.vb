@@ -13,7 +13,7 @@ Partial Module ReportWriter
         Dim cutPoints() As SDProcLib.CutPointItem = Nothing
         If isCustom Then
         Else
-            cutPoints = AppContext.AppContext.get_BQ().TZQ()
+            cutPoints = AppContext.AppContext.AnalysisForm.ReadCutPointsFromGrid()
         End If
 
         ' Returns Nothing when no list was obtained. With isCustom True no list is read, so such a
@@ -600,9 +600,9 @@ Partial Module ReportWriter
     ''' </summary>
     Private Function ReadSampleRows() As RawRecord()
 
-        If If(File.Exists(AppContext.AppContext.get_BQ().bs), 1, 0) = ResourceData.ReadInt32(148660) Then Return Nothing
+        If If(File.Exists(AppContext.AppContext.AnalysisForm.OperatorName), 1, 0) = ResourceData.ReadInt32(148660) Then Return Nothing
 
-        Dim settings As New IniFile(AppContext.AppContext.get_BQ().bs)
+        Dim settings As New IniFile(AppContext.AppContext.AnalysisForm.OperatorName)
 
         Dim index As Integer = ResourceData.ReadInt32(148664)
         Dim count As Integer = ResourceData.ReadInt32(148668)

@@ -426,14 +426,14 @@ Partial Module ReportWriter
 
         ' Returns Nothing when the existence check fails, and LoadEntries passes that Nothing on
         ' to its caller.
-        If If(File.Exists(AppContext.AppContext.BQ.bt), 1, 0) = ResourceData.ReadInt32(149988) Then Return Nothing
+        If If(File.Exists(AppContext.AppContext.AnalysisForm.ProcedureCreatedDate), 1, 0) = ResourceData.ReadInt32(149988) Then Return Nothing
 
         Dim settingsFile As IniFile
         Dim index As Integer
         Dim count As Integer
         Dim records() As RawRecord
 
-        settingsFile = New IniFile(AppContext.AppContext.BQ.bt)
+        settingsFile = New IniFile(AppContext.AppContext.AnalysisForm.ProcedureCreatedDate)
         index = ResourceData.ReadInt32(149992)
         count = ResourceData.ReadInt32(149996)
         ReDim records(ResourceData.ReadInt32(150000) - 1)
@@ -486,7 +486,7 @@ Partial Module ReportWriter
     ''' </summary>
     Private Function LookupByFileType(ByVal name As String) As String
 
-        If If(File.Exists(AppContext.AppContext.BQ.FV), 1, 0) = ResourceData.ReadInt32(150088) Then Return Nothing
+        If If(File.Exists(AppContext.AppContext.AnalysisForm.ReportFooter), 1, 0) = ResourceData.ReadInt32(150088) Then Return Nothing
 
         Dim isFirstKind As Boolean
         Dim isSecondKind As Boolean
@@ -529,7 +529,7 @@ Partial Module ReportWriter
     ''' </summary>
     Private Function LookupByAltType(ByVal name As String) As String
 
-        If If(File.Exists(AppContext.AppContext.BQ.FV), 1, 0) = ResourceData.ReadInt32(150108) Then Return Nothing
+        If If(File.Exists(AppContext.AppContext.AnalysisForm.ReportFooter), 1, 0) = ResourceData.ReadInt32(150108) Then Return Nothing
 
         Dim isFirstKind As Boolean
         Dim isSecondKind As Boolean
@@ -617,14 +617,14 @@ Partial Module ReportWriter
     ''' return an empty string.
     ''' </summary>
     Private Function SearchFileLines(ByVal name As String, ByVal suffix As String, ByVal kind As String) As String
-        If If(File.Exists(AppContext.AppContext.BQ.FV), 1, 0) = ResourceData.ReadInt32(150172) Then Return String.Empty
+        If If(File.Exists(AppContext.AppContext.AnalysisForm.ReportFooter), 1, 0) = ResourceData.ReadInt32(150172) Then Return String.Empty
 
         Dim lines() As String
         Dim line As String
         Dim parts() As String
 
         Try
-            lines = File.ReadAllLines(AppContext.AppContext.BQ.FV)
+            lines = File.ReadAllLines(AppContext.AppContext.AnalysisForm.ReportFooter)
         Catch ex As Exception
             Return String.Empty
         End Try

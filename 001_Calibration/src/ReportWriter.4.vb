@@ -7,17 +7,18 @@ Partial Friend Module ReportWriter
 
     Private Function FindBestLine$(ByVal name$, ByVal filter$, ByVal kind$)
         ' A missing or unreadable log gives an empty string, the same as no match.
-        If File.Exists(AppContext.AppContext.BQ.FV) = False Then Return String.Empty
+        If File.Exists(AppContext.AppContext.AnalysisForm.ReportFooter) = False Then Return String.Empty
 
         Dim lines() As String
         Try
-            lines = File.ReadAllLines(AppContext.AppContext.BQ.FV)
+            lines = File.ReadAllLines(AppContext.AppContext.AnalysisForm.ReportFooter)
         Catch ex As Exception
             Return String.Empty
         End Try
 
         Dim line$ = String.Empty
         Dim tokens$() = Nothing
+        Dim i%
         Dim candidates As New System.Collections.Generic.List(Of Candidate)
         For i% = 0 To lines.GetUpperBound(0)
             line$ = String.Empty
@@ -113,6 +114,7 @@ Partial Friend Module ReportWriter
         If tokens$.Length = 0 Then Return String.Empty
         If String.IsNullOrEmpty(name$) Then Return String.Empty
         Dim best$ = String.Empty
+        Dim i%
 
         For i% = 0 To tokens$.GetUpperBound(0)
             Dim token$ = tokens$(i%)
@@ -149,6 +151,7 @@ Partial Friend Module ReportWriter
         If IsNothing(tokens$) = True Then Return True
         If tokens$.Length = 0 Then Return True
         If String.IsNullOrEmpty(name$) = True Then Return True
+        Dim i%
         Select Case exact
             Case True
                 For i% = 0 To tokens$.GetUpperBound(0)
@@ -217,9 +220,9 @@ Partial Friend Module ReportWriter
 
         If IsNothing(name$) Then Return Nothing
         If name$.Length = 0 Then Return Nothing
-        If IsNothing(AppContext.AppContext.BQ.bu) Then Return Nothing
+        If IsNothing(AppContext.AppContext.AnalysisForm.ProcedureModifiedDate) Then Return Nothing
 
-        path$ = AppContext.AppContext.BQ.bu & ResourceStrings.GetString(64726) & name$ & ResourceStrings.GetString(64663)
+        path$ = AppContext.AppContext.AnalysisForm.ProcedureModifiedDate & ResourceStrings.GetString(64726) & name$ & ResourceStrings.GetString(64663)
         If File.Exists(path$) = False Then Return Nothing
 
         Return path$
@@ -230,9 +233,9 @@ Partial Friend Module ReportWriter
 
         If IsNothing(name$) Then Return Nothing
         If name$.Length = 0 Then Return Nothing
-        If IsNothing(AppContext.AppContext.BQ.bu) Then Return Nothing
+        If IsNothing(AppContext.AppContext.AnalysisForm.ProcedureModifiedDate) Then Return Nothing
 
-        path$ = AppContext.AppContext.BQ.bu & ResourceStrings.GetString(64726) & name$ & ResourceStrings.GetString(64682)
+        path$ = AppContext.AppContext.AnalysisForm.ProcedureModifiedDate & ResourceStrings.GetString(64726) & name$ & ResourceStrings.GetString(64682)
         If File.Exists(path$) = False Then Return Nothing
 
         Return path$
@@ -301,6 +304,7 @@ Partial Friend Module ReportWriter
     End Function
 
     Private Function ReadAdjustedSeries(ByVal path$) As ResultRow()
+        Dim index%
         If IsNothing(path$) Then Return Nothing
         If path$.Length = 0 Then Return Nothing
         If File.Exists(path$) = False Then Return Nothing

@@ -16,7 +16,7 @@ Partial Module ReportWriter
 		' reflects only the file just written.
 		Dim mExpDpCreated As Boolean = ResourceData.ReadInt32(151376) <> 0
 
-		Dim mExpIniFile As New IniFile(AppContext.AppContext.MainForm.SettingsFile)
+		Dim mExpIniFile As New IniFile(AppContext.AppContext.AnalysisForm.ActiveTitle)
 
 		Dim mExpModelName As String = ReportSettingsCache.ModelName(mExpIniFile)
 
@@ -29,11 +29,11 @@ Partial Module ReportWriter
 		' ExportPrefix.Length.
 		If If(IsNothing(ReportSettingsCache.SavedSettings.ExportPrefix), 1, 0) = ResourceData.ReadInt32(151384) Then
 			If showMessages And If(ReportSettingsCache.SavedSettings.ExportSummary, 1, 0) = ResourceData.ReadInt32(151388) And mExpDpNumberLength = ResourceData.ReadInt32(151392) And ReportSettingsCache.SavedSettings.ExportPrefix.Length > ResourceData.ReadInt32(151396) Then
-				AppContext.AppContext.MainForm.ShowMessage(ResourceStrings.GetString(197239), CType(ResourceData.ReadInt32(151400), MessageBoxButtons), CType(ResourceData.ReadInt32(151404), MessageBoxIcon))
+				AppContext.AppContext.AnalysisForm.ShowMessage(ResourceStrings.GetString(197239), CType(ResourceData.ReadInt32(151400), MessageBoxButtons), CType(ResourceData.ReadInt32(151404), MessageBoxIcon))
 				' Leaving here skips all three exports, not just the one the message is about.
 				Exit Sub
 			ElseIf showMessages And If(ReportSettingsCache.SavedSettings.ExportDetailed, 1, 0) = ResourceData.ReadInt32(151408) And mExpDpNumberLength = ResourceData.ReadInt32(151412) And ReportSettingsCache.SavedSettings.ExportPrefix.Length > ResourceData.ReadInt32(151416) Then
-				AppContext.AppContext.MainForm.ShowMessage(ResourceStrings.GetString(197487), CType(ResourceData.ReadInt32(151420), MessageBoxButtons), CType(ResourceData.ReadInt32(151424), MessageBoxIcon))
+				AppContext.AppContext.AnalysisForm.ShowMessage(ResourceStrings.GetString(197487), CType(ResourceData.ReadInt32(151420), MessageBoxButtons), CType(ResourceData.ReadInt32(151424), MessageBoxIcon))
 				Exit Sub
 			End If
 		End If
@@ -56,7 +56,7 @@ Partial Module ReportWriter
 					WriteSummaryFile(ResourceData.ReadInt32(151468) <> 0, mExpDpCreated)
 			End Select
 
-			If If(mExpDpCreated, 1, 0) = ResourceData.ReadInt32(151472) And showMessages Then AppContext.AppContext.MainForm.ShowMessage(ResourceStrings.GetString(197826), CType(ResourceData.ReadInt32(151476), MessageBoxButtons), CType(ResourceData.ReadInt32(151480), MessageBoxIcon))
+			If If(mExpDpCreated, 1, 0) = ResourceData.ReadInt32(151472) And showMessages Then AppContext.AppContext.AnalysisForm.ShowMessage(ResourceStrings.GetString(197826), CType(ResourceData.ReadInt32(151476), MessageBoxButtons), CType(ResourceData.ReadInt32(151480), MessageBoxIcon))
 		End If
 
 		If ReportSettingsCache.SavedSettings.ExportSummary Then
@@ -75,7 +75,7 @@ Partial Module ReportWriter
 					WriteSummaryFile(ResourceData.ReadInt32(151524) <> 0, mExpDpCreated)
 			End Select
 
-			If If(mExpDpCreated, 1, 0) = ResourceData.ReadInt32(151528) And showMessages Then AppContext.AppContext.MainForm.ShowMessage(ResourceStrings.GetString(198046), CType(ResourceData.ReadInt32(151532), MessageBoxButtons), CType(ResourceData.ReadInt32(151536), MessageBoxIcon))
+			If If(mExpDpCreated, 1, 0) = ResourceData.ReadInt32(151528) And showMessages Then AppContext.AppContext.AnalysisForm.ShowMessage(ResourceStrings.GetString(198046), CType(ResourceData.ReadInt32(151532), MessageBoxButtons), CType(ResourceData.ReadInt32(151536), MessageBoxIcon))
 		End If
 
 		If ReportSettingsCache.SavedSettings.ExportCalibration Then
@@ -85,7 +85,7 @@ Partial Module ReportWriter
 			mExpDpCreated = ResourceData.ReadInt32(151548) <> 0
 
 			WriteCalibrationReport(mExpDpCreated)
-			If If(mExpDpCreated, 1, 0) = ResourceData.ReadInt32(151552) And showMessages Then AppContext.AppContext.MainForm.ShowMessage(ResourceStrings.GetString(198266), CType(ResourceData.ReadInt32(151556), MessageBoxButtons), CType(ResourceData.ReadInt32(151560), MessageBoxIcon))
+			If If(mExpDpCreated, 1, 0) = ResourceData.ReadInt32(151552) And showMessages Then AppContext.AppContext.AnalysisForm.ShowMessage(ResourceStrings.GetString(198266), CType(ResourceData.ReadInt32(151556), MessageBoxButtons), CType(ResourceData.ReadInt32(151560), MessageBoxIcon))
 		End If
 
 		If LogWriter.LogLevel = ResourceData.ReadInt32(151564) Then LogWriter.WriteDebugLog(ResourceStrings.GetString(198385), ResourceData.ReadInt32(151568) <> 0)
@@ -102,7 +102,7 @@ Partial Module ReportWriter
 
 		' The busy state covers both building and writing and is cleared after WriteReport
 		' returns.
-		AppContext.AppContext.MainForm.SetBusy(ResourceData.ReadInt32(151576) <> 0, Nothing)
+		AppContext.AppContext.AnalysisForm.SetBusyStateTimed(ResourceData.ReadInt32(151576) <> 0, Nothing)
 
 		'Write Header
 		Dim mExpDpHeader As ReportData = BuildHeader(forExport)
@@ -152,7 +152,7 @@ Partial Module ReportWriter
 
 		WriteReport(mExpFileName, mExpDpHeader, mExpRowsCommand, mExpCutPointsCommand, mExpReportCommand, mExpDistributionCommand, mExpYieldCommand, mExpTemperatureCommand, mExpRecoveryCommand, mExpCommentCommand, mExpFooterCommand, forExport)
 
-		AppContext.AppContext.MainForm.SetBusy(ResourceData.ReadInt32(151596) <> 0, Nothing)
+		AppContext.AppContext.AnalysisForm.SetBusyStateTimed(ResourceData.ReadInt32(151596) <> 0, Nothing)
 
 		' Success is judged only by a file being present at the path afterwards. File.Exists also
 		' returns False for a Nothing, invalid or inaccessible path, so those cases report no
@@ -168,7 +168,7 @@ Partial Module ReportWriter
 	Public Sub WriteDetailedFile(ByVal forExport As Boolean, ByRef fileCreated As Boolean)
 
 		fileCreated = ResourceData.ReadInt32(151604) <> 0
-		AppContext.AppContext.MainForm.SetBusy(ResourceData.ReadInt32(151608) <> 0, Nothing)
+		AppContext.AppContext.AnalysisForm.SetBusyStateTimed(ResourceData.ReadInt32(151608) <> 0, Nothing)
 
 		'Write Header
 		Dim mExpDpHeader As ReportData = BuildShortHeader(forExport)
@@ -222,7 +222,7 @@ Partial Module ReportWriter
 
 		WriteSummaryReport(mExpFileName, mExpDpHeader, mExpRowsCommand, mExpCutPointsCommand, mExpReportCommand, mExpDistributionCommand, mExpYieldCommand, mExpTemperatureCommand, mExpRecoveryCommand, mExpCommentCommand, mExpFooterCommand, mExpSummaryCommand, forExport)
 
-		AppContext.AppContext.MainForm.SetBusy(ResourceData.ReadInt32(151640) <> 0, Nothing)
+		AppContext.AppContext.AnalysisForm.SetBusyStateTimed(ResourceData.ReadInt32(151640) <> 0, Nothing)
 
 		If IO.File.Exists(mExpFileName) Then fileCreated = ResourceData.ReadInt32(151644) <> 0
 
@@ -236,7 +236,7 @@ Partial Module ReportWriter
 
 		fileCreated = ResourceData.ReadInt32(151648) <> 0
 
-		AppContext.AppContext.MainForm.SetBusy(ResourceData.ReadInt32(151652) <> 0, Nothing)
+		AppContext.AppContext.AnalysisForm.SetBusyStateTimed(ResourceData.ReadInt32(151652) <> 0, Nothing)
 
 		'Write Header
 		Dim mExpDpHeader As DetailedReportData = BuildFullSummary()
@@ -313,7 +313,7 @@ Partial Module ReportWriter
 
 		WriteDetailedReport(mExpFileName, mExpDpHeader, mExpLabelsCommand, mExpCutPointsCommand, mExpCutPointRowsCommand, mExpReportCommand, mExpDistributionCommand, mExpYieldCommand, mExpTemperatureCommand, mExpRecoveryCommand, mExpCommentCommand, mExpFooterCommand, mExpCurveCommand, mExpCurveDataCommand)
 
-		AppContext.AppContext.MainForm.SetBusy(ResourceData.ReadInt32(151748) <> 0, Nothing)
+		AppContext.AppContext.AnalysisForm.SetBusyStateTimed(ResourceData.ReadInt32(151748) <> 0, Nothing)
 
 		If IO.File.Exists(mExpFileName) Then fileCreated = ResourceData.ReadInt32(151752) <> 0
 
@@ -329,17 +329,17 @@ Partial Module ReportWriter
 		With mExpHeader
 
 			.SourceLine = FormatField(ResourceStrings.GetString(198497), AppSettings.ActiveOptions.SourceName, forExport)
-			.SampleLine = FormatField(ResourceStrings.GetString(198514), AppContext.AppContext.MainForm.RunInfo.SampleName, forExport)
+			.SampleLine = FormatField(ResourceStrings.GetString(198514), AppContext.AppContext.AnalysisForm.ProcedureFile.SampleName, forExport)
 
-			Dim mExpDataProcTime As String = AppContext.AppContext.MainForm.RunInfo.Acquisition_Time
+			Dim mExpDataProcTime As String = AppContext.AppContext.AnalysisForm.ProcedureFile.Acquisition_Time
 			' Replaces the text that FormatField puts between label and value in export lines with
 			' its plain separator.
 			If ReportSettingsCache.SavedSettings.NormalizeTime Then mExpDataProcTime = mExpDataProcTime.Replace(ResourceStrings.GetString(66361), ResourceStrings.GetString(112263))
 			.AcquisitionLine = FormatField(ResourceStrings.GetString(198533), mExpDataProcTime, forExport)
 
-			.OperatorLine = FormatField(ResourceStrings.GetString(198558), AppContext.AppContext.MainForm.RunInfo.Operator, forExport)
-			.InstrumentLine = FormatField(ResourceStrings.GetString(198577), AppContext.AppContext.MainForm.RunInfo.InstrumentID, forExport)
-			.FirmwareLine = FormatField(ResourceStrings.GetString(198606), AppContext.AppContext.MainForm.RunInfo.FirmwareRev, forExport)
+			.OperatorLine = FormatField(ResourceStrings.GetString(198558), AppContext.AppContext.AnalysisForm.ProcedureFile.Operator, forExport)
+			.InstrumentLine = FormatField(ResourceStrings.GetString(198577), AppContext.AppContext.AnalysisForm.ProcedureFile.InstrumentID, forExport)
+			.FirmwareLine = FormatField(ResourceStrings.GetString(198606), AppContext.AppContext.AnalysisForm.ProcedureFile.FirmwareRev, forExport)
 
 			If forExport Then
 				.Caption = ResourceStrings.GetString(198633)
@@ -347,18 +347,18 @@ Partial Module ReportWriter
 				.Caption = ResourceStrings.GetString(198672)
 			End If
 
-			.MethodLine = FormatField(ResourceStrings.GetString(198701), AppContext.AppContext.MainForm.MethodInfo.CurrProc.FileName, forExport)
-			.DataFileLine = FormatField(ResourceStrings.GetString(198732), AppContext.AppContext.MainForm.RunInfo.FileName, forExport)
+			.MethodLine = FormatField(ResourceStrings.GetString(198701), AppContext.AppContext.AnalysisForm.Host.CurrProc.FileName, forExport)
+			.DataFileLine = FormatField(ResourceStrings.GetString(198732), AppContext.AppContext.AnalysisForm.ProcedureFile.FileName, forExport)
 
 			Dim mExpReferenceName As String = GetFileNameOrEmpty()
 			.ReferenceFileLine = FormatField(ResourceStrings.GetString(178028), mExpReferenceName, forExport)
 
 			' Falls back to DefaultCalibrationInfo depending on whether CalibrationInfo is
 			' Nothing. The same test appears in BuildShortHeader and BuildFullSummary.
-			If If(IsNothing(AppContext.AppContext.MainForm.CalibrationInfo), 1, 0) = ResourceData.ReadInt32(151756) Then
-				.CalibrationLine = FormatField(ResourceStrings.GetString(198753), AppContext.AppContext.MainForm.CalibrationInfo.FileName, forExport)
+			If If(IsNothing(AppContext.AppContext.AnalysisForm.ActiveRTMixFile), 1, 0) = ResourceData.ReadInt32(151756) Then
+				.CalibrationLine = FormatField(ResourceStrings.GetString(198753), AppContext.AppContext.AnalysisForm.ActiveRTMixFile.FileName, forExport)
 			Else
-				.CalibrationLine = FormatField(ResourceStrings.GetString(198753), AppContext.AppContext.MainForm.DefaultCalibrationInfo.FileName, forExport)
+				.CalibrationLine = FormatField(ResourceStrings.GetString(198753), AppContext.AppContext.AnalysisForm.NewRTMixFile.FileName, forExport)
 			End If
 
 			Dim mExpPrimaryValue As String = GetPrimaryValue()
@@ -405,19 +405,19 @@ Partial Module ReportWriter
 		With mExpHeader
 
 			.SourceLine = FormatField(ResourceStrings.GetString(198497), AppSettings.ActiveOptions.SourceName, forExport)
-			.SampleLine = FormatField(ResourceStrings.GetString(198514), AppContext.AppContext.MainForm.RunInfo.SampleName, forExport)
-			.AcquiredLine = FormatField(ResourceStrings.GetString(199393), AppContext.AppContext.MainForm.RunInfo.Acquisition_Time, forExport)
-			.OperatorLine = FormatField(ResourceStrings.GetString(198558), AppContext.AppContext.MainForm.RunInfo.Operator, forExport)
-			.MethodLine = FormatField(ResourceStrings.GetString(198701), AppContext.AppContext.MainForm.MethodInfo.CurrProc.FileName, forExport)
-			.DataFileLine = FormatField(ResourceStrings.GetString(198732), AppContext.AppContext.MainForm.RunInfo.FileName, forExport)
+			.SampleLine = FormatField(ResourceStrings.GetString(198514), AppContext.AppContext.AnalysisForm.ProcedureFile.SampleName, forExport)
+			.AcquiredLine = FormatField(ResourceStrings.GetString(199393), AppContext.AppContext.AnalysisForm.ProcedureFile.Acquisition_Time, forExport)
+			.OperatorLine = FormatField(ResourceStrings.GetString(198558), AppContext.AppContext.AnalysisForm.ProcedureFile.Operator, forExport)
+			.MethodLine = FormatField(ResourceStrings.GetString(198701), AppContext.AppContext.AnalysisForm.Host.CurrProc.FileName, forExport)
+			.DataFileLine = FormatField(ResourceStrings.GetString(198732), AppContext.AppContext.AnalysisForm.ProcedureFile.FileName, forExport)
 
 			Dim mExpReferenceName As String = GetFileNameOrEmpty()
 			.ReferenceFileLine = FormatField(ResourceStrings.GetString(178028), mExpReferenceName, forExport)
 
-			If If(IsNothing(AppContext.AppContext.MainForm.CalibrationInfo), 1, 0) = ResourceData.ReadInt32(151776) Then
-				.CalibrationLine = FormatField(ResourceStrings.GetString(198753), AppContext.AppContext.MainForm.CalibrationInfo.FileName, forExport)
+			If If(IsNothing(AppContext.AppContext.AnalysisForm.ActiveRTMixFile), 1, 0) = ResourceData.ReadInt32(151776) Then
+				.CalibrationLine = FormatField(ResourceStrings.GetString(198753), AppContext.AppContext.AnalysisForm.ActiveRTMixFile.FileName, forExport)
 			Else
-				.CalibrationLine = FormatField(ResourceStrings.GetString(198753), AppContext.AppContext.MainForm.DefaultCalibrationInfo.FileName, forExport)
+				.CalibrationLine = FormatField(ResourceStrings.GetString(198753), AppContext.AppContext.AnalysisForm.NewRTMixFile.FileName, forExport)
 			End If
 
 			Dim mExpPrimaryValue As String = GetPrimaryValue()
@@ -478,28 +478,28 @@ Partial Module ReportWriter
 				.SourceLine = ResourceStrings.GetString(199693) & AppSettings.ActiveOptions.SourceName & ResourceStrings.GetString(199857)
 			End If
 
-			.SampleLine = ResourceStrings.GetString(199920) & AppContext.AppContext.MainForm.RunInfo.SampleName & ResourceStrings.GetString(199951)
+			.SampleLine = ResourceStrings.GetString(199920) & AppContext.AppContext.AnalysisForm.ProcedureFile.SampleName & ResourceStrings.GetString(199951)
 
-			Dim mExpDataProcTime As String = AppContext.AppContext.MainForm.RunInfo.Acquisition_Time
+			Dim mExpDataProcTime As String = AppContext.AppContext.AnalysisForm.ProcedureFile.Acquisition_Time
 			If ReportSettingsCache.SavedSettings.NormalizeTime Then mExpDataProcTime = mExpDataProcTime.Replace(ResourceStrings.GetString(66361), ResourceStrings.GetString(112263))
 			.AcquisitionLine = ResourceStrings.GetString(199958) & mExpDataProcTime & ResourceStrings.GetString(199951)
 
-			.OperatorLine = ResourceStrings.GetString(199993) & AppContext.AppContext.MainForm.RunInfo.Operator & ResourceStrings.GetString(199951)
-			.InstrumentLine = ResourceStrings.GetString(200022) & AppContext.AppContext.MainForm.RunInfo.InstrumentID & ResourceStrings.GetString(199951)
-			.FirmwareLine = ResourceStrings.GetString(200061) & AppContext.AppContext.MainForm.RunInfo.FirmwareRev & ResourceStrings.GetString(199951)
-			.MethodLine = ResourceStrings.GetString(200098) & AppContext.AppContext.MainForm.MethodInfo.CurrProc.FileName & ResourceStrings.GetString(199951)
-			.DataFileLine = ResourceStrings.GetString(200137) & AppContext.AppContext.MainForm.RunInfo.FileName & ResourceStrings.GetString(199951)
+			.OperatorLine = ResourceStrings.GetString(199993) & AppContext.AppContext.AnalysisForm.ProcedureFile.Operator & ResourceStrings.GetString(199951)
+			.InstrumentLine = ResourceStrings.GetString(200022) & AppContext.AppContext.AnalysisForm.ProcedureFile.InstrumentID & ResourceStrings.GetString(199951)
+			.FirmwareLine = ResourceStrings.GetString(200061) & AppContext.AppContext.AnalysisForm.ProcedureFile.FirmwareRev & ResourceStrings.GetString(199951)
+			.MethodLine = ResourceStrings.GetString(200098) & AppContext.AppContext.AnalysisForm.Host.CurrProc.FileName & ResourceStrings.GetString(199951)
+			.DataFileLine = ResourceStrings.GetString(200137) & AppContext.AppContext.AnalysisForm.ProcedureFile.FileName & ResourceStrings.GetString(199951)
 
 			Dim mExpReferenceName As String = GetFileNameOrEmpty()
 			.ReferenceFileLine = ResourceStrings.GetString(200182) & mExpReferenceName & ResourceStrings.GetString(199951)
 
-			If If(IsNothing(AppContext.AppContext.MainForm.CalibrationInfo), 1, 0) = ResourceData.ReadInt32(151812) Then
-				.CalibrationLine = ResourceStrings.GetString(200215) & AppContext.AppContext.MainForm.CalibrationInfo.FileName & ResourceStrings.GetString(199951)
+			If If(IsNothing(AppContext.AppContext.AnalysisForm.ActiveRTMixFile), 1, 0) = ResourceData.ReadInt32(151812) Then
+				.CalibrationLine = ResourceStrings.GetString(200215) & AppContext.AppContext.AnalysisForm.ActiveRTMixFile.FileName & ResourceStrings.GetString(199951)
 			Else
-				.CalibrationLine = ResourceStrings.GetString(200215) & AppContext.AppContext.MainForm.DefaultCalibrationInfo.FileName & ResourceStrings.GetString(199951)
+				.CalibrationLine = ResourceStrings.GetString(200215) & AppContext.AppContext.AnalysisForm.NewRTMixFile.FileName & ResourceStrings.GetString(199951)
 			End If
 
-			.CalibrationCountLine = ResourceStrings.GetString(200248) & CStr(AppContext.AppContext.MainForm.gridCalibrationTable.RowCount) & ResourceStrings.GetString(62650)
+			.CalibrationCountLine = ResourceStrings.GetString(200248) & CStr(AppContext.AppContext.AnalysisForm.gridCalibrationTable.RowCount) & ResourceStrings.GetString(62650)
 			.CalibrationHeader = ResourceStrings.GetString(200305)
 			.CalibrationTable = BuildCalibrationTableText()
 			.StartTimeLine = ResourceStrings.GetString(200432) & CurveCalculations.Limits.StartTime.ToString(ResourceStrings.GetString(199152)) & ResourceStrings.GetString(62650)
@@ -508,7 +508,7 @@ Partial Module ReportWriter
 			.EndTimeNote = ResourceStrings.GetString(200537)
 
 			If AppSettings.ActiveOptions.SourceName = ResourceStrings.GetString(5550) Then
-				.ExternalStandardLine = ResourceStrings.GetString(200598) & AppContext.AppContext.MainForm.MethodInfo.CurrProc.ExtStdFileName & ResourceStrings.GetString(199951)
+				.ExternalStandardLine = ResourceStrings.GetString(200598) & AppContext.AppContext.AnalysisForm.Host.CurrProc.ExtStdFileName & ResourceStrings.GetString(199951)
 				.FactorLine = ResourceStrings.GetString(200647) & CurveCalculations.Coefficients.Factor.ToString(ResourceStrings.GetString(200720)) & ResourceStrings.GetString(62650)
 			Else
 				' These stay Nothing for other sources, as do the optional value and the initial
@@ -517,8 +517,8 @@ Partial Module ReportWriter
 				.FactorLine = Nothing
 			End If
 
-			.SampleRateLine = ResourceStrings.GetString(200727) & AppContext.AppContext.MainForm.RunInfo.SampleRate.ToString(ResourceStrings.GetString(17194)) & ResourceStrings.GetString(62650)
-			.RunTimeLine = ResourceStrings.GetString(200790) & AppContext.AppContext.MainForm.GetRunTime().ToString(ResourceStrings.GetString(17194)) & ResourceStrings.GetString(62650)
+			.SampleRateLine = ResourceStrings.GetString(200727) & AppContext.AppContext.AnalysisForm.ProcedureFile.SampleRate.ToString(ResourceStrings.GetString(17194)) & ResourceStrings.GetString(62650)
+			.RunTimeLine = ResourceStrings.GetString(200790) & AppContext.AppContext.AnalysisForm.GetSampleDuration().ToString(ResourceStrings.GetString(17194)) & ResourceStrings.GetString(62650)
 			.PointCountLine = ResourceStrings.GetString(200831) & CurveCalculations.Series.PointCount.ToString & ResourceStrings.GetString(79443)
 			.MethodNote = ResourceStrings.GetString(200866)
 
@@ -532,7 +532,7 @@ Partial Module ReportWriter
 			.IntegrationNote = ResourceStrings.GetString(201356)
 			' The interval is a stored constant divided by SampleRate. VB's / always gives a
 			' Double, so a SampleRate of 0 produces Infinity or NaN text instead of an exception.
-			.SampleIntervalLine = ResourceStrings.GetString(201433) & (ResourceData.ReadDouble(151824) / AppContext.AppContext.MainForm.RunInfo.SampleRate).ToString(ResourceStrings.GetString(17194)) & ResourceStrings.GetString(62650)
+			.SampleIntervalLine = ResourceStrings.GetString(201433) & (ResourceData.ReadDouble(151824) / AppContext.AppContext.AnalysisForm.ProcedureFile.SampleRate).ToString(ResourceStrings.GetString(17194)) & ResourceStrings.GetString(62650)
 
 			Dim mExpPrimaryValue As String = GetPrimaryValue()
 			If mExpPrimaryValue = ResourceStrings.GetString(26761) Then

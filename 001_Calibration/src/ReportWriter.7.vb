@@ -66,7 +66,7 @@ Partial Module ReportWriter
     ''' written, because result starts as Nothing and is only ever appended to.
     ''' </summary>
     Private Function FormatCutPointTable(isExport As Boolean) As String
-        Dim cutPoints As CutPointItem() = AppContext.AppContext.BQ.TZQ()
+        Dim cutPoints As CutPointItem() = AppContext.AppContext.AnalysisForm.ReadCutPointsFromGrid()
         If IsNothing(cutPoints) Then Return Nothing
         Dim result As String = Nothing
         Dim item As CutPointItem = Nothing
@@ -126,7 +126,7 @@ Partial Module ReportWriter
         Dim merged As CutPointItem() = Nothing
         ' secondary is never filled here, so the merge only ever sees the primary cut points
         ' or Nothing.
-        If ReportSettingsCache.SavedSettings.F = True Then primary = AppContext.AppContext.BQ.TZQ()
+        If ReportSettingsCache.SavedSettings.F = True Then primary = AppContext.AppContext.AnalysisForm.ReadCutPointsFromGrid()
         merged = MergeCutPoints(primary, secondary)
         If IsNothing(merged) Then Return Nothing
         Dim result As String = Nothing
@@ -182,7 +182,7 @@ Partial Module ReportWriter
         Dim primary As CutPointItem() = Nothing
         Dim secondary As CutPointItem() = Nothing
         Dim merged As CutPointItem() = Nothing
-        If ReportSettingsCache.SavedSettings.F = True Then primary = AppContext.AppContext.BQ.TZQ()
+        If ReportSettingsCache.SavedSettings.F = True Then primary = AppContext.AppContext.AnalysisForm.ReadCutPointsFromGrid()
         merged = MergeCutPoints(primary, secondary)
         If IsNothing(merged) Then Return Nothing
         Dim result As String = Nothing
@@ -329,8 +329,8 @@ Partial Module ReportWriter
         If IsNothing(rows) Then Return Nothing
         ' The model name is read from the settings file on every call, so changes to that file
         ' take effect on the next report.
-        settingsFile = New IniFile(AppContext.AppContext.BQ.YF)
-        modelName = ReportSettingsCache.M(settingsFile).ToString
+        settingsFile = New IniFile(AppContext.AppContext.AnalysisForm.ActiveTitle)
+        modelName = ReportSettingsCache.ModelName(settingsFile).ToString
         report = String.Empty
         Dim model As String = modelName
         ' Every model except one goes to BuildDetailSection, and an unrecognised model falls

@@ -55,7 +55,7 @@ Partial Module ReportWriter
     ''' calls at different times can give different folders.
     ''' </summary>
     Public Function GetReportFilePath(extension As String, Optional useStandardSuffix As Boolean = True) As String
-        Dim folder As String = ConfigStore.GetValueByField(AppContext.AppContext.BQ.Q.CurrProc.FileName, ConfigStore.EntryField.Path)
+        Dim folder As String = ConfigStore.GetValueByField(AppContext.AppContext.AnalysisForm.Host.CurrProc.FileName, ConfigStore.EntryField.Path)
         If IsNothing(folder) Then folder = Application.StartupPath & ResourceStrings.GetString(205280)
         If ConfigStore.Q = FolderMode.EventTime Then
             Dim timeText As String
@@ -97,7 +97,7 @@ Partial Module ReportWriter
 
         Dim stamp As String
         Dim resultPath As String
-        Dim folder As String = ConfigStore.GetValueByField(AppContext.AppContext.BQ.Q.CurrProc.FileName, ConfigStore.EntryField.Path)
+        Dim folder As String = ConfigStore.GetValueByField(AppContext.AppContext.AnalysisForm.Host.CurrProc.FileName, ConfigStore.EntryField.Path)
         If IsNothing(folder) Then folder = Application.StartupPath & ResourceStrings.GetString(205280)
         If ConfigStore.Q = FolderMode.EventTime Then
             Dim timeText As String = Now.ToString(ResourceStrings.GetString(140820))
@@ -126,7 +126,7 @@ Partial Module ReportWriter
         Dim tableText As String = Nothing
         Dim point As CalibrationCalculator.CalibrationPoint
         ' When the grid has no rows this returns Nothing rather than an empty string.
-        For row = 0 To AppContext.AppContext.BQ.gridCalibrationTable.RowCount - 1
+        For row = 0 To AppContext.AppContext.AnalysisForm.gridCalibrationTable.RowCount - 1
             point = CalibrationCalculator.ReadRow(row)
             tableText &= ResourceStrings.GetString(22168) & point.Name & ResourceStrings.GetString(202217) & point.RetentionTime.ToString(ResourceStrings.GetString(16516)) & ResourceStrings.GetString(66361) & point.Bpf.ToString(ResourceStrings.GetString(18093)) & ResourceStrings.GetString(66361) & point.Bpc.ToString(ResourceStrings.GetString(18093)) & ResourceStrings.GetString(66361) & point.ResponseFactor.ToString(ResourceStrings.GetString(16516)) & ResourceStrings.GetString(62650)
         Next
@@ -309,8 +309,8 @@ Partial Module ReportWriter
         Try
             ' Any existing file at this path is replaced.
             IO.File.WriteAllText(reportPath, reportText)
-            If System.IO.File.Exists(reportPath) Then AppContext.AppContext.BQ.GFQ(reportPath)
-            Dim settingsFile = New IniFile(AppContext.AppContext.BQ.YF)
+            If System.IO.File.Exists(reportPath) Then AppContext.AppContext.AnalysisForm.SaveResultsEntries(reportPath)
+            Dim settingsFile = New IniFile(AppContext.AppContext.AnalysisForm.ActiveTitle)
             ' The report kind is read from the settings file again on every write, so a change
             ' there applies to the next report.
             Dim reportKindValue As Byte = ReportSettingsCache.D(settingsFile)
@@ -320,12 +320,12 @@ Partial Module ReportWriter
                 Dim primaryCopy As String = ReportSettingsCache.SavedSettings.MQ & ResourceStrings.GetString(64726) & IO.Path.GetFileName(reportPath)
                 ' An existing file of the same name in the export folder is overwritten.
                 System.IO.File.Copy(reportPath, primaryCopy, True)
-                If System.IO.File.Exists(primaryCopy) Then AppContext.AppContext.BQ.GFQ(primaryCopy)
+                If System.IO.File.Exists(primaryCopy) Then AppContext.AppContext.AnalysisForm.SaveResultsEntries(primaryCopy)
             End If
             If IO.Directory.Exists(ReportSettingsCache.SavedSettings.MQ) = True And isPrimaryMode = False And reportKindValue = CByte(ReportKind.TwoDp) Then
                 Dim secondaryCopy As String = ReportSettingsCache.SavedSettings.MQ & ResourceStrings.GetString(64726) & IO.Path.GetFileName(reportPath)
                 System.IO.File.Copy(reportPath, secondaryCopy, True)
-                If System.IO.File.Exists(secondaryCopy) Then AppContext.AppContext.BQ.GFQ(secondaryCopy)
+                If System.IO.File.Exists(secondaryCopy) Then AppContext.AppContext.AnalysisForm.SaveResultsEntries(secondaryCopy)
             End If
         Catch ex As Exception
             If TypeOf ex Is System.IO.IOException Then

@@ -173,12 +173,12 @@ Partial Module ReportWriter
             System.IO.File.WriteAllText(sFile, tempStr)
             ' The file is registered only if it exists after the write.
             If System.IO.File.Exists(sFile) Then
-                AppContext.AppContext.Settings.RegisterOutputFile(sFile)
+                AppContext.AppContext.AnalysisForm.SaveResultsEntries(sFile)
             End If
 
             ' The INI file is opened again on every call, so a changed backup mode applies to the
             ' next report without a restart.
-            Dim objIni As New IniFile(AppContext.AppContext.Settings.IniFilePath)
+            Dim objIni As New IniFile(AppContext.AppContext.AnalysisForm.ActiveTitle)
             Dim nControl As Byte = ReportSettingsCache.BackupMode(objIni)
             ' The copy happens only when the backup folder exists and the mode equals the stored
             ' value. Otherwise the report stays only at sFile.
@@ -190,7 +190,7 @@ Partial Module ReportWriter
                 ' throws. The Catch then ends the call without registering the copy.
                 System.IO.File.Copy(sFile, newSfsFile, ResourceData.ReadInt32(156700) <> 0)
                 If System.IO.File.Exists(newSfsFile) Then
-                    AppContext.AppContext.Settings.RegisterOutputFile(newSfsFile)
+                    AppContext.AppContext.AnalysisForm.SaveResultsEntries(newSfsFile)
                 End If
             End If
 
@@ -302,10 +302,10 @@ Partial Module ReportWriter
         Try
             System.IO.File.WriteAllText(sFile, tempStr)
             If System.IO.File.Exists(sFile) Then
-                AppContext.AppContext.Settings.RegisterOutputFile(sFile)
+                AppContext.AppContext.AnalysisForm.SaveResultsEntries(sFile)
             End If
 
-            Dim objIni As New IniFile(AppContext.AppContext.Settings.IniFilePath)
+            Dim objIni As New IniFile(AppContext.AppContext.AnalysisForm.ActiveTitle)
             Dim nControl As Byte = ReportSettingsCache.BackupMode(objIni)
             ' This branch and the next are exclusive on bPosting, and each compares nControl to
             ' its own stored value. So at most one copy is made.
@@ -313,14 +313,14 @@ Partial Module ReportWriter
                 Dim newSfsFile As String = ReportSettingsCache.ActiveFilter.BackupDirectory & ResourceStrings.GetString(64726) & Path.GetFileName(sFile)
                 System.IO.File.Copy(sFile, newSfsFile, ResourceData.ReadInt32(156756) <> 0)
                 If System.IO.File.Exists(newSfsFile) Then
-                    AppContext.AppContext.Settings.RegisterOutputFile(newSfsFile)
+                    AppContext.AppContext.AnalysisForm.SaveResultsEntries(newSfsFile)
                 End If
             End If
             If System.IO.Directory.Exists(ReportSettingsCache.ActiveFilter.BackupDirectory) And bPosting = False And nControl = ResourceData.ReadInt32(156764) Then
                 Dim newSfsFile As String = ReportSettingsCache.ActiveFilter.BackupDirectory & ResourceStrings.GetString(64726) & Path.GetFileName(sFile)
                 System.IO.File.Copy(sFile, newSfsFile, ResourceData.ReadInt32(156768) <> 0)
                 If System.IO.File.Exists(newSfsFile) Then
-                    AppContext.AppContext.Settings.RegisterOutputFile(newSfsFile)
+                    AppContext.AppContext.AnalysisForm.SaveResultsEntries(newSfsFile)
                 End If
             End If
 

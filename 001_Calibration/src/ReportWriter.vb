@@ -1,7 +1,3 @@
-Imports Dragon
-Imports Dragon.SimdisPictures
-Imports DragonSimdisFileLib
-Imports DragonSimdisProcLib
 Imports System.IO
 
 Partial Module ReportWriter
@@ -23,30 +19,30 @@ Partial Module ReportWriter
 
         Dim useTemperature As Boolean = AppSettings.V.Y
 
-        My.Forms.BQ.UKQ(useTemperature)
-        My.Forms.BQ.NKQ(useTemperature)
+        My.Forms.AnalysisForm.ApplySeriesColor(useTemperature)
+        My.Forms.AnalysisForm.SetSeriesColor(useTemperature)
 
         If useTemperature = True Then
 
             ' The button names the mode it switches to, not the current one.
-            My.Forms.BQ.chkBPReultsTempToggle.Text = "Switch to Baro-Altitude"
+            My.Forms.AnalysisForm.chkBPReultsTempToggle.Text = "Switch to Baro-Altitude"
 
         Else
 
-            My.Forms.BQ.chkBPReultsTempToggle.Text = "Switch to Air Temperature"
+            My.Forms.AnalysisForm.chkBPReultsTempToggle.Text = "Switch to Air Temperature"
 
         End If
 
-        My.Forms.BQ.RKQ()
+        My.Forms.AnalysisForm.RefreshChart2()
 
 
         ' And does not short-circuit, so HasVisibleCutPoints runs even when Q.R is nonzero. The
         ' warnings tab is chosen only when there is something to warn about and Q.R is 0.
         If HasVisibleCutPoints() = True And AppSettings.Q.R = 0 Then
 
-            My.Forms.BQ.tabResultsAndWarnings.SelectTab("tabWarnings")
+            My.Forms.AnalysisForm.tabResultsAndWarnings.SelectTab("tabWarnings")
         Else
-            My.Forms.BQ.tabResultsAndWarnings.SelectTab("tabResults")
+            My.Forms.AnalysisForm.tabResultsAndWarnings.SelectTab("tabResults")
         End If
 
         ' The report is written after the tab and the labels are set.
@@ -71,7 +67,7 @@ Partial Module ReportWriter
 
         If CurveCalculations.Calibration.F = True Then Return CBool(1)
 
-        If My.Forms.BQ.gridCutPointsTable.Rows.Count > 0 Then
+        If My.Forms.AnalysisForm.gridCutPointsTable.Rows.Count > 0 Then
 
             If CurveCalculations.Calibration.T = True Then Return CBool(1)
 
@@ -94,17 +90,17 @@ Partial Module ReportWriter
         Dim trialNumber As String = Nothing
         Dim sampleName As String = Nothing
 
-        If IsNothing(My.Forms.BQ.F) = False Then
+        If IsNothing(My.Forms.AnalysisForm.ProcedureFile) = False Then
 
-            If IsNothing(My.Forms.BQ.F.SampleName) = False Then
-                sampleName = My.Forms.BQ.F.SampleName
+            If IsNothing(My.Forms.AnalysisForm.ProcedureFile.SampleName) = False Then
+                sampleName = My.Forms.AnalysisForm.ProcedureFile.SampleName
                 ' Splitting on the invalid file name characters and joining the pieces drops those
                 ' characters, e.g. "A/B:C" becomes "ABC".
                 sampleName = String.Join("", sampleName.Split(Path.GetInvalidFileNameChars()))
             End If
 
-            If IsNothing(My.Forms.BQ.F.FileName) = False Then
-                sourceFile = My.Forms.BQ.F.FileName
+            If IsNothing(My.Forms.AnalysisForm.ProcedureFile.FileName) = False Then
+                sourceFile = My.Forms.AnalysisForm.ProcedureFile.FileName
                 ' With no backslash LastIndexOf returns -1, and the whole file name is kept.
                 slashIndex = sourceFile.LastIndexOf("\")
                 trialNumber = sourceFile.Substring(slashIndex + 1, sourceFile.Length - slashIndex - 1)
@@ -692,28 +688,28 @@ Partial Module ReportWriter
 
     Private Function GetSampleNameOrNull() As String
 
-        If IsNothing(My.Forms.BQ.F) = True Then Return Nothing
+        If IsNothing(My.Forms.AnalysisForm.ProcedureFile) = True Then Return Nothing
 
-        If IsNothing(My.Forms.BQ.F.SampleName) = True Then Return Nothing
+        If IsNothing(My.Forms.AnalysisForm.ProcedureFile.SampleName) = True Then Return Nothing
 
         ' An empty name counts as missing.
-        If My.Forms.BQ.F.SampleName.Length = 0 Then Return Nothing
+        If My.Forms.AnalysisForm.ProcedureFile.SampleName.Length = 0 Then Return Nothing
 
-        Return My.Forms.BQ.F.SampleName
+        Return My.Forms.AnalysisForm.ProcedureFile.SampleName
 
     End Function
 
 
     Private Function GetOperatorOrDefault() As String
 
-        If IsNothing(My.Forms.BQ.F) = True Then Return Nothing
+        If IsNothing(My.Forms.AnalysisForm.ProcedureFile) = True Then Return Nothing
 
         ' A missing or empty operator yields "N/A", unlike a missing form, which yields Nothing.
-        If IsNothing(My.Forms.BQ.F.Operator) = True Then Return "N/A"
+        If IsNothing(My.Forms.AnalysisForm.ProcedureFile.Operator) = True Then Return "N/A"
 
-        If My.Forms.BQ.F.Operator.Length = 0 Then Return "N/A"
+        If My.Forms.AnalysisForm.ProcedureFile.Operator.Length = 0 Then Return "N/A"
 
-        Return My.Forms.BQ.F.Operator
+        Return My.Forms.AnalysisForm.ProcedureFile.Operator
 
     End Function
 

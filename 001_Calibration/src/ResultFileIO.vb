@@ -53,18 +53,18 @@ Public Module ResultFileIO
         If GeneralHelpers.IsExistingDirectoryPath(filePath) = CBool(ResourceData.ReadInt32(143692)) Then Return
         Dim folder As String = Path.GetDirectoryName(filePath)
         ' When the folder is missing and Q is set, nothing is written and no prompt is shown.
-        If Directory.Exists(folder) = False And AppHost.Host.BQ.U.Q Then
+        If Directory.Exists(folder) = False And AppContext.AppContext.AnalysisForm.BaselineView.Q Then
         Else
             Dim logPath As String
-            If Directory.Exists(folder) = False And AppHost.Host.BQ.U.Q = False Then
-                Dim answer As DialogResult = MessageBox.Show(ResourceStrings.GetString(194630) & folder & ResourceStrings.GetString(134054), AppHost.Host.BQ.HT, CType(ResourceData.ReadInt32(143708), MessageBoxButtons))
+            If Directory.Exists(folder) = False And AppContext.AppContext.AnalysisForm.BaselineView.Q = False Then
+                Dim answer As DialogResult = MessageBox.Show(ResourceStrings.GetString(194630) & folder & ResourceStrings.GetString(134054), AppContext.AppContext.AnalysisForm.ApplicationTitle, CType(ResourceData.ReadInt32(143708), MessageBoxButtons))
                 ' If the answer matches the resource code, the method returns with no folder
                 ' created and nothing written.
                 If CInt(answer) = ResourceData.ReadInt32(143712) Then Return
                 Try
                     Dim created As DirectoryInfo = Directory.CreateDirectory(folder)
                 Catch ex As Exception
-                    Dim failed As DialogResult = MessageBox.Show(ResourceStrings.GetString(134129), AppHost.Host.BQ.HT, CType(ResourceData.ReadInt32(143716), MessageBoxButtons), CType(ResourceData.ReadInt32(143720), MessageBoxIcon))
+                    Dim failed As DialogResult = MessageBox.Show(ResourceStrings.GetString(134129), AppContext.AppContext.AnalysisForm.ApplicationTitle, CType(ResourceData.ReadInt32(143716), MessageBoxButtons), CType(ResourceData.ReadInt32(143720), MessageBoxIcon))
                     Return
                 End Try
             End If

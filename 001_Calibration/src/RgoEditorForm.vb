@@ -73,7 +73,7 @@ Public NotInheritable Class RgoEditorForm
 
         ' Exactly one of this block and the next runs, depending on BQ.KNQ(). Each checks one unit
         ' button.
-        If AppContext.AppContext.BQ.KNQ() Then
+        If AppContext.AppContext.AnalysisForm.HasProcedureFile() Then
             If AppSettings.ActiveOptions.Y Then
                 rdoDegC.Checked = True
             Else
@@ -82,8 +82,8 @@ Public NotInheritable Class RgoEditorForm
         End If
 
         '*** Set the selected temperature unit from the last reviewed value ***
-        If AppContext.AppContext.BQ.KNQ() = False Then
-            Dim Q4 As New IniFile(AppContext.AppContext.BQ.YF)
+        If AppContext.AppContext.AnalysisForm.HasProcedureFile() = False Then
+            Dim Q4 As New IniFile(AppContext.AppContext.AnalysisForm.ActiveTitle)
             ' A result of 0 selects Celsius, and any other value selects Fahrenheit.
             If AppSettings.U(Q4) = 0 Then
                 rdoDegC.Checked = True
@@ -375,7 +375,7 @@ Public NotInheritable Class RgoEditorForm
         If gridRGO.Rows.Count = 0 Then Exit Sub 'to prevent exception when deleting & last row is 1
         'Get a collection of selected rows
         If gridRGO.SelectedRows.Count = 0 Then
-            MessageBox.Show("Choose one or more lines to delete.", AppContext.AppContext.BQ.HT, MessageBoxButtons.OK, MessageBoxIcon.Information)
+            MessageBox.Show("Choose one or more lines to delete.", AppContext.AppContext.AnalysisForm.ApplicationTitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
         End If
 
         'Iterate through the selected rows
@@ -421,7 +421,7 @@ Public NotInheritable Class RgoEditorForm
         ' bSaved is True after ResetEditor or a completed save, add, rename or remove, until
         ' SetEditingState(True) marks a change.
         If Me.bSaved = True Then
-            Dim nSaveWarning As DialogResult = MessageBox.Show("Changes already saved for this rgo configuration.", AppContext.AppContext.BQ.HT, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            Dim nSaveWarning As DialogResult = MessageBox.Show("Changes already saved for this rgo configuration.", AppContext.AppContext.AnalysisForm.ApplicationTitle, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
         Else
 
             'Data Check: at least one line must hold valid data
@@ -435,11 +435,11 @@ Public NotInheritable Class RgoEditorForm
             Next
 
             If literr = False Then
-                MessageBox.Show("Please fill all fields with data and verify all values are in the correct range.", AppContext.AppContext.BQ.HT, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                MessageBox.Show("Please fill all fields with data and verify all values are in the correct range.", AppContext.AppContext.AnalysisForm.ApplicationTitle, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             Else
                 'If no RGO is selected, warn operator what to do.
                 If lstRGOs.SelectedItems.Count = 0 Then
-                    Dim nSaveWarning As DialogResult = MessageBox.Show("Select an RGO to save.", AppContext.AppContext.BQ.HT, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                    Dim nSaveWarning As DialogResult = MessageBox.Show("Select an RGO to save.", AppContext.AppContext.AnalysisForm.ApplicationTitle, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 Else
                     strRGOName = CStr(lstRGOs.SelectedItem)
                     If (strRGOName.Length = 0) Then Exit Sub
@@ -457,11 +457,11 @@ Public NotInheritable Class RgoEditorForm
                     Call FileEntryStore.RemoveEntry(strRGOName, BB)
 
                     If BB = True Then
-                        Dim nSaveWarning As DialogResult = MessageBox.Show("Former line successfully renamed. Current lines need to be in ascending order", AppContext.AppContext.BQ.HT, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                        Dim nSaveWarning As DialogResult = MessageBox.Show("Former line successfully renamed. Current lines need to be in ascending order", AppContext.AppContext.AnalysisForm.ApplicationTitle, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                     Else
                         Call WriteRgo(strRGOName, BB)
                         If BB = True Then
-                            MessageBox.Show("Former line successfully renamed. Current lines need to be in ascending order", AppContext.AppContext.BQ.HT, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                            MessageBox.Show("Former line successfully renamed. Current lines need to be in ascending order", AppContext.AppContext.AnalysisForm.ApplicationTitle, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                         Else
                             Call LoadRgoList()
                             Call SetEditingState(False)
@@ -486,7 +486,7 @@ Public NotInheritable Class RgoEditorForm
 
         If strRGOName.Length = 0 Then
             'Naming fails if name is blank.
-            Dim namecheck As DialogResult = MessageBox.Show("RGO name is blank. Enter a value.", AppContext.AppContext.BQ.HT, MessageBoxButtons.OK, MessageBoxIcon.Information)
+            Dim namecheck As DialogResult = MessageBox.Show("RGO name is blank. Enter a value.", AppContext.AppContext.AnalysisForm.ApplicationTitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
             Me.txtRGOName.Select()
         Else
             'Should fail if name is not unique
@@ -495,13 +495,13 @@ Public NotInheritable Class RgoEditorForm
                 ' only changes case is refused. List items are compared untrimmed against the
                 ' trimmed text box.
                 If i.ToString.ToUpper = strRGOName.ToUpper Then
-                    Dim namecheck As DialogResult = MessageBox.Show("RGO line name: " & strRGOName & " already exists. Pick a different name.", AppContext.AppContext.BQ.HT, MessageBoxButtons.OK, MessageBoxIcon.Information)
+                    Dim namecheck As DialogResult = MessageBox.Show("RGO line name: " & strRGOName & " already exists. Pick a different name.", AppContext.AppContext.AnalysisForm.ApplicationTitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
                     Exit Sub
                 End If
             Next
 
             If lstRGOs.SelectedItems.Count = 0 Then
-                Dim nSaveWarning As DialogResult = MessageBox.Show("Select an RGO to rename.", AppContext.AppContext.BQ.HT, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                Dim nSaveWarning As DialogResult = MessageBox.Show("Select an RGO to rename.", AppContext.AppContext.AnalysisForm.ApplicationTitle, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             Else
 
                 BB = False
@@ -511,11 +511,11 @@ Public NotInheritable Class RgoEditorForm
 
                 'Rename Lines 
                 If BB = True Then
-                    Dim nSaveWarning As DialogResult = MessageBox.Show("Line could not be renamed. Duplicate name exists.", AppContext.AppContext.BQ.HT, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                    Dim nSaveWarning As DialogResult = MessageBox.Show("Line could not be renamed. Duplicate name exists.", AppContext.AppContext.AnalysisForm.ApplicationTitle, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 Else
                     Call WriteRgo(strRGOName, BB)
                     If BB = True Then
-                        Dim nSaveWarning As DialogResult = MessageBox.Show("Line could not be renamed. Duplicate name exists.", AppContext.AppContext.BQ.HT, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                        Dim nSaveWarning As DialogResult = MessageBox.Show("Line could not be renamed. Duplicate name exists.", AppContext.AppContext.AnalysisForm.ApplicationTitle, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                     Else
                         Call LoadRgoList()
                         Call SetEditingState(False)
@@ -534,13 +534,13 @@ Public NotInheritable Class RgoEditorForm
     '------------------------------------------------------------------------------
     Private Sub btnRemoveRGO_Click(sender As System.Object, e As System.EventArgs) Handles btnRemoveRGO.Click
         If lstRGOs.SelectedItems.Count = 0 Then
-            Dim nSaveWarning As DialogResult = MessageBox.Show("Select an RGO.", AppContext.AppContext.BQ.HT, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            Dim nSaveWarning As DialogResult = MessageBox.Show("Select an RGO.", AppContext.AppContext.AnalysisForm.ApplicationTitle, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
         Else
             Dim strRGOName As String = CStr(lstRGOs.SelectedItem)
 
             If strRGOName.Length = 0 Then Exit Sub
 
-            Dim CanDelete As DialogResult = MessageBox.Show("Delete " & strRGOName & "?", AppContext.AppContext.BQ.HT, MessageBoxButtons.OKCancel, MessageBoxIcon.Question)
+            Dim CanDelete As DialogResult = MessageBox.Show("Delete " & strRGOName & "?", AppContext.AppContext.AnalysisForm.ApplicationTitle, MessageBoxButtons.OKCancel, MessageBoxIcon.Question)
             ' Closing the box without pressing a button also returns Cancel.
             If CanDelete = DialogResult.Cancel Then Exit Sub
 
@@ -548,7 +548,7 @@ Public NotInheritable Class RgoEditorForm
             Call FileEntryStore.RemoveEntry(strRGOName, BB)
 
             If BB = True Then
-                Dim DeletionFailure As DialogResult = MessageBox.Show("Failed to delete selected RGO line. It does not exist in file.", AppContext.AppContext.BQ.HT, MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                Dim DeletionFailure As DialogResult = MessageBox.Show("Failed to delete selected RGO line. It does not exist in file.", AppContext.AppContext.AnalysisForm.ApplicationTitle, MessageBoxButtons.OK, MessageBoxIcon.Warning)
             Else
                 Call LoadRgoList()
                 Call SetEditingState(False)
@@ -571,13 +571,13 @@ Public NotInheritable Class RgoEditorForm
 
         If strRGOName.Length = 0 Then
             'Naming fails if the name is empty
-            Dim NameCheck As DialogResult = MessageBox.Show("Enter RGO line name.", AppContext.AppContext.BQ.HT, MessageBoxButtons.OK, MessageBoxIcon.Information)
+            Dim NameCheck As DialogResult = MessageBox.Show("Enter RGO line name.", AppContext.AppContext.AnalysisForm.ApplicationTitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
             Me.txtRGOName.Select()
         Else
             'Naming fails if the name is already in use.
             For Each Iteminlist In lstRGOs.Items
                 If Iteminlist.ToString.ToUpper = strRGOName.ToUpper Then
-                    Dim NameCheck As DialogResult = MessageBox.Show("RGO line name: " & strRGOName & " already exists. Pick a different name.", AppContext.AppContext.BQ.HT, MessageBoxButtons.OK, MessageBoxIcon.Information)
+                    Dim NameCheck As DialogResult = MessageBox.Show("RGO line name: " & strRGOName & " already exists. Pick a different name.", AppContext.AppContext.AnalysisForm.ApplicationTitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
                     Exit Sub
                 End If
             Next
@@ -589,7 +589,7 @@ Public NotInheritable Class RgoEditorForm
             Next
 
             If bHasLines = False Then
-                Dim LineCheck As DialogResult = MessageBox.Show("Enter at least one line with valid data before adding the RGO.", AppContext.AppContext.BQ.HT, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                Dim LineCheck As DialogResult = MessageBox.Show("Enter at least one line with valid data before adding the RGO.", AppContext.AppContext.AnalysisForm.ApplicationTitle, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             Else
                 'Adds the RGO to file.  
                 bb = False
@@ -600,7 +600,7 @@ Public NotInheritable Class RgoEditorForm
                 Call WriteRgo(strRGOName, bb)
 
                 If bb = True Then
-                    MessageBox.Show("Failed to add RGO " & strRGOName & ".", AppContext.AppContext.BQ.HT, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                    MessageBox.Show("Failed to add RGO " & strRGOName & ".", AppContext.AppContext.AnalysisForm.ApplicationTitle, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 Else
                     Call LoadRgoList()
                     Call SetEditingState(False)
@@ -800,7 +800,7 @@ Public NotInheritable Class RgoEditorForm
         If bEditing Then
 
             'Changes pending
-            Me.btnSaveChanges.BackColor = AppContext.AppContext.BQ.PV
+            Me.btnSaveChanges.BackColor = AppContext.AppContext.AnalysisForm.SeriesColorBlank
 
             Me.bSaved = False
 
@@ -941,12 +941,12 @@ Public NotInheritable Class RgoEditorForm
 
         ' bb starts as failure and is cleared only after the file is written. Only the first
         ' matching header is replaced, and the match ignores case.
-        If System.IO.File.Exists(AppContext.AppContext.BQ.br) = False Then
-            MessageBox.Show("Error writing RGO file." & vbCrLf & vbCrLf & strRGOType & " could not be renamed.", AppContext.AppContext.BQ.HT, MessageBoxButtons.OK, MessageBoxIcon.Error)
+        If System.IO.File.Exists(AppContext.AppContext.AnalysisForm.ProcedureDescription) = False Then
+            MessageBox.Show("Error writing RGO file." & vbCrLf & vbCrLf & strRGOType & " could not be renamed.", AppContext.AppContext.AnalysisForm.ApplicationTitle, MessageBoxButtons.OK, MessageBoxIcon.Error)
         Else
             Dim AllLines() As String
             Try
-                AllLines = System.IO.File.ReadAllLines(AppContext.AppContext.BQ.br)
+                AllLines = System.IO.File.ReadAllLines(AppContext.AppContext.AnalysisForm.ProcedureDescription)
             Catch ex As Exception
                 Exit Sub
             End Try
@@ -957,7 +957,7 @@ Public NotInheritable Class RgoEditorForm
                 If AllLines(m) = "[" & strRGOType & "]" Then
                     'Replace Line with New RGO Type
                     AllLines(m) = "[" & strNewType & "]"
-                    System.IO.File.WriteAllLines(AppContext.AppContext.BQ.br, AllLines)
+                    System.IO.File.WriteAllLines(AppContext.AppContext.AnalysisForm.ProcedureDescription, AllLines)
 
                     bb = False
                     Exit Sub
@@ -980,15 +980,15 @@ Public NotInheritable Class RgoEditorForm
         End If
 
         bb = True
-        If System.IO.File.Exists(AppContext.AppContext.BQ.br) = False Then
-            MessageBox.Show("Error writing RGO file." & vbCrLf & vbCrLf & strRGOType & " was not written to file.", AppContext.AppContext.BQ.HT, MessageBoxButtons.OK, MessageBoxIcon.Error)
+        If System.IO.File.Exists(AppContext.AppContext.AnalysisForm.ProcedureDescription) = False Then
+            MessageBox.Show("Error writing RGO file." & vbCrLf & vbCrLf & strRGOType & " was not written to file.", AppContext.AppContext.AnalysisForm.ApplicationTitle, MessageBoxButtons.OK, MessageBoxIcon.Error)
         Else
             Dim AllLines() As String
             Dim LineNum As Integer
             Dim UpperBound As Integer
             Dim NewSize As Integer
             Try
-                AllLines = System.IO.File.ReadAllLines(AppContext.AppContext.BQ.br)
+                AllLines = System.IO.File.ReadAllLines(AppContext.AppContext.AnalysisForm.ProcedureDescription)
             Catch ex As Exception
                 Exit Sub
             End Try
@@ -1029,7 +1029,7 @@ Public NotInheritable Class RgoEditorForm
                 End If
             Next
 
-            System.IO.File.WriteAllLines(AppContext.AppContext.BQ.br, AllLines)
+            System.IO.File.WriteAllLines(AppContext.AppContext.AnalysisForm.ProcedureDescription, AllLines)
 
             bb = False
             If LogWriter.R = 1 Then LogWriter.WriteDebugLog("Write RGO: finished", True)
@@ -1049,12 +1049,12 @@ Public NotInheritable Class RgoEditorForm
 
         bb = True
 
-        If System.IO.File.Exists(AppContext.AppContext.BQ.br) = False Then
-            Dim DeletionFailure As DialogResult = MessageBox.Show("Error writing RGO file." & vbCrLf & vbCrLf & strRGOType & " was not written to file.", AppContext.AppContext.BQ.HT, MessageBoxButtons.OK, MessageBoxIcon.Error)
+        If System.IO.File.Exists(AppContext.AppContext.AnalysisForm.ProcedureDescription) = False Then
+            Dim DeletionFailure As DialogResult = MessageBox.Show("Error writing RGO file." & vbCrLf & vbCrLf & strRGOType & " was not written to file.", AppContext.AppContext.AnalysisForm.ApplicationTitle, MessageBoxButtons.OK, MessageBoxIcon.Error)
         Else
             ' Append keeps the existing content and adds the section at the end of the file. bb is
             ' cleared only after the writer is closed.
-            Using strW As New System.IO.StreamWriter(System.IO.File.Open(AppContext.AppContext.BQ.br, System.IO.FileMode.Append))
+            Using strW As New System.IO.StreamWriter(System.IO.File.Open(AppContext.AppContext.AnalysisForm.ProcedureDescription, System.IO.FileMode.Append))
 
                 'write the header line
                 strW.WriteLine("[" & strRGOType & "]")
@@ -1158,15 +1158,15 @@ Public NotInheritable Class RgoEditorForm
         ' Names fit in indexes 1 to 100.
         Dim RGOCollection(100) As String
 
-        If System.IO.File.Exists(AppContext.AppContext.BQ.br) = False Then
-            MessageBox.Show("Error Reading RGO file" & vbCrLf & vbCrLf, AppContext.AppContext.BQ.HT, MessageBoxButtons.OK, MessageBoxIcon.Error)
+        If System.IO.File.Exists(AppContext.AppContext.AnalysisForm.ProcedureDescription) = False Then
+            MessageBox.Show("Error Reading RGO file" & vbCrLf & vbCrLf, AppContext.AppContext.AnalysisForm.ApplicationTitle, MessageBoxButtons.OK, MessageBoxIcon.Error)
             Return Nothing
         End If
 
         Dim AllLines() As String
 
         Try
-            AllLines = System.IO.File.ReadAllLines(AppContext.AppContext.BQ.br)
+            AllLines = System.IO.File.ReadAllLines(AppContext.AppContext.AnalysisForm.ProcedureDescription)
         Catch ex As Exception
             Return Nothing
         End Try
@@ -1219,14 +1219,14 @@ Public NotInheritable Class RgoEditorForm
         Dim RGOCollection(100) As RgoRecord
 
         'Make sure file exists
-        If System.IO.File.Exists(AppContext.AppContext.BQ.br) = False Then
-            MessageBox.Show("Error Reading RGO File" & vbCrLf & vbCrLf & AppContext.AppContext.BQ.br, AppContext.AppContext.BQ.HT, MessageBoxButtons.OK, MessageBoxIcon.Error)
+        If System.IO.File.Exists(AppContext.AppContext.AnalysisForm.ProcedureDescription) = False Then
+            MessageBox.Show("Error Reading RGO File" & vbCrLf & vbCrLf & AppContext.AppContext.AnalysisForm.ProcedureDescription, AppContext.AppContext.AnalysisForm.ApplicationTitle, MessageBoxButtons.OK, MessageBoxIcon.Error)
             Return Nothing
         End If
 
         Dim AllLines() As String
         Try
-            AllLines = System.IO.File.ReadAllLines(AppContext.AppContext.BQ.br)
+            AllLines = System.IO.File.ReadAllLines(AppContext.AppContext.AnalysisForm.ProcedureDescription)
         Catch ex As Exception
             Return Nothing
         End Try
@@ -1367,14 +1367,14 @@ Public NotInheritable Class RgoEditorForm
     Private Function RgoExists(strRGO As String) As Boolean
 
         'Test that the RGO file exists
-        If System.IO.File.Exists(AppContext.AppContext.BQ.br) = False Then
+        If System.IO.File.Exists(AppContext.AppContext.AnalysisForm.ProcedureDescription) = False Then
             ' A missing or unreadable file counts as the RGO not existing.
             Return False
         End If
 
         Dim AllLines() As String
         Try
-            AllLines = System.IO.File.ReadAllLines(AppContext.AppContext.BQ.br)
+            AllLines = System.IO.File.ReadAllLines(AppContext.AppContext.AnalysisForm.ProcedureDescription)
         Catch ex As Exception
             Return False
         End Try

@@ -94,14 +94,14 @@ Public Class SampleTypeForm
     Private Sub SampleTypeForm_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         If LogWriter.R = 1 Then LogWriter.WriteDebugLog(ResourceStrings.GetString(76819), False)
         HelpLauncher.OpenHelp(Me)
-        If AppContext.AppContext.BQ.KNQ() Then
+        If AppContext.AppContext.AnalysisForm.HasProcedureFile() Then
             If AppSettings.ActiveOptions.Y Then
                 rdoDegC.Checked = True
             Else : rdoDegF.Checked = True
             End If
         End If
-        If AppContext.AppContext.BQ.KNQ() = False Then
-            Dim ini As New IniFile(AppContext.AppContext.BQ.YF)
+        If AppContext.AppContext.AnalysisForm.HasProcedureFile() = False Then
+            Dim ini As New IniFile(AppContext.AppContext.AnalysisForm.ActiveTitle)
             Select Case AppSettings.U(ini)
                 Case 1 : rdoDegC.Checked = True
                 Case Else : rdoDegF.Checked = True
@@ -147,7 +147,7 @@ Public Class SampleTypeForm
     ''' </summary>
     Private Sub btnClose_Click(sender As Object, e As EventArgs) Handles btnClose.Click
         If HasChanges() Then
-            Dim result As DialogResult = MessageBox.Show(ResourceStrings.GetString(77151), AppContext.AppContext.BQ.HT, MessageBoxButtons.YesNo, MessageBoxIcon.Warning)
+            Dim result As DialogResult = MessageBox.Show(ResourceStrings.GetString(77151), AppContext.AppContext.AnalysisForm.ApplicationTitle, MessageBoxButtons.YesNo, MessageBoxIcon.Warning)
             If result = DialogResult.No Then Exit Sub
         End If
         Me.Dispose()
@@ -483,7 +483,7 @@ Public Class SampleTypeForm
     ''' </summary>
     Private Sub SelectOpenFile(ByRef filePath As String, ByRef isValid As Boolean)
         Dim result As DialogResult = Nothing
-        Dim folder As String = AppContext.AppContext.BQ.bv
+        Dim folder As String = AppContext.AppContext.AnalysisForm.DataDirectory
         filePath = ""
         OpenFileDialog1.Filter = ResourceStrings.GetString(77991)
         OpenFileDialog1.FileName = ""
@@ -523,7 +523,7 @@ Public Class SampleTypeForm
 
     Private Sub CloseSampleType()
         If HasChanges() Then
-            Dim result As DialogResult = MessageBox.Show(ResourceStrings.GetString(77151), AppContext.AppContext.BQ.HT, MessageBoxButtons.YesNo, MessageBoxIcon.Warning)
+            Dim result As DialogResult = MessageBox.Show(ResourceStrings.GetString(77151), AppContext.AppContext.AnalysisForm.ApplicationTitle, MessageBoxButtons.YesNo, MessageBoxIcon.Warning)
             If result = DialogResult.No Then Exit Sub
         End If
         ClearForm()
@@ -725,7 +725,7 @@ Public Class SampleTypeForm
     Private Sub SaveSampleType()
         If LogWriter.R = 1 Then LogWriter.WriteDebugLog(ResourceStrings.GetString(78724), False)
         If HasEmptyFields() = True Then
-            Dim result As DialogResult = MessageBox.Show(ResourceStrings.GetString(78803), AppContext.AppContext.BQ.HT, _
+            Dim result As DialogResult = MessageBox.Show(ResourceStrings.GetString(78803), AppContext.AppContext.AnalysisForm.ApplicationTitle, _
                         MessageBoxButtons.OK, MessageBoxIcon.Warning)
             Exit Sub
         End If
@@ -740,7 +740,7 @@ Public Class SampleTypeForm
         Dim errorMessage As String = Nothing
         ValidateTemperatures(errorMessage)
         If Not IsNothing(errorMessage) Then
-            MessageBox.Show(errorMessage, AppContext.AppContext.BQ.HT, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            MessageBox.Show(errorMessage, AppContext.AppContext.AnalysisForm.ApplicationTitle, MessageBoxButtons.OK, MessageBoxIcon.Error)
             Exit Sub
         End If
         WriteSampleType(False)
@@ -773,7 +773,7 @@ Public Class SampleTypeForm
                 ' A normal save needs the file to exist already. A type made with New has no file
                 ' on disk yet and must go through Save As.
                 If File.Exists(_sampleTypeFilePath) = False Then
-                    Dim result As DialogResult = MessageBox.Show(ResourceStrings.GetString(78961), AppContext.AppContext.BQ.HT, MessageBoxButtons.OK, MessageBoxIcon.Error)
+                    Dim result As DialogResult = MessageBox.Show(ResourceStrings.GetString(78961), AppContext.AppContext.AnalysisForm.ApplicationTitle, MessageBoxButtons.OK, MessageBoxIcon.Error)
                     Exit Sub
                 End If
                 ' A temporary file left over from an earlier run is removed first, so the write
@@ -843,7 +843,7 @@ Public Class SampleTypeForm
     ''' </summary>
     Private Sub SaveSampleTypeAs()
         If HasEmptyFields() = True Then
-            Dim result As DialogResult = MessageBox.Show(ResourceStrings.GetString(78803), AppContext.AppContext.BQ.HT, _
+            Dim result As DialogResult = MessageBox.Show(ResourceStrings.GetString(78803), AppContext.AppContext.AnalysisForm.ApplicationTitle, _
                         MessageBoxButtons.OK, MessageBoxIcon.Warning)
             Exit Sub
         End If
@@ -856,7 +856,7 @@ Public Class SampleTypeForm
         Dim errorMessage As String = Nothing
         ValidateTemperatures(errorMessage)
         If Not IsNothing(errorMessage) Then
-            Dim errorResult As DialogResult = MessageBox.Show(errorMessage, AppContext.AppContext.BQ.HT, _
+            Dim errorResult As DialogResult = MessageBox.Show(errorMessage, AppContext.AppContext.AnalysisForm.ApplicationTitle, _
                         MessageBoxButtons.OK, MessageBoxIcon.Error)
             Exit Sub
         End If
@@ -888,14 +888,14 @@ Public Class SampleTypeForm
     ''' </summary>
     Private Sub SaveSampleTypeCopy()
         If HasEmptyFields() = True Then
-            MessageBox.Show(ResourceStrings.GetString(78803), AppContext.AppContext.BQ.HT, _
+            MessageBox.Show(ResourceStrings.GetString(78803), AppContext.AppContext.AnalysisForm.ApplicationTitle, _
                         MessageBoxButtons.OK, MessageBoxIcon.Warning)
             Exit Sub
         End If
         Dim errorMessage As String = Nothing
         ValidateTemperatures(errorMessage)
         If Not IsNothing(errorMessage) Then
-            Dim errorResult As DialogResult = MessageBox.Show(errorMessage, AppContext.AppContext.BQ.HT, _
+            Dim errorResult As DialogResult = MessageBox.Show(errorMessage, AppContext.AppContext.AnalysisForm.ApplicationTitle, _
                         MessageBoxButtons.OK, MessageBoxIcon.Error)
             Exit Sub
         End If
@@ -964,7 +964,7 @@ Public Class SampleTypeForm
 
     Private Sub SelectSaveFile(ByRef filePath As String, ByRef isValid As Boolean)
         Dim result As DialogResult
-        Dim folder As String = AppContext.AppContext.BQ.bv
+        Dim folder As String = AppContext.AppContext.AnalysisForm.DataDirectory
         filePath = ""
         SaveFileDialog1.Filter = ResourceStrings.GetString(77991)
         SaveFileDialog1.FileName = ""
@@ -994,7 +994,7 @@ Public Class SampleTypeForm
             Exit Sub
         ElseIf File.Exists(_sampleTypeFilePath) Then
             Dim result As DialogResult = MessageBox.Show(ResourceStrings.GetString(79200) & Path.GetFileNameWithoutExtension(_sampleTypeFilePath) & _
-            ResourceStrings.GetString(52716), AppContext.AppContext.BQ.HT, MessageBoxButtons.YesNo, MessageBoxIcon.Warning)
+            ResourceStrings.GetString(52716), AppContext.AppContext.AnalysisForm.ApplicationTitle, MessageBoxButtons.YesNo, MessageBoxIcon.Warning)
             If result = DialogResult.No Then Exit Sub
             File.Delete(_sampleTypeFilePath)
             ClearForm()
@@ -1025,7 +1025,7 @@ Public Class SampleTypeForm
                 message = message + conflicts(i) + ResourceStrings.GetString(79443)
             Next
             message = message + ResourceStrings.GetString(79452)
-            result = MessageBox.Show(message, AppContext.AppContext.BQ.HT, _
+            result = MessageBox.Show(message, AppContext.AppContext.AnalysisForm.ApplicationTitle, _
                                          MessageBoxButtons.OK, MessageBoxIcon.Warning)
             If result = DialogResult.OK Then hasConflict = True
         End If
@@ -1140,7 +1140,7 @@ Public Class SampleTypeForm
                     File.Delete(reportPath)
                 Catch ex As Exception
                     Dim message As String = ResourceStrings.GetString(79813) & reportPath
-                    MessageBox.Show(message, AppContext.AppContext.BQ.HT, _
+                    MessageBox.Show(message, AppContext.AppContext.AnalysisForm.ApplicationTitle, _
                                                         MessageBoxButtons.OK, MessageBoxIcon.Error)
                     If stream IsNot Nothing Then stream.Close()
                     Exit Sub
@@ -1193,7 +1193,7 @@ Public Class SampleTypeForm
                     File.Delete(reportPath)
                 Catch ex As Exception
                     Dim message As String = ResourceStrings.GetString(79813) & reportPath
-                    MessageBox.Show(message, AppContext.AppContext.BQ.HT, _
+                    MessageBox.Show(message, AppContext.AppContext.AnalysisForm.ApplicationTitle, _
                                                         MessageBoxButtons.OK, MessageBoxIcon.Error)
                     If stream IsNot Nothing Then stream.Close()
                     Exit Sub
@@ -1268,7 +1268,7 @@ Public Class SampleTypeForm
     ''' compared without regard to case.
     ''' </summary>
     Private Function FindSampleNameUsage(sampleName As String, ByRef typeNames As List(Of String)) As Boolean
-        Dim folderInfo As New DirectoryInfo(AppContext.AppContext.BQ.bv)
+        Dim folderInfo As New DirectoryInfo(AppContext.AppContext.AnalysisForm.DataDirectory)
         Dim files As FileInfo() = folderInfo.GetFiles()
         Dim index As Integer = 0
         typeNames = New List(Of String)
@@ -1320,7 +1320,7 @@ Public Class SampleTypeForm
     ''' on when it reads Length. Names come from keys 0 to 100.
     ''' </summary>
     Private Function LoadAllSampleTypes() As List(Of SampleRecord)
-        Dim folder As String = AppContext.AppContext.BQ.bv
+        Dim folder As String = AppContext.AppContext.AnalysisForm.DataDirectory
         Dim extension As String = ResourceStrings.GetString(80319)
         If String.IsNullOrEmpty(folder) Then Return Nothing
         If Directory.Exists(folder) = False Then Return Nothing
@@ -1367,8 +1367,8 @@ Public Class SampleTypeForm
     ''' </summary>
     Private Function GetReportFilePath(format As String) As String
         If format <> "*.txt" And format <> "*.csv" Then format = "*.txt"
-        Dim folder As String = AppContext.AppContext.BQ.bv
-        Dim fileName As String = AppContext.AppContext.BQ.MV
+        Dim folder As String = AppContext.AppContext.AnalysisForm.DataDirectory
+        Dim fileName As String = AppContext.AppContext.AnalysisForm.ThirdLabel
         If format = "*.csv" Then
             fileName = fileName.Replace(ResourceStrings.GetString(64708), ResourceStrings.GetString(64717))
         End If

@@ -52,7 +52,7 @@ Public Module SettingsStore
     ''' <summary>
     ''' Writes a Byte under a free-form key, the counterpart of GetByteByName.
     ''' </summary>
-    Public Sub AppContext(ByVal section As String, ByVal key As String, ByVal value As Byte, ByRef ini As IniFile)
+    Public Sub SetByteByName(ByVal section As String, ByVal key As String, ByVal value As Byte, ByRef ini As IniFile)
         ini.WriteString(section, key, value.ToString)
     End Sub
 
@@ -463,6 +463,13 @@ Public Module SettingsStore
     End Sub
 
     ''' <summary>
+    ''' Reads what SetFolderValue writes, from the same prefixed section.
+    ''' </summary>
+    Public Function GetFolderValue(ByVal section As String, ByVal setting As FolderSetting, ByRef ini As IniFile) As String
+        Return ini.ReadString(ResourceStrings.GetString(193599) & section, setting.ToString, "")
+    End Function
+
+    ''' <summary>
     ''' Removes the whole section and every key in it, not a single key.
     ''' </summary>
     Public Sub DeleteKey(ByVal section As String, ByRef IS_UPDATED As Boolean, ByRef ini As IniFile)
@@ -527,6 +534,33 @@ Public Module SettingsStore
         Simdis = 8
         D86 = 9
         AddResidualToIntercept = 10
+        A = 11
+        B = 12
+        [BYTE] = 13
+        CoefficientA = 14
+        CoefficientB = 15
+        CoefficientC = 16
+        CoefficientD = 17
+        CoefficientE = 18
+        CoefficientF = 19
+        D = 20
+        DBL = 21
+        Deviation = 22
+        E = 23
+        Enabled = 24
+        Included = 25
+        INT32_ = 26
+        MarkedCoefficientA = 27
+        MarkedCoefficientB = 28
+        MarkedPredicted = 29
+        MarkedResidual = 30
+        Point = 31
+        ReferenceTemperature = 32
+        SimDisTemperature = 33
+        U = 34
+        W = 35
+        Weight = 36
+        X = 37
     End Enum
 
     Public Enum ScreenId As Integer
@@ -555,6 +589,17 @@ Public Module SettingsStore
         TOOLS_NOACK_FACTOR = 22
         TOOLS_SAMPLE_AND_SOLVENT_WEIGHTS_EDITOR = 23
         TOOLS_FILE_VIEWER = 24
+        Chart = 25
+        Export = 26
+        General = 27
+        MainForm = 28
+        MainFormHelp = 29
+        Method = 30
+        Processing = 31
+        Report = 32
+        Results = 33
+        Sample = 34
+        Settings = 35
     End Enum
 
     Public Enum FileHistorySetting As Integer
@@ -601,6 +646,14 @@ Public Module SettingsStore
         BPCurveMarkerIncrement = 36
         SetBPDistributionYAxisScaleToSample = 37
         StopPeakRectAtChartTop = 38
+        LabelBackColor = 39
+        MixColor = 40
+        MixColorMode = 41
+        OverlayMode = 42
+        K = 43
+        G = 44
+        W = 45
+        C = 46
     End Enum
 
     Public Enum CutPointSetting As Integer
@@ -642,6 +695,11 @@ Public Module SettingsStore
         a2 = 4
         a3 = 5
         Modification_Date = 6
+        CutPointTemperature = 7
+        FirstValue = 8
+        FourthValue = 9
+        SecondValue = 10
+        ThirdValue = 11
     End Enum
 
     Public Enum GeneralSetting As Integer
@@ -655,15 +713,27 @@ Public Module SettingsStore
         CreateAutomatedSampleReportPDFs = 7
         DisableCleaningTemporaryFiles = 8
         TemporaryFilesMaxMinutesAge = 9
+        TechnicianAnalysisMode = 10
+        SummaryMode = 11
+        AutoRunMode = 12
+        BuildType = 13
+        BuildVariant = 14
+        WavelengthListType = 15
     End Enum
 
     Public Enum OutputSetting As Integer
         LegacyOutputFileFormat = 0
         DownloadCSVtoLIMS = 1
+        OwnerIndex = 2
+        OwnerLabel = 3
+        BackupMode = 4
+        D = 5
     End Enum
 
     Public Enum ProcedureSetting As Integer
         EP = 0
+        Simple = 1
+        WorkingOpen = 2
     End Enum
 
     ''' <summary>
@@ -771,6 +841,15 @@ Public Module SettingsStore
         Correlation_Name = 5
         Sample_Name = 6
         Temp_Unit = 7
+        ExpectedFBP = 8
+        ExpectedIBP = 9
+        FbpTemperature = 10
+        FBPWindow = 11
+        IbpTemperature = 12
+        IBPWindow = 13
+        SampleName = 14
+        TemperatureUnits = 15
+        Units = 16
     End Enum
 
     Public Enum RunSetting As Integer
@@ -778,5 +857,7 @@ Public Module SettingsStore
         ReportPrinter = 1
         Location = 2
         PostRunAppID = 3
+        Primary = 4
+        Secondary = 5
     End Enum
 End Module

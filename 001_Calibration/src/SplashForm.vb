@@ -27,7 +27,7 @@ Public NotInheritable Class SplashForm
         ' The splash closes whatever the answer; Yes only opens the setup page first.
         If frameworkOk = False Then
             Dim result As DialogResult = DialogResult.None
-            result = MessageBox.Show("Dragon requires an active internet conneciton to run. Do you want to connect your computer to the internet? " & AppContext.AppContext.MainForm.AppName & " will now close.", "Dragon IISD", MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation)
+            result = MessageBox.Show("Dragon requires an active internet conneciton to run. Do you want to connect your computer to the internet? " & AppContext.AppContext.AnalysisForm.ApplicationTitle & " will now close.", "Dragon IISD", MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation)
             If result = DialogResult.Yes Then
                 Process.Start("http://setup.example")
             End If
@@ -53,7 +53,7 @@ Public NotInheritable Class SplashForm
             End If
 
             If TrialManager.IsActivated() Then
-                MessageBox.Show("You are running the limited PC version." & vbCrLf & TrialManager.GetTrialStatusText() & vbCrLf & "The PC Version can only run on the machine it was licensed on." & vbCrLf & "The RHEL Version is required to run on a Server and on other machines.", AppContext.AppContext.MainForm.AppName, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                MessageBox.Show("You are running the limited PC version." & vbCrLf & TrialManager.GetTrialStatusText() & vbCrLf & "The PC Version can only run on the machine it was licensed on." & vbCrLf & "The RHEL Version is required to run on a Server and on other machines.", AppContext.AppContext.AnalysisForm.ApplicationTitle, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             End If
 
 
@@ -91,13 +91,13 @@ Public NotInheritable Class SplashForm
                 Dim fileName As String = args(1).Replace("/file:", "")
 
                 If fileName.Length = 0 Then
-                    MessageBox.Show("DragonIISD.exe /file:<filename>", AppContext.AppContext.MainForm.AppName, MessageBoxButtons.OK, MessageBoxIcon.Error)
+                    MessageBox.Show("DragonIISD.exe /file:<filename>", AppContext.AppContext.AnalysisForm.ApplicationTitle, MessageBoxButtons.OK, MessageBoxIcon.Error)
                     Close()
                     Exit Sub
                 End If
                 ' Names of 1 to 4 characters are rejected; "a.dat" (5 characters) is accepted.
                 If fileName.Length < 5 Then
-                    MessageBox.Show("DragonIISD.exe /file:<filename>  (Filename must be at least 3 characters.)", AppContext.AppContext.MainForm.AppName, MessageBoxButtons.OK, MessageBoxIcon.Error)
+                    MessageBox.Show("DragonIISD.exe /file:<filename>  (Filename must be at least 3 characters.)", AppContext.AppContext.AnalysisForm.ApplicationTitle, MessageBoxButtons.OK, MessageBoxIcon.Error)
                     Close()
                     Exit Sub
                 End If
@@ -105,19 +105,19 @@ Public NotInheritable Class SplashForm
                 ' The name is stored encrypted under "#WorkingOpen" in the settings INI, and saved
                 ' is then read as the outcome.
                 Dim encrypted As String = SecureStore.Encrypt(fileName)
-                Dim ini As New IniFile(AppContext.AppContext.MainForm.SettingsFile)
+                Dim ini As New IniFile(AppContext.AppContext.AnalysisForm.ActiveTitle)
                 Dim saved As Boolean = False
                 SettingsStore.SetProcedureValue("#WorkingOpen", SettingsStore.ProcedureSetting.WorkingOpen, encrypted, saved, ini)
 
                 ' Whether saving succeeds or fails, the splash closes and the main form is never
                 ' shown on a /file: run.
                 If saved = False Then
-                    Dim result As DialogResult = MessageBox.Show("The file could not be registered.", AppContext.AppContext.MainForm.AppName, MessageBoxButtons.YesNo, MessageBoxIcon.Information)
+                    Dim result As DialogResult = MessageBox.Show("The file could not be registered.", AppContext.AppContext.AnalysisForm.ApplicationTitle, MessageBoxButtons.YesNo, MessageBoxIcon.Information)
                     Close()
                     Exit Sub
                 End If
                 If saved Then
-                    Dim result As DialogResult = MessageBox.Show("The file has been registered. Please start the application again.", AppContext.AppContext.MainForm.AppName, MessageBoxButtons.YesNo, MessageBoxIcon.Information)
+                    Dim result As DialogResult = MessageBox.Show("The file has been registered. Please start the application again.", AppContext.AppContext.AnalysisForm.ApplicationTitle, MessageBoxButtons.YesNo, MessageBoxIcon.Information)
                     Close()
                     Exit Sub
                 End If
@@ -135,7 +135,7 @@ Public NotInheritable Class SplashForm
     ''' Show the Console 
     ''' </summary>
     Private Sub ShowApp()
-        AppContext.AppContext.MainForm.Show()
+        AppContext.AppContext.AnalysisForm.Show()
         Me.Close()
     End Sub
 
@@ -147,7 +147,7 @@ Public NotInheritable Class SplashForm
     Private Sub Timer1_Tick(sender As Object, e As EventArgs) Handles Timer1.Tick
         ' The timer is disposed first so Tick cannot fire again.
         Timer1.Dispose()
-        AppContext.AppContext.MainForm.Show()
+        AppContext.AppContext.AnalysisForm.Show()
         Me.Close()
     End Sub
 #End Region

@@ -9,9 +9,9 @@ Public Module TableFile
         ' exists again.
         success = False
         '----------
-        If (AppContext.AppContext.BQ.bq = String.Empty) Then Exit Sub
+        If (AppContext.AppContext.AnalysisForm.ProcedureName = String.Empty) Then Exit Sub
         '----------
-        If (System.IO.File.Exists(AppContext.AppContext.BQ.bq) = False) Then Exit Sub
+        If (System.IO.File.Exists(AppContext.AppContext.AnalysisForm.ProcedureName) = False) Then Exit Sub
         '----------
         Dim lines() As String
         '----------
@@ -22,7 +22,7 @@ Public Module TableFile
         If (backupDone = False) Then Exit Sub
         '----------
         Try
-            lines = System.IO.File.ReadAllLines(AppContext.AppContext.BQ.bq)
+            lines = System.IO.File.ReadAllLines(AppContext.AppContext.AnalysisForm.ProcedureName)
         Catch ex As Exception
             Exit Sub
         End Try
@@ -78,11 +78,11 @@ Public Module TableFile
         '----------
         Try
             '----------
-            System.IO.File.Delete(AppContext.AppContext.BQ.bq)
+            System.IO.File.Delete(AppContext.AppContext.AnalysisForm.ProcedureName)
             '----------
-            System.IO.File.WriteAllLines(AppContext.AppContext.BQ.bq, lines)
+            System.IO.File.WriteAllLines(AppContext.AppContext.AnalysisForm.ProcedureName, lines)
             '----------
-            If (System.IO.File.Exists(AppContext.AppContext.BQ.bq) = True) Then success = True '(success)
+            If (System.IO.File.Exists(AppContext.AppContext.AnalysisForm.ProcedureName) = True) Then success = True '(success)
             '----------
         Catch ex As Exception
         End Try
@@ -90,19 +90,19 @@ Public Module TableFile
     Private Sub CreateBackup(ByRef success As Boolean)
         success = False '(backup not successful)
         '----------
-        If (AppContext.AppContext.BQ.bq = String.Empty) Then Exit Sub
+        If (AppContext.AppContext.AnalysisForm.ProcedureName = String.Empty) Then Exit Sub
         '----------
-        If (System.IO.File.Exists(AppContext.AppContext.BQ.bq) = False) Then Exit Sub
+        If (System.IO.File.Exists(AppContext.AppContext.AnalysisForm.ProcedureName) = False) Then Exit Sub
         '----------
         Dim stamp As String = DateTime.Now().ToString(ResourceStrings.GetString(193461)) '(current datetime)
         ' The backup name is the table path plus a suffix and the current time stamp. File.Copy
         ' does not overwrite, so if a backup with the same stamp already exists it throws, success
         ' stays False and the rewrite is skipped.
-        Dim backupPath As String = AppContext.AppContext.BQ.bq & ResourceStrings.GetString(112476) & stamp '(file name and date and time)
+        Dim backupPath As String = AppContext.AppContext.AnalysisForm.ProcedureName & ResourceStrings.GetString(112476) & stamp '(file name and date and time)
         '----------
         Try
             '----------
-            System.IO.File.Copy(AppContext.AppContext.BQ.bq, backupPath)
+            System.IO.File.Copy(AppContext.AppContext.AnalysisForm.ProcedureName, backupPath)
             '----------
             If (System.IO.File.Exists(backupPath)) Then success = True '(success)
             '----------
@@ -125,7 +125,7 @@ Public Module TableFile
         Dim lines() As String
         '----------
         Try
-            lines = System.IO.File.ReadAllLines(AppContext.AppContext.BQ.bq)
+            lines = System.IO.File.ReadAllLines(AppContext.AppContext.AnalysisForm.ProcedureName)
         Catch ex As Exception
             Return False
         End Try
@@ -164,7 +164,7 @@ Public Module TableFile
         Dim lines() As String
         '----------
         Try
-            lines = System.IO.File.ReadAllLines(AppContext.AppContext.BQ.bq)
+            lines = System.IO.File.ReadAllLines(AppContext.AppContext.AnalysisForm.ProcedureName)
         Catch ex As Exception
             found = False
             Return Nothing
@@ -235,7 +235,7 @@ Public Module TableFile
         Dim lines() As String
         '----------
         Try
-            lines = System.IO.File.ReadAllLines(AppContext.AppContext.BQ.bq)
+            lines = System.IO.File.ReadAllLines(AppContext.AppContext.AnalysisForm.ProcedureName)
         Catch ex As Exception
             found = False
             Return Nothing
@@ -386,7 +386,7 @@ Public Module TableFile
         Dim lines() As String
         '----------
         Try
-            lines = System.IO.File.ReadAllLines(AppContext.AppContext.BQ.bq)
+            lines = System.IO.File.ReadAllLines(AppContext.AppContext.AnalysisForm.ProcedureName)
         Catch ex As Exception
             found = False
             Return Nothing
@@ -479,11 +479,11 @@ Public Module TableFile
         Dim lines() As String
         '----------
         Try
-            lines = System.IO.File.ReadAllLines(AppContext.AppContext.BQ.bq)
+            lines = System.IO.File.ReadAllLines(AppContext.AppContext.AnalysisForm.ProcedureName)
         Catch ex As Exception
             ' Only this reader shows a message when the file cannot be read. The others return
             ' Nothing without one.
-            AppContext.AppContext.BQ.WK(ResourceStrings.GetString(148252) & AppContext.AppContext.BQ.bq & ResourceStrings.GetString(193492), MessageBoxButtons.OK, MessageBoxIcon.Error)
+            AppContext.AppContext.AnalysisForm.ShowMessage(ResourceStrings.GetString(148252) & AppContext.AppContext.AnalysisForm.ProcedureName & ResourceStrings.GetString(193492), MessageBoxButtons.OK, MessageBoxIcon.Error)
             Return Nothing
         End Try
         '----------
@@ -544,7 +544,7 @@ Public Module TableFile
         Dim lines() As String
         '----------
         Try
-            lines = System.IO.File.ReadAllLines(AppContext.AppContext.BQ.bq)
+            lines = System.IO.File.ReadAllLines(AppContext.AppContext.AnalysisForm.ProcedureName)
         Catch ex As Exception
             Return Nothing
         End Try
@@ -590,7 +590,7 @@ Public Module TableFile
         Try
             ' The whole file is read again on every call. A reader that asks for seven or eight
             ' columns reads the file that many times, plus its own read.
-            lines = System.IO.File.ReadAllLines(AppContext.AppContext.BQ.bq) 'read each line
+            lines = System.IO.File.ReadAllLines(AppContext.AppContext.AnalysisForm.ProcedureName) 'read each line
         Catch ex As Exception
             Return index
         End Try

@@ -49,12 +49,12 @@ Public NotInheritable Class WeightEntryForm
 
         If Not IsNumeric(sender.Text()) Then
             Me.ErrorProvider1.SetError(sender, ResourceStrings.GetString(18844))
-            sender.ForeColor = Calibration.AppContext.AppContext.BQ.ZV
-            sender.BackColor = Calibration.AppContext.AppContext.BQ.KV
+            sender.ForeColor = Global.Calibration.AppContext.AppContext.AnalysisForm.ErrorForeColor
+            sender.BackColor = Global.Calibration.AppContext.AppContext.AnalysisForm.ErrorBackColor
         ElseIf IsNumeric(sender.Text()) And (CDbl(sender.Text()) <= 0) Then
             Me.ErrorProvider1.SetError(sender, ResourceStrings.GetString(18945))
-            sender.ForeColor = Calibration.AppContext.AppContext.BQ.ZV
-            sender.BackColor = Calibration.AppContext.AppContext.BQ.KV
+            sender.ForeColor = Global.Calibration.AppContext.AppContext.AnalysisForm.ErrorForeColor
+            sender.BackColor = Global.Calibration.AppContext.AppContext.AnalysisForm.ErrorBackColor
         Else
             Me.ErrorProvider1.SetError(sender, "")
             sender.ForeColor = System.Drawing.Color.Black
@@ -70,12 +70,12 @@ Public NotInheritable Class WeightEntryForm
 
         If Not IsNumeric(sender.Text()) Then
             Me.ErrorProvider1.SetError(sender, ResourceStrings.GetString(18844))
-            sender.ForeColor = Calibration.AppContext.AppContext.BQ.ZV
-            sender.BackColor = Calibration.AppContext.AppContext.BQ.KV
+            sender.ForeColor = Global.Calibration.AppContext.AppContext.AnalysisForm.ErrorForeColor
+            sender.BackColor = Global.Calibration.AppContext.AppContext.AnalysisForm.ErrorBackColor
         ElseIf IsNumeric(sender.Text()) And (CDbl(sender.Text()) <= 0) Then
             Me.ErrorProvider1.SetError(sender, ResourceStrings.GetString(18945))
-            sender.ForeColor = Calibration.AppContext.AppContext.BQ.ZV
-            sender.BackColor = Calibration.AppContext.AppContext.BQ.KV
+            sender.ForeColor = Global.Calibration.AppContext.AppContext.AnalysisForm.ErrorForeColor
+            sender.BackColor = Global.Calibration.AppContext.AppContext.AnalysisForm.ErrorBackColor
         Else
             Me.ErrorProvider1.SetError(sender, "")
             sender.ForeColor = System.Drawing.Color.Black

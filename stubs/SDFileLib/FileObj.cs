@@ -20,6 +20,9 @@ namespace SDFileLib
         public string SampleName { get; private set; }
         /// <summary>The run's injection_date_time_stamp as stored (YYYYMMDDhhmmss+hhmm).</summary>
         public string Acquisition_Time { get; private set; }
+        public string Operator { get; private set; }
+        public string InstrumentID { get; private set; }
+        public string FirmwareRev { get; private set; }
         public double SampleWeight { get; set; }
         public double SolventWeight { get; set; }
         /// <summary>Points per second.</summary>
@@ -44,6 +47,9 @@ namespace SDFileLib
             FileName = fileName;
             SampleName = Att(cdf, "sample_name")?.ToString();
             Acquisition_Time = Att(cdf, "injection_date_time_stamp")?.ToString();
+            Operator = Att(cdf, "operator_name")?.ToString();
+            InstrumentID = Att(cdf, "instrument_id")?.ToString();
+            FirmwareRev = Att(cdf, "instrument_fw_version")?.ToString();
             SampleWeight = Convert.ToDouble(Att(cdf, "sample_amount") ?? 0.0);
             SolventWeight = Convert.ToDouble(Att(cdf, "solvent_amount") ?? 0.0);
             _interval = Convert.ToDouble(Vals(cdf, "actual_sampling_interval").FirstOrDefault() ?? 0.0) * n;
@@ -79,6 +85,9 @@ namespace SDFileLib
             PutAtt(cdf, "aia_template_revision", NC_CHAR, "1.0");
             if (SampleName != null) PutAtt(cdf, "sample_name", NC_CHAR, SampleName);
             if (Acquisition_Time != null) PutAtt(cdf, "injection_date_time_stamp", NC_CHAR, Acquisition_Time);
+            if (Operator != null) PutAtt(cdf, "operator_name", NC_CHAR, Operator);
+            if (InstrumentID != null) PutAtt(cdf, "instrument_id", NC_CHAR, InstrumentID);
+            if (FirmwareRev != null) PutAtt(cdf, "instrument_fw_version", NC_CHAR, FirmwareRev);
             PutAtt(cdf, "sample_amount", NC_DOUBLE, SampleWeight);
             PutAtt(cdf, "solvent_amount", NC_DOUBLE, SolventWeight);
             PutVar(cdf, "actual_sampling_interval", null, new object[] { _interval });

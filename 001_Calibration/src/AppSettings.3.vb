@@ -1,0 +1,475 @@
+Partial Public NotInheritable Class AppSettings
+
+    ''' <summary>
+    ''' The analysis method: the Analysis* fields hold the applied settings (read from the
+    ''' procedure or taken from the settings page), the CurrAnalysis* fields what the page shows.
+    ''' The other names read the applied settings under the names the calculations use.
+    ''' </summary>
+    Public NotInheritable Class MethodSettings
+        Public SourceName As String
+        Public AnalysisProcName, AnalysisProcDescription, AnalysisOperator As String
+        Public AnalysisUseCelcius, AnalysisCalculateBaslineZeroAndSubtract, AnalysisUsePeakAreas, AnalysisSaveExpectedIBPandFBP As Boolean
+        Public AnalysisSOMRestrictToTemp, AnalysisSOMRestrictToVapPress, AnalysisSOMRestrictToEnergyTotal, AnalysisSOMRestrictToEnergySpecific As Boolean
+        Public AnalysisEOMRestrictToTemp, AnalysisEOMRestrictToVapPress, AnalysisEOMRestrictToEnergyTotal, AnalysisEOMRestrictToEnergySpecific As Boolean
+        Public AnalysisCompareLastNumberOfSlices As Integer
+        Public AnalysisMaxPercentDiifFromBlank, AnalysisSOMRestrictValue, AnalysisSOMForceValue, AnalysisEOMRestrictValue, AnalysisEOMForceValue As Double
+        Public AnalysisBaselineExpectedIBP, AnalysisBaselineIBPWindow, AnalysisBaselineExpectedFBP, AnalysisBaselineFBPWindow As Double
+        Public AnalysisSlopeStartPercent, AnalysisSlopeEndPercent, AnalysisMinValidSampleArea, AnalysisIBPDefinition, AnalysisFBPDefinition As Double
+
+        Public CurrAnalysisMethodName, CurrAnalysisMethodDescription, CurrAnalysisOperator As String
+        Public CurrAnalysisTemperatureCelciusEnabled, CurrAnalysisCalcBaselineZeroAndSubtractEnabled, CurrAnalysisUsePeakAreas As Boolean
+        Public CurrAnalysisLastSliceDefault As Integer
+        Public CurrAnalysisMaxPercentUpdate, CurrAnalysisSOMRestrictValue, CurrAnalysisSOMForceValue, CurrAnalysisEOMRestrictValue, CurrAnalysisEOMForceValue As Double
+        Public CurrAnalysisProcExpectedIBP, CurrAnalysisProcIBPWindow, CurrAnalysisProcExpectedFBP, CurrAnalysisProcFBPWindow As Double
+        Public CurrAnalysisSlopeStartPercent, CurrAnalysisSlopeEndPercent, CurrAnalysisProcMinValidSampleArea As Double
+        Public CurrAnalysisResultsIbpDefinition, CurrAnalysisResultsFbpDefinition As Double
+
+        ' Options of the method that the procedure does not hold.
+        Public F, UseBpc, UseCorrectedSeries, ReverseColumns, ZuluTime, UseSignalCheck, IsEnabled, DataIsTiming As Boolean
+        Public CheckWindow As Integer
+        Public Z, ScaleFactor, StartTime, StopTime, EndTime, SignalFactor, OptionalValue, Threshold, TargetValue As Double
+        Public MaxValue, DepthValue, RangeValue, RatioValue, LoadValue, CountValue, RangeLimit, DT_F, DT_C As Double
+
+        Public ReadOnly Property SOMRestrictTemp As Boolean
+            Get
+                Return AnalysisSOMRestrictToTemp
+            End Get
+        End Property
+        Public ReadOnly Property SOMRestrictTime As Boolean
+            Get
+                Return AnalysisSOMRestrictToVapPress
+            End Get
+        End Property
+        Public ReadOnly Property SOMForceTemp As Boolean
+            Get
+                Return AnalysisSOMRestrictToEnergyTotal
+            End Get
+        End Property
+        Public ReadOnly Property SOMForceTime As Boolean
+            Get
+                Return AnalysisSOMRestrictToEnergySpecific
+            End Get
+        End Property
+        Public ReadOnly Property SOMRestrictValue As Double
+            Get
+                Return AnalysisSOMRestrictValue
+            End Get
+        End Property
+        Public ReadOnly Property SOMForceValue As Double
+            Get
+                Return AnalysisSOMForceValue
+            End Get
+        End Property
+        Public ReadOnly Property EOMRestrictTemp As Boolean
+            Get
+                Return AnalysisEOMRestrictToTemp
+            End Get
+        End Property
+        Public ReadOnly Property EOMRestrictTime As Boolean
+            Get
+                Return AnalysisEOMRestrictToVapPress
+            End Get
+        End Property
+        Public ReadOnly Property EOMForceTemp As Boolean
+            Get
+                Return AnalysisEOMRestrictToEnergyTotal
+            End Get
+        End Property
+        Public ReadOnly Property EOMForceTime As Boolean
+            Get
+                Return AnalysisEOMRestrictToEnergySpecific
+            End Get
+        End Property
+        Public ReadOnly Property EOMRestrictValue As Double
+            Get
+                Return AnalysisEOMRestrictValue
+            End Get
+        End Property
+        Public ReadOnly Property EOMForceValue As Double
+            Get
+                Return AnalysisEOMForceValue
+            End Get
+        End Property
+        Public ReadOnly Property TQ As Boolean
+            Get
+                Return SOMRestrictTime
+            End Get
+        End Property
+        Public ReadOnly Property VQ As Boolean
+            Get
+                Return SOMRestrictTemp
+            End Get
+        End Property
+        Public ReadOnly Property GQ As Double
+            Get
+                Return SOMRestrictValue
+            End Get
+        End Property
+        Public ReadOnly Property O As Boolean
+            Get
+                Return EOMRestrictTime
+            End Get
+        End Property
+        Public ReadOnly Property R As Boolean
+            Get
+                Return EOMRestrictTemp
+            End Get
+        End Property
+        Public ReadOnly Property L As Double
+            Get
+                Return EOMRestrictValue
+            End Get
+        End Property
+        Public ReadOnly Property IbpValue As Double
+            Get
+                Return SOMForceValue
+            End Get
+        End Property
+        Public ReadOnly Property FbpValue As Double
+            Get
+                Return EOMForceValue
+            End Get
+        End Property
+        Public ReadOnly Property LowerLimit As Double
+            Get
+                Return SOMRestrictValue
+            End Get
+        End Property
+        Public ReadOnly Property UpperLimit As Double
+            Get
+                Return EOMRestrictValue
+            End Get
+        End Property
+        Public ReadOnly Property Ibp As Double
+            Get
+                Return SOMForceValue
+            End Get
+        End Property
+        Public ReadOnly Property Fq As Double
+            Get
+                Return SOMRestrictValue
+            End Get
+        End Property
+        Public ReadOnly Property Fbp As Double
+            Get
+                Return EOMForceValue
+            End Get
+        End Property
+        Public ReadOnly Property Range As Double
+            Get
+                Return EOMRestrictValue
+            End Get
+        End Property
+        Public ReadOnly Property LowerBound As Double
+            Get
+                Return If(SOMForceTime Or SOMForceTemp, SOMForceValue, SOMRestrictValue)
+            End Get
+        End Property
+        Public ReadOnly Property UpperBound As Double
+            Get
+                Return If(EOMForceTime Or EOMForceTemp, EOMForceValue, EOMRestrictValue)
+            End Get
+        End Property
+        Public ReadOnly Property StartValue As Double
+            Get
+                Return AnalysisBaselineExpectedIBP
+            End Get
+        End Property
+        Public ReadOnly Property EndValue As Double
+            Get
+                Return AnalysisBaselineExpectedFBP
+            End Get
+        End Property
+        Public ReadOnly Property Y As Boolean
+            Get
+                Return AnalysisUseCelcius
+            End Get
+        End Property
+        Public ReadOnly Property TemperatureFlag As Boolean
+            Get
+                Return AnalysisUseCelcius
+            End Get
+        End Property
+        Public ReadOnly Property UseSecondaryUnit As Boolean
+            Get
+                Return AnalysisUseCelcius
+            End Get
+        End Property
+        Public ReadOnly Property UsePrimaryUnits As Boolean
+            Get
+                Return AnalysisUseCelcius
+            End Get
+        End Property
+        Public ReadOnly Property ShowSecondaryUnits As Boolean
+            Get
+                Return AnalysisUseCelcius
+            End Get
+        End Property
+        Public ReadOnly Property UseLabelHighlight As Boolean
+            Get
+                Return AnalysisUseCelcius
+            End Get
+        End Property
+        Public ReadOnly Property IsMetric As Boolean
+            Get
+                Return AnalysisUseCelcius
+            End Get
+        End Property
+        Public ReadOnly Property DisplayDegC As Boolean
+            Get
+                Return AnalysisUseCelcius
+            End Get
+        End Property
+        Public ReadOnly Property UseFahrenheit As Boolean
+            Get
+                Return Not AnalysisUseCelcius
+            End Get
+        End Property
+        Public ReadOnly Property X As Double
+            Get
+                Return AnalysisIBPDefinition
+            End Get
+        End Property
+        Public ReadOnly Property InitialPercent As Double
+            Get
+                Return AnalysisIBPDefinition
+            End Get
+        End Property
+        Public ReadOnly Property InitialCut As Double
+            Get
+                Return AnalysisIBPDefinition
+            End Get
+        End Property
+        Public ReadOnly Property RangeStart As Double
+            Get
+                Return AnalysisIBPDefinition
+            End Get
+        End Property
+        Public ReadOnly Property S As Double
+            Get
+                Return AnalysisFBPDefinition
+            End Get
+        End Property
+        Public ReadOnly Property FinalPercent As Double
+            Get
+                Return AnalysisFBPDefinition
+            End Get
+        End Property
+        Public ReadOnly Property FinalCut As Double
+            Get
+                Return AnalysisFBPDefinition
+            End Get
+        End Property
+        Public ReadOnly Property RangeEnd As Double
+            Get
+                Return AnalysisFBPDefinition
+            End Get
+        End Property
+        Public ReadOnly Property C As Double
+            Get
+                Return AnalysisSlopeStartPercent
+            End Get
+        End Property
+        Public ReadOnly Property IbpThreshold As Double
+            Get
+                Return AnalysisSlopeStartPercent
+            End Get
+        End Property
+        Public ReadOnly Property W As Double
+            Get
+                Return AnalysisSlopeEndPercent
+            End Get
+        End Property
+        Public ReadOnly Property FbpThreshold As Double
+            Get
+                Return AnalysisSlopeEndPercent
+            End Get
+        End Property
+        Public ReadOnly Property UsePeakDetection As Boolean
+            Get
+                Return AnalysisUsePeakAreas
+            End Get
+        End Property
+        Public ReadOnly Property IncludeBaseline As Boolean
+            Get
+                Return AnalysisCalculateBaslineZeroAndSubtract
+            End Get
+        End Property
+        Public ReadOnly Property SubtractBaseline As Boolean
+            Get
+                Return AnalysisCalculateBaslineZeroAndSubtract
+            End Get
+        End Property
+        Public ReadOnly Property ShowBaseline As Boolean
+            Get
+                Return AnalysisCalculateBaslineZeroAndSubtract
+            End Get
+        End Property
+        Public ReadOnly Property PointCount As Integer
+            Get
+                Return AnalysisCompareLastNumberOfSlices
+            End Get
+        End Property
+    End Class
+
+    ''' <summary>
+    ''' The blank settings of the procedure under the names the blank page uses: ShowFooter
+    ''' subtract-blank, ShowHeader auto-replace, PageWidth the maximum peak count, TopMargin the
+    ''' maximum area, ShowTotals abort-auto-replace; PageHeight, LeftMargin, ShowSummary and
+    ''' ShowDetails hold the blank run's peak count, area and their pass flags.
+    ''' </summary>
+    Public NotInheritable Class BlankSettings
+        Public BlankFileName, SourceName As String
+        Public ShowFooter, ShowHeader, ShowTotals, PrintQcReport, ShowSummary, ShowDetails As Boolean
+        Public PageWidth, PageHeight As Integer
+        Public TopMargin, LeftMargin As Double
+    End Class
+
+    ''' <summary>The external standard settings; the lettered values are results of the ESTD run.</summary>
+    Public NotInheritable Class EstdSettings
+        Public FileName, T As String
+        Public SampleWeight, SolventWeight, ResponseFactor, StartOfMaterial, EndOfMaterial, TotalArea As Double
+        Public StartSearchTime, ForceMatBalTo100IfMatBalGreaterThan, BPDistributionLimit, MinimumBpf As Double
+        Public AutoCalculateandReplaceAutoRF, LockStartOfMaterial, LockEndOfMaterial As Boolean
+        Public CalculateCumCondDistWith_MaterialBalance, UseExternalStandard As Boolean
+        Public D, DValue, F, FValue, L, LValue, NValue, O, OValue As Double
+
+        Public ReadOnly Property R As Double
+            Get
+                Return ResponseFactor
+            End Get
+        End Property
+        Public ReadOnly Property RValue As Double
+            Get
+                Return ResponseFactor
+            End Get
+        End Property
+        Public ReadOnly Property V As Double
+            Get
+                Return StartSearchTime
+            End Get
+        End Property
+        Public ReadOnly Property X As Double
+            Get
+                Return BPDistributionLimit
+            End Get
+        End Property
+        Public ReadOnly Property TargetValue As Double
+            Get
+                Return BPDistributionLimit
+            End Get
+        End Property
+        Public ReadOnly Property BalanceLimit As Double
+            Get
+                Return ForceMatBalTo100IfMatBalGreaterThan
+            End Get
+        End Property
+        Public ReadOnly Property SourcePath As String
+            Get
+                Return T
+            End Get
+        End Property
+    End Class
+
+    ''' <summary>The automatic quench: on when AutoQuench is not 0, over a time window above a threshold.</summary>
+    Public NotInheritable Class QuenchState
+        Public AutoQuench As Integer
+        Public AutoStartTime, AutoEndTime, AutoThreshold, AutoFactor As Double
+
+        Public ReadOnly Property AutoEnabled As Boolean
+            Get
+                Return AutoQuench <> 0
+            End Get
+        End Property
+        Public ReadOnly Property Enabled As Boolean
+            Get
+                Return AutoQuench <> 0
+            End Get
+        End Property
+        Public ReadOnly Property Q As Boolean
+            Get
+                Return AutoQuench <> 0
+            End Get
+        End Property
+        Public ReadOnly Property StartTime As Double
+            Get
+                Return AutoStartTime
+            End Get
+        End Property
+        Public ReadOnly Property T As Double
+            Get
+                Return AutoStartTime
+            End Get
+        End Property
+        Public ReadOnly Property EndTime As Double
+            Get
+                Return AutoEndTime
+            End Get
+        End Property
+        Public ReadOnly Property F As Double
+            Get
+                Return AutoEndTime
+            End Get
+        End Property
+        Public ReadOnly Property MinLevel As Double
+            Get
+                Return AutoThreshold
+            End Get
+        End Property
+        Public ReadOnly Property Factor As Double
+            Get
+                Return AutoFactor
+            End Get
+        End Property
+    End Class
+
+    ''' <summary>
+    ''' File codes ("^"-separated) and run flags of the settings file: H reference, M blank, D RT
+    ''' mix and X ESTD codes; T set EOM at FET, N include FBP, R show warnings, U the allowed point
+    ''' count difference between blank and sample.
+    ''' </summary>
+    Public NotInheritable Class FileCodes
+        Public H, M, D, X As String
+        Public T, N, R As Byte
+        Public U As Integer
+    End Class
+
+    Public NotInheritable Class RunSettings
+        Public CalculationMode As Byte
+        Public MinimumRunMinutes As Double
+        Public ResultsTableMode As ENUM_RESULTSTABLEVISIBLE_T
+    End Class
+
+    Public NotInheritable Class AnalysisSnapshot
+        Public AnalysisProcName, AnalysisProcDescription, AnalysisOperator As String
+        Public AnalysisUsePeakAreas, AnalysisSaveExpectedIBPandFBP, AnalysisCalculateBaslineZeroAndSubtract As Boolean
+        Public AnalysisCompareLastNumberOfSlices As Integer
+        Public AnalysisSOMForceValue, AnalysisSOMRestrictValue, AnalysisBaselineExpectedIBP, AnalysisBaselineExpectedFBP As Double
+        Public AnalysisMinValidSampleArea, AnalysisIBPDefinition, AnalysisBaselineFBPWindow As Double
+    End Class
+
+    Public NotInheritable Class RgoInfo
+        Public SelectedName As String
+    End Class
+
+    Public NotInheritable Class AccessInfo
+        Public Level As Integer
+    End Class
+
+    Public NotInheritable Class InstrumentInfo
+        Public Kind As Integer
+    End Class
+
+    Public NotInheritable Class ModeInfo
+        Public Mode As Integer
+    End Class
+
+    Public NotInheritable Class MatrixDefinition
+        Public MatrixTypeToUse As MatrixTypes
+    End Class
+
+    Public NotInheritable Class ObjectiveInfo
+        Public ParentObjectiveID As Integer
+    End Class
+
+End Class

@@ -1,0 +1,319 @@
+''' <summary>
+''' The chart colours and display switches of the settings file (SettingsStore.ChartSetting). The
+''' parameterized properties read and write one entry each time; DisplayInfo holds the values that
+''' XQ last loaded for drawing. Colours are Win32 COLORREF integers.
+''' </summary>
+Public NotInheritable Class ColorSettings
+
+    Public NotInheritable Class DisplaySettings
+        Public BlankColor, asblank, BlankSeriesColor, MixColor As Integer
+        Public SampleColor, estimated_amine, MaterialColor, asAminePercent As Integer
+        Public BaselineColor, asMaterialLines, RtMixColor, as_Selected_Rect_Pt As Integer
+        Public OverlayColor, asMS, CalibrantColor, asATD, ReferenceColor, asInjection As Integer
+        Public MixtureColor, dp_User_Added_Pts As Integer
+        Public RunOrderLabelColor, as_Lower_Rect_Pt, SequenceLabelColor, as_Upper_Rect_Pt As Integer
+        Public HighlightColor, S, Z, CutLineColor, LabelBackColor, K, G, W, C, FontSize As Integer
+        Public ShowBlank, ShowSample, ShowMaterials, ShowMixture, MixColorMode, OverlayMode As Byte
+    End Class
+
+    Public Shared DisplayInfo As New DisplaySettings
+
+    ''' <summary>
+    ''' Reloads DisplayInfo from the settings file of the main window. Entries that no option names
+    ''' are read under the field's own name.
+    ''' </summary>
+    Public Shared Sub XQ()
+        Dim ini As New IniFile(My.Forms.AnalysisForm.ActiveTitle)
+        Dim d As New DisplaySettings
+        d.BlankColor = Read(SettingsStore.ChartSetting.BlankPlotColor, ini)
+        d.asblank = d.BlankColor
+        d.BlankSeriesColor = d.BlankColor
+        d.SampleColor = Read(SettingsStore.ChartSetting.SampleRawPlotColor, ini)
+        d.estimated_amine = d.SampleColor
+        d.MaterialColor = Read(SettingsStore.ChartSetting.SampleCorrPlotColor, ini)
+        d.asAminePercent = d.MaterialColor
+        d.BaselineColor = Read(SettingsStore.ChartSetting.MaterialLinesColor, ini)
+        d.asMaterialLines = d.BaselineColor
+        d.RtMixColor = Read(SettingsStore.ChartSetting.ActiveRTMixPlotColor, ini)
+        d.as_Selected_Rect_Pt = d.RtMixColor
+        d.OverlayColor = Read(SettingsStore.ChartSetting.NewRTMixPlotColor, ini)
+        d.asMS = d.OverlayColor
+        d.CalibrantColor = Read(SettingsStore.ChartSetting.SecondaryRTMixPlotColor, ini)
+        d.asATD = d.CalibrantColor
+        d.ReferenceColor = Read(SettingsStore.ChartSetting.ESTDPlotColor, ini)
+        d.asInjection = d.ReferenceColor
+        d.MixtureColor = Read(SettingsStore.ChartSetting.ISTDPlotColor, ini)
+        d.dp_User_Added_Pts = d.MixtureColor
+        d.RunOrderLabelColor = Read(SettingsStore.ChartSetting.IBPLineColor, ini)
+        d.as_Lower_Rect_Pt = d.RunOrderLabelColor
+        d.SequenceLabelColor = Read(SettingsStore.ChartSetting.FBPLineColor, ini)
+        d.as_Upper_Rect_Pt = d.SequenceLabelColor
+        d.HighlightColor = Read(SettingsStore.ChartSetting.PeakFillColor, ini)
+        d.S = Read(SettingsStore.ChartSetting.ExcludeFillColor, ini)
+        d.Z = Read(SettingsStore.ChartSetting.QuenchFillColor, ini)
+        d.CutLineColor = Read(SettingsStore.ChartSetting.CutLineColor, ini)
+        d.FontSize = Read(SettingsStore.ChartSetting.PeakTextSize, ini)
+        d.ShowBlank = SettingsStore.GetChartByte(SettingsStore.ChartSetting.BlankVisible, ini)
+        d.ShowSample = SettingsStore.GetChartByte(SettingsStore.ChartSetting.SampRawVisible, ini)
+        d.ShowMaterials = SettingsStore.GetChartByte(SettingsStore.ChartSetting.SampCorrVisible, ini)
+        d.ShowMixture = SettingsStore.GetChartByte(SettingsStore.ChartSetting.ISTDVisible, ini)
+        d.LabelBackColor = Read(SettingsStore.ChartSetting.LabelBackColor, ini)
+        d.K = Read(SettingsStore.ChartSetting.K, ini)
+        d.G = Read(SettingsStore.ChartSetting.G, ini)
+        d.W = Read(SettingsStore.ChartSetting.W, ini)
+        d.C = Read(SettingsStore.ChartSetting.C, ini)
+        d.MixColor = Read(SettingsStore.ChartSetting.MixColor, ini)
+        d.MixColorMode = SettingsStore.GetChartByte(SettingsStore.ChartSetting.MixColorMode, ini)
+        d.OverlayMode = SettingsStore.GetChartByte(SettingsStore.ChartSetting.OverlayMode, ini)
+        DisplayInfo = d
+    End Sub
+
+    Private Shared Function Read(ByVal setting As SettingsStore.ChartSetting, ByVal ini As IniFile) As Integer
+        Return SettingsStore.GetChartInt(setting, ini)
+    End Function
+
+    Private Shared Sub Write(ByVal setting As SettingsStore.ChartSetting, ByVal value As Integer, ByVal ini As IniFile)
+        Dim updated As Boolean
+        SettingsStore.SetChartValue(setting, CStr(value), updated, ini)
+    End Sub
+
+    ''' <summary>
+    ''' The label step of the filtered series, the boiling-point curve marker increment.
+    ''' </summary>
+    Public Shared Function ContourInterval(ByVal ini As IniFile) As Integer
+        Return Read(SettingsStore.ChartSetting.BPCurveMarkerIncrement, ini)
+    End Function
+
+    ''' <summary>
+    ''' Whether the peak box stops at the top of the chart.
+    ''' </summary>
+    Public Shared Function HeightMode(ByVal ini As IniFile) As Byte
+        Return SettingsStore.GetChartByte(SettingsStore.ChartSetting.StopPeakRectAtChartTop, ini)
+    End Function
+
+    Public Shared Property F(ByVal ini As IniFile) As Integer
+        Get
+            Return Read(SettingsStore.ChartSetting.BlankPlotColor, ini)
+        End Get
+        Set(ByVal value As Integer)
+            Write(SettingsStore.ChartSetting.BlankPlotColor, value, ini)
+        End Set
+    End Property
+
+    Public Shared Property V(ByVal ini As IniFile) As Integer
+        Get
+            Return Read(SettingsStore.ChartSetting.ActiveRTMixPlotColor, ini)
+        End Get
+        Set(ByVal value As Integer)
+            Write(SettingsStore.ChartSetting.ActiveRTMixPlotColor, value, ini)
+        End Set
+    End Property
+
+    Public Shared Property T(ByVal ini As IniFile) As Integer
+        Get
+            Return Read(SettingsStore.ChartSetting.NewRTMixPlotColor, ini)
+        End Get
+        Set(ByVal value As Integer)
+            Write(SettingsStore.ChartSetting.NewRTMixPlotColor, value, ini)
+        End Set
+    End Property
+
+    Public Shared Property G(ByVal ini As IniFile) As Integer
+        Get
+            Return Read(SettingsStore.ChartSetting.SecondaryRTMixPlotColor, ini)
+        End Get
+        Set(ByVal value As Integer)
+            Write(SettingsStore.ChartSetting.SecondaryRTMixPlotColor, value, ini)
+        End Set
+    End Property
+
+    Public Shared Property N(ByVal ini As IniFile) As Integer
+        Get
+            Return Read(SettingsStore.ChartSetting.SampleRawPlotColor, ini)
+        End Get
+        Set(ByVal value As Integer)
+            Write(SettingsStore.ChartSetting.SampleRawPlotColor, value, ini)
+        End Set
+    End Property
+
+    Public Shared Property R(ByVal ini As IniFile) As Integer
+        Get
+            Return Read(SettingsStore.ChartSetting.SampleCorrPlotColor, ini)
+        End Get
+        Set(ByVal value As Integer)
+            Write(SettingsStore.ChartSetting.SampleCorrPlotColor, value, ini)
+        End Set
+    End Property
+
+    Public Shared Property L(ByVal ini As IniFile) As Integer
+        Get
+            Return Read(SettingsStore.ChartSetting.ESTDPlotColor, ini)
+        End Get
+        Set(ByVal value As Integer)
+            Write(SettingsStore.ChartSetting.ESTDPlotColor, value, ini)
+        End Set
+    End Property
+
+    Public Shared Property U(ByVal ini As IniFile) As Integer
+        Get
+            Return Read(SettingsStore.ChartSetting.BPCurvePlotColor, ini)
+        End Get
+        Set(ByVal value As Integer)
+            Write(SettingsStore.ChartSetting.BPCurvePlotColor, value, ini)
+        End Set
+    End Property
+
+    Public Shared Property C(ByVal ini As IniFile) As Integer
+        Get
+            Return Read(SettingsStore.ChartSetting.PeakTextSize, ini)
+        End Get
+        Set(ByVal value As Integer)
+            Write(SettingsStore.ChartSetting.PeakTextSize, value, ini)
+        End Set
+    End Property
+
+    Public Shared Property VQ(ByVal ini As IniFile) As Integer
+        Get
+            Return Read(SettingsStore.ChartSetting.BPCurveMarkerIncrement, ini)
+        End Get
+        Set(ByVal value As Integer)
+            Write(SettingsStore.ChartSetting.BPCurveMarkerIncrement, value, ini)
+        End Set
+    End Property
+
+    Public Shared Property M(ByVal ini As IniFile) As Integer
+        Get
+            Return Read(SettingsStore.ChartSetting.PeakFillColor, ini)
+        End Get
+        Set(ByVal value As Integer)
+            Write(SettingsStore.ChartSetting.PeakFillColor, value, ini)
+        End Set
+    End Property
+
+    Public Shared Property X(ByVal ini As IniFile) As Integer
+        Get
+            Return Read(SettingsStore.ChartSetting.ExcludeFillColor, ini)
+        End Get
+        Set(ByVal value As Integer)
+            Write(SettingsStore.ChartSetting.ExcludeFillColor, value, ini)
+        End Set
+    End Property
+
+    Public Shared Property P(ByVal ini As IniFile) As Integer
+        Get
+            Return Read(SettingsStore.ChartSetting.CutFillColor, ini)
+        End Get
+        Set(ByVal value As Integer)
+            Write(SettingsStore.ChartSetting.CutFillColor, value, ini)
+        End Set
+    End Property
+
+    Public Shared Property I(ByVal ini As IniFile) As Integer
+        Get
+            Return Read(SettingsStore.ChartSetting.QuenchFillColor, ini)
+        End Get
+        Set(ByVal value As Integer)
+            Write(SettingsStore.ChartSetting.QuenchFillColor, value, ini)
+        End Set
+    End Property
+
+    Public Shared Property Z(ByVal ini As IniFile) As Integer
+        Get
+            Return Read(SettingsStore.ChartSetting.MaterialLinesColor, ini)
+        End Get
+        Set(ByVal value As Integer)
+            Write(SettingsStore.ChartSetting.MaterialLinesColor, value, ini)
+        End Set
+    End Property
+
+    Public Shared Property K(ByVal ini As IniFile) As Integer
+        Get
+            Return Read(SettingsStore.ChartSetting.IBPLineColor, ini)
+        End Get
+        Set(ByVal value As Integer)
+            Write(SettingsStore.ChartSetting.IBPLineColor, value, ini)
+        End Set
+    End Property
+
+    Public Shared Property W(ByVal ini As IniFile) As Integer
+        Get
+            Return Read(SettingsStore.ChartSetting.FBPLineColor, ini)
+        End Get
+        Set(ByVal value As Integer)
+            Write(SettingsStore.ChartSetting.FBPLineColor, value, ini)
+        End Set
+    End Property
+
+    Public Shared Property TQ(ByVal ini As IniFile) As Byte
+        Get
+            Return SettingsStore.GetChartByte(SettingsStore.ChartSetting.BlankVisible, ini)
+        End Get
+        Set(ByVal value As Byte)
+            Write(SettingsStore.ChartSetting.BlankVisible, value, ini)
+        End Set
+    End Property
+
+    Public Shared Property GQ(ByVal ini As IniFile) As Byte
+        Get
+            Return SettingsStore.GetChartByte(SettingsStore.ChartSetting.SampRawVisible, ini)
+        End Get
+        Set(ByVal value As Byte)
+            Write(SettingsStore.ChartSetting.SampRawVisible, value, ini)
+        End Set
+    End Property
+
+    Public Shared Property NQ(ByVal ini As IniFile) As Byte
+        Get
+            Return SettingsStore.GetChartByte(SettingsStore.ChartSetting.SampCorrVisible, ini)
+        End Get
+        Set(ByVal value As Byte)
+            Write(SettingsStore.ChartSetting.SampCorrVisible, value, ini)
+        End Set
+    End Property
+
+    Public Shared Property LQ(ByVal ini As IniFile) As Byte
+        Get
+            Return SettingsStore.GetChartByte(SettingsStore.ChartSetting.ShowBlankCDFPath, ini)
+        End Get
+        Set(ByVal value As Byte)
+            Write(SettingsStore.ChartSetting.ShowBlankCDFPath, value, ini)
+        End Set
+    End Property
+
+    Public Shared Property DQ(ByVal ini As IniFile) As Byte
+        Get
+            Return SettingsStore.GetChartByte(SettingsStore.ChartSetting.ShowSampleCDFPath, ini)
+        End Get
+        Set(ByVal value As Byte)
+            Write(SettingsStore.ChartSetting.ShowSampleCDFPath, value, ini)
+        End Set
+    End Property
+
+    Public Shared Property UQ(ByVal ini As IniFile) As Byte
+        Get
+            Return SettingsStore.GetChartByte(SettingsStore.ChartSetting.ShowRTMixCDFPath, ini)
+        End Get
+        Set(ByVal value As Byte)
+            Write(SettingsStore.ChartSetting.ShowRTMixCDFPath, value, ini)
+        End Set
+    End Property
+
+    Public Shared Property MQ(ByVal ini As IniFile) As Byte
+        Get
+            Return SettingsStore.GetChartByte(SettingsStore.ChartSetting.SetBPDistributionYAxisScaleToSample, ini)
+        End Get
+        Set(ByVal value As Byte)
+            Write(SettingsStore.ChartSetting.SetBPDistributionYAxisScaleToSample, value, ini)
+        End Set
+    End Property
+
+    Public Shared Property HQ(ByVal ini As IniFile) As Byte
+        Get
+            Return SettingsStore.GetChartByte(SettingsStore.ChartSetting.StopPeakRectAtChartTop, ini)
+        End Get
+        Set(ByVal value As Byte)
+            Write(SettingsStore.ChartSetting.StopPeakRectAtChartTop, value, ini)
+        End Set
+    End Property
+
+End Class

@@ -1,0 +1,3 @@
+Public Enum DataMode As Integer
+    [Default] = 0
+End Enum

@@ -1,0 +1,3 @@
+Public Enum ENUM_RESULTSTABLEVISIBLE_T As Integer
+    e_ResultsTable = 1
+End Enum

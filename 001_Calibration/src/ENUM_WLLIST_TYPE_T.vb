@@ -1,0 +1,3 @@
+Public Enum ENUM_WLLIST_TYPE_T As Integer
+    EST_STEP = 1
+End Enum

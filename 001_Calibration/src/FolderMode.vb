@@ -1,0 +1,6 @@
+''' <summary>
+''' Output folder mode (ConfigStore.Q): EventTime adds a subfolder named from the current time.
+''' </summary>
+Public Enum FolderMode As Integer
+    EventTime = 1
+End Enum

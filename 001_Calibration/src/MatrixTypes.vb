@@ -1,0 +1,3 @@
+Public Enum MatrixTypes As Integer
+    NoB = 1
+End Enum

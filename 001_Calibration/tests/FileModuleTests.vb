@@ -1,0 +1,64 @@
+Imports Calibration
+
+' The file modules that the cut-point, ISO 3924 and user-application jobs rest on, called as the forms call them.
+Public Class FileModuleTests
+    Implements IDisposable
+    Private ReadOnly _dir As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N"))).FullName
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Directory.Delete(_dir, True)
+    End Sub
+
+    <Fact>
+    Public Sub CutPointCsv_ExportThenImportGivesTheRowsBack()
+        Dim file As String = Path.Combine(_dir, "cuts.csv")
+        Dim rows(2, 2) As String
+        rows(0, 1) = "Naphtha, light" : rows(1, 1) = "160" : rows(2, 1) = "IBP-160"
+        rows(0, 2) = "Kerosene" : rows(1, 2) = "250" : rows(2, 2) = "160-250"
+        CsvGridIO.SaveRows(file, rows)
+        IO.File.AppendAllText(file, Environment.NewLine & "ignored,1,after the blank line" & Environment.NewLine)
+        Dim exists As Boolean
+        Dim back As String(,) = CsvGridIO.LoadRows(file, exists)
+        Assert.True(exists)
+        Assert.Equal(2, back.GetUpperBound(1))
+        Assert.Equal({"Naphtha; light", "160", "IBP-160"}, {back(0, 1), back(1, 1), back(2, 1)})
+        Assert.Equal("Kerosene", back(0, 2))
+    End Sub
+
+    <Fact>
+    Public Sub CutPointCsv_MissingFileGivesNothing()
+        Dim exists As Boolean = True
+        Assert.Null(CsvGridIO.LoadRows(Path.Combine(_dir, "none.csv"), exists))
+        Assert.False(exists)
+    End Sub
+
+    <Fact>
+    Public Sub BackupPath_KeepsFolderAndNameAndNeedsAnExtension()
+        Dim result As String = PathBuilder.BuildBackupPath(Path.Combine(_dir, "run.csv"), "bat")
+        Assert.StartsWith(_dir & "\run.", result)
+        Assert.EndsWith(".bat", result)
+        Assert.Equal(3, result.Substring(_dir.Length).Split("."c).Length)
+        Assert.Equal(String.Empty, PathBuilder.BuildBackupPath(Path.Combine(_dir, "run.csv"), ""))
+    End Sub
+
+    <Fact>
+    Public Sub RecordFile_EachRecordIsAppendedWithItsHeader()
+        Dim file As String = Path.Combine(_dir, "apps.txt")
+        ReportWriter2.WriteReport(New ReportWriter2.ReportRecord With {.Title = "a.exe", .Location = "2", .Detail = "x"}, file)
+        ReportWriter2.WriteReport(New ReportWriter2.ReportRecord With {.Title = "b.exe", .Location = "1", .Detail = "y"}, file)
+        Dim lines As String() = IO.File.ReadAllLines(file)
+        Assert.Equal(8, lines.Length)
+        Assert.Equal("Listbox Destination File: b.exe", lines(5))
+        Assert.Equal("Count : 1", lines(6))
+    End Sub
+
+    <Fact>
+    Public Sub NormalizePath_ReportsWhetherTheFileIsThere()
+        Dim found As Boolean = True
+        Assert.Null(ReportWriter2.NormalizePath(Nothing, found))
+        Assert.False(found)
+        IO.File.WriteAllText(Path.Combine(_dir, "here.txt"), "")
+        ReportWriter2.NormalizePath(Path.Combine(_dir, "here.txt"), found)
+        Assert.True(found)
+    End Sub
+End Class
