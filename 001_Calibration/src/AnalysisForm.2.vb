@@ -92,8 +92,8 @@ Partial Public NotInheritable Class AnalysisForm
         Dim targetScreen As Screen
         ' Centres on the main form's screen or on this form's own screen, depending on whether
         ' MainForm is Nothing compared to a stored value.
-        If If(IsNothing(My.Forms.AnalysisForm), 1, 0) = ResourceData.ReadInt32(129928) Then
-            targetScreen = Screen.FromControl(My.Forms.AnalysisForm)
+        If If(IsNothing(My.Application.ApplicationContext.MainForm), 1, 0) = ResourceData.ReadInt32(129928) Then
+            targetScreen = Screen.FromControl(My.Application.ApplicationContext.MainForm)
         Else
             targetScreen = Screen.FromControl(Me)
         End If

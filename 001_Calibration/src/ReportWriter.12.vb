@@ -163,14 +163,14 @@ Partial Module ReportWriter
         ' only in the set case. The two Ifs below are complementary, so exactly one of them
         ' adds 212937.
         If AppContext.AppContext.AnalysisForm.BaselineView.Q = False Then
-            If IsNothing(AppContext.AppContext.AnalysisForm.ReferenceFile) = False Then
+            If IsNothing(AppContext.AppContext.AnalysisForm.TargetFile) = False Then
                 parameters.Add(New ReportParameter(ResourceStrings.GetString(212937), ResourceStrings.GetString(61353)))
                 text = ResourceStrings.GetString(213004) & timeStamp
                 parameters.Add(New ReportParameter(ResourceStrings.GetString(213075), text))
                 text = Nothing
             End If
 
-            If IsNothing(AppContext.AppContext.AnalysisForm.ReferenceFile) Then
+            If IsNothing(AppContext.AppContext.AnalysisForm.TargetFile) Then
                 parameters.Add(New ReportParameter(ResourceStrings.GetString(212937), ResourceStrings.GetString(61344)))
             End If
 
@@ -297,13 +297,13 @@ Partial Module ReportWriter
         ' The timestamp text 214979 is only added when BQ.N is set.
         If AppContext.AppContext.AnalysisForm.BaselineView.Q = False Then
             parameters.Add(New ReportParameter(ResourceStrings.GetString(214796), ResourceStrings.GetString(61344)))
-            If IsNothing(AppContext.AppContext.AnalysisForm.TargetFile) = False Then
+            If IsNothing(AppContext.AppContext.AnalysisForm.NewRTMixFile) = False Then
                 parameters.Add(New ReportParameter(ResourceStrings.GetString(214843), ResourceStrings.GetString(61353)))
                 text = ResourceStrings.GetString(214910) & Now.ToLongTimeString.ToUpper & ResourceStrings.GetString(212928) & Now.ToLongDateString.ToUpper
                 parameters.Add(New ReportParameter(ResourceStrings.GetString(214979), text))
                 text = Nothing
             End If
-            If IsNothing(AppContext.AppContext.AnalysisForm.TargetFile) Then
+            If IsNothing(AppContext.AppContext.AnalysisForm.NewRTMixFile) Then
                 parameters.Add(New ReportParameter(ResourceStrings.GetString(214843), ResourceStrings.GetString(61344)))
             End If
         End If

@@ -83,6 +83,22 @@ public class ProcObjTests : IDisposable
     }
 
     [Fact]
+    public void EmptyBlankAndNoRTMixRunsLeaveTheESTDRecordInItsPlace()
+    {
+        var proc = new ProcObj { ESTDObj = Run("estd", 1, 2) };
+        string file = Path.Combine(_dir, "estd.proc");
+        proc.SaveToFile(file);
+
+        var back = new ProcObj();
+        back.LoadFromFile(file);
+
+        Assert.Equal(0, back.RTMixCount);
+        Assert.True(string.IsNullOrEmpty(back.BlankObj.FileName));
+        Assert.Equal(("estd", 2), (back.ESTDObj.SampleName, back.ESTDObj.PointCount));
+        Assert.Equal(Path.Combine(_dir, "estd.cdf"), back.ExtStdFileName);
+    }
+
+    [Fact]
     public void LoadingANameThatNamesNoFileKeepsTheObjectAsItWas()
     {
         var proc = new ProcObj { Name = "Kept" };
