@@ -374,7 +374,7 @@ Partial Public NotInheritable Class AppSettings
     Public Shared Function GetTotalPeakArea(ByVal run As SDFileLib.FileObj) As Double
         If run Is Nothing Then Return 0
         Dim total As Double = 0
-        For i As Integer = 1 To run.PeakCount
+        For i As Integer = 0 To run.PeakCount - 1
             total += CType(run.Peaks.Get_Item(i), SDFileLib.PeakItem).Area
         Next
         Return total

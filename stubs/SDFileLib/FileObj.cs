@@ -32,9 +32,9 @@ namespace SDFileLib
         public double[] RawPoints { get; private set; } = new double[1];
         /// <summary>Seconds from injection of each slot of RawPoints.</summary>
         public double[] RawTimes { get; private set; } = new double[1];
-        /// <summary>PeakItem objects, 1-based.</summary>
-        public Collection Peaks { get; private set; } = new Collection();
-        public int PeakCount => Peaks.Get_Count();
+        /// <summary>Peaks in VB ReDim style, as callers index them from 0 to PeakCount: the last slot repeats the final peak.</summary>
+        public PeakList Peaks { get; private set; } = new PeakList(new PeakItem[0]);
+        public int PeakCount => Math.Max(Peaks.Count - 1, 0);
 
         public void OpenDataFile(string fileName, FileType type) => OpenDataFile(fileName, 1);
 
@@ -70,12 +70,13 @@ namespace SDFileLib
             for (int i = 0; i <= PointCount; i++) RawTimes[i] = _delay + i * _interval;
 
             object[][] cols = PeakVars.Select(name => Vals(cdf, name)).ToArray();
-            Peaks = new Collection();
-            for (int i = 0; i < cols[0].Length; i++)
+            var peaks = new PeakItem[cols[0].Length];
+            for (int i = 0; i < peaks.Length; i++)
             {
                 Func<int, double> v = c => i < cols[c].Length && cols[c][i] != null ? Convert.ToDouble(cols[c][i]) : double.NaN;
-                Peaks.Add(new PeakItem { Time = v(0), Area = v(1), PeakStart = v(2), PeakEnd = v(3), Width = v(4), WeightPercent = v(5), Volume = v(6), Window = v(7) });
+                peaks[i] = new PeakItem { Time = v(0), Area = v(1), PeakStart = v(2), PeakEnd = v(3), Width = v(4), WeightPercent = v(5), Volume = v(6), Window = v(7) };
             }
+            Peaks = new PeakList(peaks);
         }
 
         public void SaveDataFile(string fileName)
@@ -96,7 +97,7 @@ namespace SDFileLib
             if (PeakCount > 0)
             {
                 CDF_DimRec dim = PutDim(cdf, "peak_number", PeakCount);
-                var peaks = Enumerable.Range(1, PeakCount).Select(i => (PeakItem)Peaks.Get_Item(i)).ToList();
+                var peaks = Enumerable.Range(0, PeakCount).Select(i => Peaks.Get_Item(i)).ToList();
                 Func<PeakItem, double>[] get = { p => p.Time, p => p.Area, p => p.PeakStart, p => p.PeakEnd, p => p.Width, p => p.WeightPercent, p => p.Volume, p => p.Window };
                 for (int c = 0; c < PeakVars.Length; c++) PutVar(cdf, PeakVars[c], dim, peaks.Select(p => (object)get[c](p)).ToArray());
             }
@@ -108,7 +109,7 @@ namespace SDFileLib
             PointCount = 0;
             RawPoints = new double[1];
             RawTimes = new double[1];
-            Peaks = new Collection();
+            Peaks = new PeakList(new PeakItem[0]);
         }
 
         private static object Att(netCDF cdf, string name) => (cdf.Get_AttByName(name, Global)?.Value as object[])?.FirstOrDefault();
