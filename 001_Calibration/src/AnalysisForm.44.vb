@@ -203,8 +203,48 @@ Partial Public NotInheritable Class AnalysisForm
     Public Structure AnalysisOptions
         Public Enabled As Boolean
         Public Value As String
-        Public AutoNameFiles, IsActive, IsAutoMode, IsBatchMode, Q As Boolean
-        Public BatchSource As String
+        ''' <summary>
+        ''' The batch run (a run-settings file and a data file on the command line): set by LoadProject.
+        ''' The batch run is also the automatic run, names its files itself, runs with the utility
+        ''' active and asks nothing (IsAutoMode, AutoNameFiles, IsActive, Q).
+        ''' </summary>
+        Public Property IsBatchMode As Boolean
+            Get
+                Return Enabled
+            End Get
+            Set(ByVal batch As Boolean)
+                Enabled = batch
+            End Set
+        End Property
+        Public ReadOnly Property IsAutoMode As Boolean
+            Get
+                Return Enabled
+            End Get
+        End Property
+        Public ReadOnly Property AutoNameFiles As Boolean
+            Get
+                Return Enabled
+            End Get
+        End Property
+        Public ReadOnly Property IsActive As Boolean
+            Get
+                Return Enabled
+            End Get
+        End Property
+        Public ReadOnly Property Q As Boolean
+            Get
+                Return Enabled
+            End Get
+        End Property
+        ''' <summary>The report printer of the run-settings file, kept with the batch switch.</summary>
+        Public Property BatchSource As String
+            Get
+                Return Value
+            End Get
+            Set(ByVal printer As String)
+                Value = printer
+            End Set
+        End Property
     End Structure
 
 

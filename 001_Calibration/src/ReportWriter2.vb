@@ -37,7 +37,7 @@ Public Module ReportWriter2
     Public Function ReadFirstValue(ByVal filename As String) As String
         Dim settingsFile As IniFile = New IniFile(filename)
         ' Both readers use the "RunSettings" section and differ only in the setting requested.
-        Dim value As String = SettingsStore.GetRunValue("RunSettings", SettingsStore.RunSetting.Primary, settingsFile)
+        Dim value As String = SettingsStore.GetRunValue("RunSettings", SettingsStore.RunSetting.DefaultProcedureFile, settingsFile)
         settingsFile = Nothing
         Return value
     End Function
@@ -47,7 +47,7 @@ Public Module ReportWriter2
     ''' </summary>
     Public Function ReadSecondValue(ByVal filename As String) As String
         Dim settingsFile As IniFile = New IniFile(filename)
-        Dim value As String = SettingsStore.GetRunValue("RunSettings", SettingsStore.RunSetting.Secondary, settingsFile)
+        Dim value As String = SettingsStore.GetRunValue("RunSettings", SettingsStore.RunSetting.ReportPrinter, settingsFile)
         settingsFile = Nothing
         Return value
     End Function

@@ -857,7 +857,5 @@ Public Module SettingsStore
         ReportPrinter = 1
         Location = 2
         PostRunAppID = 3
-        Primary = 4
-        Secondary = 5
     End Enum
 End Module
