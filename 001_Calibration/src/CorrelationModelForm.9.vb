@@ -154,7 +154,7 @@ Partial Public NotInheritable Class CorrelationModelForm
         Dim y As Double = 0
         Dim truefalse As Boolean = False
         ' The last grid row is never read by the fit.
-        For r = 0 To gridCustomModel.Rows.Count - 2
+        For r As Integer = 0 To gridCustomModel.Rows.Count - 2
             ' Only rows with an empty GUIDX cell contribute to the sums. If none qualify, count
             ' stays 0 and the intercept divides 0 by 0.
             If IsNothing(gridCustomModel.Rows(r).Cells(GUIDX).Value) = True Then
@@ -202,7 +202,7 @@ Partial Public NotInheritable Class CorrelationModelForm
         If gridCustomModel.Rows.Count = 0 Then Exit Sub
 
         'convert the x and y if required.
-        For r = 0 To gridCustomModel.Rows.Count - 1
+        For r As Integer = 0 To gridCustomModel.Rows.Count - 1
             ' Rows with a GUIDX value are neither filled in here nor used in the fit.
             If IsNothing(gridCustomModel.Rows(r).Cells(GUIDX).Value) = True Then
                 'make sure the Cval is set (since this might have changed).
@@ -244,7 +244,7 @@ Partial Public NotInheritable Class CorrelationModelForm
         lblIntercept.Text = Math.Round(Intercept, _correlationCount).ToString()
         Dim yv As Double = 0
         Dim ix As Integer = 0
-        For r = 0 To gridCustomModel.Rows.Count - 1
+        For r As Integer = 0 To gridCustomModel.Rows.Count - 1
             ' Every row's AVAL is overwritten with the rounded slope, including rows that have a
             ' GUIDX value.
             gridCustomModel.Rows(r).Cells(AVAL).Value = Math.Round(slope, _selectedRowIndex)
@@ -279,7 +279,7 @@ Partial Public NotInheritable Class CorrelationModelForm
 
 
         'convert the x and y if required.
-        For r = 0 To gridCustomModel.Rows.Count - 1
+        For r As Integer = 0 To gridCustomModel.Rows.Count - 1
             If IsNothing(gridCustomModel.Rows(r).Cells(GUIDX).Value) = True Then
                 'make sure the Cval is set (since this might have changed).
                 If IsNothing(gridCustomModel.Rows(r).Cells(CVAL).Value) = True Then
@@ -318,7 +318,7 @@ Partial Public NotInheritable Class CorrelationModelForm
         lblIntercept.Text = Math.Round(Intercept, _correlationCount).ToString()
         Dim yv As Double = 0
         Dim ix As Integer = 0
-        For r = 0 To gridCustomModel.Rows.Count - 1
+        For r As Integer = 0 To gridCustomModel.Rows.Count - 1
             gridCustomModel.Rows(r).Cells(AVAL).Value = Math.Round(slope, _selectedRowIndex)
 
             yv = CDbl(gridCustomModel.Rows(r).Cells(YVAL).Value)
@@ -381,7 +381,7 @@ Partial Public NotInheritable Class CorrelationModelForm
         End If
 
         Dim t As Integer = gridCustomModel.Rows.Count - 1
-        For r = 0 To t
+        For r As Integer = 0 To t
             ' Every row gets the same rounded slope in ZVAL and intercept in RVAL. MVAL is the
             ' fitted value m*x+b to one decimal, and NVAL is the residual y-MVAL. For example m=2,
             ' b=1, x=3 and y=7.4 give MVAL 7 and NVAL 0.4.
@@ -391,7 +391,7 @@ Partial Public NotInheritable Class CorrelationModelForm
             gridCustomModel.Rows(r).Cells(NVAL).Value = Math.Round(gridCustomModel.Rows(r).Cells(YVAL).Value - gridCustomModel.Rows(r).Cells(MVAL).Value, 1)
         Next
 
-        For r = 0 To gridCustomModel.Rows.Count - 1
+        For r As Integer = 0 To gridCustomModel.Rows.Count - 1
             ' IsNoneSelected is asked once per row. When it is true, USE is set on every row.
             If IsNoneSelected() Then
                 gridCustomModel.Rows(r).Cells(USE).Value = True

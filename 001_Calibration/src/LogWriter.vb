@@ -3,12 +3,103 @@ Imports SDFileLib
 Module LogWriter
     Private gDebugLog_Allowed As Byte
     ''' <summary>
-    ''' Levels and switches that callers test before extra log lines; nothing sets them, so they
-    ''' stay 0. The b fields take the Options dialog's logging check states, and the
-    ''' g_Connection fields hold the ones it shows (above 0 is on).
+    ''' The level that callers test before the extra lines they write with WriteDebugLog (and
+    ''' before the ZZZ.txt status dump): the debug-log switch, as DebugLogLevel caches it.
     ''' </summary>
-    Public R, DebugLevel, LogLevel, TraceLevel, DebugMode, DebugWriteSimFlag, gDebug, Mode As Integer
-    Public bMessageLogging, bTraceLogging, bErrorLogging, g_Connection_Message_Logging, g_Connection_Trace_Logging, g_Connection_Error_Logging As Byte
+    Public ReadOnly Property R As Integer
+        Get
+            Return DebugLogLevel
+        End Get
+    End Property
+    Public ReadOnly Property DebugLevel As Integer
+        Get
+            Return DebugLogLevel
+        End Get
+    End Property
+    Public ReadOnly Property LogLevel As Integer
+        Get
+            Return DebugLogLevel
+        End Get
+    End Property
+    Public ReadOnly Property TraceLevel As Integer
+        Get
+            Return DebugLogLevel
+        End Get
+    End Property
+    Public ReadOnly Property DebugMode As Integer
+        Get
+            Return DebugLogLevel
+        End Get
+    End Property
+    Public ReadOnly Property DebugWriteSimFlag As Integer
+        Get
+            Return DebugLogLevel
+        End Get
+    End Property
+    Public ReadOnly Property gDebug As Integer
+        Get
+            Return DebugLogLevel
+        End Get
+    End Property
+    Public ReadOnly Property Mode As Integer
+        Get
+            Return DebugLogLevel
+        End Get
+    End Property
+    ''' <summary>
+    ''' The Options dialog's message, trace and error logging boxes: the b names take the saved
+    ''' check states, the g_Connection names the ones it shows (above 0 is on). Message logging is
+    ''' the debug log, whose cached switch is read again once it is saved.
+    ''' </summary>
+    Public Property bMessageLogging As Byte
+        Get
+            Return DebugLogLevel
+        End Get
+        Set(ByVal value As Byte)
+            DebugLogLevel = value
+            LoadDebugLogEnabled()
+        End Set
+    End Property
+    Public Property bTraceLogging As Byte
+        Get
+            Return TraceLogLevel
+        End Get
+        Set(ByVal value As Byte)
+            TraceLogLevel = value
+        End Set
+    End Property
+    Public Property bErrorLogging As Byte
+        Get
+            Return ErrorLogLevel
+        End Get
+        Set(ByVal value As Byte)
+            ErrorLogLevel = value
+        End Set
+    End Property
+    Public Property g_Connection_Message_Logging As Byte
+        Get
+            Return bMessageLogging
+        End Get
+        Set(ByVal value As Byte)
+            bMessageLogging = value
+        End Set
+    End Property
+    Public Property g_Connection_Trace_Logging As Byte
+        Get
+            Return bTraceLogging
+        End Get
+        Set(ByVal value As Byte)
+            bTraceLogging = value
+        End Set
+    End Property
+    Public Property g_Connection_Error_Logging As Byte
+        Get
+            Return bErrorLogging
+        End Get
+        Set(ByVal value As Byte)
+            bErrorLogging = value
+        End Set
+    End Property
     ''' <summary>
     ''' These paths are built once, when the module is first used. A later change to the
     ''' application directory is not picked up.
