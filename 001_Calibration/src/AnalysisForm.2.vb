@@ -108,6 +108,14 @@ Partial Public NotInheritable Class AnalysisForm
         LoadProject()
     End Sub
 
+    ''' <summary>
+    ''' Exit in the File menu and the Exit button close the main window; OnFormClosing asks about
+    ''' unsaved changes and cleans up.
+    ''' </summary>
+    Private Sub OnExitClick(sender As Object, e As EventArgs) Handles MenuExit.Click, btnExit.Click
+        Me.Close()
+    End Sub
+
     Private Sub OnFormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
         ' When the blank-view flag matches, the close is answered by resetting that flag and
         ' setting e.Cancel rather than by the shutdown path below.

@@ -67,17 +67,20 @@ Partial Public NotInheritable Class AppSettings
         End Get
     End Property
 
-    ''' <summary>File code lists and run flags of the settings file, read on first use.</summary>
+    ''' <summary>
+    ''' File code lists and run flags of the settings file, read anew on each use like the other
+    ''' settings entries, so a save from the Options dialog is seen at once.
+    ''' </summary>
     Public Shared ReadOnly Property Q As FileCodes
         Get
-            If _codes Is Nothing Then LoadRunSettings()
+            LoadRunSettings()
             Return _codes
         End Get
     End Property
 
     Public Shared ReadOnly Property RunLimits As RunSettings
         Get
-            If _runLimits Is Nothing Then LoadRunSettings()
+            LoadRunSettings()
             Return _runLimits
         End Get
     End Property
@@ -300,6 +303,8 @@ Partial Public NotInheritable Class AppSettings
         _codes.U = BlankAndSamplePointCountDifference(ini)
         _runLimits.MinimumRunMinutes = MinimumRunTime(ini)
         _runLimits.CalculationMode = ProcByte(SettingsStore.ProcessingSetting.AutoCalc, ini)
+        ' The results or warnings tab after a load follows the show-warnings switch.
+        _runLimits.ResultsTableMode = CType(_codes.R, ENUM_RESULTSTABLEVISIBLE_T)
     End Sub
 
     ''' <summary>Rereads the start-up settings (file codes and run limits).</summary>

@@ -347,7 +347,7 @@ Module ReportSettingsCache
         Public RevInterval As Double
         Public OutputFilePctOffResolution As Double
         ' Read through ActiveFilter by the reports and the main window.
-        Public AuditEnabled, AutoSave, IsEnabled, UseEdCheckSet, UseIonCheckSet As Boolean
+        Public AuditEnabled As Boolean
         Public IncludeCharts, IncludeCutPointReport, IncludeCutPoints, IncludeImages, IncludeLimitCheck As Boolean
         Public IncludeModelHigh, IncludeModelMax, IncludeModelSlope, IncludeRangeCheck, IncludeResults As Boolean
         Public IncludeSecondaryReport, IncludeShortResults As Boolean
@@ -356,11 +356,38 @@ Module ReportSettingsCache
         Public LimitValue, SQ As Double
         Public BackupDirectory, LQ, ResultsSource, ShortResultsSource, UQ As String
         ' Read through SavedSettings by the reports.
-        Public AQ, AutoCalculateWithDefault, ExportCalibration, ExportDetailed, ExportSummary, HasSavedSettings, IncludeCurve As Boolean
+        Public AQ, ExportCalibration, ExportDetailed, ExportSummary, HasSavedSettings, IncludeCurve As Boolean
         Public NormalizeTime, P, QQ, ReloadCurves, ShowBaseline, ShowOverlay, ShowReference, Y As Boolean
         Public AmountDecimals, DecimalColumn, Decimals, TimeDecimals As Integer
         Public BQ, PQ, StartValue, YQ As Double
         Public ExportPrefix, MQ As String
+        ' The QC print switches under the names that the file loads test: after a blank, an RT
+        ' mix, an ESTD and a reference (ED or ION check set) file.
+        Public ReadOnly Property AutoSave As Boolean
+            Get
+                Return BlankQc
+            End Get
+        End Property
+        Public ReadOnly Property IsEnabled As Boolean
+            Get
+                Return RtQc
+            End Get
+        End Property
+        Public ReadOnly Property AutoCalculateWithDefault As Boolean
+            Get
+                Return EstdQc
+            End Get
+        End Property
+        Public ReadOnly Property UseEdCheckSet As Boolean
+            Get
+                Return ReferenceQc
+            End Get
+        End Property
+        Public ReadOnly Property UseIonCheckSet As Boolean
+            Get
+                Return ReferenceQc
+            End Get
+        End Property
     End Structure
 
     Public Enum SettingSlot
