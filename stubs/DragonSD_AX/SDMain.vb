@@ -4,9 +4,10 @@
 ' (FileObj.SaveDataFile), each after its Int32 length.
 Namespace DragonSD_AX
 
+    ' The weights start at -999999999, the callers' mark for a weight not set.
     Public Class SDReport
-        Public Property SampleWeight As Double
-        Public Property SolventWeight As Double
+        Public Property SampleWeight As Double = -999999999
+        Public Property SolventWeight As Double = -999999999
     End Class
 
     Public Class SDMain

@@ -1,6 +1,6 @@
 ' Stands in for Microsoft.Reporting.WinForms (ReportViewer's local report, parameters and render
 ' callback; the renderer cannot be had): it interprets no report definition and renders the report
-' name and the parameters it was given as plain UTF-8 text.
+' name and the parameters it was given as plain UTF-8 text, and, for printing, one plain metafile page.
 Namespace Microsoft.Reporting.WinForms
 
     Public Delegate Function CreateStreamCallback(name As String, extension As String, encoding As Text.Encoding, mimeType As String, willSeek As Boolean) As Stream
@@ -59,10 +59,25 @@ Namespace Microsoft.Reporting.WinForms
             Return Text.Encoding.UTF8.GetBytes(ToText())
         End Function
 
+        ' The callers print each page stream as a metafile. With no renderer the report is one plain page: an
+        ' Enhanced Metafile (little-endian) of a header record for a Letter-size page and the end record.
         Public Sub Render(format As String, deviceInfo As String, createStream As CreateStreamCallback, ByRef warnings As Warning())
-            Dim bytes As Byte() = Render(format)
-            Dim s As Stream = createStream(Path.GetFileNameWithoutExtension(If(_resource, "")), "txt", Text.Encoding.UTF8, "text/plain", False)
-            s.Write(bytes, 0, bytes.Length)
+            Dim s As Stream = createStream(Path.GetFileNameWithoutExtension(If(_resource, "")), "emf", Nothing, "image/emf", True)
+            Dim w As New BinaryWriter(s)
+            ' EMR_HEADER: type 1, size, bounds in pixels, frame in 0.01 mm, signature " EMF", version, file size,
+            ' record count; handles and a reserved word; no description or palette; the page in pixels and in mm.
+            For Each v As Integer In {1, 88, 0, 0, 849, 1099, 0, 0, 21590, 27940, &H464D4520, &H10000, 108, 2}
+                w.Write(v)
+            Next
+            w.Write(CShort(1)) : w.Write(CShort(0))
+            For Each v As Integer In {0, 0, 0, 850, 1100, 216, 279}
+                w.Write(v)
+            Next
+            ' EMR_EOF: type 14, size, no palette entries, their offset, the size again.
+            For Each v As Integer In {14, 20, 0, 16, 20}
+                w.Write(v)
+            Next
+            w.Flush()
             warnings = New Warning() {}
         End Sub
     End Class

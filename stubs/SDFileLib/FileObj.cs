@@ -10,6 +10,8 @@ namespace SDFileLib
     {
         private const int NC_CHAR = 2, NC_DOUBLE = 6;
         private const string Global = "-1";
+        // The callers' mark for a weight that is not set (a run file without sample_amount or solvent_amount).
+        private const double Unset = -999999999;
         // PeakItem fields in the order Time, Area, PeakStart, PeakEnd, Width, WeightPercent, Volume, Window.
         private static readonly string[] PeakVars = { "peak_retention_time", "peak_area", "peak_start_time", "peak_end_time", "peak_width", "peak_amount", "peak_volume", "peak_window" };
         private double _interval, _delay;
@@ -23,8 +25,8 @@ namespace SDFileLib
         public string Operator { get; private set; }
         public string InstrumentID { get; private set; }
         public string FirmwareRev { get; private set; }
-        public double SampleWeight { get; set; }
-        public double SolventWeight { get; set; }
+        public double SampleWeight { get; set; } = Unset;
+        public double SolventWeight { get; set; } = Unset;
         /// <summary>Points per second.</summary>
         public double SampleRate => _interval > 0 ? 1 / _interval : 0;
         public int PointCount { get; private set; }
@@ -38,34 +40,29 @@ namespace SDFileLib
 
         public void OpenDataFile(string fileName, FileType type) => OpenDataFile(fileName, 1);
 
-        /// <summary>Reads the run, averaging each bunchFactor consecutive points into one.</summary>
+        /// <summary>Reads the run as the file holds it. The second argument is what the callers pass there (a bunch
+        /// factor, a FileType, 0): no caller reads a bunched series, and the program compares a blank's rate with the
+        /// sample's, so the points and interval stay the file's own and a save writes them back unchanged.</summary>
         public void OpenDataFile(string fileName, int bunchFactor)
         {
             var cdf = new netCDF();
             cdf.OpenCDF(fileName);
-            int n = Math.Max(bunchFactor, 1);
             FileName = fileName;
             SampleName = Att(cdf, "sample_name")?.ToString();
             Acquisition_Time = Att(cdf, "injection_date_time_stamp")?.ToString();
             Operator = Att(cdf, "operator_name")?.ToString();
             InstrumentID = Att(cdf, "instrument_id")?.ToString();
             FirmwareRev = Att(cdf, "instrument_fw_version")?.ToString();
-            SampleWeight = Convert.ToDouble(Att(cdf, "sample_amount") ?? 0.0);
-            SolventWeight = Convert.ToDouble(Att(cdf, "solvent_amount") ?? 0.0);
-            _interval = Convert.ToDouble(Vals(cdf, "actual_sampling_interval").FirstOrDefault() ?? 0.0) * n;
+            SampleWeight = Convert.ToDouble(Att(cdf, "sample_amount") ?? Unset);
+            SolventWeight = Convert.ToDouble(Att(cdf, "solvent_amount") ?? Unset);
+            _interval = Convert.ToDouble(Vals(cdf, "actual_sampling_interval").FirstOrDefault() ?? 0.0);
             _delay = Convert.ToDouble(Vals(cdf, "actual_delay_time").FirstOrDefault() ?? 0.0);
 
             object[] raw = Vals(cdf, "ordinary_number_values");
-            PointCount = (raw.Length + n - 1) / n;
+            PointCount = raw.Length;
             RawPoints = new double[PointCount + 1];
             RawTimes = new double[PointCount + 1];
-            for (int i = 0; i < PointCount; i++)
-            {
-                int start = i * n, end = Math.Min(raw.Length, start + n);
-                double sum = 0;
-                for (int j = start; j < end; j++) sum += Convert.ToDouble(raw[j]);
-                RawPoints[i] = sum / (end - start);
-            }
+            for (int i = 0; i < PointCount; i++) RawPoints[i] = Convert.ToDouble(raw[i]);
             if (PointCount > 0) RawPoints[PointCount] = RawPoints[PointCount - 1];
             for (int i = 0; i <= PointCount; i++) RawTimes[i] = _delay + i * _interval;
 

@@ -7,8 +7,10 @@ namespace netCDF_AX
     {
         public string Name { get; set; }
         public int ID { get; set; }
-        /// <summary>0 is the unlimited (record) dimension.</summary>
+        /// <summary>0 is the unlimited (record) dimension; read from a file, that dimension holds its number of records.</summary>
         public int Len { get; set; }
+        /// <summary>The record dimension of a file read, kept unlimited when the file is written again.</summary>
+        internal bool Unlimited { get; set; }
     }
 
     public class CDF_VarRec

@@ -68,6 +68,7 @@ namespace netCDF_AX
             int numrecs = Int();
             int nDims = List(NC_DIMENSION);
             for (int i = 0; i < nDims; i++) _dims.Add(new CDF_DimRec { Name = Name(), Len = Int(), ID = i });
+            foreach (var d in _dims.Where(d => d.Len == 0)) { d.Unlimited = true; d.Len = numrecs; }
             ReadAtts(_atts);
             int nVars = List(NC_VARIABLE);
             var begins = new int[nVars];
@@ -103,7 +104,7 @@ namespace netCDF_AX
 
         public int Output2CDF(string path, string ext)
         {
-            if (_dims.Count(d => d.Len == 0) > 1) throw new InvalidOperationException("A netCDF classic file has at most one unlimited dimension");
+            if (_dims.Count(IsUnlimited) > 1) throw new InvalidOperationException("A netCDF classic file has at most one unlimited dimension");
             var data = _vars.Select(Encode).ToList();
             int numrecs = 0;
             for (int i = 0; i < _vars.Count; i++)
@@ -132,7 +133,7 @@ namespace netCDF_AX
             h.Write(new byte[] { (byte)'C', (byte)'D', (byte)'F', 1 }, 0, 4);
             Int(numrecs);
             Int(_dims.Count == 0 ? 0 : NC_DIMENSION); Int(_dims.Count);
-            foreach (var d in _dims) { Name(d.Name); Int(d.Len); }
+            foreach (var d in _dims) { Name(d.Name); Int(IsUnlimited(d) ? 0 : d.Len); }
             WriteAtts(_atts);
             Int(_vars.Count == 0 ? 0 : NC_VARIABLE); Int(_vars.Count);
             var beginAt = new long[_vars.Count];
@@ -258,11 +259,13 @@ namespace netCDF_AX
             string name = ((CDF_DimRec)v.Dimensions.Get_Item(i)).Name;
             int id = _dims.FindIndex(d => d.Name == name);
             if (id < 0) throw new InvalidOperationException("Variable " + v.Name + " uses unknown dimension " + name);
-            if (i > 1 && _dims[id].Len == 0) throw new InvalidOperationException("Only the first dimension of " + v.Name + " may be unlimited");
+            if (i > 1 && IsUnlimited(_dims[id])) throw new InvalidOperationException("Only the first dimension of " + v.Name + " may be unlimited");
             return id;
         }).ToArray();
 
-        private bool IsRecord(CDF_VarRec v) => v.Dimensions.Get_Count() > 0 && _dims[DimIds(v)[0]].Len == 0;
+        private static bool IsUnlimited(CDF_DimRec d) => d.Len == 0 || d.Unlimited;
+
+        private bool IsRecord(CDF_VarRec v) => v.Dimensions.Get_Count() > 0 && IsUnlimited(_dims[DimIds(v)[0]]);
 
         // Items in one slab: the whole fixed variable, or one record of a record variable.
         private int SlabItems(CDF_VarRec v) => DimIds(v).Skip(IsRecord(v) ? 1 : 0).Aggregate(1, (n, id) => n * _dims[id].Len);
