@@ -717,24 +717,25 @@ namespace SDProcLib
             // RTMix File
             for (int cnt = 0; cnt < _rtmixCount; cnt++)
             {
-            FileObj rtmObj = cnt == 0 ? _rtmixObj : new FileObj();
-            ReadBinaryHeader(ref fs, ref br, ref bh);
-            if (bh.RecSize > 0)
-            {
-                buffer = GetFileStreamBuffer(ref fs, bh.RecSize);
-                tempFile = string.Empty;
-                tempFile = GetTemporaryFileName(fileName, "RTMix_Temp", ".cdf");
-                CreateTemporaryFile(tempFile, buffer);
-                // A single record is read into _rtmixObj and appended to RTMixFiles. That same
-                // object also stays in RTMixObj.
-                rtmObj.OpenDataFile(tempFile, 1);
-                rtmObj.FileName = bh.OrgFileName;
-                // Add appends, so loading into an object whose RTMixFiles already holds entries
-                // keeps those entries.
-                _rtmixFiles.Add(rtmObj);
-                _calFileName = bh.OrgFileName;
-                File.Delete(tempFile);
-            }
+                FileObj rtmObj = cnt == 0 ? _rtmixObj : new FileObj();
+                ReadBinaryHeader(ref fs, ref br, ref bh);
+                if (bh.RecSize > 0)
+                {
+                    buffer = GetFileStreamBuffer(ref fs, bh.RecSize);
+                    tempFile = string.Empty;
+                    tempFile = GetTemporaryFileName(fileName, "RTMix_Temp", ".cdf");
+                    CreateTemporaryFile(tempFile, buffer);
+                    // One record per RT-mix run, RTMixCount of them: the first is read into _rtmixObj,
+                    // which also stays in RTMixObj, each later one into a new FileObj, and each is
+                    // appended to RTMixFiles.
+                    rtmObj.OpenDataFile(tempFile, 1);
+                    rtmObj.FileName = bh.OrgFileName;
+                    // Add appends, so loading into an object whose RTMixFiles already holds entries
+                    // keeps those entries.
+                    _rtmixFiles.Add(rtmObj);
+                    _calFileName = bh.OrgFileName;
+                    File.Delete(tempFile);
+                }
             }
             // /RTMIX File
             // ESTD FILE

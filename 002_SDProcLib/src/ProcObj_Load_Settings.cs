@@ -120,7 +120,7 @@ namespace SDProcLib
         /// </summary>
         private void LoadReportSettings()
         {
-            if (_reportSettings == null) _reportSettings = new ReportSettings();
+            if( _reportSettings == null ) _reportSettings = new ReportSettings();
             _reportSettings.CarbonNumberDistributionWeight = AttFlag("carbonnumberdistributionweight", _reportSettings.CarbonNumberDistributionWeight);
             _reportSettings.StripCommaFromDateTimeFields = AttFlag("stripcommafromdatetimefields", _reportSettings.StripCommaFromDateTimeFields);
             _reportSettings.ReportTempFandC = AttFlag("reporttempfandc", _reportSettings.ReportTempFandC);
@@ -183,27 +183,41 @@ namespace SDProcLib
             LoadCustomBPList();
         }
 
+        /// <summary>
+        /// Element 0 of the global attribute's value, or null when the file has no such attribute.
+        /// </summary>
         private object AttValue(string attributeName)
         {
             CDF_AttribRec att = _rawData.Get_AttByName(attributeName, Constants.nc_global.ToString());
             return att == null ? null : ((object[])att.Value)[0];
         }
 
+        /// <summary>
+        /// The global attribute as a number, or current when the attribute is absent.
+        /// </summary>
         private double AttNumber(string attributeName, double current)
         {
             object value = AttValue(attributeName);
             return value == null ? current : Convert.ToDouble(value);
         }
 
+        /// <summary>
+        /// A true/false setting, stored as 1 or 0: only 1 reads as true. An absent attribute gives
+        /// current.
+        /// </summary>
         private bool AttFlag(string attributeName, bool current)
         {
             return AttNumber(attributeName, current ? 1 : 0) == 1;
         }
 
+        /// <summary>
+        /// A text setting with its terminating nulls removed; its spaces are part of the text and
+        /// stay. An absent attribute gives current.
+        /// </summary>
         private string AttText(string attributeName, string current)
         {
             object value = AttValue(attributeName);
-            return value == null ? current : GetTrimmedString(value.ToString(), "\0");
+            return value == null ? current : value.ToString().TrimEnd('\0');
         }
     }
 }

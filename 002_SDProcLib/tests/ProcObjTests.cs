@@ -1,5 +1,6 @@
 using System;
 using System.IO;
+using System.Linq;
 using netCDF_AX;
 using SDFileLib;
 using SDProcLib;
@@ -31,12 +32,28 @@ public class ProcObjTests : IDisposable
         return run;
     }
 
+    // Rewrites a saved procedure's settings record (the first: a 260-byte header, its size at byte 256, then the
+    // netCDF bytes) as another writer would have stored it.
+    private void EditSettings(string procFile, Action<netCDF> edit)
+    {
+        byte[] proc = File.ReadAllBytes(procFile);
+        int size = BitConverter.ToInt32(proc, 256);
+        string path = Path.Combine(_dir, "settings.cdf");
+        File.WriteAllBytes(path, proc.Skip(260).Take(size).ToArray());
+        var cdf = new netCDF();
+        cdf.OpenCDF(path);
+        edit(cdf);
+        cdf.Output2CDF(path, "cdf");
+        byte[] settings = File.ReadAllBytes(path);
+        File.WriteAllBytes(procFile, proc.Take(256).Concat(BitConverter.GetBytes(settings.Length)).Concat(settings).Concat(proc.Skip(260 + size)).ToArray());
+    }
+
     [Fact]
     public void SavedProcedureLoadsBackIntoNewObject()
     {
         var proc = new ProcObj
         {
-            Name = "Gas oil", Description = "Daily", OperatorID = "JD", IsCelsius = true, SubtractBlank = false,
+            Name = "  Gas oil  ", Description = "Daily", OperatorID = "JD", IsCelsius = true, SubtractBlank = false,
             AutoQuenchThreshhold = 2.5, LastSlices = 7, BlankMaxPeakCount = 3, ExpectedFBP = 538.5,
             DateCreated = new DateTime(2024, 5, 6), AnalysisType = AnalysisTypes.atD7213,
         };
@@ -58,7 +75,7 @@ public class ProcObjTests : IDisposable
         var back = new ProcObj();
         back.LoadFromFile(file);
 
-        Assert.Equal(("Gas oil", "Daily", "JD", true, false), (back.Name, back.Description, back.OperatorID, back.IsCelsius, back.SubtractBlank));
+        Assert.Equal(("  Gas oil  ", "Daily", "JD", true, false), (back.Name, back.Description, back.OperatorID, back.IsCelsius, back.SubtractBlank));
         Assert.Equal((2.5, 7, 3, 538.5), (back.AutoQuenchThreshhold, back.LastSlices, back.BlankMaxPeakCount, back.ExpectedFBP));
         Assert.Equal(new DateTime(2024, 5, 6), back.DateCreated);
         Assert.Equal(AnalysisTypes.atD7213, back.AnalysisType);
@@ -80,6 +97,43 @@ public class ProcObjTests : IDisposable
         Assert.Equal(4, back.RTMixFiles.Get_Item(2).PointCount);
         Assert.Equal(Path.Combine(_dir, "mix2.cdf"), back.CalFileName);
         Assert.True(string.IsNullOrEmpty(back.ESTDObj.FileName));
+    }
+
+    [Fact]
+    public void BunchedBlankSavedAndLoadedTwiceKeepsItsPointsAndRate()
+    {
+        var proc = new ProcObj { BlankObj = Run("blank", 1, 2, 3, 4, 5, 6) };
+        string file = Path.Combine(_dir, "bunched.proc");
+        proc.SaveToFile(file);
+        EditSettings(file, cdf => cdf.Put_AttByName("SDSet_BunchFactor", "-1", new CDF_AttribRec { AttType = 4, Len = 1, Value = new object[] { 2 } }));
+
+        var back = new ProcObj();
+        back.LoadFromFile(file);
+        back.SaveToFile(file);
+        back = new ProcObj();
+        back.LoadFromFile(file);
+
+        Assert.Equal((6, 2.0), (back.BlankObj.PointCount, back.BlankObj.SampleRate));
+        Assert.Equal(new double[] { 1, 2, 3, 4, 5, 6 }, back.BlankObj.RawPoints.Take(6));
+    }
+
+    [Fact]
+    public void RTMixListAlongTheRecordDimensionLoads()
+    {
+        var proc = new ProcObj();
+        // A custom BP gives CustomBP_number a length, so rtmix_number can be the file's one record dimension.
+        proc.ReportSettings.CustomBPList.Add(new CustomBPItem { Percent = 42.5 });
+        proc.RTMixList.Add(new RTMixItem { Name = "nC5", Time = 1.5 });
+        proc.RTMixList.Add(new RTMixItem { Name = "nC6", Time = 2.5 });
+        string file = Path.Combine(_dir, "records.proc");
+        proc.SaveToFile(file);
+        EditSettings(file, cdf => cdf.Get_DimByName("rtmix_number", -1).Len = 0);
+
+        var back = new ProcObj();
+        back.LoadFromFile(file);
+
+        Assert.Equal(2, back.RTMixList.Get_Count());
+        Assert.Equal(("nC6", 2.5), ((string)back.RTMixList.Get_Item(2).Name, (double)back.RTMixList.Get_Item(2).Time));
     }
 
     [Fact]
