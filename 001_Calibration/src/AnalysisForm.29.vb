@@ -797,6 +797,7 @@ Partial Public NotInheritable Class AnalysisForm
             AppContext.AppContext.PressureCurveForm.chartBPCurve.ChartAreas(ResourceData.ReadInt32(99152)).BackColor = Color.White
             AppContext.AppContext.PressureCurveForm.chartBPCurve.Titles.Clear()
             Dim imagePath As String = BuildOutputFilePath()
+            CalibrationName = imagePath
             ' The image is saved while the form is shown, and Close follows the save.
             GeneralHelpers.SaveChartImage(AppContext.AppContext.PressureCurveForm.chartBPCurve, imagePath)
 

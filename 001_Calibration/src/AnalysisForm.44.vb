@@ -125,8 +125,8 @@ Partial Public NotInheritable Class AnalysisForm
         e_IONSAMPLEFILE
         e_LoadBlank
         e_Saved
-        Print
-        SaveToFile
+        Print = PrintBPReportForUserApp
+        SaveToFile = PrintBPReportPDF
     End Enum
     ''' <summary>
     ''' Values count up from 0 in the order listed, so New_Blank is 0 and Active_ESTD is 8. Any

@@ -694,7 +694,7 @@ Partial Public NotInheritable Class AnalysisForm
 
                 ReportWriter.ShowReport(Nothing)
                 EnableAnalysisControls(False)
-                OpenAllCutFiles(False)
+                OpenAllCutFiles(True)
                 OpenAllCutFiles(False)
 
             Case CalibrationAction.PrintBPReportPDF

@@ -227,14 +227,14 @@ Module ReportSettingsCache
     End Property
 
     ''' <summary>
-    ''' The model name of the exports, read as OwnerLabel.
+    ''' The model name of the exports: the legacy output format that the options page writes.
     ''' </summary>
     Public Function ModelName(ByVal settingsFile As IniFile) As String
-        Return OwnerLabel(settingsFile)
+        Return LegacyOutputFormat(settingsFile)
     End Function
 
     Public Function NumberLength(ByVal settingsFile As IniFile) As Byte
-        Return OwnerIndex(settingsFile)
+        Return LegacyDownloadType(settingsFile)
     End Function
 
     ''' <summary>

@@ -611,7 +611,7 @@ Partial Friend Module ReportWriter
         saveFileOpen.Close()
 
         ' The exported file is opened only when it exists after writing.
-        If File.Exists(reportPath) Then AppContext.AppContext.AnalysisForm.SaveResultsEntries(reportPath)
+        If File.Exists(reportPath) Then GeneralHelpers.OpenFile(reportPath)
 
         sourceRep = Nothing
     End Sub
@@ -652,7 +652,7 @@ Partial Friend Module ReportWriter
         saveFileOpen.Write(reportBytes, 0, reportBytes.Length)
         saveFileOpen.Close()
 
-        If File.Exists(reportPath) Then AppContext.AppContext.AnalysisForm.SaveResultsEntries(reportPath)
+        If File.Exists(reportPath) Then GeneralHelpers.OpenFile(reportPath)
 
         sourceRep = Nothing
     End Sub
@@ -691,7 +691,7 @@ Partial Friend Module ReportWriter
         saveFileOpen.Write(reportBytes, 0, reportBytes.Length)
         saveFileOpen.Close()
 
-        If File.Exists(reportPath) Then AppContext.AppContext.AnalysisForm.SaveResultsEntries(reportPath)
+        If File.Exists(reportPath) Then GeneralHelpers.OpenFile(reportPath)
 
         sourceRep = Nothing
     End Sub
