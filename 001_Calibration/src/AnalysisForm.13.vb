@@ -195,8 +195,8 @@ Partial Public NotInheritable Class AnalysisForm
         ' If ResolveResults returns Nothing, the list stays empty and SQ is still shown with it.
         If If(IsNothing(adjustedRows), 1, 0) = ResourceData.ReadInt32(86008) Then
             For ctr As Integer = ResourceData.ReadInt32(86016) To adjustedRows.Count - ResourceData.ReadInt32(86012) Step ResourceData.ReadInt32(86020)
-                adjustedTimes.Add(adjustedRows(ctr).Q)
-                adjustedPositions.Add(adjustedRows(ctr).V)
+                adjustedTimes.Add(adjustedRows(ctr).Level)
+                adjustedPositions.Add(adjustedRows(ctr).Position)
             Next
         End If
 
@@ -205,8 +205,8 @@ Partial Public NotInheritable Class AnalysisForm
         relativePositions = New List(Of Double)
         If If(IsNothing(relativeRows), 1, 0) = ResourceData.ReadInt32(86028) Then
             For ctr As Integer = ResourceData.ReadInt32(86036) To relativeRows.Count - ResourceData.ReadInt32(86032) Step ResourceData.ReadInt32(86040)
-                relativeTimes.Add(relativeRows(ctr).Q)
-                relativePositions.Add(relativeRows(ctr).V)
+                relativeTimes.Add(relativeRows(ctr).Level)
+                relativePositions.Add(relativeRows(ctr).Position)
             Next
         End If
 

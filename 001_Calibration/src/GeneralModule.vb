@@ -249,8 +249,6 @@ Partial Friend Module ReportWriter
         Public Level As Double
         Public Value As Double
         Public Position As Double
-        Public Q As Double
-        Public V As Double
     End Structure
 
     Private Structure Sample2
@@ -265,55 +263,44 @@ Partial Friend Module ReportWriter
     End Enum
 
     Public Structure DetailedReportData
-        Public Column1 As String
-        Public Column2 As String
-        Public Column3 As String
-        Public Column4 As String
-        Public Column5 As String
-        Public Column6 As String
-        Public Column7 As String
-        Public Column8 As String
-        Public Column9 As String
-        Public Column10 As String
-        Public Column11 As String
-        Public Column12 As String
-        Public Column13 As String
-        Public Column14 As String
-        Public Column15 As String
-        Public Column16 As String
-        Public Column17 As String
-        Public Column18 As String
-        Public Column19 As String
-        Public Column20 As String
-        Public Column21 As String
-        Public Column22 As String
-        Public Column23 As String
-        Public Column24 As String
-        Public Column25 As String
-        Public Column26 As String
-        Public Column27 As String
-        Public Column28 As String
-        Public Column29 As String
-        Public Column30 As String
-        Public Column31 As String
-        Public Column32 As String
-        Public Column33 As String
-        Public Column34 As String
-        Public Column35 As String
-        Public Column36 As String
-        Public Column37 As String
-        Public Column38 As String
-        Public AcquisitionLine, BaselineNote, CalibrationCountLine, CalibrationHeader, CalibrationLine As String
-        Public CalibrationTable, CutPointLine, DataFileLine, EndTimeLine, EndTimeNote As String
-        Public ExternalStandardLine, FactorLine, FinalPointLine, FirmwareLine, InitialPointLine As String
-        Public InstrumentLine, IntegrationNote, Line01, Line02, Line03, Line04, Line05, Line06, Line07 As String
-        Public Line08, Line09, Line10, Line11, Line12, Line13, Line14, Line15, Line16, Line17, Line18 As String
-        Public Line19, Line20, Line21, Line22, Line23, Line24, Line25, Line26, Line27, Line28, Line29 As String
-        Public Line30, Line31, Line32, Line33, Line34, Line35, Line36, Line37, Line38, LowerLimitLine As String
-        Public MethodLine, MethodNote, OperatorLine, OptionalValueLine, PointCountLine, PrimaryValueLine As String
-        Public ProcessingNote, ReferenceFileLine, RunTimeLine, SampleIntervalLine, SampleLine As String
-        Public SampleRateLine, SecondaryValueLine, SeriesEndLine, SeriesStartLine, SourceLine As String
-        Public StartTimeLine, StartTimeNote, Title, UpperLimitLine As String
+        Public Title As String
+        Public SourceLine As String
+        Public SampleLine As String
+        Public AcquisitionLine As String
+        Public OperatorLine As String
+        Public InstrumentLine As String
+        Public FirmwareLine As String
+        Public MethodLine As String
+        Public DataFileLine As String
+        Public ReferenceFileLine As String
+        Public CalibrationLine As String
+        Public CalibrationCountLine As String
+        Public CalibrationHeader As String
+        Public CalibrationTable As String
+        Public StartTimeLine As String
+        Public StartTimeNote As String
+        Public EndTimeLine As String
+        Public EndTimeNote As String
+        Public ExternalStandardLine As String
+        Public FactorLine As String
+        Public SampleRateLine As String
+        Public RunTimeLine As String
+        Public PointCountLine As String
+        Public MethodNote As String
+        Public BaselineNote As String
+        Public ProcessingNote As String
+        Public IntegrationNote As String
+        Public SampleIntervalLine As String
+        Public PrimaryValueLine As String
+        Public SecondaryValueLine As String
+        Public OptionalValueLine As String
+        Public LowerLimitLine As String
+        Public UpperLimitLine As String
+        Public SeriesStartLine As String
+        Public SeriesEndLine As String
+        Public InitialPointLine As String
+        Public FinalPointLine As String
+        Public CutPointLine As String
     End Structure
 
     Public Structure Candidate
@@ -331,43 +318,35 @@ Partial Friend Module ReportWriter
     End Structure
 
     Public Structure ReportData
-        Public Column1 As String
-        Public Column2 As String
-        Public Column3 As String
-        Public Column4 As String
-        Public Column5 As String
-        Public Column6 As String
-        Public Column7 As String
-        Public Column8 As String
-        Public Column9 As String
-        Public Column10 As String
-        Public Column11 As String
-        Public Column12 As String
-        Public Column13 As String
-        Public Column14 As String
-        Public Column15 As String
-        Public Column16 As String
-        Public Column17 As String
-        Public Column18 As String
-        Public Column19 As String
-        Public Column20 As String
-        Public Column21 As String
-        Public Column22 As String
-        Public Column23 As String
-        Public Column24 As String
-        Public Column25 As String
-        Public Column26 As String
-        Public Column27 As String
-        Public Column28 As String
-        Public Column29 As String
-        Public AcquiredLine, AcquisitionLine, AQ, C, CalibrationLine, Caption, CutPointLine, D As String
-        Public DataFileLine, E, EndTimeLine, F, FactorLine, FbpLine, FirmwareLine, FQ, FqLine, G, H, I As String
-        Public IbpLine, InitialPointLine, InstrumentLine, J, K, L, Line01, Line02, Line03, Line04, Line05 As String
-        Public Line06, Line07, Line08, Line09, Line10, Line11, Line12, Line13, Line14, Line15, Line16 As String
-        Public Line17, Line18, Line19, Line20, Line21, LowerLimitLine, M, MethodLine, ModeLine, N, O As String
-        Public OperatorLine, P, PrimaryValueLine, Q, QQ, R, RangeLine, ReferenceFileLine, S, SampleLine As String
-        Public SeriesEndLine, SeriesStartLine, SourceLine, StartTimeLine, T, ThresholdLine, U, UnitsLine As String
-        Public UpperLimitLine, V, VQ, W, X, Y, Z As String
+        Public SourceLine As String
+        Public SampleLine As String
+        Public AcquisitionLine As String
+        Public AcquiredLine As String
+        Public OperatorLine As String
+        Public InstrumentLine As String
+        Public FirmwareLine As String
+        Public Caption As String
+        Public MethodLine As String
+        Public DataFileLine As String
+        Public ReferenceFileLine As String
+        Public CalibrationLine As String
+        Public PrimaryValueLine As String
+        Public LowerLimitLine As String
+        Public UpperLimitLine As String
+        Public IbpLine As String
+        Public FqLine As String
+        Public FbpLine As String
+        Public RangeLine As String
+        Public SeriesStartLine As String
+        Public SeriesEndLine As String
+        Public StartTimeLine As String
+        Public EndTimeLine As String
+        Public UnitsLine As String
+        Public ModeLine As String
+        Public FactorLine As String
+        Public ThresholdLine As String
+        Public InitialPointLine As String
+        Public CutPointLine As String
     End Structure
 End Module
 

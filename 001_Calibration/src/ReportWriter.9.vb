@@ -26,54 +26,54 @@ Partial Module ReportWriter
 
             ' Header lines use Append, not AppendLine, so any line breaks must already be inside
             ' the header line values.
-            sb.Append(headerObj.Line01)
-            sb.Append(headerObj.Line02)
-            sb.Append(headerObj.Line03)
-            sb.Append(headerObj.Line04)
-            sb.Append(headerObj.Line05)
-            sb.Append(headerObj.Line06)
-            sb.Append(headerObj.Line07)
-            sb.Append(headerObj.Line08)
-            sb.Append(headerObj.Line09)
-            sb.Append(headerObj.Line10)
-            sb.Append(headerObj.Line11)
-            sb.Append(headerObj.Line12)
-            sb.Append(headerObj.Line13)
-            sb.Append(headerObj.Line14)
-            sb.Append(headerObj.Line15)
-            sb.Append(headerObj.Line16)
-            sb.Append(headerObj.Line17)
-            sb.Append(headerObj.Line18)
-            If IsNothing(headerObj.Line19) = False Then
-                sb.Append(headerObj.Line19)
+            sb.Append(headerObj.Title)
+            sb.Append(headerObj.SourceLine)
+            sb.Append(headerObj.SampleLine)
+            sb.Append(headerObj.AcquisitionLine)
+            sb.Append(headerObj.OperatorLine)
+            sb.Append(headerObj.InstrumentLine)
+            sb.Append(headerObj.FirmwareLine)
+            sb.Append(headerObj.MethodLine)
+            sb.Append(headerObj.DataFileLine)
+            sb.Append(headerObj.ReferenceFileLine)
+            sb.Append(headerObj.CalibrationLine)
+            sb.Append(headerObj.CalibrationCountLine)
+            sb.Append(headerObj.CalibrationHeader)
+            sb.Append(headerObj.CalibrationTable)
+            sb.Append(headerObj.StartTimeLine)
+            sb.Append(headerObj.StartTimeNote)
+            sb.Append(headerObj.EndTimeLine)
+            sb.Append(headerObj.EndTimeNote)
+            If IsNothing(headerObj.ExternalStandardLine) = False Then
+                sb.Append(headerObj.ExternalStandardLine)
             End If
-            If IsNothing(headerObj.Line20) = False Then
-                sb.Append(headerObj.Line20)
+            If IsNothing(headerObj.FactorLine) = False Then
+                sb.Append(headerObj.FactorLine)
             End If
-            sb.Append(headerObj.Line21)
-            sb.Append(headerObj.Line22)
-            sb.Append(headerObj.Line23)
-            sb.Append(headerObj.Line24)
-            sb.Append(headerObj.Line25)
-            sb.Append(headerObj.Line26)
-            sb.Append(headerObj.Line27)
-            sb.Append(headerObj.Line28)
-            sb.Append(headerObj.Line29)
-            sb.Append(headerObj.Line30)
-            If IsNothing(headerObj.Line31) = False Then
-                sb.Append(headerObj.Line31)
+            sb.Append(headerObj.SampleRateLine)
+            sb.Append(headerObj.RunTimeLine)
+            sb.Append(headerObj.PointCountLine)
+            sb.Append(headerObj.MethodNote)
+            sb.Append(headerObj.BaselineNote)
+            sb.Append(headerObj.ProcessingNote)
+            sb.Append(headerObj.IntegrationNote)
+            sb.Append(headerObj.SampleIntervalLine)
+            sb.Append(headerObj.PrimaryValueLine)
+            sb.Append(headerObj.SecondaryValueLine)
+            If IsNothing(headerObj.OptionalValueLine) = False Then
+                sb.Append(headerObj.OptionalValueLine)
             End If
-            sb.Append(headerObj.Line32)
-            sb.Append(headerObj.Line33)
-            sb.Append(headerObj.Line34)
-            sb.Append(headerObj.Line35)
-            If IsNothing(headerObj.Line36) = False Then
-                sb.Append(headerObj.Line36)
+            sb.Append(headerObj.LowerLimitLine)
+            sb.Append(headerObj.UpperLimitLine)
+            sb.Append(headerObj.SeriesStartLine)
+            sb.Append(headerObj.SeriesEndLine)
+            If IsNothing(headerObj.InitialPointLine) = False Then
+                sb.Append(headerObj.InitialPointLine)
             End If
-            If IsNothing(headerObj.Line37) = False Then
-                sb.Append(headerObj.Line37)
+            If IsNothing(headerObj.FinalPointLine) = False Then
+                sb.Append(headerObj.FinalPointLine)
             End If
-            sb.Append(headerObj.Line38)
+            sb.Append(headerObj.CutPointLine)
 
         End If
 
@@ -223,27 +223,27 @@ Partial Module ReportWriter
         If IsNothing(headerObj) = False Then
 
             ' These lines have no Nothing checks, unlike the detailed header.
-            sb.Append(headerObj.Line01)
-            sb.Append(headerObj.Line02)
-            sb.Append(headerObj.Line03)
-            sb.Append(headerObj.Line04)
-            sb.Append(headerObj.Line05)
-            sb.Append(headerObj.Line06)
-            sb.Append(headerObj.Line07)
-            sb.Append(headerObj.Line08)
-            sb.Append(headerObj.Line09)
-            sb.Append(headerObj.Line10)
-            sb.Append(headerObj.Line11)
-            sb.Append(headerObj.Line12)
-            sb.Append(headerObj.Line13)
-            sb.Append(headerObj.Line14)
-            sb.Append(headerObj.Line15)
-            sb.Append(headerObj.Line16)
-            sb.Append(headerObj.Line17)
-            sb.Append(headerObj.Line18)
-            sb.Append(headerObj.Line19)
-            sb.Append(headerObj.Line20)
-            sb.Append(headerObj.Line21)
+            sb.Append(headerObj.SourceLine)
+            sb.Append(headerObj.SampleLine)
+            sb.Append(headerObj.AcquiredLine)
+            sb.Append(headerObj.OperatorLine)
+            sb.Append(headerObj.MethodLine)
+            sb.Append(headerObj.DataFileLine)
+            sb.Append(headerObj.ReferenceFileLine)
+            sb.Append(headerObj.CalibrationLine)
+            sb.Append(headerObj.PrimaryValueLine)
+            sb.Append(headerObj.LowerLimitLine)
+            sb.Append(headerObj.UpperLimitLine)
+            sb.Append(headerObj.IbpLine)
+            sb.Append(headerObj.RangeLine)
+            sb.Append(headerObj.StartTimeLine)
+            sb.Append(headerObj.EndTimeLine)
+            sb.Append(headerObj.UnitsLine)
+            sb.Append(headerObj.ModeLine)
+            sb.Append(headerObj.FactorLine)
+            sb.Append(headerObj.ThresholdLine)
+            sb.Append(headerObj.InitialPointLine)
+            sb.Append(headerObj.CutPointLine)
 
         End If
 
