@@ -346,21 +346,403 @@ Module ReportSettingsCache
         Public RevInit As Double
         Public RevInterval As Double
         Public OutputFilePctOffResolution As Double
-        ' Read through ActiveFilter by the reports and the main window.
-        Public AuditEnabled, AutoSave, IsEnabled, UseEdCheckSet, UseIonCheckSet As Boolean
-        Public IncludeCharts, IncludeCutPointReport, IncludeCutPoints, IncludeImages, IncludeLimitCheck As Boolean
-        Public IncludeModelHigh, IncludeModelMax, IncludeModelSlope, IncludeRangeCheck, IncludeResults As Boolean
-        Public IncludeSecondaryReport, IncludeShortResults As Boolean
-        Public F, GQ, H, I, L, M, N, NQ, O, R, RQ, T, U, V, X As Boolean
-        Public BackupNumber, CopyCount, DQ, DecimalPlaces, HQ, LabelWidth, LogNumber, SeriesIndex, XQ As Integer
-        Public LimitValue, SQ As Double
-        Public BackupDirectory, LQ, ResultsSource, ShortResultsSource, UQ As String
-        ' Read through SavedSettings by the reports.
-        Public AQ, AutoCalculateWithDefault, ExportCalibration, ExportDetailed, ExportSummary, HasSavedSettings, IncludeCurve As Boolean
-        Public NormalizeTime, P, QQ, ReloadCurves, ShowBaseline, ShowOverlay, ShowReference, Y As Boolean
-        Public AmountDecimals, DecimalColumn, Decimals, TimeDecimals As Integer
-        Public BQ, PQ, StartValue, YQ As Double
-        Public ExportPrefix, MQ As String
+        ' Read by GetLogPrefix and GetBackupPrefix, which nothing calls, and by FormatRounded to
+        ' choose its lower bound: no report setting holds these.
+        Public BackupNumber, LogNumber As Integer
+        Public QQ As Boolean
+        ' The names under which the reports, the main window and the output files read the
+        ' settings above.
+        ' HQ, DecimalPlaces, SeriesIndex, Decimals, AmountDecimals: the temperature precision: the rounding
+        ' digits of the temperatures (°C/°F labels, ScaleRound/UnscaleRound, the BP and cut-point lines).
+        Public ReadOnly Property HQ As Integer
+            Get
+                Return TempPrecision
+            End Get
+        End Property
+        Public ReadOnly Property DecimalPlaces As Integer
+            Get
+                Return TempPrecision
+            End Get
+        End Property
+        Public ReadOnly Property SeriesIndex As Integer
+            Get
+                Return TempPrecision
+            End Get
+        End Property
+        Public ReadOnly Property Decimals As Integer
+            Get
+                Return TempPrecision
+            End Get
+        End Property
+        Public ReadOnly Property AmountDecimals As Integer
+            Get
+                Return TempPrecision
+            End Get
+        End Property
+        ' XQ, TimeDecimals, DecimalColumn, LabelWidth: the report precision: the digits of the percent and
+        ' amount columns, paired with the temperature digits.
+        Public ReadOnly Property XQ As Integer
+            Get
+                Return ReportPrecision
+            End Get
+        End Property
+        Public ReadOnly Property TimeDecimals As Integer
+            Get
+                Return ReportPrecision
+            End Get
+        End Property
+        Public ReadOnly Property DecimalColumn As Integer
+            Get
+                Return ReportPrecision
+            End Get
+        End Property
+        Public ReadOnly Property LabelWidth As Integer
+            Get
+                Return ReportPrecision
+            End Get
+        End Property
+        ' CopyCount, DQ: the copies to print.
+        Public ReadOnly Property CopyCount As Integer
+            Get
+                Return NumCopies
+            End Get
+        End Property
+        Public ReadOnly Property DQ As Integer
+            Get
+                Return NumCopies
+            End Get
+        End Property
+        ' SQ, LimitValue, StartValue: the percent-off increment of the BP listings.
+        Public ReadOnly Property SQ As Double
+            Get
+                Return ReportPercOff
+            End Get
+        End Property
+        Public ReadOnly Property LimitValue As Double
+            Get
+                Return ReportPercOff
+            End Get
+        End Property
+        Public ReadOnly Property StartValue As Double
+            Get
+                Return ReportPercOff
+            End Get
+        End Property
+        ' PQ: the reverse percent-off temperature interval (the step, never 0).
+        Public ReadOnly Property PQ As Double
+            Get
+                Return RevInterval
+            End Get
+        End Property
+        ' BQ: the reverse percent-off initial value.
+        Public ReadOnly Property BQ As Double
+            Get
+                Return RevInit
+            End Get
+        End Property
+        ' YQ: the reverse percent-off final value.
+        Public ReadOnly Property YQ As Double
+            Get
+                Return RevFinal
+            End Get
+        End Property
+        ' UQ, ResultsSource: the D86 correlation model of the results table.
+        Public ReadOnly Property UQ As String
+            Get
+                Return D86Model
+            End Get
+        End Property
+        Public ReadOnly Property ResultsSource As String
+            Get
+                Return D86Model
+            End Get
+        End Property
+        ' LQ, ShortResultsSource: the D1160 correlation model of the short results table.
+        Public ReadOnly Property LQ As String
+            Get
+                Return D1160Model
+            End Get
+        End Property
+        Public ReadOnly Property ShortResultsSource As String
+            Get
+                Return D1160Model
+            End Get
+        End Property
+        ' MQ, BackupDirectory, ExportPrefix: the LIMS download folder the reports are copied to.
+        Public ReadOnly Property MQ As String
+            Get
+                Return LimsExportFolder
+            End Get
+        End Property
+        Public ReadOnly Property BackupDirectory As String
+            Get
+                Return LimsExportFolder
+            End Get
+        End Property
+        Public ReadOnly Property ExportPrefix As String
+            Get
+                Return LimsExportFolder
+            End Get
+        End Property
+        ' T, IncludeResults: the D86 correlation results.
+        Public ReadOnly Property T As Boolean
+            Get
+                Return D86Report
+            End Get
+        End Property
+        Public ReadOnly Property IncludeResults As Boolean
+            Get
+                Return D86Report
+            End Get
+        End Property
+        ' V, IncludeShortResults: the D1160 correlation results.
+        Public ReadOnly Property V As Boolean
+            Get
+                Return D1160Report
+            End Get
+        End Property
+        Public ReadOnly Property IncludeShortResults As Boolean
+            Get
+                Return D1160Report
+            End Get
+        End Property
+        ' N, IncludeRangeCheck: the NOACK calculation.
+        Public ReadOnly Property N As Boolean
+            Get
+                Return NoAck
+            End Get
+        End Property
+        Public ReadOnly Property IncludeRangeCheck As Boolean
+            Get
+                Return NoAck
+            End Get
+        End Property
+        ' R, IncludeLimitCheck: the MOV (D6417) calculation.
+        Public ReadOnly Property R As Boolean
+            Get
+                Return MovD6417
+            End Get
+        End Property
+        Public ReadOnly Property IncludeLimitCheck As Boolean
+            Get
+                Return MovD6417
+            End Get
+        End Property
+        ' O, IncludeModelHigh: the D56 flash point.
+        Public ReadOnly Property O As Boolean
+            Get
+                Return FlashD56
+            End Get
+        End Property
+        Public ReadOnly Property IncludeModelHigh As Boolean
+            Get
+                Return FlashD56
+            End Get
+        End Property
+        ' L, IncludeModelMax: the D93 flash point.
+        Public ReadOnly Property L As Boolean
+            Get
+                Return FlashD93
+            End Get
+        End Property
+        Public ReadOnly Property IncludeModelMax As Boolean
+            Get
+                Return FlashD93
+            End Get
+        End Property
+        ' U, IncludeModelSlope: the D3828 flash point.
+        Public ReadOnly Property U As Boolean
+            Get
+                Return FlashD3828
+            End Get
+        End Property
+        Public ReadOnly Property IncludeModelSlope As Boolean
+            Get
+                Return FlashD3828
+            End Get
+        End Property
+        ' H, IncludeCharts: the percent off vs BP pages.
+        Public ReadOnly Property H As Boolean
+            Get
+                Return PrintSimDis
+            End Get
+        End Property
+        Public ReadOnly Property IncludeCharts As Boolean
+            Get
+                Return PrintSimDis
+            End Get
+        End Property
+        ' X, IncludeCutPoints: the BP vs percent off pages (the reverse percent offs).
+        Public ReadOnly Property X As Boolean
+            Get
+                Return PrintSimDis2
+            End Get
+        End Property
+        Public ReadOnly Property IncludeCutPoints As Boolean
+            Get
+                Return PrintSimDis2
+            End Get
+        End Property
+        ' F, IncludeCutPointReport: the cut points.
+        Public ReadOnly Property F As Boolean
+            Get
+                Return CutPointsReport
+            End Get
+        End Property
+        Public ReadOnly Property IncludeCutPointReport As Boolean
+            Get
+                Return CutPointsReport
+            End Get
+        End Property
+        ' RQ, IncludeSecondaryReport: the cut points by carbon number.
+        Public ReadOnly Property RQ As Boolean
+            Get
+                Return CarbonNumberDistributionWeight
+            End Get
+        End Property
+        Public ReadOnly Property IncludeSecondaryReport As Boolean
+            Get
+                Return CarbonNumberDistributionWeight
+            End Get
+        End Property
+        ' GQ, IncludeImages: the chromatogram image.
+        Public ReadOnly Property GQ As Boolean
+            Get
+                Return PlotGraph
+            End Get
+        End Property
+        Public ReadOnly Property IncludeImages As Boolean
+            Get
+                Return PlotGraph
+            End Get
+        End Property
+        ' I, ShowBaseline: the material lines of the chart image.
+        Public ReadOnly Property I As Boolean
+            Get
+                Return ShowMaterialLines
+            End Get
+        End Property
+        Public ReadOnly Property ShowBaseline As Boolean
+            Get
+                Return ShowMaterialLines
+            End Get
+        End Property
+        ' M, ShowReference: the SimDis curve of the chart image.
+        Public ReadOnly Property M As Boolean
+            Get
+                Return PlotBp
+            End Get
+        End Property
+        Public ReadOnly Property ShowReference As Boolean
+            Get
+                Return PlotBp
+            End Get
+        End Property
+        ' ShowOverlay: the calibration curve overlaid on the chart image.
+        Public ReadOnly Property ShowOverlay As Boolean
+            Get
+                Return PlotCalibrationCurve
+            End Get
+        End Property
+        ' ReloadCurves: the distillation curves.
+        Public ReadOnly Property ReloadCurves As Boolean
+            Get
+                Return PrintDistillationCurvesReport
+            End Get
+        End Property
+        ' IsEnabled: the RT mix QC report.
+        Public ReadOnly Property IsEnabled As Boolean
+            Get
+                Return RtQc
+            End Get
+        End Property
+        ' AutoSave, HasSavedSettings: the blank QC report.
+        Public ReadOnly Property AutoSave As Boolean
+            Get
+                Return BlankQc
+            End Get
+        End Property
+        Public ReadOnly Property HasSavedSettings As Boolean
+            Get
+                Return BlankQc
+            End Get
+        End Property
+        ' AutoCalculateWithDefault: the ESTD QC report.
+        Public ReadOnly Property AutoCalculateWithDefault As Boolean
+            Get
+                Return EstdQc
+            End Get
+        End Property
+        ' UseEdCheckSet, UseIonCheckSet: the reference (RGO) QC report.
+        Public ReadOnly Property UseEdCheckSet As Boolean
+            Get
+                Return ReferenceQc
+            End Get
+        End Property
+        Public ReadOnly Property UseIonCheckSet As Boolean
+            Get
+                Return ReferenceQc
+            End Get
+        End Property
+        ' AuditEnabled, NQ: temperatures in F and C: the second report layout.
+        Public ReadOnly Property AuditEnabled As Boolean
+            Get
+                Return ReportTempFandC
+            End Get
+        End Property
+        Public ReadOnly Property NQ As Boolean
+            Get
+                Return ReportTempFandC
+            End Get
+        End Property
+        ' AQ: the date and time left out of the output file names.
+        Public ReadOnly Property AQ As Boolean
+            Get
+                Return StripTextDateTime
+            End Get
+        End Property
+        ' NormalizeTime: the commas taken out of the date and time fields.
+        Public ReadOnly Property NormalizeTime As Boolean
+            Get
+                Return StripCommaFromDateTimeFields
+            End Get
+        End Property
+        ' ExportDetailed: the results saved to ASCII.
+        Public ReadOnly Property ExportDetailed As Boolean
+            Get
+                Return StoreToAscii
+            End Get
+        End Property
+        ' ExportSummary: the results saved to CSV.
+        Public ReadOnly Property ExportSummary As Boolean
+            Get
+                Return StoreToDelim
+            End Get
+        End Property
+        ' ExportCalibration: the results saved to the detailed CSV.
+        Public ReadOnly Property ExportCalibration As Boolean
+            Get
+                Return StoreSigCsv
+            End Get
+        End Property
+        ' IncludeCurve: the detector signal values in the detailed CSV.
+        Public ReadOnly Property IncludeCurve As Boolean
+            Get
+                Return StoreSigBp
+            End Get
+        End Property
+        ' Y: the output file at every 1 percent off.
+        Public ReadOnly Property Y As Boolean
+            Get
+                Return ReportBpEveryOnePercent
+            End Get
+        End Property
+        ' P: the output file for merge analysis.
+        Public ReadOnly Property P As Boolean
+            Get
+                Return ReportBpForMerge
+            End Get
+        End Property
     End Structure
 
     Public Enum SettingSlot

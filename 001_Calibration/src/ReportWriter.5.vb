@@ -271,9 +271,9 @@ Partial Module ReportWriter
 
 		Dim mExpCutPoints As List(Of String) = Nothing
 		Dim mExpCutPointsCommand As String = Nothing
-		' Without IncludeCutPoints both cut-point values stay Nothing and are passed on as
+		' Without the reverse percent offs both cut-point values stay Nothing and are passed on as
 		' Nothing.
-		If ReportSettingsCache.SavedSettings.IncludeCutPoints Then
+		If ReportSettingsCache.SavedSettings.OutputFileSaveReversePctOffs Then
 			mExpCutPoints = BuildCutPointLines(AppSettings.ActiveOptions.UseCorrectedSeries, ReportSettingsCache.SavedSettings.Decimals, ResourceData.ReadInt32(151708) <> 0)
 			mExpCutPointsCommand = BuildParsedRows(mExpCutPoints)
 		End If
