@@ -1,7 +1,8 @@
 ''' <summary>
-''' The report kind stored in the settings file (ReportSettingsCache.D); 0 stores none.
+''' The LIMS download type stored in the settings file (ReportSettingsCache.D): the options page
+''' stores SetBit.On for CSV, whose file is the export form, and SetBit.Off for TAB, the plain form.
 ''' </summary>
 Public Enum ReportKind As Byte
-    Ddp = 1
-    TwoDp = 2
+    Ddp = SetBit.On
+    TwoDp = SetBit.Off
 End Enum

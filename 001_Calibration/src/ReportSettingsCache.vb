@@ -266,17 +266,17 @@ Module ReportSettingsCache
     End Property
 
     ''' <summary>
-    ''' When a report is copied to the backup folder.
+    ''' When a report is copied to the LIMS folder: the download type that the options page writes.
     ''' </summary>
     Public Function BackupMode(ByVal settingsFile As IniFile) As Byte
-        Return SettingsStore.GetOutputByte(SettingsStore.OutputSetting.BackupMode, settingsFile)
+        Return LegacyDownloadType(settingsFile)
     End Function
 
     ''' <summary>
-    ''' The ReportKind whose reports are copied to the export folder.
+    ''' The ReportKind whose reports are copied to the LIMS folder: the download type as well.
     ''' </summary>
     Public Function D(ByVal settingsFile As IniFile) As Byte
-        Return SettingsStore.GetOutputByte(SettingsStore.OutputSetting.D, settingsFile)
+        Return LegacyDownloadType(settingsFile)
     End Function
 
     ''' <summary>
@@ -353,7 +353,7 @@ Module ReportSettingsCache
         ' The names under which the reports, the main window and the output files read the
         ' settings above.
         ' HQ, DecimalPlaces, SeriesIndex, Decimals, AmountDecimals: the temperature precision: the rounding
-        ' digits of the temperatures (°C/°F labels, ScaleRound/UnscaleRound, the BP and cut-point lines).
+        ' digits of the temperatures (degree C and F labels, ScaleRound/UnscaleRound, the BP and cut-point lines).
         Public ReadOnly Property HQ As Integer
             Get
                 Return TempPrecision

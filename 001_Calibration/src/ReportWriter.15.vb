@@ -528,9 +528,8 @@ Partial Friend Module ReportWriter
         ' The report will update the skew test results.
 
         If ReportSettingsCache.ActiveFilter.CopyCount > ResourceData.ReadInt32(160204) Then
-            ' The loop runs from 0 to CopyCount inclusive, so the report is rendered and printed
-            ' CopyCount + 1 times, e.g. CopyCount 3 gives four print jobs.
-            For adx As Integer = 0 To ReportSettingsCache.ActiveFilter.CopyCount
+            ' One print job for each of the copies set in the options, e.g. CopyCount 3 gives three.
+            For adx As Integer = 1 To ReportSettingsCache.ActiveFilter.CopyCount
                 RenderReportPages(sourceRep)
             Next
         Else

@@ -726,8 +726,6 @@ Public Module SettingsStore
         DownloadCSVtoLIMS = 1
         OwnerIndex = 2
         OwnerLabel = 3
-        BackupMode = 4
-        D = 5
     End Enum
 
     Public Enum ProcedureSetting As Integer
