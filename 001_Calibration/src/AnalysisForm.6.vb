@@ -634,22 +634,22 @@ Partial Public NotInheritable Class AnalysisForm
         End If
 
         ' remember the enabled lines
-        lineSeries0 = Me.Chart1.Series("").Enabled
-        lineSeries1 = Me.Chart1.Series("").Enabled
-        lineSeries2 = Me.Chart1.Series("").Enabled
+        lineSeries0 = Me.Chart1.Series(ResourceStrings.GetString(126281)).Enabled
+        lineSeries1 = Me.Chart1.Series(ResourceStrings.GetString(126302)).Enabled
+        lineSeries2 = Me.Chart1.Series(ResourceStrings.GetString(126323)).Enabled
 
         If ReportSettingsCache.SavedSettings.ShowBaseline = True Then
-            Me.Chart1.Series("").Enabled = True
-            Me.Chart1.Series("").Enabled = True
+            Me.Chart1.Series(ResourceStrings.GetString(126281)).Enabled = True
+            Me.Chart1.Series(ResourceStrings.GetString(126302)).Enabled = True
         Else
-            Me.Chart1.Series("").Enabled = False
-            Me.Chart1.Series("").Enabled = False
+            Me.Chart1.Series(ResourceStrings.GetString(126281)).Enabled = False
+            Me.Chart1.Series(ResourceStrings.GetString(126302)).Enabled = False
         End If
 
         If ReportSettingsCache.SavedSettings.ShowReference = True Then
-            Me.Chart1.Series("").Enabled = True
+            Me.Chart1.Series(ResourceStrings.GetString(126323)).Enabled = True
         Else
-            Me.Chart1.Series("").Enabled = False
+            Me.Chart1.Series(ResourceStrings.GetString(126323)).Enabled = False
         End If
 
         ' The overlay is added only for the image and removed right after saving, together with
@@ -663,9 +663,9 @@ Partial Public NotInheritable Class AnalysisForm
         If ReportSettingsCache.SavedSettings.ReloadCurves Then LoadCurveData()
 
         ' turn the lines back to their former state
-        Me.Chart1.Series("").Enabled = lineSeries0
-        Me.Chart1.Series("").Enabled = lineSeries1
-        Me.Chart1.Series("").Enabled = lineSeries2
+        Me.Chart1.Series(ResourceStrings.GetString(126281)).Enabled = lineSeries0
+        Me.Chart1.Series(ResourceStrings.GetString(126302)).Enabled = lineSeries1
+        Me.Chart1.Series(ResourceStrings.GetString(126323)).Enabled = lineSeries2
 
         Me.Cursor = Cursors.WaitCursor              ' set cursor to Wait
 
