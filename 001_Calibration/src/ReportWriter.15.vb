@@ -528,9 +528,8 @@ Partial Friend Module ReportWriter
         ' The report will update the skew test results.
 
         If ReportSettingsCache.ActiveFilter.CopyCount > ResourceData.ReadInt32(160204) Then
-            ' The loop runs from 0 to CopyCount inclusive, so the report is rendered and printed
-            ' CopyCount + 1 times, e.g. CopyCount 3 gives four print jobs.
-            For adx As Integer = 0 To ReportSettingsCache.ActiveFilter.CopyCount
+            ' One print job for each of the copies set in the options, e.g. CopyCount 3 gives three.
+            For adx As Integer = 1 To ReportSettingsCache.ActiveFilter.CopyCount
                 RenderReportPages(sourceRep)
             Next
         Else
@@ -611,7 +610,7 @@ Partial Friend Module ReportWriter
         saveFileOpen.Close()
 
         ' The exported file is opened only when it exists after writing.
-        If File.Exists(reportPath) Then AppContext.AppContext.AnalysisForm.SaveResultsEntries(reportPath)
+        If File.Exists(reportPath) Then GeneralHelpers.OpenFile(reportPath)
 
         sourceRep = Nothing
     End Sub
@@ -652,7 +651,7 @@ Partial Friend Module ReportWriter
         saveFileOpen.Write(reportBytes, 0, reportBytes.Length)
         saveFileOpen.Close()
 
-        If File.Exists(reportPath) Then AppContext.AppContext.AnalysisForm.SaveResultsEntries(reportPath)
+        If File.Exists(reportPath) Then GeneralHelpers.OpenFile(reportPath)
 
         sourceRep = Nothing
     End Sub
@@ -691,7 +690,7 @@ Partial Friend Module ReportWriter
         saveFileOpen.Write(reportBytes, 0, reportBytes.Length)
         saveFileOpen.Close()
 
-        If File.Exists(reportPath) Then AppContext.AppContext.AnalysisForm.SaveResultsEntries(reportPath)
+        If File.Exists(reportPath) Then GeneralHelpers.OpenFile(reportPath)
 
         sourceRep = Nothing
     End Sub
