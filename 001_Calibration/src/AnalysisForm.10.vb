@@ -53,7 +53,7 @@ Partial Public NotInheritable Class AnalysisForm
 
         If AppSettings.Instrument.Kind = ResourceData.ReadInt32(82776) Then
             'Lower and upper limit lines of the primary marker
-            If Chart1.Series(ResourceStrings.GetString(129222)).Points.Count > ResourceData.ReadInt32(82780) And CurrentMode = ResourceData.ReadInt32(82784) And If(Not (ChartStyles.AxisStyles.LowerValue >= ResourceData.ReadDouble(82788)), 1, 0) = ResourceData.ReadInt32(82796) And If(Not (ChartStyles.AxisStyles.UpperValue >= ResourceData.ReadDouble(82800)), 1, 0) = ResourceData.ReadInt32(82808) Then
+            If Chart1.Series(ResourceStrings.GetString(129222)).Points.Count > ResourceData.ReadInt32(82780) And CurrentMode = ResourceData.ReadInt32(82784) And If(Not (CurveCalculations.Limits.Upper >= ResourceData.ReadDouble(82788)), 1, 0) = ResourceData.ReadInt32(82796) And If(Not (CurveCalculations.Limits.Lower >= ResourceData.ReadDouble(82800)), 1, 0) = ResourceData.ReadInt32(82808) Then
                 ' The primary marker's flags are set here before the hit test, so a press that
                 ' misses both lines leaves them at this value, not at the previous press's
                 ' value.
@@ -69,10 +69,10 @@ Partial Public NotInheritable Class AnalysisForm
                     ' accept 4.9 < x < 5.1. If the two lines are closer than 2 × HitTolerance,
                     ' both branches can fire on one press.
                     Dim xValue As Double = Chart1.ChartAreas(ResourceData.ReadInt32(82832)).AxisX.PixelPositionToValue(e.X)
-                    Dim lowerStart As Double = ChartStyles.AxisStyles.LowerValue - HitTolerance
-                    Dim lowerEnd As Double = ChartStyles.AxisStyles.LowerValue + HitTolerance
-                    Dim upperStart As Double = ChartStyles.AxisStyles.UpperValue - HitTolerance
-                    Dim upperEnd As Double = ChartStyles.AxisStyles.UpperValue + HitTolerance
+                    Dim lowerStart As Double = CurveCalculations.Limits.Upper - HitTolerance
+                    Dim lowerEnd As Double = CurveCalculations.Limits.Upper + HitTolerance
+                    Dim upperStart As Double = CurveCalculations.Limits.Lower - HitTolerance
+                    Dim upperEnd As Double = CurveCalculations.Limits.Lower + HitTolerance
                     If xValue > lowerStart And xValue < lowerEnd Then
                         ' The lower line can be grabbed only when the settings report it both
                         ' movable and in range. The upper line is checked separately below.
@@ -95,7 +95,7 @@ Partial Public NotInheritable Class AnalysisForm
             End If
 
             'Lower and upper lines of the range marker
-            If Chart1.Series(ResourceStrings.GetString(81877)).Points.Count > ResourceData.ReadInt32(82876) And CurrentMode = ResourceData.ReadInt32(82880) And ChartStyles.ScrollStyles.LowerValue > ResourceData.ReadDouble(82884) And ChartStyles.ScrollStyles.UpperValue > ResourceData.ReadDouble(82892) Then
+            If Chart1.Series(ResourceStrings.GetString(81877)).Points.Count > ResourceData.ReadInt32(82876) And CurrentMode = ResourceData.ReadInt32(82880) And CurveCalculations.Coefficients.Lower > ResourceData.ReadDouble(82884) And CurveCalculations.Coefficients.Upper > ResourceData.ReadDouble(82892) Then
                 ' The range marker and the cursor marker both use IsAutoCalculating for the
                 ' lower line and IsAutoReplacing for the upper line. Mouse-up cannot tell the
                 ' two markers apart, only the mode can.
@@ -105,10 +105,10 @@ Partial Public NotInheritable Class AnalysisForm
                 hit = Chart1.HitTest(e.X, e.Y)
                 If hit.ChartElementType = ResourceData.ReadInt32(82908) Or hit.ChartElementType = ResourceData.ReadInt32(82912) Or hit.ChartElementType = ResourceData.ReadInt32(82916) Then
                     Dim xValue As Double = Chart1.ChartAreas(ResourceData.ReadInt32(82920)).AxisX.PixelPositionToValue(e.X)
-                    Dim lowerStart As Double = ChartStyles.ScrollStyles.LowerValue - HitTolerance
-                    Dim lowerEnd As Double = ChartStyles.ScrollStyles.LowerValue + HitTolerance
-                    Dim upperStart As Double = ChartStyles.ScrollStyles.UpperValue - HitTolerance
-                    Dim upperEnd As Double = ChartStyles.ScrollStyles.UpperValue + HitTolerance
+                    Dim lowerStart As Double = CurveCalculations.Coefficients.Lower - HitTolerance
+                    Dim lowerEnd As Double = CurveCalculations.Coefficients.Lower + HitTolerance
+                    Dim upperStart As Double = CurveCalculations.Coefficients.Upper - HitTolerance
+                    Dim upperEnd As Double = CurveCalculations.Coefficients.Upper + HitTolerance
                     ' Unlike the primary marker, these lines have no movable or in-range
                     ' settings check. A hit inside the tolerance window is enough.
                     If xValue > lowerStart And xValue < lowerEnd Then
@@ -127,7 +127,7 @@ Partial Public NotInheritable Class AnalysisForm
             End If
 
             'Lower and upper lines of the cursor marker
-            If Chart1.Series(ResourceStrings.GetString(81877)).Points.Count > ResourceData.ReadInt32(82948) And CurrentMode = ResourceData.ReadInt32(82952) And ChartStyles.CursorStyles.LowerValue > ResourceData.ReadDouble(82956) And ChartStyles.CursorStyles.UpperValue > ResourceData.ReadDouble(82964) Then
+            If Chart1.Series(ResourceStrings.GetString(81877)).Points.Count > ResourceData.ReadInt32(82948) And CurrentMode = ResourceData.ReadInt32(82952) And CurveCalculations.Coefficients.Lower > ResourceData.ReadDouble(82956) And CurveCalculations.Coefficients.Upper > ResourceData.ReadDouble(82964) Then
                 ' The cursor marker tests the same series' point count as the range marker.
                 ' Only the mode value and the CursorStyles values separate the two blocks.
                 IsAutoCalculating = ResourceData.ReadInt32(82972) <> 0
@@ -136,10 +136,10 @@ Partial Public NotInheritable Class AnalysisForm
                 hit = Chart1.HitTest(e.X, e.Y)
                 If hit.ChartElementType = ResourceData.ReadInt32(82980) Or hit.ChartElementType = ResourceData.ReadInt32(82984) Or hit.ChartElementType = ResourceData.ReadInt32(82988) Then
                     Dim xValue As Double = Chart1.ChartAreas(ResourceData.ReadInt32(82992)).AxisX.PixelPositionToValue(e.X)
-                    Dim lowerStart As Double = ChartStyles.CursorStyles.LowerValue - HitTolerance
-                    Dim lowerEnd As Double = ChartStyles.CursorStyles.LowerValue + HitTolerance
-                    Dim upperStart As Double = ChartStyles.CursorStyles.UpperValue - HitTolerance
-                    Dim upperEnd As Double = ChartStyles.CursorStyles.UpperValue + HitTolerance
+                    Dim lowerStart As Double = CurveCalculations.Coefficients.Lower - HitTolerance
+                    Dim lowerEnd As Double = CurveCalculations.Coefficients.Lower + HitTolerance
+                    Dim upperStart As Double = CurveCalculations.Coefficients.Upper - HitTolerance
+                    Dim upperEnd As Double = CurveCalculations.Coefficients.Upper + HitTolerance
                     If xValue > lowerStart And xValue < lowerEnd Then
                         IsAutoCalculating = ResourceData.ReadInt32(82996) <> 0
                         Me.Cursor = System.Windows.Forms.Cursors.Hand
@@ -362,17 +362,17 @@ Partial Public NotInheritable Class AnalysisForm
         Dim wasVisible As Boolean = Chart1.Visible
 
         If CurrentMode = ResourceData.ReadInt32(83428) Then
-            If ChartStyles.AxisStyles.LowerValue > ResourceData.ReadDouble(83432) Then
-                DrawVerticalMarker(ChartStyles.AxisStyles.LowerValue)
+            If CurveCalculations.Limits.Upper > ResourceData.ReadDouble(83432) Then
+                DrawVerticalMarker(CurveCalculations.Limits.Upper)
             End If
-            If ChartStyles.AxisStyles.UpperValue > ResourceData.ReadDouble(83440) Then
-                DrawHorizontalMarker(ChartStyles.AxisStyles.UpperValue)
+            If CurveCalculations.Limits.Lower > ResourceData.ReadDouble(83440) Then
+                DrawHorizontalMarker(CurveCalculations.Limits.Lower)
             End If
-            If ChartStyles.AxisStyles.MarkerValue > ResourceData.ReadDouble(83448) Then
-                PlotMarkerLine(ChartStyles.AxisStyles.MarkerValue)
+            If CurveCalculations.CurrentSample.Q > ResourceData.ReadDouble(83448) Then
+                PlotMarkerLine(CurveCalculations.CurrentSample.Q)
             End If
-            If AppSettings.ActiveOptions.SourceName <> ResourceStrings.GetString(5550) And ChartStyles.AxisStyles.DistanceValue > ResourceData.ReadDouble(83464) Then
-                PlotDistanceLabels(ChartStyles.AxisStyles.DistanceValue)
+            If AppSettings.ActiveOptions.SourceName <> ResourceStrings.GetString(5550) And CurveCalculations.CurrentSample.T > ResourceData.ReadDouble(83464) Then
+                PlotDistanceLabels(CurveCalculations.CurrentSample.T)
             End If
             If AppSettings.ActiveOptions.SourceName = ResourceStrings.GetString(5550) And CurveCalculations.CurrentSample.Offset > ResourceData.ReadDouble(83480) Then
                 PlotDistanceLabels(CurveCalculations.CurrentSample.Offset)

@@ -97,9 +97,9 @@ Partial Public NotInheritable Class AnalysisForm
                     CPFirst = CurveCalculations.CurrentSample.AltFbpCelsius
                 End If
             Case Codes.CutPointKeyWords.SOM
-                CurveCalculations.InterpolateAt(CurveCalculations.Limits.SomTime, CPFirst, CPEnd)
+                CurveCalculations.InterpolateAt(CurveCalculations.Limits.SomTime, CPEnd, CPFirst)
             Case Codes.CutPointKeyWords.EOM
-                CurveCalculations.InterpolateAt(CurveCalculations.Limits.EomTime, CPFirst, CPEnd)
+                CurveCalculations.InterpolateAt(CurveCalculations.Limits.EomTime, CPEnd, CPFirst)
             Case Codes.CutPointKeyWords.RESID
                 CPEnd = CurveCalculations.CurrentSample.FbpFahrenheit
                 CPFirst = CurveCalculations.CurrentSample.FbpCelsius

@@ -324,13 +324,13 @@ Partial Public NotInheritable Class AnalysisForm
 
                 If e.Button = ResourceData.ReadInt32(82356) And RangeSelectionEnabled = CBool(ResourceData.ReadInt32(82360)) And MaterialDragEnabled = CBool(ResourceData.ReadInt32(82364)) Then
 
-                    If Chart1.Series(ResourceStrings.GetString(129222)).Points.Count > ResourceData.ReadInt32(82368) And CurrentMode = ResourceData.ReadInt32(82372) And (Not ChartStyles.PrimaryMarker.Start >= ResourceData.ReadDouble(82376)) = CBool(ResourceData.ReadInt32(82384)) And (Not ChartStyles.PrimaryMarker.End >= ResourceData.ReadDouble(82388)) = CBool(ResourceData.ReadInt32(82396)) Then
+                    If Chart1.Series(ResourceStrings.GetString(129222)).Points.Count > ResourceData.ReadInt32(82368) And CurrentMode = ResourceData.ReadInt32(82372) And (Not CurveCalculations.Limits.Upper >= ResourceData.ReadDouble(82376)) = CBool(ResourceData.ReadInt32(82384)) And (Not CurveCalculations.Limits.Lower >= ResourceData.ReadDouble(82388)) = CBool(ResourceData.ReadInt32(82396)) Then
 
                         Dim xValue As Double = Chart1.ChartAreas(ResourceData.ReadInt32(82400)).AxisX.PixelPositionToValue(e.X)
                         ' A marker is hit when it lies strictly within HitTolerance of the cursor
                         ' value. With HitTolerance 0.5 and the cursor at 10.0, a start marker
                         ' between 9.5 and 10.5, both ends excluded, counts.
-                        If ChartStyles.PrimaryMarker.Start > xValue - HitTolerance And ChartStyles.PrimaryMarker.Start < xValue + HitTolerance Then
+                        If CurveCalculations.Limits.Upper > xValue - HitTolerance And CurveCalculations.Limits.Upper < xValue + HitTolerance Then
 
                             ' The hand cursor, which offers dragging, needs the start marker
                             ' unlocked and unfixed and a matching access level; otherwise Cross is
@@ -348,7 +348,7 @@ Partial Public NotInheritable Class AnalysisForm
 
                         End If
 
-                        If ChartStyles.PrimaryMarker.End > xValue - HitTolerance And ChartStyles.PrimaryMarker.End < xValue + HitTolerance Then
+                        If CurveCalculations.Limits.Lower > xValue - HitTolerance And CurveCalculations.Limits.Lower < xValue + HitTolerance Then
 
                             If AppSettings.EndMarkerLocked() = CBool(ResourceData.ReadInt32(82416)) And AppSettings.EndMarkerFixed() = CBool(ResourceData.ReadInt32(82420)) And AppSettings.UserAccess.Level = ResourceData.ReadInt32(82424) Then
                                 Me.Cursor = Cursors.Hand
@@ -376,7 +376,7 @@ Partial Public NotInheritable Class AnalysisForm
 
                         ' The new start is tested against End minus HitTolerance, so its allowed
                         ' position is measured from one tolerance width inside the end marker.
-                        If xValue > ResourceData.ReadDouble(82448) And (Not xValue <= ChartStyles.PrimaryMarker.End - HitTolerance) = CBool(ResourceData.ReadInt32(82456)) Then
+                        If xValue > ResourceData.ReadDouble(82448) And (Not xValue <= CurveCalculations.Limits.Lower - HitTolerance) = CBool(ResourceData.ReadInt32(82456)) Then
 
                             ChartStyles.PrimaryMarker.Start = xValue
                             ' The stored marker value is updated before drawing, and the drawing
@@ -398,7 +398,7 @@ Partial Public NotInheritable Class AnalysisForm
 
                         ' This mirrors the start test: the new end is compared with Start plus
                         ' HitTolerance, not with Start itself.
-                        If (Not xValue >= ChartStyles.PrimaryMarker.Start + HitTolerance) = CBool(ResourceData.ReadInt32(82480)) Then
+                        If (Not xValue >= CurveCalculations.Limits.Upper + HitTolerance) = CBool(ResourceData.ReadInt32(82480)) Then
 
                             ChartStyles.PrimaryMarker.End = xValue
                             Call DrawHorizontalMarker(ChartStyles.PrimaryMarker.End)

@@ -291,9 +291,49 @@ Friend Module ChartStyles
         Dim Fourth As Double
         Dim Fifth As Double
         Dim Label As String
-        Dim AreaReject, AverageWidth, F, G, Q, Rate, SampleRate, T, Threshold, V As Double
+        Dim AreaReject, AverageWidth, Threshold As Double
         Dim N As String
         Dim AnalysisColumn, AreaColumn, CheckColumn, PeakColumn As Integer
+
+        ' The bounds CaptureSeriesBounds stores, under the names the overlay rescale reads:
+        ' V the last raw time (Third), Q the series maximum (First), F the minimum (Second).
+        Public ReadOnly Property V As Double
+            Get
+                Return Third
+            End Get
+        End Property
+        Public ReadOnly Property Q As Double
+            Get
+                Return First
+            End Get
+        End Property
+        Public ReadOnly Property F As Double
+            Get
+                Return Second
+            End Get
+        End Property
+        ' The run's sample rate, stored in Fourth.
+        Public ReadOnly Property SampleRate As Double
+            Get
+                Return Fourth
+            End Get
+        End Property
+        Public ReadOnly Property Rate As Double
+            Get
+                Return Fourth
+            End Get
+        End Property
+        Public ReadOnly Property T As Double
+            Get
+                Return Fourth
+            End Get
+        End Property
+        ' The area reject value that the calibration page shows.
+        Public ReadOnly Property G As Double
+            Get
+                Return AreaReject
+            End Get
+        End Property
     End Structure
 
     Public Structure LabelMetrics
@@ -318,9 +358,35 @@ Friend Module ChartStyles
         Dim Gap As Double
         Dim Extent As Double
         Dim Title As String
-        Dim LowerValue, UpperValue, MarkerValue, DistanceValue, F, Q, T, Start, [End], O, R, G, N, Lower As Double
+        Dim Start, [End], O, R, G, N, Lower As Double
         Dim Upper, V As Double
-        Dim L As String
+
+        ' CaptureSeriesBounds stores the series minimum in Maximum and the maximum in Minimum
+        ' (read back crosswise), and the last raw time in Size: the overlay rescale reads them as
+        ' F (lowest y), Q (highest y) and T (last time); L is the run's file name kept in Title.
+        Public ReadOnly Property F As Double
+            Get
+                Return Maximum
+            End Get
+        End Property
+        Public ReadOnly Property Q As Double
+            Get
+                Return Minimum
+            End Get
+        End Property
+        Public Property T As Double
+            Get
+                Return Size
+            End Get
+            Set(value As Double)
+                Size = value
+            End Set
+        End Property
+        Public ReadOnly Property L As String
+            Get
+                Return Title
+            End Get
+        End Property
     End Structure
 
 End Module

@@ -588,8 +588,67 @@ Partial Public Module CurveCalculations
         Dim Scale As Double
         Dim Bias As Double
         Dim Residual As Double
-        Dim EndOfMaterial, F, Factor, Lower, Q, ResponseFactor, SampleWeight, SolventWeight As Double
-        Dim StartOfMaterial, TotalArea, Upper, Value As Double
+        Dim Factor, Value As Double
+        ' The external standard values as the ESTD steps fill them (RunCommand cases 27 and 28):
+        ' Intercept the start and LinearTerm the end of material, which the lower and upper
+        ' calibration lines show (Q/Lower, F/Upper), QuadraticTerm the response factor, Scale the
+        ' sample and Bias the solvent weight, Residual the total area.
+        Public Property Q As Double
+            Get
+                Return Intercept
+            End Get
+            Set(value As Double)
+                Intercept = value
+            End Set
+        End Property
+        Public Property F As Double
+            Get
+                Return LinearTerm
+            End Get
+            Set(value As Double)
+                LinearTerm = value
+            End Set
+        End Property
+        Public ReadOnly Property Lower As Double
+            Get
+                Return Intercept
+            End Get
+        End Property
+        Public ReadOnly Property StartOfMaterial As Double
+            Get
+                Return Intercept
+            End Get
+        End Property
+        Public ReadOnly Property Upper As Double
+            Get
+                Return LinearTerm
+            End Get
+        End Property
+        Public ReadOnly Property EndOfMaterial As Double
+            Get
+                Return LinearTerm
+            End Get
+        End Property
+        Public ReadOnly Property ResponseFactor As Double
+            Get
+                Return QuadraticTerm
+            End Get
+        End Property
+        Public ReadOnly Property SampleWeight As Double
+            Get
+                Return Scale
+            End Get
+        End Property
+        Public ReadOnly Property SolventWeight As Double
+            Get
+                Return Bias
+            End Get
+        End Property
+        Public ReadOnly Property TotalArea As Double
+            Get
+                Return Residual
+            End Get
+        End Property
     End Structure
 
     ''' <summary>
@@ -613,13 +672,242 @@ Partial Public Module CurveCalculations
         Dim Times As List(Of Double)
         Dim Lows As List(Of Double)
         Dim Highs As List(Of Double)
-        Dim AlternateValues, CorrectedValues, Percents, Points, PrimaryValues, RawValues, S As List(Of Double)
-        Dim SecondaryValues, X, Y As List(Of Double)
-        Dim AltFbpCelsius, AltFbpFahrenheit, AltFbpTime, CutoffTime, CutPercent, EndTime, F, FbpCelsius As Double
-        Dim FbpFahrenheit, FbpTime, FinalPoint, FinalPointAlt, G, IbpCelsius, IbpFahrenheit, IbpTime As Double
-        Dim InitialPoint, InitialPointAlt, L, M, N, O, Offset, PeakValue, PrimaryFinal, PrimaryInitial, Q As Double
-        Dim R, Reading, SecondaryFinal, SecondaryInitial, StartPercent, StartTime, T, U, V As Double
-        Dim CutPoints As List(Of String)
+        Dim Reading, StartPercent As Double
+        ' The curve's values under the names their readers use. InterpolateAt gives Bpf (Fahrenheit)
+        ' then Bpc (Celsius), the primary unit. The IBP point (ActiveOptions.StartTime): its time
+        ' StartValue, Fahrenheit EndValue, Celsius Midpoint.
+        Public ReadOnly Property IbpTime As Double
+            Get
+                Return StartValue
+            End Get
+        End Property
+        Public ReadOnly Property Q As Double
+            Get
+                Return StartValue
+            End Get
+        End Property
+        Public ReadOnly Property StartTime As Double
+            Get
+                Return StartValue
+            End Get
+        End Property
+        Public ReadOnly Property IbpFahrenheit As Double
+            Get
+                Return EndValue
+            End Get
+        End Property
+        Public ReadOnly Property SecondaryInitial As Double
+            Get
+                Return EndValue
+            End Get
+        End Property
+        Public ReadOnly Property InitialPointAlt As Double
+            Get
+                Return EndValue
+            End Get
+        End Property
+        Public ReadOnly Property F As Double
+            Get
+                Return EndValue
+            End Get
+        End Property
+        Public ReadOnly Property IbpCelsius As Double
+            Get
+                Return Midpoint
+            End Get
+        End Property
+        Public ReadOnly Property PrimaryInitial As Double
+            Get
+                Return Midpoint
+            End Get
+        End Property
+        Public ReadOnly Property InitialPoint As Double
+            Get
+                Return Midpoint
+            End Get
+        End Property
+        Public ReadOnly Property V As Double
+            Get
+                Return Midpoint
+            End Get
+        End Property
+        ' The FBP point of BuildPrimaryCurve (ActiveOptions.EndTime): time Range, Fahrenheit MinValue,
+        ' Celsius MaxValue; the alternate FBP that sources other than the cut-point one use.
+        Public ReadOnly Property AltFbpTime As Double
+            Get
+                Return Range
+            End Get
+        End Property
+        Public ReadOnly Property T As Double
+            Get
+                Return Range
+            End Get
+        End Property
+        Public ReadOnly Property CutoffTime As Double
+            Get
+                Return Range
+            End Get
+        End Property
+        Public ReadOnly Property AltFbpFahrenheit As Double
+            Get
+                Return MinValue
+            End Get
+        End Property
+        Public ReadOnly Property SecondaryFinal As Double
+            Get
+                Return MinValue
+            End Get
+        End Property
+        Public ReadOnly Property FinalPointAlt As Double
+            Get
+                Return MinValue
+            End Get
+        End Property
+        Public ReadOnly Property G As Double
+            Get
+                Return MinValue
+            End Get
+        End Property
+        Public ReadOnly Property AltFbpCelsius As Double
+            Get
+                Return MaxValue
+            End Get
+        End Property
+        Public ReadOnly Property PrimaryFinal As Double
+            Get
+                Return MaxValue
+            End Get
+        End Property
+        Public ReadOnly Property FinalPoint As Double
+            Get
+                Return MaxValue
+            End Get
+        End Property
+        Public ReadOnly Property N As Double
+            Get
+                Return MaxValue
+            End Get
+        End Property
+        ' The last point BuildSecondaryCurve records (the cut-point source's FBP): time LastValue,
+        ' Fahrenheit LastTime, Celsius LastRate, its percent Duration and the rest Remainder.
+        Public ReadOnly Property FbpTime As Double
+            Get
+                Return LastValue
+            End Get
+        End Property
+        Public ReadOnly Property O As Double
+            Get
+                Return LastValue
+            End Get
+        End Property
+        Public ReadOnly Property Offset As Double
+            Get
+                Return LastValue
+            End Get
+        End Property
+        Public ReadOnly Property EndTime As Double
+            Get
+                Return LastValue
+            End Get
+        End Property
+        Public ReadOnly Property FbpFahrenheit As Double
+            Get
+                Return LastTime
+            End Get
+        End Property
+        Public ReadOnly Property L As Double
+            Get
+                Return LastTime
+            End Get
+        End Property
+        Public ReadOnly Property FbpCelsius As Double
+            Get
+                Return LastRate
+            End Get
+        End Property
+        Public ReadOnly Property U As Double
+            Get
+                Return LastRate
+            End Get
+        End Property
+        Public ReadOnly Property CutPercent As Double
+            Get
+                Return Duration
+            End Get
+        End Property
+        Public ReadOnly Property R As Double
+            Get
+                Return Duration
+            End Get
+        End Property
+        Public ReadOnly Property PeakValue As Double
+            Get
+                Return Duration
+            End Get
+        End Property
+        Public ReadOnly Property M As Double
+            Get
+                Return Remainder
+            End Get
+        End Property
+        ' The stepped curve: Times the percents, Highs the Celsius and Lows the Fahrenheit values.
+        Public ReadOnly Property Percents As List(Of Double)
+            Get
+                Return Times
+            End Get
+        End Property
+        Public ReadOnly Property X As List(Of Double)
+            Get
+                Return Times
+            End Get
+        End Property
+        Public ReadOnly Property Points As List(Of Double)
+            Get
+                Return Times
+            End Get
+        End Property
+        Public ReadOnly Property PrimaryValues As List(Of Double)
+            Get
+                Return Highs
+            End Get
+        End Property
+        Public ReadOnly Property CorrectedValues As List(Of Double)
+            Get
+                Return Highs
+            End Get
+        End Property
+        Public ReadOnly Property Y As List(Of Double)
+            Get
+                Return Highs
+            End Get
+        End Property
+        Public ReadOnly Property SecondaryValues As List(Of Double)
+            Get
+                Return Lows
+            End Get
+        End Property
+        Public ReadOnly Property AlternateValues As List(Of Double)
+            Get
+                Return Lows
+            End Get
+        End Property
+        Public ReadOnly Property RawValues As List(Of Double)
+            Get
+                Return Lows
+            End Get
+        End Property
+        Public ReadOnly Property S As List(Of Double)
+            Get
+                Return Lows
+            End Get
+        End Property
+        ' The percents as text, matched against cut point names.
+        Public ReadOnly Property CutPoints As List(Of String)
+            Get
+                If Times Is Nothing Then Return Nothing
+                Return Times.ConvertAll(Function(t) CStr(t))
+            End Get
+        End Property
     End Structure
 
     Public Structure SeriesData
@@ -674,9 +962,65 @@ Partial Public Module CurveCalculations
         Dim Span As Double
         Dim Margin As Double
         Dim Enabled As Boolean
-        Dim Bearing, EndTime, EomTime, EomValue, Expected, F, L, LowerBound, LowerLimit, LValue, M, Mean As Double
-        Dim O, Observed, Offset, OValue, Q, SomTime, SomValue, Spread, StartTime, T, U, UpperBound As Double
-        Dim UpperLimit As Double
+        Dim Bearing, EndTime, Expected, L, LValue, M, Mean As Double
+        Dim O, Offset, OValue, Spread, StartTime, T, U As Double
+        ' Start (Lower) and end (Upper) of material under the names the saves, cut points and
+        ' reports read; Observed is the end of material that the set-EOM-at-FET button compares.
+        Public ReadOnly Property SomValue As Double
+            Get
+                Return Lower
+            End Get
+        End Property
+        Public ReadOnly Property SomTime As Double
+            Get
+                Return Lower
+            End Get
+        End Property
+        Public ReadOnly Property Q As Double
+            Get
+                Return Lower
+            End Get
+        End Property
+        Public ReadOnly Property LowerBound As Double
+            Get
+                Return Lower
+            End Get
+        End Property
+        Public ReadOnly Property LowerLimit As Double
+            Get
+                Return Lower
+            End Get
+        End Property
+        Public ReadOnly Property EomValue As Double
+            Get
+                Return Upper
+            End Get
+        End Property
+        Public ReadOnly Property EomTime As Double
+            Get
+                Return Upper
+            End Get
+        End Property
+        Public ReadOnly Property F As Double
+            Get
+                Return Upper
+            End Get
+        End Property
+        Public ReadOnly Property UpperBound As Double
+            Get
+                Return Upper
+            End Get
+        End Property
+        Public ReadOnly Property UpperLimit As Double
+            Get
+                Return Upper
+            End Get
+        End Property
+        Public ReadOnly Property Observed As Double
+            Get
+                Return Upper
+            End Get
+        End Property
     End Structure
 
     Public Structure AuxiliaryProfileData
