@@ -25,10 +25,71 @@ Partial Public NotInheritable Class AppSettings
         Public CurrAnalysisResultsIbpDefinition, CurrAnalysisResultsFbpDefinition As Double
 
         ' Options of the method that the procedure does not hold.
-        Public F, UseBpc, UseCorrectedSeries, ReverseColumns, ZuluTime, UseSignalCheck, IsEnabled, DataIsTiming As Boolean
-        Public CheckWindow As Integer
-        Public Z, ScaleFactor, StartTime, StopTime, EndTime, SignalFactor, OptionalValue, Threshold, TargetValue As Double
-        Public MaxValue, DepthValue, RangeValue, RatioValue, LoadValue, CountValue, RangeLimit, DT_F, DT_C As Double
+        Public ReverseColumns, ZuluTime, IsEnabled As Boolean
+        Public ScaleFactor, StopTime, OptionalValue, Threshold, TargetValue As Double
+        Public MaxValue, DepthValue, RangeValue, RatioValue, LoadValue, CountValue, DT_F, DT_C As Double
+
+        ' The applied settings under the names the calculations read: F and UseSignalCheck the
+        ' baseline-zero subtraction with its check of the last slices (CheckWindow) against the
+        ' blank (SignalFactor, the maximum percent difference); UseBpc, UseCorrectedSeries and
+        ' DataIsTiming the Celsius unit; Z the minimum valid sample area; StartTime and EndTime
+        ' the IBP and FBP definitions (percent off) that the curve runs between, RangeLimit the
+        ' last of them.
+        Public ReadOnly Property F As Boolean
+            Get
+                Return AnalysisCalculateBaslineZeroAndSubtract
+            End Get
+        End Property
+        Public ReadOnly Property UseSignalCheck As Boolean
+            Get
+                Return AnalysisCalculateBaslineZeroAndSubtract
+            End Get
+        End Property
+        Public ReadOnly Property CheckWindow As Integer
+            Get
+                Return AnalysisCompareLastNumberOfSlices
+            End Get
+        End Property
+        Public ReadOnly Property SignalFactor As Double
+            Get
+                Return AnalysisMaxPercentDiifFromBlank
+            End Get
+        End Property
+        Public ReadOnly Property UseBpc As Boolean
+            Get
+                Return AnalysisUseCelcius
+            End Get
+        End Property
+        Public ReadOnly Property UseCorrectedSeries As Boolean
+            Get
+                Return AnalysisUseCelcius
+            End Get
+        End Property
+        Public ReadOnly Property DataIsTiming As Boolean
+            Get
+                Return AnalysisUseCelcius
+            End Get
+        End Property
+        Public ReadOnly Property Z As Double
+            Get
+                Return AnalysisMinValidSampleArea
+            End Get
+        End Property
+        Public ReadOnly Property StartTime As Double
+            Get
+                Return AnalysisIBPDefinition
+            End Get
+        End Property
+        Public ReadOnly Property EndTime As Double
+            Get
+                Return AnalysisFBPDefinition
+            End Get
+        End Property
+        Public ReadOnly Property RangeLimit As Double
+            Get
+                Return AnalysisFBPDefinition
+            End Get
+        End Property
 
         Public ReadOnly Property SOMRestrictTemp As Boolean
             Get
@@ -329,14 +390,42 @@ Partial Public NotInheritable Class AppSettings
     Public NotInheritable Class EstdSettings
         Public FileName, T As String
         Public SampleWeight, SolventWeight, ResponseFactor, StartOfMaterial, EndOfMaterial, TotalArea As Double
-        Public StartSearchTime, ForceMatBalTo100IfMatBalGreaterThan, BPDistributionLimit, MinimumBpf As Double
+        Public StartSearchTime, ForceMatBalTo100IfMatBalGreaterThan, BPDistributionLimit As Double
         Public AutoCalculateandReplaceAutoRF, LockStartOfMaterial, LockEndOfMaterial As Boolean
         Public CalculateCumCondDistWith_MaterialBalance, UseExternalStandard As Boolean
-        Public D, DValue, F, FValue, L, LValue, NValue, O, OValue As Double
+        Public DValue, FValue, LValue, NValue, OValue As Double
 
+        ' The ESTD steps read L and F as the (locked) start and end of material, R and O as the
+        ' sample and solvent weights and D as the response factor.
+        Public ReadOnly Property L As Double
+            Get
+                Return StartOfMaterial
+            End Get
+        End Property
+        Public ReadOnly Property F As Double
+            Get
+                Return EndOfMaterial
+            End Get
+        End Property
         Public ReadOnly Property R As Double
             Get
+                Return SampleWeight
+            End Get
+        End Property
+        Public ReadOnly Property O As Double
+            Get
+                Return SolventWeight
+            End Get
+        End Property
+        Public ReadOnly Property D As Double
+            Get
                 Return ResponseFactor
+            End Get
+        End Property
+        ' The boiling point up to which the distribution is calculated ends the ESTD curve.
+        Public ReadOnly Property MinimumBpf As Double
+            Get
+                Return BPDistributionLimit
             End Get
         End Property
         Public ReadOnly Property RValue As Double
@@ -453,11 +542,21 @@ Partial Public NotInheritable Class AppSettings
     End Class
 
     Public NotInheritable Class AccessInfo
-        Public Level As Integer
+        ' The user's access level: the technician analysis mode of the settings file.
+        Public ReadOnly Property Level As Integer
+            Get
+                Return ConfigStore.TechnicianAnalysisMode
+            End Get
+        End Property
     End Class
 
     Public NotInheritable Class InstrumentInfo
-        Public Kind As Integer
+        ' The instrument's kind: the build type of the settings file.
+        Public ReadOnly Property Kind As Integer
+            Get
+                Return ConfigStore.BuildType
+            End Get
+        End Property
     End Class
 
     Public NotInheritable Class ModeInfo
