@@ -945,8 +945,51 @@ Partial Public Module CurveCalculations
         Dim [Shadows] As IEnumerable(Of Double)
         Dim Echoes As IEnumerable(Of Double)
         Dim D, EndValue, J, PeakValue, StartValue, X As Double
-        Dim H, L, M, Markers, R, S, TQ, W, XValues, YValues, Z, ZValues As List(Of Double)
-        Dim PointCount, U As Integer
+        Dim H, L, R, S, Z As List(Of Double)
+        Dim U As Integer
+        ' The series under the names the chart binds read: the times (Amounts), the readings
+        ' after the blank (Readings), the cumulative percents the analysis sums (Timestamps),
+        ' whose presence the marker drawings wait for, and the ESTD run's times and peaks.
+        Public ReadOnly Property XValues As List(Of Double)
+            Get
+                Return If(Amounts Is Nothing, Nothing, Amounts.ToList())
+            End Get
+        End Property
+        Public ReadOnly Property YValues As List(Of Double)
+            Get
+                Return If(Readings Is Nothing, Nothing, Readings.ToList())
+            End Get
+        End Property
+        Public ReadOnly Property ZValues As List(Of Double)
+            Get
+                Return If(Timestamps Is Nothing, Nothing, Timestamps.ToList())
+            End Get
+        End Property
+        Public ReadOnly Property Markers As IEnumerable(Of Double)
+            Get
+                Return Timestamps
+            End Get
+        End Property
+        Public ReadOnly Property M As IEnumerable(Of Double)
+            Get
+                Return Timestamps
+            End Get
+        End Property
+        Public ReadOnly Property W As List(Of Double)
+            Get
+                Return If(Intervals Is Nothing, Nothing, Intervals.ToList())
+            End Get
+        End Property
+        Public ReadOnly Property TQ As List(Of Double)
+            Get
+                Return If(Peaks Is Nothing, Nothing, Peaks.ToList())
+            End Get
+        End Property
+        Public ReadOnly Property PointCount As Integer
+            Get
+                Return Length
+            End Get
+        End Property
     End Structure
 
     Public Structure LimitSettings
@@ -1028,7 +1071,29 @@ Partial Public Module CurveCalculations
         Dim Secondary As Boolean
         Dim Tertiary As Boolean
         Dim Active As Boolean
-        Dim CutPointsValid, F, Q, T, V As Boolean
+        Dim CutPointsValid As Boolean
+        ' The calculation's warning flags under the names HasVisibleCutPoints reads; T warns of
+        ' cut points that failed their check.
+        Public ReadOnly Property Q As Boolean
+            Get
+                Return Primary
+            End Get
+        End Property
+        Public ReadOnly Property V As Boolean
+            Get
+                Return Secondary
+            End Get
+        End Property
+        Public ReadOnly Property F As Boolean
+            Get
+                Return Tertiary
+            End Get
+        End Property
+        Public ReadOnly Property T As Boolean
+            Get
+                Return Not CutPointsValid
+            End Get
+        End Property
         Dim IncludePeak, IncludeRoundedPair, IncludeUnitValue, IncludeLimit As Boolean
     End Structure
 
