@@ -12,7 +12,18 @@ Friend Module ChartStyles
     Public CursorStyles As AxisMetrics
     Public LabelStyles As LabelMetrics
     Public PrimaryMarker, RangeMarker, LoadMarker, AxisBounds As AxisMetrics
-    Public LowerLimit, UpperLimit As ColorPalette
+    ' The new and the second RT mix's bounds under the names the calibration-table routines
+    ' read (as the peak naming on the form reads Secondary/TertiaryColors by mode).
+    Public ReadOnly Property LowerLimit As ColorPalette
+        Get
+            Return SecondaryColors
+        End Get
+    End Property
+    Public ReadOnly Property UpperLimit As ColorPalette
+        Get
+            Return TertiaryColors
+        End Get
+    End Property
     Public ChartNote As RectangleAnnotation
     Public DefaultLabel As String
 
@@ -291,7 +302,7 @@ Friend Module ChartStyles
         Dim Fourth As Double
         Dim Fifth As Double
         Dim Label As String
-        Dim AreaReject, AverageWidth, Threshold As Double
+        Dim AreaReject, Threshold As Double
         Dim N As String
         Dim AnalysisColumn, AreaColumn, CheckColumn, PeakColumn As Integer
 
@@ -310,6 +321,12 @@ Friend Module ChartStyles
         Public ReadOnly Property F As Double
             Get
                 Return Second
+            End Get
+        End Property
+        ' The end of the range the peak naming searches up to: the last raw time.
+        Public ReadOnly Property AverageWidth As Double
+            Get
+                Return Third
             End Get
         End Property
         ' The run's sample rate, stored in Fourth.
