@@ -7,7 +7,6 @@ Public Module FileEntryStore
     Private Const DICT_CONTROL_OPENBRACKET As String = "["
     Private Const DICT_CONTROL_CLOSEBRACKET As String = "]"
     Private Const DICT_DELIM As String = vbTab
-    Private Const DICT_ENTRY_START As String = "DICT_ENTRY_START"
     Private Const ERROR_TEXT_EXE As String = "UNITS=DEG F"
     Private Const NORMAL_TEXT_EXE As String = "UNITS=DEG C"
 
@@ -70,7 +69,7 @@ Public Module FileEntryStore
                     End If
 
                     ' current entry - does not check validity
-                    If fullStr.ToUpper.StartsWith(DICT_ENTRY_START) Then
+                    If IsEntryLine(fullStr) Then
                         '
                         ' the entry will be in the form of "ident = value,text"
                         resultsArray(0, indx) = fullStr.Substring(0, fullStr.IndexOf(delimiter))
@@ -101,6 +100,12 @@ Public Module FileEntryStore
             Return Nothing
         End If
 
+    End Function
+
+    ' An entry line as RgoEditorForm writes it: text, a tab, then a comma ("12.5<Tab>300,10").
+    ' The Units= line has no tab and is no entry.
+    Private Function IsEntryLine(ByVal fullStr As String) As Boolean
+        Return fullStr.IndexOf(DICT_DELIM) > 0 AndAlso fullStr.IndexOf(",") > fullStr.IndexOf(DICT_DELIM)
     End Function
 
     ''' <summary>
@@ -178,7 +183,7 @@ Public Module FileEntryStore
         fullStr = inputArray(indexSect + 1)
         ' The entry test uses the line as it stands, while the two marker tests below trim it
         ' first.
-        If fullStr.ToUpper.StartsWith(DICT_ENTRY_START) = True Then
+        If IsEntryLine(fullStr) = True Then
             Return True
         ElseIf fullStr.ToUpper.Trim = ERROR_TEXT_EXE Then
             ' ERROR_TEXT_EXE marks the section active. NORMAL_TEXT_EXE and any other text mark

@@ -61,4 +61,21 @@ Public Class FileModuleTests
         ReportWriter2.NormalizePath(Path.Combine(_dir, "here.txt"), found)
         Assert.True(found)
     End Sub
+
+    <Fact>
+    Public Sub RgoTable_ReadsTheSectionAsRgoEditorFormWritesIt()
+        Dim file As String = Path.Combine(_dir, "rgo.txt")
+        Dim t As String = Convert.ToChar(9)
+        IO.File.WriteAllLines(file, {"[Other]", "Units=Deg C", "10" & t & "100,5",
+                                     "[Crude A]", "Units=Deg F", "IBP" & t & "300,10", "50" & t & "600,8", "FBP" & t & "900,12",
+                                     "[Next]", "1" & t & "1,1"})
+        Dim readOK, foundSect As Boolean
+        Dim table As String(,) = FileEntryStore.LoadTable(file, "Crude A", readOK, foundSect)
+        Assert.True(readOK)
+        Assert.True(foundSect)
+        Assert.Equal(2, table.GetUpperBound(1))
+        Assert.Equal({"IBP", "300", "10"}, {table(0, 0), table(1, 0), table(2, 0)})
+        Assert.Equal({"FBP", "900", "12"}, {table(0, 2), table(1, 2), table(2, 2)})
+    End Sub
+
 End Class
