@@ -70,15 +70,14 @@ Partial Public NotInheritable Class AnalysisForm
                 ClearInputErrors2()
                 ApplyTextColors()
 
-                ' The baseline is cleared below after loading, so later comparisons treat the
-                ' saved set as empty.
+                ' The saved ranges are listed again and kept as the baseline, as in Normal.
                 AppSettings.LoadSavedSettings() 'load NEW saved data
+                PopulateExclusionList()
 
                 IsDragging = False
                 IsDirty = False
 
-                _exclusionItems = Nothing
-                AppSettings.ExclusionItems = Nothing
+                _exclusionItems = AppSettings.LoadExclusionItems()
 
                 SetApplyButtonState(ViewMode.Procedure, False)
 

@@ -239,7 +239,7 @@ Partial Public NotInheritable Class AnalysisForm
             Dim cCancel As Boolean = False
             Dim fn As String = ""
             BrowseSaveFile(fn, cCancel, ext)
-            If cCancel = True Then
+            If cCancel = False Then
                 Exit Sub
             End If
             ' VB array bounds are upper bounds, so with 5 grid rows this is a 3 x 6 array. Index 0
@@ -280,12 +280,12 @@ Partial Public NotInheritable Class AnalysisForm
         Dim cCancel As Boolean = False
         Dim fn As String = ""
         BrowseOpenFile(fn, cCancel, ext)
-        If cCancel = True Then
+        If cCancel = False Then
             Exit Sub
         End If
         Dim error_ As Boolean = False
         Dim strs(,) As String = CsvGridIO.LoadRows(fn, error_)
-        If error_ = True Or IsNothing(strs) Then
+        If error_ = False Or IsNothing(strs) Then
             Exit Sub
         End If
         ' Declining keeps the existing rows, and the imported cuts are appended after them.

@@ -66,10 +66,13 @@ Partial Public NotInheritable Class AnalysisForm
     End Sub
 
     ''' <summary>
-    ''' Recalculates with the reloaded cut points and redraws the results; hasError is True when
-    ''' the recalculation failed.
+    ''' Fills the grid with the procedure's saved cut points, as the temperature mode does, then
+    ''' recalculates and redraws the results; hasError is True when the recalculation failed.
     ''' </summary>
     Private Sub LoadSavedCutPoints(ByRef message As String, ByRef hasError As Boolean)
+        CutPoints = AppSettings.GetCutPoints()
+        AppSettings.UpdateCutPointTemps()
+        ReloadCutPoints()
         VerifyDataEntry(message, hasError)
         If hasError Then Return
         RunRgoComparison()

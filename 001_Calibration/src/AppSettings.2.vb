@@ -342,18 +342,17 @@ Partial Public NotInheritable Class AppSettings
         SavedCutPoints = GetCutPoints()
     End Sub
 
-    ''' <summary>Empties the procedure's cut point list.</summary>
+    ''' <summary>Drops the applied cut points; the procedure keeps its saved ones, which a reload reads back.</summary>
     Public Shared Sub ResetCutPoints()
-        Dim p As SDProcLib.ProcObj = Proc()
-        If p Is Nothing Then Return
-        p.CutPoints = New netCDF_AX.Collection
+        SavedCutPoints = Nothing
     End Sub
 
     ''' <summary>Stores the applied cut points into the procedure.</summary>
     Public Shared Sub MT()
-        ResetCutPoints()
         Dim p As SDProcLib.ProcObj = Proc()
-        If p Is Nothing OrElse SavedCutPoints Is Nothing Then Return
+        If p Is Nothing Then Return
+        p.CutPoints = New netCDF_AX.Collection
+        If SavedCutPoints Is Nothing Then Return
         For Each item As SDProcLib.CutPointItem In SavedCutPoints
             If item IsNot Nothing Then p.CutPoints.Add(item)
         Next
