@@ -92,11 +92,11 @@ Partial Public NotInheritable Class AnalysisForm
         fbpWindow = 0
         units = Nothing
         Dim settingsFile As New IniFile(fileName)
-        expectedIbp = SettingsStore.GetExportDouble("Analysis", SettingsStore.ExportSetting.ExpectedIBP, settingsFile)
-        ibpWindow = SettingsStore.GetExportDouble("Analysis", SettingsStore.ExportSetting.IBPWindow, settingsFile)
-        expectedFbp = SettingsStore.GetExportDouble("Analysis", SettingsStore.ExportSetting.ExpectedFBP, settingsFile)
-        fbpWindow = SettingsStore.GetExportDouble("Analysis", SettingsStore.ExportSetting.FBPWindow, settingsFile)
-        units = SettingsStore.GetExportString("Analysis", SettingsStore.ExportSetting.TemperatureUnits, settingsFile)
+        expectedIbp = SettingsStore.GetExportDouble("Analysis", SettingsStore.ExportSetting.IBP, settingsFile)
+        ibpWindow = SettingsStore.GetExportDouble("Analysis", SettingsStore.ExportSetting.IBP_Window, settingsFile)
+        expectedFbp = SettingsStore.GetExportDouble("Analysis", SettingsStore.ExportSetting.FBP, settingsFile)
+        fbpWindow = SettingsStore.GetExportDouble("Analysis", SettingsStore.ExportSetting.FBP_Window, settingsFile)
+        units = SettingsStore.GetExportString("Analysis", SettingsStore.ExportSetting.Temp_Unit, settingsFile)
 
         '' ''Exit if none of these inputs were found
         If (expectedIbp = 0 And ibpWindow = 0 And expectedFbp = 0 And fbpWindow = 0) Or String.IsNullOrEmpty(units) Then
@@ -424,7 +424,7 @@ Partial Public NotInheritable Class AnalysisForm
 
                         For index = 0 To 1
                             Dim storedName As String = Nothing
-                            storedName = SettingsStore.GetExportString(index.ToString, SettingsStore.ExportSetting.SampleName, settingsFile)
+                            storedName = SettingsStore.GetExportString(index.ToString, SettingsStore.ExportSetting.Sample_Name, settingsFile)
                             If IsNothing(storedName) Then Continue For
                             If storedName.Length < 1 Then Continue For
 
@@ -452,7 +452,7 @@ Partial Public NotInheritable Class AnalysisForm
 
                         For index = 0 To 5
                             Dim storedName As String = Nothing
-                            storedName = SettingsStore.GetExportString(index.ToString, SettingsStore.ExportSetting.SampleName, settingsFile)
+                            storedName = SettingsStore.GetExportString(index.ToString, SettingsStore.ExportSetting.Sample_Name, settingsFile)
                             If IsNothing(storedName) Then Continue For
                             If storedName.Length < 1 Then Continue For
 

@@ -549,18 +549,18 @@ Public Class SampleTypeForm
         If LogWriter.R = 1 Then LogWriter.WriteDebugLog(ResourceStrings.GetString(78445), False)
         Dim ini As IniFile = New IniFile(filePath)
         Dim units As String = Nothing
-        units = SettingsStore.GetExportString(ResourceStrings.GetString(78532), SettingsStore.ExportSetting.Units, ini)
-        txtExpectedIBPTemperature.Text = SettingsStore.GetExportDouble(ResourceStrings.GetString(78532), SettingsStore.ExportSetting.IbpTemperature, ini)
-        txtExpectedIBPWindow.Text = SettingsStore.GetExportDouble(ResourceStrings.GetString(78532), SettingsStore.ExportSetting.IbpWindow, ini)
-        txtExpectedFBPTemperature.Text = SettingsStore.GetExportDouble(ResourceStrings.GetString(78532), SettingsStore.ExportSetting.FbpTemperature, ini)
-        txtExpectedFBPWindow.Text = SettingsStore.GetExportDouble(ResourceStrings.GetString(78532), SettingsStore.ExportSetting.FbpWindow, ini)
+        units = SettingsStore.GetExportString(ResourceStrings.GetString(78532), SettingsStore.ExportSetting.Temp_Unit, ini)
+        txtExpectedIBPTemperature.Text = SettingsStore.GetExportDouble(ResourceStrings.GetString(78532), SettingsStore.ExportSetting.IBP, ini)
+        txtExpectedIBPWindow.Text = SettingsStore.GetExportDouble(ResourceStrings.GetString(78532), SettingsStore.ExportSetting.IBP_Window, ini)
+        txtExpectedFBPTemperature.Text = SettingsStore.GetExportDouble(ResourceStrings.GetString(78532), SettingsStore.ExportSetting.FBP, ini)
+        txtExpectedFBPWindow.Text = SettingsStore.GetExportDouble(ResourceStrings.GetString(78532), SettingsStore.ExportSetting.FBP_Window, ini)
         Dim names As String = Nothing
         Dim count As Integer = 0
         ' Sample names are read from keys 1 to 100. A list longer than 100 names is written in
         ' full but does not come back in full.
         For index As Integer = 1 To 100
             Dim name As String = Nothing
-            name = SettingsStore.GetExportString(index.ToString(), SettingsStore.ExportSetting.SampleName, ini)
+            name = SettingsStore.GetExportString(index.ToString(), SettingsStore.ExportSetting.Sample_Name, ini)
             If Not IsNothing(name) Then
                 If name.Length > 0 Then
                     names = names + name + ResourceStrings.GetString(78557)
@@ -588,7 +588,7 @@ Public Class SampleTypeForm
         Dim count As Integer = 0
         For index As Integer = 1 To 100
             Dim name As String = Nothing
-            name = SettingsStore.GetExportString(index.ToString(), SettingsStore.ExportSetting.SampleName, ini)
+            name = SettingsStore.GetExportString(index.ToString(), SettingsStore.ExportSetting.Sample_Name, ini)
             If Not IsNothing(name) Then
                 If name.Length > 0 Then
                     names = names + name + ResourceStrings.GetString(78557)
@@ -796,21 +796,21 @@ Public Class SampleTypeForm
             units = ResourceStrings.GetString(4390)
         Else : units = ResourceStrings.GetString(4387)
         End If
-        SettingsStore.SetExportValue(ResourceStrings.GetString(78532), SettingsStore.ExportSetting.Units, units, failed, ini)
+        SettingsStore.SetExportValue(ResourceStrings.GetString(78532), SettingsStore.ExportSetting.Temp_Unit, units, failed, ini)
         If failed = True Then hasError = True
-        SettingsStore.SetExportValue(ResourceStrings.GetString(78532), SettingsStore.ExportSetting.IbpTemperature, value, failed, ini)
+        SettingsStore.SetExportValue(ResourceStrings.GetString(78532), SettingsStore.ExportSetting.IBP, value, failed, ini)
         If failed = True Then hasError = True
         failed = False
         value = txtExpectedIBPWindow.Text
-        SettingsStore.SetExportValue(ResourceStrings.GetString(78532), SettingsStore.ExportSetting.IbpWindow, value, failed, ini)
+        SettingsStore.SetExportValue(ResourceStrings.GetString(78532), SettingsStore.ExportSetting.IBP_Window, value, failed, ini)
         If failed = True Then hasError = True
         failed = False
         value = txtExpectedFBPTemperature.Text
-        SettingsStore.SetExportValue(ResourceStrings.GetString(78532), SettingsStore.ExportSetting.FbpTemperature, value, failed, ini)
+        SettingsStore.SetExportValue(ResourceStrings.GetString(78532), SettingsStore.ExportSetting.FBP, value, failed, ini)
         If failed = True Then hasError = True
         failed = False
         value = txtExpectedFBPWindow.Text
-        SettingsStore.SetExportValue(ResourceStrings.GetString(78532), SettingsStore.ExportSetting.FbpWindow, value, failed, ini)
+        SettingsStore.SetExportValue(ResourceStrings.GetString(78532), SettingsStore.ExportSetting.FBP_Window, value, failed, ini)
         If failed = True Then hasError = True
         ' The list is split on commas exactly as typed, with spaces kept. Empty entries are
         ' skipped without using up a number, so "A,,B" is stored as 1=A and 2=B.
@@ -821,7 +821,7 @@ Public Class SampleTypeForm
                 value = names(i)
                 If value.Length > 0 Then
                     nameIndex = nameIndex + 1
-                    SettingsStore.SetExportValue(nameIndex.ToString(), SettingsStore.ExportSetting.SampleName, value, failed, ini)
+                    SettingsStore.SetExportValue(nameIndex.ToString(), SettingsStore.ExportSetting.Sample_Name, value, failed, ini)
                 End If
             Next
         End If
@@ -1284,7 +1284,7 @@ Public Class SampleTypeForm
                     index = 0
                     Do While index <= 100
                         Dim name As String = Nothing
-                        name = SettingsStore.GetExportString(index.ToString(), SettingsStore.ExportSetting.SampleName, ini)
+                        name = SettingsStore.GetExportString(index.ToString(), SettingsStore.ExportSetting.Sample_Name, ini)
                         If Not IsNothing(name) Then
                             If name.Length > 0 Then
                                 If name.ToUpper() = sampleName.ToUpper() Then
@@ -1333,15 +1333,15 @@ Public Class SampleTypeForm
             Dim names As String
             record.FilePath = filePath
             record.Name = Path.GetFileNameWithoutExtension(filePath)
-            record.Units = SettingsStore.GetExportString(ResourceStrings.GetString(78532), SettingsStore.ExportSetting.Units, ini)
-            record.IbpTemperature = SettingsStore.GetExportDouble(ResourceStrings.GetString(78532), SettingsStore.ExportSetting.IbpTemperature, ini)
-            record.IbpWindow = SettingsStore.GetExportDouble(ResourceStrings.GetString(78532), SettingsStore.ExportSetting.IbpWindow, ini)
-            record.FbpTemperature = SettingsStore.GetExportDouble(ResourceStrings.GetString(78532), SettingsStore.ExportSetting.FbpTemperature, ini)
-            record.FbpWindow = SettingsStore.GetExportDouble(ResourceStrings.GetString(78532), SettingsStore.ExportSetting.FbpWindow, ini)
+            record.Units = SettingsStore.GetExportString(ResourceStrings.GetString(78532), SettingsStore.ExportSetting.Temp_Unit, ini)
+            record.IbpTemperature = SettingsStore.GetExportDouble(ResourceStrings.GetString(78532), SettingsStore.ExportSetting.IBP, ini)
+            record.IbpWindow = SettingsStore.GetExportDouble(ResourceStrings.GetString(78532), SettingsStore.ExportSetting.IBP_Window, ini)
+            record.FbpTemperature = SettingsStore.GetExportDouble(ResourceStrings.GetString(78532), SettingsStore.ExportSetting.FBP, ini)
+            record.FbpWindow = SettingsStore.GetExportDouble(ResourceStrings.GetString(78532), SettingsStore.ExportSetting.FBP_Window, ini)
             names = String.Empty
             Dim index As Integer = 0
             Do While index <= 100
-                Dim name As String = SettingsStore.GetExportString(index.ToString(), SettingsStore.ExportSetting.SampleName, ini)
+                Dim name As String = SettingsStore.GetExportString(index.ToString(), SettingsStore.ExportSetting.Sample_Name, ini)
                 If Not IsNothing(name) Then
                     If name.Length > 0 Then
                         names = names & name & ResourceStrings.GetString(64705)

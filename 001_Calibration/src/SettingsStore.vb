@@ -841,15 +841,6 @@ Public Module SettingsStore
         Correlation_Name = 5
         Sample_Name = 6
         Temp_Unit = 7
-        ExpectedFBP = 8
-        ExpectedIBP = 9
-        FbpTemperature = 10
-        FBPWindow = 11
-        IbpTemperature = 12
-        IBPWindow = 13
-        SampleName = 14
-        TemperatureUnits = 15
-        Units = 16
     End Enum
 
     Public Enum RunSetting As Integer
