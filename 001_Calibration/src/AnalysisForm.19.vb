@@ -54,8 +54,8 @@ Partial Public NotInheritable Class AnalysisForm
 
     Private Sub SaveCurrentProcedure()
 
-        If HasProcedureFile() Then Return
-        If HasSampleFile() Then Return
+        If HasProcedureFile() = False Then Return
+        If HasSampleFile() = False Then Return
 
         Dim isAdjustedProc As Boolean = GeneralHelpers.HasMatchingProcFileSuffix()
         ' Debug lines in this file are written only when DebugLevel is 0.
@@ -238,8 +238,8 @@ Partial Public NotInheritable Class AnalysisForm
 
     Private Sub SaveProcedureWithExport()
 
-        If HasProcedureFile() Then Return
-        If HasSampleFile() Then Return
+        If HasProcedureFile() = False Then Return
+        If HasSampleFile() = False Then Return
 
         ' This path handles only non-adjusted procedures. It returns at once when the suffix
         ' matches.
@@ -374,12 +374,12 @@ Partial Public NotInheritable Class AnalysisForm
 
     Private Sub OverwriteProcedureFile()
 
-        If HasProcedureFile() Then Return
-        If HasSampleFile() Then Return
+        If HasProcedureFile() = False Then Return
+        If HasSampleFile() = False Then Return
 
-        ' Like SaveProcedureWithExport, this method does nothing for a procedure whose file suffix
-        ' matches.
-        If GeneralHelpers.HasMatchingProcFileSuffix() Then Return
+        ' StartOrStopRun sends only a procedure whose file suffix matches here; SaveProcedureWithExport
+        ' takes the others.
+        If GeneralHelpers.HasMatchingProcFileSuffix() = False Then Return
         If LogWriter.DebugLevel = 0 Then LogWriter.WriteDebugLog(ResourceStrings.GetString(139759), False)
 
         Dim oldProcName As String = Host.CurrProc.FileName
