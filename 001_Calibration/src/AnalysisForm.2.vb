@@ -623,7 +623,7 @@ Partial Public NotInheritable Class AnalysisForm
         btnChartUnzoomed.Select()
     End Sub
 
-    Private Sub SaveProcedureAs(sender As Object, e As EventArgs) Handles btnOpenSample.Click
+    Private Sub SaveProcedureAs(sender As Object, e As EventArgs) Handles btnOpenSample.Click, MenuOpenSampleFile.Click
         Dim cancelled As Boolean = ResourceData.ReadInt32(75484) <> 0
         Dim selectedPath As String = ""
         BrowseSampleFile(selectedPath, cancelled, Nothing)
@@ -634,11 +634,11 @@ Partial Public NotInheritable Class AnalysisForm
         HideDashboard()
     End Sub
 
-    Private Sub ExportResults(sender As Object, e As EventArgs) Handles btnCloseSample.Click
+    Private Sub ExportResults(sender As Object, e As EventArgs) Handles btnCloseSample.Click, MenuCloseCurrentSample.Click
         ResetViewState()
     End Sub
 
-    Private Sub StartOrStopRun(sender As Object, e As EventArgs) Handles btnSaveSDF.Click
+    Private Sub StartOrStopRun(sender As Object, e As EventArgs) Handles btnSaveSDF.Click, MenuSaveResultsToSDFFile.Click
         ' A procedure file with the expected suffix is overwritten in place; any other file is
         ' saved through the export path.
         If GeneralHelpers.HasMatchingProcFileSuffix() Then
@@ -648,7 +648,7 @@ Partial Public NotInheritable Class AnalysisForm
         End If
     End Sub
 
-    Private Sub OpenProcedure(sender As Object, e As EventArgs) Handles btnOpenProcedure.Click
+    Private Sub OpenProcedure(sender As Object, e As EventArgs) Handles btnOpenProcedure.Click, MenuOpenProcedureFile.Click
         Dim cancelled As Boolean = ResourceData.ReadInt32(75496) <> 0
         Dim selectedPath As String = ""
         BrowseProcedureFile(selectedPath, cancelled, Nothing)
@@ -657,7 +657,7 @@ Partial Public NotInheritable Class AnalysisForm
         LoadProcedure(selectedPath, ResourceData.ReadInt32(75508) <> 0, loadFailed, ResourceData.ReadInt32(75512) <> 0)
     End Sub
 
-    Private Sub ToggleEditMode(sender As Object, e As EventArgs) Handles btnCloseProcedure.Click
+    Private Sub ToggleEditMode(sender As Object, e As EventArgs) Handles btnCloseProcedure.Click, MenuCloseCurrentProcedure.Click
         ' The busy state is set before the save prompt and cleared on both the cancelled and the
         ' confirmed paths.
         SetBusyStateTimed(ResourceData.ReadInt32(75516) <> 0, Nothing)
@@ -689,7 +689,7 @@ Partial Public NotInheritable Class AnalysisForm
         End If
     End Sub
 
-    Private Sub UpdateSaveButtonState(sender As Object, e As EventArgs) Handles btnSaveProcedure.Click
+    Private Sub UpdateSaveButtonState(sender As Object, e As EventArgs) Handles btnSaveProcedure.Click, MenuSaveCurrentProcedure.Click
         Dim saved As Boolean = ResourceData.ReadInt32(75564) <> 0
         SaveAndReloadProcedure(ResourceData.ReadInt32(75568) <> 0, saved)
         If saved Then btnSaveProcedure.BackColor = ButtonBackColor
@@ -700,7 +700,7 @@ Partial Public NotInheritable Class AnalysisForm
         splitMain.Panel1.Select()
     End Sub
 
-    Private Sub ShowSettingsDialog2(sender As Object, e As EventArgs) Handles btnOpenSettings.Click
+    Private Sub ShowSettingsDialog2(sender As Object, e As EventArgs) Handles btnOpenSettings.Click, MenuOptions.Click
         My.Forms.OptionsForm.StartPosition = CType(ResourceData.ReadInt32(75572), FormStartPosition)
         Dim result As DialogResult = My.Forms.OptionsForm.ShowDialog()
         ' Setting a My.Forms entry to Nothing disposes that instance, so the next ShowDialog
@@ -719,6 +719,80 @@ Partial Public NotInheritable Class AnalysisForm
         RunReport(CType(ResourceData.ReadInt32(75592), CalibrationAction), Nothing)
         splitMain.Panel1.Select()
         SetBusyStateTimed(ResourceData.ReadInt32(75596) <> 0, Nothing)
+    End Sub
+
+    ' The menu items whose routine their name shows, joined as the toolbar buttons above are.
+    Private Sub SaveProcedureAsClick(sender As Object, e As EventArgs) Handles MenuSaveCurrentProcedureAs.Click
+        Dim saved As Boolean = False
+        SaveAndReloadProcedure(True, saved)
+        If saved Then btnSaveProcedure.BackColor = ButtonBackColor
+    End Sub
+
+    Private Sub OpenSdfClick(sender As Object, e As EventArgs) Handles MenuOpenSDFFile.Click
+        OpenSdfDialog()
+    End Sub
+
+    Private Sub ShowReportClick(sender As Object, e As EventArgs) Handles MenuShowAnalysisReport.Click
+        RunReport(CalibrationAction.ShowBPReport)
+    End Sub
+
+    Private Sub PrintReportClick(sender As Object, e As EventArgs) Handles MenuPrintAnalysisReport.Click
+        RunReport(CalibrationAction.PrintBPReportDirect)
+    End Sub
+
+    Private Sub PdfReportClick(sender As Object, e As EventArgs) Handles MenuSaveAnalysisReportToPDF.Click
+        RunReport(CalibrationAction.PrintBPReportPDF)
+    End Sub
+
+    Private Sub ShowEditorClick(sender As Object, e As EventArgs) Handles MenuCorrelationsEditor.Click, MenuReferenceGasOilEditor.Click, MenuSampleTypesEditor.Click, MenuFileViewer.Click
+        If sender Is MenuCorrelationsEditor Then
+            My.Forms.CorrelationModelForm.ShowDialog()
+            My.Forms.CorrelationModelForm = Nothing
+        ElseIf sender Is MenuReferenceGasOilEditor Then
+            My.Forms.RgoEditorForm.ShowDialog()
+            My.Forms.RgoEditorForm = Nothing
+        ElseIf sender Is MenuSampleTypesEditor Then
+            My.Forms.SampleTypeForm.ShowDialog()
+            My.Forms.SampleTypeForm = Nothing
+        Else
+            My.Forms.ChartForm.ShowDialog()
+            My.Forms.ChartForm = Nothing
+        End If
+    End Sub
+
+    Private Sub HelpClick(sender As Object, e As EventArgs) Handles MenuHelpUserManual.Click
+        HelpLauncher.OpenHelp(Me)
+    End Sub
+
+    ' The recent-file menus, filled when the File menu opens from the lists that the Save*Entries
+    ' routines keep: procedures (SaveSampleEntries, LoadProcedure), samples (SaveProcedureEntries,
+    ' LoadFileAndRefresh) and SDF files (SaveCalibrantEntries).
+    Private Sub FillRecentMenus(sender As Object, e As EventArgs) Handles FileMenu.DropDownOpening
+        FillRecentMenu(MenuRecentProcedureFiles, LoadSampleEntries())
+        FillRecentMenu(MenuRecentSampleFiles, LoadProcedureEntries())
+        FillRecentMenu(MenuRecentSDFFiles, LoadCalibrantEntries())
+    End Sub
+
+    Private Sub FillRecentMenu(ByVal menu As ToolStripMenuItem, ByVal entries As Dictionary(Of Integer, String))
+        menu.DropDownItems.Clear()
+        For Each entry As KeyValuePair(Of Integer, String) In entries
+            menu.DropDownItems.Add(entry.Value, Nothing, AddressOf OpenRecentFile)
+        Next
+    End Sub
+
+    ' Each entry opens its file as the matching Open routine does, without the dialog.
+    Private Sub OpenRecentFile(sender As Object, e As EventArgs)
+        Dim item As ToolStripItem = DirectCast(sender, ToolStripItem)
+        If item.OwnerItem Is MenuRecentProcedureFiles Then
+            Dim loadFailed As Boolean = ResourceData.ReadInt32(75504) <> 0
+            LoadProcedure(item.Text, ResourceData.ReadInt32(75508) <> 0, loadFailed, ResourceData.ReadInt32(75512) <> 0)
+        ElseIf item.OwnerItem Is MenuRecentSampleFiles Then
+            ShowDashboard()
+            LoadFileAndRefresh(item.Text, ResourceData.ReadInt32(75492) <> 0)
+            HideDashboard()
+        Else
+            OpenSdfFile(item.Text)
+        End If
     End Sub
 
 End Class
