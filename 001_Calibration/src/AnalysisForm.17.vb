@@ -489,7 +489,7 @@ Partial Public NotInheritable Class AnalysisForm
         End If
         If LogWriter.LogLevel = ENUM_LOGLEVEL_T.S Then LogWriter.WriteDebugLog(ResourceStrings.GetString(138596), False)
 
-        ApplyViewState(AnalysisViewMode.e_TopTabResults)
+        ApplyViewState(AnalysisViewMode.OpeningSample)
 
         ' The saved entries and _selectedBlankPath use the final file name, which is the original
         ' one for an open sample.
@@ -568,7 +568,7 @@ Partial Public NotInheritable Class AnalysisForm
         tabDashboard.Visible = False
 
         ApplyDisplayMode(AnalysisViewMode.e_TopTabResults)
-        ApplyViewState(AnalysisViewMode.e_TopTabResults)
+        ApplyViewState(AnalysisViewMode.ClosingSample)
 
         If HasProcedureFile() Then SelectTabPage(ViewMode.Procedure) Else ApplyChartLayout()
 

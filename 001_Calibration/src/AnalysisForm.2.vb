@@ -728,10 +728,6 @@ Partial Public NotInheritable Class AnalysisForm
         If saved Then btnSaveProcedure.BackColor = ButtonBackColor
     End Sub
 
-    Private Sub OpenSdfClick(sender As Object, e As EventArgs) Handles MenuOpenSDFFile.Click
-        OpenSdfDialog()
-    End Sub
-
     Private Sub ShowReportClick(sender As Object, e As EventArgs) Handles MenuShowAnalysisReport.Click
         RunReport(CalibrationAction.ShowBPReport)
     End Sub

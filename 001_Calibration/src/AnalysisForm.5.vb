@@ -430,18 +430,18 @@ Partial Public NotInheritable Class AnalysisForm
                     Me.MenuRecentProcedureFiles.Visible = 0
                     Me.MenuOpenSampleFile.Visible = 1
                     Me.btnOpenSample.Enabled = 1
-                    Me.MenuCloseCurrentSample.Visible = 0
-                    Me.btnCloseSample.Enabled = 0
-                    Me.btnCalculateSampleResults.Enabled = 0
+                    Me.MenuCloseCurrentSample.Visible = 1
+                    Me.btnCloseSample.Enabled = 1
+                    Me.btnCalculateSampleResults.Enabled = 1
                     Me.MenuRecentSampleFiles.Visible = 1
                     Me.MenuSampleSeparator.Visible = 0
-                    Me.MenuSaveResultsToSDFFile.Visible = 0
+                    Me.MenuSaveResultsToSDFFile.Visible = 1
                     Me.MenuOpenSDFFile.Visible = 1
                     Me.MenuRecentSDFFiles.Visible = 1
                     Me.MenuSDFSeparator.Visible = 1
-                    Me.MenuPrintAnalysisReport.Visible = 0
-                    Me.MenuShowAnalysisReport.Visible = 0
-                    Me.MenuSaveAnalysisReportToPDF.Visible = 0
+                    Me.MenuPrintAnalysisReport.Visible = 1
+                    Me.MenuShowAnalysisReport.Visible = 1
+                    Me.MenuSaveAnalysisReportToPDF.Visible = 1
                     Me.MenuReportSeparator.Visible = 0
 
                     ' This is the same suffix rule as when opening a procedure. Saving is
@@ -459,9 +459,9 @@ Partial Public NotInheritable Class AnalysisForm
                     End If
 
                     Me.btnPrintReport.Enabled = 0
-                    Me.btnShowReport.Enabled = 0
+                    Me.btnShowReport.Enabled = 1
                     Me.btnCreateOutputFiles.Enabled = 0
-                    Me.btnSaveSDF.Enabled = 0
+                    Me.btnSaveSDF.Enabled = 1
 
                     If AppSettings.ActiveOptions.SourceName = "EO" Then
                         Me.btnSetEOMatFET.Visible = 1

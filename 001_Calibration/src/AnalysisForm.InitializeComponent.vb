@@ -1468,7 +1468,6 @@ Partial Public NotInheritable Class AnalysisForm
         Me.RfValue.Name = "RfValue"
         Me.RmrValue.Name = "RmrValue"
         Me.MolecularWeight.Name = "MolecularWeight"
-        Me.Chart1.ContextMenuStrip = Me.ContextMenuCalibrationChart
         Me.MainMenuStrip = Me.MenuStrip1
         AddHandler Me.MenuOpenSDFFile.Click, Sub() OpenSdfDialog()
         Me.tabDashboard.Controls.Add(Me.pgeBlankSettings)
