@@ -1468,7 +1468,6 @@ Partial Public NotInheritable Class AnalysisForm
         Me.RfValue.Name = "RfValue"
         Me.RmrValue.Name = "RmrValue"
         Me.MolecularWeight.Name = "MolecularWeight"
-        Me.Chart1.ContextMenuStrip = Me.ContextMenuCalibrationChart
         Me.MainMenuStrip = Me.MenuStrip1
         AddHandler Me.MenuOpenSDFFile.Click, Sub() OpenSdfDialog()
         Me.tabDashboard.Controls.Add(Me.pgeBlankSettings)
@@ -1804,12 +1803,12 @@ Partial Public NotInheritable Class AnalysisForm
         Me.splitCalibrationSettings.Panel2.Controls.Add(Me.grpCalibrationShortCutKeys)
         Me.SplitBlankSettings.Panel1.Controls.Add(Me.btnBlankReloadSavedSettings)
         Me.SplitBlankSettings.Panel1.Controls.Add(Me.btnBlankApplyChanges)
-        Me.SplitBlankSettings.Panel1.Controls.Add(Me.txtBlankFileName)
+        Me.SplitBlankSettings.Panel2.Controls.Add(Me.txtBlankFileName)
         Me.SplitBlankSettings.Panel1.Controls.Add(Me.btnBlankClearFile)
         Me.SplitBlankSettings.Panel1.Controls.Add(Me.btnBlankSelectFile)
         Me.SplitBlankSettings.Panel1.Controls.Add(Me.Label34)
-        Me.SplitBlankSettings.Panel1.Controls.Add(Me.chkBlankAutoReplaceBlankFile)
-        Me.SplitBlankSettings.Panel1.Controls.Add(Me.chkBlankAutoCorrectBlankForBleedAtSampleEnd)
+        Me.SplitBlankSettings.Panel2.Controls.Add(Me.chkBlankAutoReplaceBlankFile)
+        Me.SplitBlankSettings.Panel2.Controls.Add(Me.chkBlankAutoCorrectBlankForBleedAtSampleEnd)
         Me.SplitBlankSettings.Panel2.Controls.Add(Me.grpFoldersEditLocations)
         Me.SplitBlankSettings.Panel2.Controls.Add(Me.btnBlankQCReport)
         Me.splitExclusions.Panel1.Controls.Add(Me.btnExclusionsReloadSavedSettings)
