@@ -134,10 +134,10 @@ Partial Public NotInheritable Class AnalysisForm
         SelectTabPage(ViewMode.Blank)
 
         If ConfigStore.BuildType = ENUM_DRAGON_BUILD_T.ED Then 'reset RESULTS
-            RunProcedureWithDialog(CalibrationAction.e_LoadBlank, ReportWriter.GetTimestampedFilePath(ResourceStrings.GetString(136688)))
+            RunProcedureWithDialog(CalibrationAction.PrintBlankQCReportPDF, ReportWriter.GetTimestampedFilePath(ResourceStrings.GetString(136688)))
         End If
 
-        If IsNothing(ReportSettingsCache.ActiveFilter) = False AndAlso ReportSettingsCache.ActiveFilter.AutoSave Then RunProcedureWithDialog(CalibrationAction.e_Saved, FT.FileName)
+        If IsNothing(ReportSettingsCache.ActiveFilter) = False AndAlso ReportSettingsCache.ActiveFilter.AutoSave Then RunProcedureWithDialog(CalibrationAction.PrintBlankQCReportPDF, FT.FileName)
 
         FT = Nothing
 
@@ -391,8 +391,8 @@ Partial Public NotInheritable Class AnalysisForm
             If LogWriter.LogLevel = ENUM_LOGLEVEL_T.S Then LogWriter.WriteDebugLog(ResourceStrings.GetString(137447), False)
         End If
 
-        ' e_TopTabReview has no Case in ApplyDisplayMode, so this call only clears
-        ' txtCutPointsTotalPercent and keeps ProcedureFile.
+        ' e_TopTabReview is e_TopTabEoe: it loads the sample-type baseline and the info text and
+        ' keeps ProcedureFile.
         ApplyDisplayMode(AnalysisViewMode.e_TopTabReview)
 
         RefreshSampleFileInfo(fileName)
@@ -415,9 +415,9 @@ Partial Public NotInheritable Class AnalysisForm
             Dim ms As String = Nothing
 
 
-            ' The source named by resource 5550 runs the Blank command and every other source runs
-            ' WholeCell. In each branch the two If conditions are complementary, so the command
-            ' runs exactly once.
+            ' The source named by resource 5550 (the one with ESTD and quench) opens a non-full
+            ' elution sample and every other source a full elution one, with or without a blank.
+            ' In each branch the two If conditions are complementary, so the command runs exactly once.
             Select Case AppSettings.ActiveOptions.SourceName
                 Case ResourceStrings.GetString(5550)
 
@@ -439,12 +439,12 @@ Partial Public NotInheritable Class AnalysisForm
 
                     If IsNothing(ReferenceFile) = False Or IsNothing(TargetFile) = False Then
                         If LogWriter.LogLevel = ENUM_LOGLEVEL_T.S Then LogWriter.WriteDebugLog(ResourceStrings.GetString(137969), False)
-                        CurveCalculations.RunCommand(CurveCalculations.Command.Blank, ms, bc)
+                        CurveCalculations.RunCommand(CurveCalculations.Command.SampleOpenedNonFullElutionWithBlank, ms, bc)
                     End If
 
                     If IsNothing(ReferenceFile) = True And IsNothing(TargetFile) = True Then
                         If LogWriter.LogLevel = ENUM_LOGLEVEL_T.S Then LogWriter.WriteDebugLog(ResourceStrings.GetString(138090), False)
-                        CurveCalculations.RunCommand(CurveCalculations.Command.Blank, ms, bc)
+                        CurveCalculations.RunCommand(CurveCalculations.Command.SampleOpenedNonFullElutionNoBlank, ms, bc)
                     End If
 
 
@@ -453,12 +453,12 @@ Partial Public NotInheritable Class AnalysisForm
 
                     If IsNothing(ReferenceFile) = False Or IsNothing(TargetFile) = False Then
                         If LogWriter.LogLevel = ENUM_LOGLEVEL_T.S Then LogWriter.WriteDebugLog(ResourceStrings.GetString(138217), False)
-                        CurveCalculations.RunCommand(CurveCalculations.Command.WholeCell, ms, bc)
+                        CurveCalculations.RunCommand(CurveCalculations.Command.SampleOpenedFullElutionWithBlank, ms, bc)
                     End If
 
                     If IsNothing(ReferenceFile) = True And IsNothing(TargetFile) = True Then
                         If LogWriter.LogLevel = ENUM_LOGLEVEL_T.S Then LogWriter.WriteDebugLog(ResourceStrings.GetString(138359), False)
-                        CurveCalculations.RunCommand(CurveCalculations.Command.WholeCell, ms, bc)
+                        CurveCalculations.RunCommand(CurveCalculations.Command.SampleOpenedFullElutionNoBlank, ms, bc)
                     End If
 
             End Select
@@ -483,13 +483,13 @@ Partial Public NotInheritable Class AnalysisForm
             ' A message from the command is shown even on success. On failure a manual session
             ' resets the view and returns, and an auto session closes the form.
             If IsNothing(ms) = False Then ShowMessage(ms, MessageBoxButtons.OK, MessageBoxIcon.Information)
-            If bc = False And BaselineView.IsAutoMode = False Then ResetViewState() : ApplyViewState(AnalysisViewMode.e_TopTabResults) : Exit Sub
+            If bc = False And BaselineView.IsAutoMode = False Then ResetViewState() : ApplyViewState(AnalysisViewMode.ClosingSample) : Exit Sub
             If bc = False And BaselineView.IsAutoMode = True Then Me.Close() : Exit Sub
 
         End If
         If LogWriter.LogLevel = ENUM_LOGLEVEL_T.S Then LogWriter.WriteDebugLog(ResourceStrings.GetString(138596), False)
 
-        ApplyViewState(AnalysisViewMode.e_TopTabResults)
+        ApplyViewState(AnalysisViewMode.OpeningSample)
 
         ' The saved entries and _selectedBlankPath use the final file name, which is the original
         ' one for an open sample.
@@ -534,17 +534,17 @@ Partial Public NotInheritable Class AnalysisForm
             If BaselineView.IsAutoMode Then
                 'check the ED and the ION wavelengths
 
-                If HasProcedureFile() And MatchesPrimaryFilter(fileName) And ReportSettingsCache.ActiveFilter.UseEdCheckSet And AppSettings.ActiveOptions.SourceName <> ResourceStrings.GetString(5550) Then RunAnalysisProcedure(CalibrationAction.e_EDCHECKSETFILE, Nothing)
-                If HasProcedureFile() And MatchesPrimaryFilter(fileName) And ConfigStore.BuildType = ENUM_DRAGON_BUILD_T.ED And AppSettings.ActiveOptions.SourceName <> ResourceStrings.GetString(5550) Then RunAnalysisProcedure(CalibrationAction.e_EDSAMPLEFILE, ReportWriter.GetTimestampedFilePath(ResourceStrings.GetString(138958)))
+                If HasProcedureFile() And MatchesPrimaryFilter(fileName) And ReportSettingsCache.ActiveFilter.UseEdCheckSet And AppSettings.ActiveOptions.SourceName <> ResourceStrings.GetString(5550) Then RunAnalysisProcedure(CalibrationAction.PrintRGOQCReportDirect, Nothing)
+                If HasProcedureFile() And MatchesPrimaryFilter(fileName) And ConfigStore.BuildType = ENUM_DRAGON_BUILD_T.ED And AppSettings.ActiveOptions.SourceName <> ResourceStrings.GetString(5550) Then RunAnalysisProcedure(CalibrationAction.PrintRGOQCReportPDF, ReportWriter.GetTimestampedFilePath(ResourceStrings.GetString(138958)))
 
-                If HasProcedureFile() And MatchesPrimaryFilter(fileName) And ReportSettingsCache.ActiveFilter.UseIonCheckSet And AppSettings.ActiveOptions.SourceName = ResourceStrings.GetString(5550) Then RunAnalysisProcedure(CalibrationAction.e_IONCHECKSETFILE, Nothing)
-                If HasProcedureFile() And MatchesPrimaryFilter(fileName) And ConfigStore.BuildType = ENUM_DRAGON_BUILD_T.ION And AppSettings.ActiveOptions.SourceName = ResourceStrings.GetString(5550) Then RunAnalysisProcedure(CalibrationAction.e_IONSAMPLEFILE, ReportWriter.GetTimestampedFilePath(ResourceStrings.GetString(138958)))
+                If HasProcedureFile() And MatchesPrimaryFilter(fileName) And ReportSettingsCache.ActiveFilter.UseIonCheckSet And AppSettings.ActiveOptions.SourceName = ResourceStrings.GetString(5550) Then RunAnalysisProcedure(CalibrationAction.PrintRGOQCReportDirect, Nothing)
+                If HasProcedureFile() And MatchesPrimaryFilter(fileName) And ConfigStore.BuildType = ENUM_DRAGON_BUILD_T.ION And AppSettings.ActiveOptions.SourceName = ResourceStrings.GetString(5550) Then RunAnalysisProcedure(CalibrationAction.PrintRGOQCReportPDF, ReportWriter.GetTimestampedFilePath(ResourceStrings.GetString(138958)))
 
                 ' Files matching neither the primary nor the secondary filter get the balance
                 ' blank report, and with an EST_STEP wavelength list also the EST step report.
-                If HasProcedureFile() And MatchesPrimaryFilter(fileName) = False And MatchesSecondaryFilter(fileName) = False Then RunReport(CalibrationAction.e_BalanceLoadBlank, Nothing)
+                If HasProcedureFile() And MatchesPrimaryFilter(fileName) = False And MatchesSecondaryFilter(fileName) = False Then RunReport(CalibrationAction.PrintBPReportDirect, Nothing)
 
-                If HasProcedureFile() And MatchesPrimaryFilter(fileName) = False And MatchesSecondaryFilter(fileName) = False And ConfigStore.WavelengthListType = ENUM_WLLIST_TYPE_T.EST_STEP Then RunReport(CalibrationAction.e_BalanceLoadSampleFromESTStep, ReportWriter.GetReportFilePath(ResourceStrings.GetString(138971), True))
+                If HasProcedureFile() And MatchesPrimaryFilter(fileName) = False And MatchesSecondaryFilter(fileName) = False And ConfigStore.WavelengthListType = ENUM_WLLIST_TYPE_T.EST_STEP Then RunReport(CalibrationAction.PrintBPReportPDF, ReportWriter.GetReportFilePath(ResourceStrings.GetString(138971), True))
 
                 ' Balance variant builds save the procedure with export at the end of each auto
                 ' run.
@@ -568,7 +568,7 @@ Partial Public NotInheritable Class AnalysisForm
         tabDashboard.Visible = False
 
         ApplyDisplayMode(AnalysisViewMode.e_TopTabResults)
-        ApplyViewState(AnalysisViewMode.e_TopTabResults)
+        ApplyViewState(AnalysisViewMode.ClosingSample)
 
         If HasProcedureFile() Then SelectTabPage(ViewMode.Procedure) Else ApplyChartLayout()
 
@@ -741,8 +741,8 @@ Partial Public NotInheritable Class AnalysisForm
     End Sub
     ''' <summary>
     ''' When Host, CurrProc or ProcedureFile is missing, success stays False and message is set.
-    ''' WholeCell runs whatever the source, and the two Ifs are complementary, so it runs exactly
-    ''' once.
+    ''' The manual calculation runs whatever the source, with or without a blank; the two Ifs
+    ''' are complementary, so it runs exactly once.
     ''' </summary>
     Private Sub ValidateCalculationInputs(ByRef message As String, ByRef success As Boolean)
 
@@ -754,8 +754,8 @@ Partial Public NotInheritable Class AnalysisForm
         ElseIf IsNothing(Host.CurrProc) Or IsNothing(ProcedureFile) Then
             message = ResourceStrings.GetString(139017)
         Else
-            If IsNothing(ReferenceFile) And IsNothing(TargetFile) Then CurveCalculations.RunCommand(CurveCalculations.Command.WholeCell, message, success)
-            If IsNothing(ReferenceFile) = False Or IsNothing(TargetFile) = False Then CurveCalculations.RunCommand(CurveCalculations.Command.WholeCell, message, success)
+            If IsNothing(ReferenceFile) And IsNothing(TargetFile) Then CurveCalculations.RunCommand(CurveCalculations.Command.ManualCalculationOfResultsNoBlank, message, success)
+            If IsNothing(ReferenceFile) = False Or IsNothing(TargetFile) = False Then CurveCalculations.RunCommand(CurveCalculations.Command.ManualCalculationOfResultsWithBlank, message, success)
 
             If success Then
                 UpdateCursorMarkers()

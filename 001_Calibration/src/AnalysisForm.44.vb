@@ -79,7 +79,6 @@ Partial Public NotInheritable Class AnalysisForm
         e_TopTabEoe
         e_TopTabFileInfo
         e_TopTabResults
-        e_TopTabReview
         Initialized
         Load
         Loaded
@@ -91,11 +90,13 @@ Partial Public NotInheritable Class AnalysisForm
         Refresh
         ReloadSaved
         Save
-        Saved
-        STDMenu
         TemperatureMode
         Update
         UseFileMode
+        ' Reloading the saved quench settings is ApplyQuenchMode's Load; opening a sample sets up
+        ' the sample-type baseline and info text, ApplyDisplayMode's e_TopTabEoe.
+        Saved = Load
+        e_TopTabReview = e_TopTabEoe
     End Enum
     Private Enum SelectionState As Integer
         First
@@ -148,9 +149,6 @@ Partial Public NotInheritable Class AnalysisForm
         ChannelThree
         COARSE_MAP_BLANK_SELECT_COLUMN
         Data_Table_In_Use
-        e_BaseLineChannel
-        e_BlankFile
-        e_loadSample
         EQUAL
         F
         Generic
@@ -165,7 +163,12 @@ Partial Public NotInheritable Class AnalysisForm
         Procedure
         RetentionTime
         Standard
-        WholeCell
+        ' A blank just loaded into ReferenceFile is the active blank; an opened sample is Sample;
+        ' a sample closed with no procedure leaves no run to show.
+        e_BaseLineChannel = Active_Blank
+        e_loadSample = Sample
+        e_BlankFile = other
+        WholeCell = other
     End Enum
     Public Enum ViewMode As Integer
         Quality

@@ -466,9 +466,9 @@ Partial Public NotInheritable Class AnalysisForm
     Private Sub UpdateButtonStates(ByVal o_sender As Button)
 
         ' The save-as and 7096 assign buttons are always enabled, disabled and coloured together.
-        ' They are active only in STDMenu mode with flagged rows.
+        ' They are active only while the new RTMix is shown and rows are flagged.
         If o_sender Is Me.btnCalibrationSaveAsActiveRTMix Then
-            If Me.CurrentMode = AnalysisViewMode.STDMenu Then
+            If Me.CurrentMode = PlotMode.New_RTMix Then
                 If CalibrationCalculator.HasFlaggedRows() = True Then
                     o_sender.Enabled = True
                     Me.btnCalibrationAssignExperimental7096.Enabled = True

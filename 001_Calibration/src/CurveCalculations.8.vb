@@ -728,9 +728,8 @@ Partial Public Module CurveCalculations
         ESTDMaterialLineAdjusted = 32
         ESTDOpened = 33
         ESTDCalculateRFRequested = 34
-        Blank
-        BlankWC
-        WholeCell
+        ' Closing a sample (ApplyDisplayMode's e_TopTabResults).
+        BlankWC = SampleClosed
         ' Names of the exclusion and quench steps, each run without or with a blank.
         Input = ExclusionSettingsAppliedNoBlank
         Output = ExclusionSettingsAppliedWithBlank
