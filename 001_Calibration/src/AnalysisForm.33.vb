@@ -83,7 +83,7 @@ Partial Public NotInheritable Class AnalysisForm
     Private Sub OnDashboardTabChanged2()
         ' A negative index means no tab is selected, so SelectedTab would be Nothing.
         If tabDashboard.SelectedIndex < 0 Then Return
-        If tabDashboard.SelectedTab.Name = "ChartsTab" Then RefreshDashboard()
+        If tabDashboard.SelectedTab.Name = "pgeExclusions" Then RefreshDashboard()
     End Sub
 
 
@@ -175,7 +175,7 @@ Partial Public NotInheritable Class AnalysisForm
     ''' </summary>
     Public Sub RefreshDashboard()
 
-        If (Me.tabDashboard.SelectedTab.Name = "ChartsTab") = False Then
+        If (Me.tabDashboard.SelectedTab.Name = "pgeExclusions") = False Then
         Else
             ' Each call adds a band per row, so clearing must come first or repeated refreshes
             ' would stack duplicate bands.

@@ -470,7 +470,7 @@ Partial Public NotInheritable Class AnalysisForm
     ''' the tab is selected.
     ''' </summary>
     Public Sub OnDashboardTabSelected()
-        If tabDashboard.SelectedTab.Name <> "tabQuenchParameters" Then
+        If tabDashboard.SelectedTab.Name <> "pgeQuenchRanges" Then
             Exit Sub
         End If
         ClearAnnotations()

@@ -9,7 +9,7 @@ Partial Public NotInheritable Class AnalysisForm
     ' The procedure file last accepted by BrowseProcedureFile while no procedure was loaded.
     Private DK As String
     ' The dashboard tab whose selection redraws the quench ranges.
-    Private Const strNameTabAnalysisExp As String = "tabQuenchParameters"
+    Private Const strNameTabAnalysisExp As String = "pgeQuenchRanges"
 
     Friend ReadOnly Property MaxEntryCount As Integer
         Get

@@ -674,6 +674,14 @@ Partial Public NotInheritable Class AnalysisForm
         Me.gridCalibrationTable.Location = New System.Drawing.Point(6, 6)
         Me.gridCalibrationTable.Size = New System.Drawing.Size(480, 180)
         Me.gridCalibrationTable.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.Peak_Name, Me.BpFColumnProperty, Me.BpCColumnProperty, Me.RetentionTime, Me.Window, Me.Weight, Me.Volume, Me.RfValue, Me.RmrValue, Me.MolecularWeight, Me.Density, Me.Area, Me.Signal, Me.Peak_Height, Me.Peak_Width, Me.RT_at_Max_Signal, Me.IsAssigned})
+        ' The cells ColumnKind names past IsFixed (B1 to Sigma_RT), then the five columns that
+        ' ApplyViewState locks and unlocks by name.
+        For kind As CalibrationCalculator.ColumnKind = CalibrationCalculator.ColumnKind.B1 To CalibrationCalculator.ColumnKind.Sigma_RT
+            Me.gridCalibrationTable.Columns.Add(kind.ToString(), "")
+        Next
+        For Each columnName As String In New String() {"colCalibrationNewPositionLabel", "colCalibrationMaterial", "colCalibrationPeakALL", "colCalibrationAssignment", "colCalibrationCalStatus"}
+            Me.gridCalibrationTable.Columns.Add(columnName, "")
+        Next
         Me.pgeFileInfo.Name = "pgeFileInfo"
         Me.grpFileInfoProcedure.Name = "grpFileInfoProcedure"
         Me.grpFileInfoProcedure.Location = New System.Drawing.Point(6, 6)
@@ -685,6 +693,16 @@ Partial Public NotInheritable Class AnalysisForm
         Me.Label5.Location = New System.Drawing.Point(6, 30)
         Me.Label5.Size = New System.Drawing.Size(150, 17)
         Me.Chart1.Name = "Chart1"
+        ' One chart area and two legends, as ChartStyles.ConfigureChartAreas indexes them.
+        Dim ChartArea1 As System.Windows.Forms.DataVisualization.Charting.ChartArea = New System.Windows.Forms.DataVisualization.Charting.ChartArea()
+        Dim Legend1 As System.Windows.Forms.DataVisualization.Charting.Legend = New System.Windows.Forms.DataVisualization.Charting.Legend()
+        Dim Legend2 As System.Windows.Forms.DataVisualization.Charting.Legend = New System.Windows.Forms.DataVisualization.Charting.Legend()
+        ChartArea1.Name = "ChartArea1"
+        Me.Chart1.ChartAreas.Add(ChartArea1)
+        Legend1.Name = "Default"
+        Me.Chart1.Legends.Add(Legend1)
+        Legend2.Name = "Legend2"
+        Me.Chart1.Legends.Add(Legend2)
         Me.txtFileInfoProcFileCreated.Name = "txtFileInfoProcFileCreated"
         Me.txtFileInfoProcFileCreated.Location = New System.Drawing.Point(6, 51)
         Me.txtFileInfoProcFileCreated.Size = New System.Drawing.Size(120, 20)

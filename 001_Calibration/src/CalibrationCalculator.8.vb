@@ -37,8 +37,10 @@ Partial Public Module CalibrationCalculator
         ReplicateName
         ReplicateNameNum
         ReplicateNameNumV
-        RT
         Sigma_RT
+        ' B1 to Sigma_RT (17 to 35) are the grid columns that InitializeComponent adds after
+        ' IsFixed; RT is the retention time column.
+        RT = RetentionTime
     End Enum
 
     ''' <summary>
