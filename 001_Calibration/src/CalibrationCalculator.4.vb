@@ -490,7 +490,7 @@ Partial Public Module CalibrationCalculator
 
 
                 'Add Analysis Data
-                For i = 0 To AnalysisForm.Host.CurrProc.CalibrationPoints.Get_Count
+                For i = 1 To AnalysisForm.Host.CurrProc.CalibrationPoints.Get_Count
                     Dim calibPoint As SDProcLib.CalibPointItem = AnalysisForm.Host.CurrProc.CalibrationPoints.Get_Item(i)
                     'Find the calibration peak that matches
                     peakIndex = FindNearestPeakIndex(calibPoint.Retention_Time, calibPoint.Window, AnalysisForm.PlotMode.Data_Table_In_Use)
