@@ -143,23 +143,14 @@ Partial Public NotInheritable Class AnalysisForm
         Active_Blank
         New_ESTD
         Active_ESTD
-        Active
-        B
-        Backup
-        ChannelThree
         COARSE_MAP_BLANK_SELECT_COLUMN
-        Data_Table_In_Use
         EQUAL
-        F
         Generic
         HAYABUSA
         HAYABUSA2
         InternalStandard
-        L
         Mass
         MIO
-        New_MS_Calibration
-        New_UV_Calibration
         Procedure
         RetentionTime
         Standard
@@ -169,6 +160,17 @@ Partial Public NotInheritable Class AnalysisForm
         e_loadSample = Sample
         e_BlankFile = other
         WholeCell = other
+        ' CalibrationCalculator names the three RT-mix runs (ActivePoints and ActiveRTMixFile,
+        ' BackupPoints and NewRTMixFile, ChannelThreePeaks and ResultFile) by these members.
+        Active = Active_RTMix
+        B = Active_RTMix
+        Data_Table_In_Use = Active_RTMix
+        Backup = New_RTMix
+        F = New_RTMix
+        New_UV_Calibration = New_RTMix
+        ChannelThree = Second_RTMix
+        L = Second_RTMix
+        New_MS_Calibration = Second_RTMix
     End Enum
     Public Enum ViewMode As Integer
         Quality

@@ -335,7 +335,7 @@ Partial Public Module CalibrationCalculator
 
         Dim b As Integer
         If IsNothing(e) Then Return Nothing
-        If e = PlotMode.F = False And e = PlotMode.L = False Then Return Nothing
+        If e = PlotMode.Active_RTMix = False And e = PlotMode.New_RTMix = False Then Return Nothing
         If String.IsNullOrEmpty(o) Then Return Nothing
         If o.Length = 0 Then Return Nothing
         If p <= 0 Then Return Nothing
@@ -353,14 +353,14 @@ Partial Public Module CalibrationCalculator
         Dim z As Byte = 0
         Dim y As SDFileLib.FileObj = Nothing
 
-        ' PlotMode.F reads ActiveRTMixFile and PlotMode.L reads NewRTMixFile; every other mode was
+        ' Active_RTMix reads ActiveRTMixFile and New_RTMix reads NewRTMixFile; every other mode was
         ' rejected above.
-        If e = PlotMode.F Then
+        If e = PlotMode.Active_RTMix Then
             If IsNothing(AppContext.AppContext.AnalysisForm.ActiveRTMixFile) Then Return Nothing
             y = AppContext.AppContext.AnalysisForm.ActiveRTMixFile
         End If
 
-        If e = PlotMode.L Then
+        If e = PlotMode.New_RTMix Then
             If IsNothing(AppContext.AppContext.AnalysisForm.NewRTMixFile) Then Return Nothing
             y = AppContext.AppContext.AnalysisForm.NewRTMixFile
         End If
@@ -439,7 +439,7 @@ Partial Public Module CalibrationCalculator
         ' Both outputs start at 0, so every early exit leaves 0, meaning no crossing was found.
         b = Nothing
         If IsNothing(e) Then Exit Sub
-        If e = PlotMode.F = False And e = PlotMode.L = False Then Exit Sub
+        If e = PlotMode.Active_RTMix = False And e = PlotMode.New_RTMix = False Then Exit Sub
         If String.IsNullOrEmpty(o) Then Exit Sub
         If o.Length = 0 Then Exit Sub
         If p <= 0 Then Exit Sub
@@ -466,12 +466,12 @@ Partial Public Module CalibrationCalculator
         Dim source As SDFileLib.FileObj = Nothing
 
         'Get file
-        If e = PlotMode.F Then
+        If e = PlotMode.Active_RTMix Then
             If IsNothing(AppContext.AppContext.AnalysisForm.ActiveRTMixFile) Then Exit Sub
             source = AppContext.AppContext.AnalysisForm.ActiveRTMixFile
         End If
 
-        If e = PlotMode.L Then
+        If e = PlotMode.New_RTMix Then
             If IsNothing(AppContext.AppContext.AnalysisForm.NewRTMixFile) Then Exit Sub
             source = AppContext.AppContext.AnalysisForm.NewRTMixFile
         End If

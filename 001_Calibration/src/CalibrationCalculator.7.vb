@@ -12,10 +12,10 @@ Partial Public Module CalibrationCalculator
         End If
         Dim dataFile As SDFileLib.FileObj = Nothing
 
-        ' Only HAYABUSA and HAYABUSA2 choose a file. Any other mode leaves dataFile as
+        ' Only Active_RTMix and New_RTMix choose a file. Any other mode leaves dataFile as
         ' Nothing, so the mode must be one of these two before SampleRate is read.
-        If mode = AnalysisForm.PlotMode.HAYABUSA Then dataFile = AppContext.AppContext.AnalysisForm.ActiveRTMixFile
-        If mode = AnalysisForm.PlotMode.HAYABUSA2 Then dataFile = AppContext.AppContext.AnalysisForm.NewRTMixFile
+        If mode = AnalysisForm.PlotMode.Active_RTMix Then dataFile = AppContext.AppContext.AnalysisForm.ActiveRTMixFile
+        If mode = AnalysisForm.PlotMode.New_RTMix Then dataFile = AppContext.AppContext.AnalysisForm.NewRTMixFile
         Dim sampleRate As Double = dataFile.SampleRate
 
         Dim band As CalibrationPoint
@@ -97,8 +97,8 @@ Partial Public Module CalibrationCalculator
 
         Dim dataFile As SDFileLib.FileObj = Nothing
 
-        If mode = AnalysisForm.PlotMode.HAYABUSA Then dataFile = AppContext.AppContext.AnalysisForm.ActiveRTMixFile
-        If mode = AnalysisForm.PlotMode.HAYABUSA2 Then dataFile = AppContext.AppContext.AnalysisForm.NewRTMixFile
+        If mode = AnalysisForm.PlotMode.Active_RTMix Then dataFile = AppContext.AppContext.AnalysisForm.ActiveRTMixFile
+        If mode = AnalysisForm.PlotMode.New_RTMix Then dataFile = AppContext.AppContext.AnalysisForm.NewRTMixFile
 
         Dim samples As New List(Of Double)
         Dim deviation As Double
@@ -120,8 +120,8 @@ Partial Public Module CalibrationCalculator
 
         Dim dataFile As SDFileLib.FileObj = Nothing
 
-        If mode = AnalysisForm.PlotMode.HAYABUSA Then dataFile = AppContext.AppContext.AnalysisForm.ActiveRTMixFile
-        If mode = AnalysisForm.PlotMode.HAYABUSA2 Then dataFile = AppContext.AppContext.AnalysisForm.NewRTMixFile
+        If mode = AnalysisForm.PlotMode.Active_RTMix Then dataFile = AppContext.AppContext.AnalysisForm.ActiveRTMixFile
+        If mode = AnalysisForm.PlotMode.New_RTMix Then dataFile = AppContext.AppContext.AnalysisForm.NewRTMixFile
 
         Dim samples As New List(Of Double)
         Dim sampleCount As Integer = dataFile.SampleRate
