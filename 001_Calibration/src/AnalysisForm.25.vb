@@ -154,7 +154,7 @@ Partial Public NotInheritable Class AnalysisForm
                 InitializeControlTags()
                 _suppressEvents2 = False
                 _hasPendingChanges = False
-                SetApplyButtonState(ViewMode.Procedure, False)
+                SetApplyButtonState(ViewMode.analysisSettings, False)
 
             Case AnalysisViewMode.LoadRecommended
                 ' Unlike the other loading modes, this one does not call
@@ -171,7 +171,7 @@ Partial Public NotInheritable Class AnalysisForm
                 InitializeControlTags()
                 _suppressEvents2 = False
                 _hasPendingChanges = True
-                SetApplyButtonState(ViewMode.Procedure, True)
+                SetApplyButtonState(ViewMode.analysisSettings, True)
                 LoadSampleTypeBaseline()
                 btnAnalysisApplyChanges.Enabled = True
                 btnAnalysisReloadSavedSettings.Enabled = True
@@ -192,7 +192,7 @@ Partial Public NotInheritable Class AnalysisForm
                 InitializeControlTags()
                 _suppressEvents2 = False
                 _hasPendingChanges = False
-                SetApplyButtonState(ViewMode.Procedure, False)
+                SetApplyButtonState(ViewMode.analysisSettings, False)
 
             Case AnalysisViewMode.Refresh
                 _suppressEvents2 = True
@@ -206,7 +206,7 @@ Partial Public NotInheritable Class AnalysisForm
                 InitializeControlTags()
                 _suppressEvents2 = False
                 _hasPendingChanges = False
-                SetApplyButtonState(ViewMode.Procedure, False)
+                SetApplyButtonState(ViewMode.analysisSettings, False)
                 LoadSampleTypeBaseline()
 
             Case AnalysisViewMode.Update
@@ -221,7 +221,7 @@ Partial Public NotInheritable Class AnalysisForm
                 InitializeControlTags()
                 _suppressEvents2 = False
                 _hasPendingChanges = False
-                SetApplyButtonState(ViewMode.Procedure, False)
+                SetApplyButtonState(ViewMode.analysisSettings, False)
                 btnAnalysisApplyChanges.Enabled = False
                 LoadSampleTypeBaseline()
 

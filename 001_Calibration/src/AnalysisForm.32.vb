@@ -38,7 +38,7 @@ Partial Public NotInheritable Class AnalysisForm
                 IsDragging = False
                 IsDirty = False
 
-                SetApplyButtonState(ViewMode.Procedure, False)
+                SetApplyButtonState(ViewMode.exclusionSettings, False)
                 btnExclusionsApplyChanges.Enabled = False
 
             Case AnalysisViewMode.Initialized
@@ -58,7 +58,7 @@ Partial Public NotInheritable Class AnalysisForm
                 _exclusionItems = Nothing
                 AppSettings.ExclusionItems = Nothing
 
-                SetApplyButtonState(ViewMode.Procedure, False)
+                SetApplyButtonState(ViewMode.exclusionSettings, False)
 
             Case AnalysisViewMode.Loaded
 
@@ -80,7 +80,7 @@ Partial Public NotInheritable Class AnalysisForm
                 _exclusionItems = Nothing
                 AppSettings.ExclusionItems = Nothing
 
-                SetApplyButtonState(ViewMode.Procedure, False)
+                SetApplyButtonState(ViewMode.exclusionSettings, False)
 
         End Select
     End Sub
@@ -171,7 +171,7 @@ Partial Public NotInheritable Class AnalysisForm
             UpdateChartAxes()
             btnExclusionsAddToList.BackColor = ButtonBackColor
             btnExclusionsApplyChanges.Enabled = True
-            SetApplyButtonState(ViewMode.Procedure, True)
+            SetApplyButtonState(ViewMode.exclusionSettings, True)
         End If
     End Sub
 
@@ -306,10 +306,10 @@ Partial Public NotInheritable Class AnalysisForm
 
         ' With no ranges on either side there is nothing to apply.
         If iLoadedUpperBound = 0 And iSettingsUpperBound = 0 Then
-            SetApplyButtonState(ViewMode.Procedure, False)
+            SetApplyButtonState(ViewMode.exclusionSettings, False)
 
         ElseIf iLoadedUpperBound < iSettingsUpperBound Or iLoadedUpperBound > iSettingsUpperBound Then
-            SetApplyButtonState(ViewMode.Procedure, True)
+            SetApplyButtonState(ViewMode.exclusionSettings, True)
             btnExclusionsApplyChanges.Enabled = True
             btnExclusionsReloadSavedSettings.Enabled = True
 
@@ -327,14 +327,14 @@ Partial Public NotInheritable Class AnalysisForm
                     End If
                 Next
                 If _setValueExists = False Then
-                    SetApplyButtonState(ViewMode.Procedure, True)
+                    SetApplyButtonState(ViewMode.exclusionSettings, True)
                     btnExclusionsApplyChanges.Enabled = True
                     btnExclusionsReloadSavedSettings.Enabled = True
                     Exit Sub
                 End If
             Next
             ' Every listed range matched a baseline range, so the list is treated as unchanged.
-            SetApplyButtonState(ViewMode.Procedure, False)
+            SetApplyButtonState(ViewMode.exclusionSettings, False)
         End If
     End Sub
 #End Region

@@ -179,10 +179,10 @@ Partial Public NotInheritable Class AnalysisForm
         End If
 
         If iCurQuenchCnt = 0 And iLastQuenchCnt = 0 Then
-            SetApplyButtonState(ViewMode.Procedure, True)
+            SetApplyButtonState(ViewMode.QuenchingSettings, True)
         Else
             If iCurQuenchCnt < iLastQuenchCnt Or iCurQuenchCnt > iLastQuenchCnt Then
-                SetApplyButtonState(ViewMode.Procedure, False)
+                SetApplyButtonState(ViewMode.QuenchingSettings, False)
                 btnQuenchApplyChanges.Enabled = False
                 btnQuenchReloadSavedSettings.Enabled = False
             Else
@@ -202,13 +202,13 @@ Partial Public NotInheritable Class AnalysisForm
                             End If
                         Next
                         If blnMatchFound = False Then
-                            SetApplyButtonState(ViewMode.Procedure, False)
+                            SetApplyButtonState(ViewMode.QuenchingSettings, False)
                             btnQuenchApplyChanges.Enabled = False
                             btnQuenchReloadSavedSettings.Enabled = False
                             Exit Sub
                         End If
                     Next
-                    SetApplyButtonState(ViewMode.Procedure, True)
+                    SetApplyButtonState(ViewMode.QuenchingSettings, True)
                 End If
             End If
         End If
@@ -229,7 +229,7 @@ Partial Public NotInheritable Class AnalysisForm
             With CType(sender, CheckBox)
                 .Tag = 1
             End With
-            SetApplyButtonState(ViewMode.Procedure, False)
+            SetApplyButtonState(ViewMode.QuenchingSettings, False)
             btnQuenchApplyChanges.Enabled = False
             btnQuenchReloadSavedSettings.Enabled = False
         End If
@@ -237,7 +237,7 @@ Partial Public NotInheritable Class AnalysisForm
             With CType(sender, TextBox)
                 .Tag = 1
             End With
-            SetApplyButtonState(ViewMode.Procedure, False)
+            SetApplyButtonState(ViewMode.QuenchingSettings, False)
             btnQuenchApplyChanges.Enabled = False
             btnQuenchReloadSavedSettings.Enabled = False
         End If

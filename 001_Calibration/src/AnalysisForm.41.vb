@@ -21,7 +21,7 @@ Partial Public NotInheritable Class AnalysisForm
         If IsRowValid(e.RowIndex) Then
             SetEditButtonsEnabled(True)
             btnCutPointsApplyChanges.Enabled = True
-            SetApplyButtonState(ViewMode.Procedure, True)
+            SetApplyButtonState(ViewMode.chartSettings, True)
             ' When the active source name matches resource 5550, a cell holding the text of
             ' resource 71452 is replaced by resource 159090. Otherwise the reverse swap applies,
             ' so the stored keyword always follows the active source. VB "And" evaluates both
@@ -35,7 +35,7 @@ Partial Public NotInheritable Class AnalysisForm
         Else
             SetEditButtonsEnabled(False)
             btnCutPointsApplyChanges.Enabled = False
-            SetApplyButtonState(ViewMode.Procedure, False)
+            SetApplyButtonState(ViewMode.chartSettings, False)
         End If
     End Sub
 
@@ -105,7 +105,7 @@ Partial Public NotInheritable Class AnalysisForm
         ApplyColorScheme()
         btnCutPointsGenerateCuts.BackColor = Me.ButtonBackColor
         btnCutPointsApplyChanges.Enabled = True
-        SetApplyButtonState(ViewMode.Procedure, True)
+        SetApplyButtonState(ViewMode.chartSettings, True)
     End Sub
 
     ''' <summary>
@@ -155,7 +155,7 @@ Partial Public NotInheritable Class AnalysisForm
             gridCutPointsTable.Rows.Remove(row)
         Next
         btnCutPointsApplyChanges.Enabled = True
-        SetApplyButtonState(ViewMode.Procedure, True)
+        SetApplyButtonState(ViewMode.chartSettings, True)
     End Sub
 
     Private Sub ClearTableClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCutPointsClearAll.Click
@@ -168,12 +168,12 @@ Partial Public NotInheritable Class AnalysisForm
         gridCutPointsTable.Rows.Clear()
         txtCutPointsTotalPercent.Text = Nothing
         btnCutPointsApplyChanges.Enabled = True
-        SetApplyButtonState(ViewMode.Procedure, True)
+        SetApplyButtonState(ViewMode.chartSettings, True)
     End Sub
 
     Private Sub UpdateApplyState(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkCutPointsShowCutsInsideOtherCuts.CheckedChanged
         btnCutPointsApplyChanges.Enabled = True
-        SetApplyButtonState(ViewMode.Procedure, True)
+        SetApplyButtonState(ViewMode.chartSettings, True)
     End Sub
 
     ''' <summary>
@@ -321,7 +321,7 @@ Partial Public NotInheritable Class AnalysisForm
             End If
         Next
         btnCutPointsApplyChanges.Enabled = True
-        SetApplyButtonState(ViewMode.Procedure, True)
+        SetApplyButtonState(ViewMode.chartSettings, True)
     End Sub
 
     Private Sub ShowSettingsDialog(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCutPointsByCarbonNumberEditor.Click
@@ -366,7 +366,7 @@ Partial Public NotInheritable Class AnalysisForm
                 lblCutPointsTableStatus.Visible = False
                 RtMixSeriesColorOn = False
                 IsLegendVisible = False
-                SetApplyButtonState(ViewMode.Procedure, True)
+                SetApplyButtonState(ViewMode.chartSettings, True)
                 btnCutPointsApplyChanges.Enabled = False
                 Exit Sub
             Case AnalysisViewMode.AbsoluteMode
@@ -382,7 +382,7 @@ Partial Public NotInheritable Class AnalysisForm
                 lblCutPointsTableStatus.Visible = False
                 RtMixSeriesColorOn = False
                 IsLegendVisible = False
-                SetApplyButtonState(ViewMode.Procedure, True)
+                SetApplyButtonState(ViewMode.chartSettings, True)
                 btnCutPointsApplyChanges.Enabled = False
                 Exit Sub
             Case AnalysisViewMode.DefaultMode
@@ -397,7 +397,7 @@ Partial Public NotInheritable Class AnalysisForm
                 CutPoints = Nothing
                 _cutPointLabels = Nothing
                 AppSettings.SavedCutPoints = Nothing
-                SetApplyButtonState(ViewMode.Procedure, True)
+                SetApplyButtonState(ViewMode.chartSettings, True)
                 Exit Sub
             Case AnalysisViewMode.UseFileMode
                 RtMixSeriesColorOn = True
@@ -412,7 +412,7 @@ Partial Public NotInheritable Class AnalysisForm
                 CutPoints = Nothing
                 _cutPointLabels = Nothing
                 AppSettings.SavedCutPoints = Nothing
-                SetApplyButtonState(ViewMode.Procedure, True)
+                SetApplyButtonState(ViewMode.chartSettings, True)
                 Exit Sub
         End Select
     End Sub
