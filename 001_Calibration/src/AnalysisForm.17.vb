@@ -306,7 +306,7 @@ Partial Public NotInheritable Class AnalysisForm
 
     End Sub
     ''' <summary>
-    ''' Loads or takes over a sample file, runs the blank or whole-cell calculation, then sets up
+    ''' Loads or takes over a sample file, runs the sample-opened calculation, then sets up
     ''' tabs and auto-mode reports.
     ''' </summary>
     Private Sub LoadFileAndRefresh(ByVal fileName As String, ByVal isOpen As Boolean) '--------------------------------------------------'
@@ -483,13 +483,13 @@ Partial Public NotInheritable Class AnalysisForm
             ' A message from the command is shown even on success. On failure a manual session
             ' resets the view and returns, and an auto session closes the form.
             If IsNothing(ms) = False Then ShowMessage(ms, MessageBoxButtons.OK, MessageBoxIcon.Information)
-            If bc = False And BaselineView.IsAutoMode = False Then ResetViewState() : ApplyViewState(AnalysisViewMode.ClosingSample) : Exit Sub
+            If bc = False And BaselineView.IsAutoMode = False Then ResetViewState() : ApplyViewState(AnalysisViewMode.e_TopTabResults) : Exit Sub
             If bc = False And BaselineView.IsAutoMode = True Then Me.Close() : Exit Sub
 
         End If
         If LogWriter.LogLevel = ENUM_LOGLEVEL_T.S Then LogWriter.WriteDebugLog(ResourceStrings.GetString(138596), False)
 
-        ApplyViewState(AnalysisViewMode.OpeningSample)
+        ApplyViewState(AnalysisViewMode.e_TopTabResults)
 
         ' The saved entries and _selectedBlankPath use the final file name, which is the original
         ' one for an open sample.
@@ -568,7 +568,7 @@ Partial Public NotInheritable Class AnalysisForm
         tabDashboard.Visible = False
 
         ApplyDisplayMode(AnalysisViewMode.e_TopTabResults)
-        ApplyViewState(AnalysisViewMode.ClosingSample)
+        ApplyViewState(AnalysisViewMode.e_TopTabResults)
 
         If HasProcedureFile() Then SelectTabPage(ViewMode.Procedure) Else ApplyChartLayout()
 
