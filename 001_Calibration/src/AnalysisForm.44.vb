@@ -79,7 +79,6 @@ Partial Public NotInheritable Class AnalysisForm
         e_TopTabEoe
         e_TopTabFileInfo
         e_TopTabResults
-        e_TopTabReview
         Initialized
         Load
         Loaded
@@ -91,11 +90,13 @@ Partial Public NotInheritable Class AnalysisForm
         Refresh
         ReloadSaved
         Save
-        Saved
-        STDMenu
         TemperatureMode
         Update
         UseFileMode
+        ' Reloading the saved quench settings is ApplyQuenchMode's Load; opening a sample sets up
+        ' the sample-type baseline and info text, ApplyDisplayMode's e_TopTabEoe.
+        Saved = Load
+        e_TopTabReview = e_TopTabEoe
     End Enum
     Private Enum SelectionState As Integer
         First
@@ -142,30 +143,34 @@ Partial Public NotInheritable Class AnalysisForm
         Active_Blank
         New_ESTD
         Active_ESTD
-        Active
-        B
-        Backup
-        ChannelThree
         COARSE_MAP_BLANK_SELECT_COLUMN
-        Data_Table_In_Use
-        e_BaseLineChannel
-        e_BlankFile
-        e_loadSample
         EQUAL
-        F
         Generic
         HAYABUSA
         HAYABUSA2
         InternalStandard
-        L
         Mass
         MIO
-        New_MS_Calibration
-        New_UV_Calibration
         Procedure
         RetentionTime
         Standard
-        WholeCell
+        ' A blank just loaded into ReferenceFile is the active blank; an opened sample is Sample;
+        ' a sample closed with no procedure leaves no run to show.
+        e_BaseLineChannel = Active_Blank
+        e_loadSample = Sample
+        e_BlankFile = other
+        WholeCell = other
+        ' CalibrationCalculator names the three RT-mix runs (ActivePoints and ActiveRTMixFile,
+        ' BackupPoints and NewRTMixFile, ChannelThreePeaks and ResultFile) by these members.
+        Active = Active_RTMix
+        B = Active_RTMix
+        Data_Table_In_Use = Active_RTMix
+        Backup = New_RTMix
+        F = New_RTMix
+        New_UV_Calibration = New_RTMix
+        ChannelThree = Second_RTMix
+        L = Second_RTMix
+        New_MS_Calibration = Second_RTMix
     End Enum
     Public Enum ViewMode As Integer
         Quality
