@@ -118,14 +118,6 @@ Partial Public NotInheritable Class AnalysisForm
         PrintCalibrationReportPDF
         ShowESTDReferenceReport
         PrintESTDReferenceReport
-        e_BalanceLoadBlank
-        e_BalanceLoadSampleFromESTStep
-        e_EDCHECKSETFILE
-        e_EDSAMPLEFILE
-        e_IONCHECKSETFILE
-        e_IONSAMPLEFILE
-        e_LoadBlank
-        e_Saved
         Print = PrintBPReportForUserApp
         SaveToFile = PrintBPReportPDF
     End Enum
