@@ -20,7 +20,7 @@ Partial Public NotInheritable Class OptionsForm
       'Example Usage: 
       '   TagControls()
 
-      For Each TC As Control In _optionsTabs.TabPages.Item(ResourceStrings.GetString(91868)).Controls
+      For Each TC As Control In tabOptions.TabPages.Item(ResourceStrings.GetString(91868)).Controls
 
         ' Debug.Print output appears only in builds with DEBUG defined.
         Debug.Print(TC.Name)
@@ -503,7 +503,7 @@ Partial Public NotInheritable Class OptionsForm
     ''' </summary>
     Private Sub ApplyTextColors()
 
-      For Each TC As Control In _optionsTabs.TabPages.Item(ResourceStrings.GetString(91868)).Controls
+      For Each TC As Control In tabOptions.TabPages.Item(ResourceStrings.GetString(91868)).Controls
 
         If TypeOf TC Is GroupBox Then
 

@@ -3,8 +3,8 @@ Partial Public NotInheritable Class OptionsForm
 
 #Region "Options"
     ''' <summary>
-    ''' Returns True as soon as one control of the section has its Tag equal to "OLD", and False
-    ''' when none does. Only direct children of GroupBoxes on the section's page are scanned,
+    ''' Returns True as soon as one control of the section has its Tag equal to the value that the
+    ''' section's tagging code stores for a change, and False when none does. Only direct children of GroupBoxes on the section's page are scanned,
     ''' filtered by control type and a case-insensitive name prefix. Controls outside that pattern
     ''' need their own check further down, or their edits go unnoticed.
     ''' </summary>
@@ -17,15 +17,15 @@ Partial Public NotInheritable Class OptionsForm
                     If TypeOf ctl Is GroupBox Then
                         For Each child As Control In ctl.Controls
                             If TypeOf child Is TextBox And child.Name.ToUpper.StartsWith("TXTANALYSIS") Then
-                                ' Only the exact string "OLD" marks an edit. Any other Tag,
+                                ' Only the changed marker marks an edit. Any other Tag,
                                 ' including none, counts as unchanged, so the section stays
                                 ' highlighted for as long as any matching control keeps this Tag.
-                                If child.Tag = "OLD" Then
+                                If child.Tag = ResourceData.ReadInt32(53672) Then
                                     Return True
                                 End If
                             End If
                             If TypeOf child Is CheckBox And child.Name.ToUpper.StartsWith("CHKANALYSIS") Then
-                                If child.Tag = "OLD" Then
+                                If child.Tag = ResourceData.ReadInt32(53592) Then
                                     Return True
                                 End If
                             End If
@@ -38,17 +38,17 @@ Partial Public NotInheritable Class OptionsForm
                     If TypeOf ctl Is GroupBox Then
                         For Each child As Control In ctl.Controls
                             If TypeOf child Is Label And child.Name.ToUpper.StartsWith("LBLCHARTS") Then
-                                If child.Tag = "OLD" Then
+                                If child.Tag = ResourceData.ReadInt32(54080) Then
                                     Return True
                                 End If
                             End If
                             If TypeOf child Is CheckBox And child.Name.ToUpper.StartsWith("CHKCHARTS") Then
-                                If child.Tag = "OLD" Then
+                                If child.Tag = ResourceData.ReadInt32(54040) Then
                                     Return True
                                 End If
                             End If
                             If TypeOf child Is NumericUpDown And child.Name.ToUpper.StartsWith("NUMCHARTS") Then
-                                If child.Tag = "OLD" Then
+                                If child.Tag = ResourceData.ReadInt32(54120) Then
                                     Return True
                                 End If
                             End If
@@ -57,24 +57,24 @@ Partial Public NotInheritable Class OptionsForm
                 Next
                 ' This NumericUpDown is checked by field, so it counts wherever it sits in the
                 ' control tree.
-                If Me.numChartsBPCurveMarkerIncrement.Tag = "OLD" Then Return True
+                If Me.numChartsBPCurveMarkerIncrement.Tag = ResourceData.ReadInt32(54120) Then Return True
                 Return False
             Case AnalysisScope.Folders
                 For Each ctl As Control In Me.tabOptions.TabPages.Item("pgeFolderAndFileSettings").Controls
                     If TypeOf ctl Is GroupBox Then
                         For Each child As Control In ctl.Controls
                             If TypeOf child Is RadioButton And child.Name.ToUpper.StartsWith("RBOFOLDERS") Then
-                                If child.Tag = "OLD" Then
+                                If child.Tag = True Then
                                     Return True
                                 End If
                             End If
                             If TypeOf child Is CheckBox And child.Name.ToUpper.StartsWith("CHKFOLDERS") Then
-                                If child.Tag = "OLD" Then
+                                If child.Tag = True Then
                                     Return True
                                 End If
                             End If
                             If TypeOf child Is NumericUpDown And child.Name.ToUpper.StartsWith("NUMFOLDERS") Then
-                                If child.Tag = "OLD" Then
+                                If child.Tag = True Then
                                     Return True
                                 End If
                             End If
@@ -84,35 +84,35 @@ Partial Public NotInheritable Class OptionsForm
                 Next
                 ' ListBox is not one of the types matched above, so the locations list is checked
                 ' by field.
-                If Me.lstFoldersLocations.Tag = "OLD" Then Return True
+                If Me.lstFoldersLocations.Tag = True Then Return True
                 Return False
             Case AnalysisScope.Reporting
                 For Each ctl As Control In Me.tabOptions.TabPages.Item("pgeReportSettings").Controls
                     If TypeOf ctl Is GroupBox Then
                         For Each child As Control In ctl.Controls
                             If TypeOf child Is TextBox And child.Name.ToUpper.StartsWith("TXTREPORTING") Then
-                                If child.Tag = "OLD" Then
+                                If child.Tag = CommonTBD + 9 Then
                                     Return True
                                 End If
                             End If
                             If TypeOf child Is CheckBox And child.Name.ToUpper.StartsWith("CHKREPORTING") Then
-                                If child.Tag = "OLD" Then
+                                If child.Tag = CommonTBD + 1 Then
                                     Return True
                                 End If
                             End If
                             If TypeOf child Is ComboBox And child.Name.ToUpper.StartsWith("CMBREPORTING") Then
-                                If child.Tag = "OLD" Then
+                                If child.Tag = CommonTBD + 5 Then
                                     Return True
                                 End If
                             End If
                             If TypeOf child Is NumericUpDown And child.Name.ToUpper.StartsWith("NUMREPORTING") Then
-                                If child.Tag = "OLD" Then
+                                If child.Tag = CommonTBD + 13 Then
                                     Return True
                                 End If
                             End If
 
                             If TypeOf child Is RadioButton And child.Name.ToUpper.StartsWith("RBOREPORTING") Then
-                                If child.Tag = "OLD" Then
+                                If child.Tag = CommonTBD + 17 Then
                                     Return True
                                 End If
                             End If
@@ -124,25 +124,25 @@ Partial Public NotInheritable Class OptionsForm
                 ' the page rather than inside a GroupBox.
                 For Each ctl As Control In Me.tabOptions.TabPages.Item("pgeReportSettings").Controls
                     If TypeOf ctl Is NumericUpDown And ctl.Name.ToUpper.StartsWith("NUMREPORTING") Then
-                        If ctl.Tag = "OLD" Then
+                        If ctl.Tag = CommonTBD + 13 Then
                             Return True
                         End If
                     End If
                     If TypeOf ctl Is TextBox And ctl.Name.ToUpper.StartsWith("TXTREPORTING") Then
-                        If ctl.Tag = "OLD" Then
+                        If ctl.Tag = CommonTBD + 9 Then
                             Return True
                         End If
                     End If
                 Next
                 ' The QC print checkboxes are checked by field, so they count wherever they sit in
                 ' the control tree.
-                If chkReportingQCPrintBlank.Tag = "OLD" Then
+                If chkReportingQCPrintBlank.Tag = CommonTBD + 1 Then
                     Return True
-                ElseIf Me.chkReportingQCPrintRTMix.Tag = "OLD" Then
+                ElseIf Me.chkReportingQCPrintRTMix.Tag = CommonTBD + 1 Then
                     Return True
-                ElseIf Me.chkReportingQCPrintRGO.Tag = "OLD" Then
+                ElseIf Me.chkReportingQCPrintRGO.Tag = CommonTBD + 1 Then
                     Return True
-                ElseIf Me.chkReportingQCPrintESTD.Tag = "OLD" Then
+                ElseIf Me.chkReportingQCPrintESTD.Tag = CommonTBD + 1 Then
                     Return True
                 ElseIf AppContext.AppContext.PercentOffsetDialog.DocumentChanged Then
                     Return True
@@ -153,17 +153,17 @@ Partial Public NotInheritable Class OptionsForm
                     If TypeOf ctl Is GroupBox Then
                         For Each child As Control In ctl.Controls
                             If TypeOf child Is TextBox And child.Name.ToUpper.StartsWith("TXTAPPLICATIONS") Then
-                                If child.Tag = "OLD" Then
+                                If child.Tag = ResourceData.ReadInt32(59056) Then
                                     Return True
                                 End If
                             End If
                             If TypeOf child Is CheckBox And child.Name.ToUpper.StartsWith("CHKAPPLICATIONS") Then
-                                If child.Tag = "OLD" Then
+                                If child.Tag = ResourceData.ReadInt32(58976) Then
                                     Return True
                                 End If
                             End If
                             If TypeOf child Is RadioButton And child.Name.ToUpper.StartsWith("RBOAPPLICATIONS") Then
-                                If child.Tag = "OLD" Then
+                                If child.Tag = ResourceData.ReadInt32(59016) Then
                                     Return True
                                 End If
                             End If
@@ -176,17 +176,17 @@ Partial Public NotInheritable Class OptionsForm
                                         If TypeOf pageControl Is GroupBox Then
                                             For Each groupControl As Control In pageControl.Controls
                                                 If TypeOf groupControl Is TextBox Then
-                                                    If groupControl.Tag = "OLD" Then
+                                                    If groupControl.Tag = ResourceData.ReadInt32(59056) Then
                                                         Return True
                                                     End If
                                                 End If
                                                 If TypeOf groupControl Is CheckBox Then
-                                                    If groupControl.Tag = "OLD" Then
+                                                    If groupControl.Tag = ResourceData.ReadInt32(58976) Then
                                                         Return True
                                                     End If
                                                 End If
                                                 If TypeOf groupControl Is RadioButton Then
-                                                    If groupControl.Tag = "OLD" Then
+                                                    If groupControl.Tag = ResourceData.ReadInt32(59016) Then
                                                         Return True
                                                     End If
                                                 End If

@@ -47,8 +47,8 @@ Partial Public NotInheritable Class OptionsForm
         Folders = 2
         UserApplications = 3
         Reporting = 4
-        Analysis2
-        Reports
+        Analysis2 = Analysis
+        Reports = Reporting
     End Enum
 
     ''' <summary>

@@ -320,7 +320,7 @@ Partial Public NotInheritable Class OptionsForm
     Private Sub ShowDefaultStatus()
         Dim info As String = ResourceStrings.GetString(107692)
 
-        Me._automationCodesInfoLabel.Text = info
+        Me.lblAnalysisAutomationCodesInfo.Text = info
 
     End Sub
     Private Function IsCodeValid(code As String) As Boolean

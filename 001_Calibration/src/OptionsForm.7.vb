@@ -248,7 +248,7 @@ Partial Public NotInheritable Class OptionsForm
   Private Sub ApplyTextBoxColors()
     ' Only text boxes that sit directly inside a group box on the Folders tab are reached. Boxes
     ' nested more deeply keep their colours.
-    For Each pa As Control In Me.tabOptions.TabPages("tabFolders").Controls
+    For Each pa As Control In Me.tabOptions.TabPages("pgeFolderAndFileSettings").Controls
       If TypeOf pa Is GroupBox Then
         For Each pb As Control In pa.Controls
           ' The name test ignores case and covers only names that start with NUMFOLDERS.
