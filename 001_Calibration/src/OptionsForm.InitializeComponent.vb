@@ -302,16 +302,16 @@ Partial Public NotInheritable Class OptionsForm
         Me.chkChartsPeakBoxEndsAtChartTop = New System.Windows.Forms.CheckBox()
         Me.SuspendLayout()
         Me.lblAnalysisMinimumRunTime.Name = "lblAnalysisMinimumRunTime"
-        Me.lblAnalysisMinimumRunTime.Location = New System.Drawing.Point(6, 6)
+        Me.lblAnalysisMinimumRunTime.Location = New System.Drawing.Point(6, 19)
         Me.lblAnalysisMinimumRunTime.Size = New System.Drawing.Size(150, 17)
         Me.txtAnalysisBlankAndSamplePointCountDifference.Name = "txtAnalysisBlankAndSamplePointCountDifference"
-        Me.txtAnalysisBlankAndSamplePointCountDifference.Location = New System.Drawing.Point(6, 27)
+        Me.txtAnalysisBlankAndSamplePointCountDifference.Location = New System.Drawing.Point(6, 85)
         Me.txtAnalysisBlankAndSamplePointCountDifference.Size = New System.Drawing.Size(120, 20)
         Me.lblAnalysisBlankAndSamplePointCountDifference.Name = "lblAnalysisBlankAndSamplePointCountDifference"
-        Me.lblAnalysisBlankAndSamplePointCountDifference.Location = New System.Drawing.Point(6, 51)
+        Me.lblAnalysisBlankAndSamplePointCountDifference.Location = New System.Drawing.Point(6, 64)
         Me.lblAnalysisBlankAndSamplePointCountDifference.Size = New System.Drawing.Size(150, 17)
         Me.txtAnalysisMinimumRunTime.Name = "txtAnalysisMinimumRunTime"
-        Me.txtAnalysisMinimumRunTime.Location = New System.Drawing.Point(6, 72)
+        Me.txtAnalysisMinimumRunTime.Location = New System.Drawing.Point(6, 40)
         Me.txtAnalysisMinimumRunTime.Size = New System.Drawing.Size(120, 20)
         Me.btnAnalysisSelectInitialDefaultProcedureFile.Name = "btnAnalysisSelectInitialDefaultProcedureFile"
         Me.btnAnalysisSelectInitialDefaultProcedureFile.Location = New System.Drawing.Point(6, 6)
@@ -333,101 +333,101 @@ Partial Public NotInheritable Class OptionsForm
         Me.chkAnalysisAutoLoadDefaultProcedure.Location = New System.Drawing.Point(6, 84)
         Me.chkAnalysisAutoLoadDefaultProcedure.Size = New System.Drawing.Size(220, 17)
         Me.chkAnalysisDefaultTemperatureisCelcius.Name = "chkAnalysisDefaultTemperatureisCelcius"
-        Me.chkAnalysisDefaultTemperatureisCelcius.Location = New System.Drawing.Point(6, 123)
+        Me.chkAnalysisDefaultTemperatureisCelcius.Location = New System.Drawing.Point(6, 109)
         Me.chkAnalysisDefaultTemperatureisCelcius.Size = New System.Drawing.Size(220, 17)
         Me.chkAnalysisDefaultTemperatureisFahrenheit.Name = "chkAnalysisDefaultTemperatureisFahrenheit"
-        Me.chkAnalysisDefaultTemperatureisFahrenheit.Location = New System.Drawing.Point(6, 144)
+        Me.chkAnalysisDefaultTemperatureisFahrenheit.Location = New System.Drawing.Point(6, 130)
         Me.chkAnalysisDefaultTemperatureisFahrenheit.Size = New System.Drawing.Size(220, 17)
         Me.pgeChartSettings.Name = "pgeChartSettings"
         Me.chkChartsBlankVisibleByDefault.Name = "chkChartsBlankVisibleByDefault"
-        Me.chkChartsBlankVisibleByDefault.Location = New System.Drawing.Point(6, 6)
+        Me.chkChartsBlankVisibleByDefault.Location = New System.Drawing.Point(6, 19)
         Me.chkChartsBlankVisibleByDefault.Size = New System.Drawing.Size(220, 17)
         Me.lblChartsBlankLineColor.Name = "lblChartsBlankLineColor"
-        Me.lblChartsBlankLineColor.Location = New System.Drawing.Point(6, 27)
+        Me.lblChartsBlankLineColor.Location = New System.Drawing.Point(6, 40)
         Me.lblChartsBlankLineColor.Size = New System.Drawing.Size(150, 17)
         Me.lblChartsBlank.Name = "lblChartsBlank"
-        Me.lblChartsBlank.Location = New System.Drawing.Point(6, 48)
+        Me.lblChartsBlank.Location = New System.Drawing.Point(6, 61)
         Me.lblChartsBlank.Size = New System.Drawing.Size(150, 17)
         Me.lblChartsActiveRTMixLineColor.Name = "lblChartsActiveRTMixLineColor"
-        Me.lblChartsActiveRTMixLineColor.Location = New System.Drawing.Point(6, 69)
+        Me.lblChartsActiveRTMixLineColor.Location = New System.Drawing.Point(6, 82)
         Me.lblChartsActiveRTMixLineColor.Size = New System.Drawing.Size(150, 17)
         Me.lblChartsActiveRTMix.Name = "lblChartsActiveRTMix"
-        Me.lblChartsActiveRTMix.Location = New System.Drawing.Point(6, 90)
+        Me.lblChartsActiveRTMix.Location = New System.Drawing.Point(6, 103)
         Me.lblChartsActiveRTMix.Size = New System.Drawing.Size(150, 17)
         Me.lblChartsBoilingPointCurveLineColor.Name = "lblChartsBoilingPointCurveLineColor"
-        Me.lblChartsBoilingPointCurveLineColor.Location = New System.Drawing.Point(6, 111)
+        Me.lblChartsBoilingPointCurveLineColor.Location = New System.Drawing.Point(6, 124)
         Me.lblChartsBoilingPointCurveLineColor.Size = New System.Drawing.Size(150, 17)
         Me.lblChartsBoilingPointCurve.Name = "lblChartsBoilingPointCurve"
-        Me.lblChartsBoilingPointCurve.Location = New System.Drawing.Point(6, 132)
+        Me.lblChartsBoilingPointCurve.Location = New System.Drawing.Point(6, 145)
         Me.lblChartsBoilingPointCurve.Size = New System.Drawing.Size(150, 17)
         Me.lblChartsExternalStandardLineColor.Name = "lblChartsExternalStandardLineColor"
-        Me.lblChartsExternalStandardLineColor.Location = New System.Drawing.Point(6, 153)
+        Me.lblChartsExternalStandardLineColor.Location = New System.Drawing.Point(6, 166)
         Me.lblChartsExternalStandardLineColor.Size = New System.Drawing.Size(150, 17)
         Me.lblChartsExternalStandard.Name = "lblChartsExternalStandard"
-        Me.lblChartsExternalStandard.Location = New System.Drawing.Point(6, 174)
+        Me.lblChartsExternalStandard.Location = New System.Drawing.Point(6, 187)
         Me.lblChartsExternalStandard.Size = New System.Drawing.Size(150, 17)
         Me.chkChartsCorrectedSampleVisibleByDefault.Name = "chkChartsCorrectedSampleVisibleByDefault"
-        Me.chkChartsCorrectedSampleVisibleByDefault.Location = New System.Drawing.Point(6, 195)
+        Me.chkChartsCorrectedSampleVisibleByDefault.Location = New System.Drawing.Point(6, 208)
         Me.chkChartsCorrectedSampleVisibleByDefault.Size = New System.Drawing.Size(220, 17)
         Me.lblChartsCorrectedSampleLineColor.Name = "lblChartsCorrectedSampleLineColor"
-        Me.lblChartsCorrectedSampleLineColor.Location = New System.Drawing.Point(6, 216)
+        Me.lblChartsCorrectedSampleLineColor.Location = New System.Drawing.Point(6, 229)
         Me.lblChartsCorrectedSampleLineColor.Size = New System.Drawing.Size(150, 17)
         Me.lblChartsCorrectedSample.Name = "lblChartsCorrectedSample"
-        Me.lblChartsCorrectedSample.Location = New System.Drawing.Point(6, 237)
+        Me.lblChartsCorrectedSample.Location = New System.Drawing.Point(6, 250)
         Me.lblChartsCorrectedSample.Size = New System.Drawing.Size(150, 17)
         Me.chkChartsUncorrectedSampleVisibleByDefault.Name = "chkChartsUncorrectedSampleVisibleByDefault"
-        Me.chkChartsUncorrectedSampleVisibleByDefault.Location = New System.Drawing.Point(6, 258)
+        Me.chkChartsUncorrectedSampleVisibleByDefault.Location = New System.Drawing.Point(6, 271)
         Me.chkChartsUncorrectedSampleVisibleByDefault.Size = New System.Drawing.Size(220, 17)
         Me.lblChartsUncorrectedSampleLineColor.Name = "lblChartsUncorrectedSampleLineColor"
-        Me.lblChartsUncorrectedSampleLineColor.Location = New System.Drawing.Point(6, 279)
+        Me.lblChartsUncorrectedSampleLineColor.Location = New System.Drawing.Point(6, 292)
         Me.lblChartsUncorrectedSampleLineColor.Size = New System.Drawing.Size(150, 17)
         Me.lblChartsUncorrectedSample.Name = "lblChartsUncorrectedSample"
-        Me.lblChartsUncorrectedSample.Location = New System.Drawing.Point(6, 300)
+        Me.lblChartsUncorrectedSample.Location = New System.Drawing.Point(6, 313)
         Me.lblChartsUncorrectedSample.Size = New System.Drawing.Size(150, 17)
         Me.lblChartsNewSecondaryRTMixLineColor.Name = "lblChartsNewSecondaryRTMixLineColor"
-        Me.lblChartsNewSecondaryRTMixLineColor.Location = New System.Drawing.Point(6, 321)
+        Me.lblChartsNewSecondaryRTMixLineColor.Location = New System.Drawing.Point(6, 334)
         Me.lblChartsNewSecondaryRTMixLineColor.Size = New System.Drawing.Size(150, 17)
         Me.lblChartsNewSecondaryRTMix.Name = "lblChartsNewSecondaryRTMix"
-        Me.lblChartsNewSecondaryRTMix.Location = New System.Drawing.Point(6, 342)
+        Me.lblChartsNewSecondaryRTMix.Location = New System.Drawing.Point(6, 355)
         Me.lblChartsNewSecondaryRTMix.Size = New System.Drawing.Size(150, 17)
         Me.lblChartsNewPrimaryRTMixLineColor.Name = "lblChartsNewPrimaryRTMixLineColor"
-        Me.lblChartsNewPrimaryRTMixLineColor.Location = New System.Drawing.Point(6, 363)
+        Me.lblChartsNewPrimaryRTMixLineColor.Location = New System.Drawing.Point(6, 376)
         Me.lblChartsNewPrimaryRTMixLineColor.Size = New System.Drawing.Size(150, 17)
         Me.lblChartsNewPrimaryRTMix.Name = "lblChartsNewPrimaryRTMix"
-        Me.lblChartsNewPrimaryRTMix.Location = New System.Drawing.Point(6, 384)
+        Me.lblChartsNewPrimaryRTMix.Location = New System.Drawing.Point(6, 397)
         Me.lblChartsNewPrimaryRTMix.Size = New System.Drawing.Size(150, 17)
         Me.lblChartsExclusionAreaFillColor.Name = "lblChartsExclusionAreaFillColor"
-        Me.lblChartsExclusionAreaFillColor.Location = New System.Drawing.Point(6, 405)
+        Me.lblChartsExclusionAreaFillColor.Location = New System.Drawing.Point(6, 418)
         Me.lblChartsExclusionAreaFillColor.Size = New System.Drawing.Size(150, 17)
         Me.lblChartsExclusions.Name = "lblChartsExclusions"
-        Me.lblChartsExclusions.Location = New System.Drawing.Point(6, 426)
+        Me.lblChartsExclusions.Location = New System.Drawing.Point(6, 439)
         Me.lblChartsExclusions.Size = New System.Drawing.Size(150, 17)
         Me.lblChartsCutPointAreaFillColor.Name = "lblChartsCutPointAreaFillColor"
-        Me.lblChartsCutPointAreaFillColor.Location = New System.Drawing.Point(6, 447)
+        Me.lblChartsCutPointAreaFillColor.Location = New System.Drawing.Point(6, 460)
         Me.lblChartsCutPointAreaFillColor.Size = New System.Drawing.Size(150, 17)
         Me.lblChartsCutPoints.Name = "lblChartsCutPoints"
-        Me.lblChartsCutPoints.Location = New System.Drawing.Point(6, 468)
+        Me.lblChartsCutPoints.Location = New System.Drawing.Point(6, 481)
         Me.lblChartsCutPoints.Size = New System.Drawing.Size(150, 17)
         Me.lblChartsQuenchFactorAreaFillColor.Name = "lblChartsQuenchFactorAreaFillColor"
-        Me.lblChartsQuenchFactorAreaFillColor.Location = New System.Drawing.Point(6, 489)
+        Me.lblChartsQuenchFactorAreaFillColor.Location = New System.Drawing.Point(6, 502)
         Me.lblChartsQuenchFactorAreaFillColor.Size = New System.Drawing.Size(150, 17)
         Me.lblChartsQuench.Name = "lblChartsQuench"
-        Me.lblChartsQuench.Location = New System.Drawing.Point(6, 510)
+        Me.lblChartsQuench.Location = New System.Drawing.Point(6, 523)
         Me.lblChartsQuench.Size = New System.Drawing.Size(150, 17)
         Me.Label17.Name = "Label17"
-        Me.Label17.Location = New System.Drawing.Point(6, 531)
+        Me.Label17.Location = New System.Drawing.Point(474, 362)
         Me.Label17.Size = New System.Drawing.Size(150, 17)
         Me.Label8.Name = "Label8"
-        Me.Label8.Location = New System.Drawing.Point(234, 6)
+        Me.Label8.Location = New System.Drawing.Point(474, 56)
         Me.Label8.Size = New System.Drawing.Size(150, 17)
         Me.Label18.Name = "Label18"
-        Me.Label18.Location = New System.Drawing.Point(234, 27)
+        Me.Label18.Location = New System.Drawing.Point(474, 77)
         Me.Label18.Size = New System.Drawing.Size(150, 17)
         Me.chkAnalysisDoNotAllowManualSOMandEOMAdjustment.Name = "chkAnalysisDoNotAllowManualSOMandEOMAdjustment"
-        Me.chkAnalysisDoNotAllowManualSOMandEOMAdjustment.Location = New System.Drawing.Point(6, 165)
+        Me.chkAnalysisDoNotAllowManualSOMandEOMAdjustment.Location = New System.Drawing.Point(6, 151)
         Me.chkAnalysisDoNotAllowManualSOMandEOMAdjustment.Size = New System.Drawing.Size(220, 17)
         Me.chkAnalysisManuallyRecalculateResultsAfterSOMandEOMAdjustment.Name = "chkAnalysisManuallyRecalculateResultsAfterSOMandEOMAdjustment"
-        Me.chkAnalysisManuallyRecalculateResultsAfterSOMandEOMAdjustment.Location = New System.Drawing.Point(6, 186)
+        Me.chkAnalysisManuallyRecalculateResultsAfterSOMandEOMAdjustment.Location = New System.Drawing.Point(6, 172)
         Me.chkAnalysisManuallyRecalculateResultsAfterSOMandEOMAdjustment.Size = New System.Drawing.Size(220, 17)
         Me.grpAnalysisDefaultProcedureFile.Name = "grpAnalysisDefaultProcedureFile"
         Me.grpAnalysisDefaultProcedureFile.Location = New System.Drawing.Point(6, 207)
@@ -443,17 +443,17 @@ Partial Public NotInheritable Class OptionsForm
         Me.Label22.Location = New System.Drawing.Point(6, 110)
         Me.Label22.Size = New System.Drawing.Size(150, 17)
         Me.grpChartsTitleOptions.Name = "grpChartsTitleOptions"
-        Me.grpChartsTitleOptions.Location = New System.Drawing.Point(234, 48)
+        Me.grpChartsTitleOptions.Location = New System.Drawing.Point(474, 98)
         Me.grpChartsTitleOptions.Size = New System.Drawing.Size(232, 46)
         Me.chkChartsShowCDFPathOnRTMix.Name = "chkChartsShowCDFPathOnRTMix"
         Me.chkChartsShowCDFPathOnRTMix.Location = New System.Drawing.Point(6, 6)
         Me.chkChartsShowCDFPathOnRTMix.Size = New System.Drawing.Size(220, 17)
         Me.grpChartLineColors.Name = "grpChartLineColors"
-        Me.grpChartLineColors.Location = New System.Drawing.Point(234, 98)
-        Me.grpChartLineColors.Size = New System.Drawing.Size(166, 46)
+        Me.grpChartLineColors.Location = New System.Drawing.Point(6, 6)
+        Me.grpChartLineColors.Size = New System.Drawing.Size(462, 548)
         Me.grpChartsAnnotationOptions.Name = "grpChartsAnnotationOptions"
-        Me.grpChartsAnnotationOptions.Location = New System.Drawing.Point(234, 148)
-        Me.grpChartsAnnotationOptions.Size = New System.Drawing.Size(232, 159)
+        Me.grpChartsAnnotationOptions.Location = New System.Drawing.Point(474, 148)
+        Me.grpChartsAnnotationOptions.Size = New System.Drawing.Size(232, 165)
         Me.numChartsPeakTextSize.Name = "numChartsPeakTextSize"
         Me.numChartsPeakTextSize.Location = New System.Drawing.Point(6, 6)
         Me.numChartsPeakTextSize.Size = New System.Drawing.Size(80, 20)
@@ -470,7 +470,7 @@ Partial Public NotInheritable Class OptionsForm
         Me.pgeReportSettings.Name = "pgeReportSettings"
         Me.grpAnalysisProcessingOptions.Name = "grpAnalysisProcessingOptions"
         Me.grpAnalysisProcessingOptions.Location = New System.Drawing.Point(6, 334)
-        Me.grpAnalysisProcessingOptions.Size = New System.Drawing.Size(166, 46)
+        Me.grpAnalysisProcessingOptions.Size = New System.Drawing.Size(232, 197)
         Me.SplitContainer1.Name = "SplitContainer1"
         Me.SplitContainer1.Dock = System.Windows.Forms.DockStyle.Fill
         Me.SplitContainer1.Orientation = System.Windows.Forms.Orientation.Horizontal
@@ -512,7 +512,7 @@ Partial Public NotInheritable Class OptionsForm
         Me.Label24.Size = New System.Drawing.Size(150, 17)
         Me.grpFoldersFileNameOptions.Name = "grpFoldersFileNameOptions"
         Me.grpFoldersFileNameOptions.Location = New System.Drawing.Point(266, 6)
-        Me.grpFoldersFileNameOptions.Size = New System.Drawing.Size(232, 234)
+        Me.grpFoldersFileNameOptions.Size = New System.Drawing.Size(232, 240)
         Me.rdoFilesyyyymmdd_hhmm_GCFileName.Name = "rdoFilesyyyymmdd_hhmm_GCFileName"
         Me.rdoFilesyyyymmdd_hhmm_GCFileName.Location = New System.Drawing.Point(6, 6)
         Me.rdoFilesyyyymmdd_hhmm_GCFileName.Size = New System.Drawing.Size(220, 17)
@@ -544,7 +544,7 @@ Partial Public NotInheritable Class OptionsForm
         Me.rdoFilesSampleName_mmddyyyy.Location = New System.Drawing.Point(6, 195)
         Me.rdoFilesSampleName_mmddyyyy.Size = New System.Drawing.Size(220, 17)
         Me.grpFoldersEditLocations.Name = "grpFoldersEditLocations"
-        Me.grpFoldersEditLocations.Location = New System.Drawing.Point(266, 244)
+        Me.grpFoldersEditLocations.Location = New System.Drawing.Point(266, 250)
         Me.grpFoldersEditLocations.Size = New System.Drawing.Size(166, 102)
         Me.txtFoldersEditLocation.Name = "txtFoldersEditLocation"
         Me.txtFoldersEditLocation.Location = New System.Drawing.Point(6, 6)
@@ -561,7 +561,7 @@ Partial Public NotInheritable Class OptionsForm
         Me.Label28.Size = New System.Drawing.Size(150, 17)
         Me.Label27.Name = "Label27"
         Me.chkFoldersCreateResultandReportSubFolders.Name = "chkFoldersCreateResultandReportSubFolders"
-        Me.chkFoldersCreateResultandReportSubFolders.Location = New System.Drawing.Point(266, 371)
+        Me.chkFoldersCreateResultandReportSubFolders.Location = New System.Drawing.Point(6, 69)
         Me.chkFoldersCreateResultandReportSubFolders.Size = New System.Drawing.Size(220, 17)
         Me.btnFoldersRenameLocation.Name = "btnFoldersRenameLocation"
         Me.btnFoldersRenameLocation.Location = New System.Drawing.Point(266, 392)
@@ -766,16 +766,16 @@ Partial Public NotInheritable Class OptionsForm
         Me.btnReportsApplyChanges.Location = New System.Drawing.Point(6, 231)
         Me.btnReportsApplyChanges.Size = New System.Drawing.Size(110, 23)
         Me.lblChartsMaterialLinesColor.Name = "lblChartsMaterialLinesColor"
-        Me.lblChartsMaterialLinesColor.Location = New System.Drawing.Point(234, 311)
+        Me.lblChartsMaterialLinesColor.Location = New System.Drawing.Point(234, 19)
         Me.lblChartsMaterialLinesColor.Size = New System.Drawing.Size(150, 17)
         Me.lblChartsMaterial.Name = "lblChartsMaterial"
-        Me.lblChartsMaterial.Location = New System.Drawing.Point(234, 332)
+        Me.lblChartsMaterial.Location = New System.Drawing.Point(234, 40)
         Me.lblChartsMaterial.Size = New System.Drawing.Size(150, 17)
         Me.lblFoldersMRULimit.Name = "lblFoldersMRULimit"
-        Me.lblFoldersMRULimit.Location = New System.Drawing.Point(266, 419)
+        Me.lblFoldersMRULimit.Location = New System.Drawing.Point(92, 92)
         Me.lblFoldersMRULimit.Size = New System.Drawing.Size(150, 17)
         Me.numFoldersMRULimit.Name = "numFoldersMRULimit"
-        Me.numFoldersMRULimit.Location = New System.Drawing.Point(266, 440)
+        Me.numFoldersMRULimit.Location = New System.Drawing.Point(6, 90)
         Me.numFoldersMRULimit.Size = New System.Drawing.Size(80, 20)
         Me.Label46.Name = "Label46"
         Me.Label46.Location = New System.Drawing.Point(266, 464)
@@ -784,10 +784,10 @@ Partial Public NotInheritable Class OptionsForm
         Me.Label48.Location = New System.Drawing.Point(266, 485)
         Me.Label48.Size = New System.Drawing.Size(150, 17)
         Me.lblChartsPeakAreaFillColor.Name = "lblChartsPeakAreaFillColor"
-        Me.lblChartsPeakAreaFillColor.Location = New System.Drawing.Point(234, 353)
+        Me.lblChartsPeakAreaFillColor.Location = New System.Drawing.Point(234, 61)
         Me.lblChartsPeakAreaFillColor.Size = New System.Drawing.Size(150, 17)
         Me.Label3.Name = "Label3"
-        Me.Label3.Location = New System.Drawing.Point(234, 374)
+        Me.Label3.Location = New System.Drawing.Point(234, 82)
         Me.Label3.Size = New System.Drawing.Size(150, 17)
         Me.btnFoldersCDFLocation.Name = "btnFoldersCDFLocation"
         Me.btnFoldersCDFLocation.Location = New System.Drawing.Point(266, 506)
@@ -859,16 +859,16 @@ Partial Public NotInheritable Class OptionsForm
         Me.numReportingReportPrecision.Location = New System.Drawing.Point(486, 114)
         Me.numReportingReportPrecision.Size = New System.Drawing.Size(80, 20)
         Me.lblChartsIBPLineColor.Name = "lblChartsIBPLineColor"
-        Me.lblChartsIBPLineColor.Location = New System.Drawing.Point(234, 395)
+        Me.lblChartsIBPLineColor.Location = New System.Drawing.Point(234, 103)
         Me.lblChartsIBPLineColor.Size = New System.Drawing.Size(150, 17)
         Me.lblChartsIBP.Name = "lblChartsIBP"
-        Me.lblChartsIBP.Location = New System.Drawing.Point(234, 416)
+        Me.lblChartsIBP.Location = New System.Drawing.Point(234, 124)
         Me.lblChartsIBP.Size = New System.Drawing.Size(150, 17)
         Me.lblChartsFBPLineColor.Name = "lblChartsFBPLineColor"
-        Me.lblChartsFBPLineColor.Location = New System.Drawing.Point(234, 437)
+        Me.lblChartsFBPLineColor.Location = New System.Drawing.Point(234, 145)
         Me.lblChartsFBPLineColor.Size = New System.Drawing.Size(150, 17)
         Me.lblChartsFBP.Name = "lblChartsFBP"
-        Me.lblChartsFBP.Location = New System.Drawing.Point(234, 458)
+        Me.lblChartsFBP.Location = New System.Drawing.Point(234, 166)
         Me.lblChartsFBP.Size = New System.Drawing.Size(150, 17)
         Me.grpParameter1FileExtension.Name = "grpParameter1FileExtension"
         Me.grpParameter1FileExtension.Location = New System.Drawing.Point(6, 247)
@@ -1040,7 +1040,7 @@ Partial Public NotInheritable Class OptionsForm
         Me.Label23.Size = New System.Drawing.Size(150, 17)
         Me.grpAnalysisCodes.Name = "grpAnalysisCodes"
         Me.grpAnalysisCodes.Location = New System.Drawing.Point(246, 6)
-        Me.grpAnalysisCodes.Size = New System.Drawing.Size(232, 267)
+        Me.grpAnalysisCodes.Size = New System.Drawing.Size(232, 273)
         Me.lblAnalysisAutomationCodesInfo.Name = "lblAnalysisAutomationCodesInfo"
         Me.lblAnalysisAutomationCodesInfo.Location = New System.Drawing.Point(6, 6)
         Me.lblAnalysisAutomationCodesInfo.Size = New System.Drawing.Size(150, 17)
@@ -1076,7 +1076,7 @@ Partial Public NotInheritable Class OptionsForm
         Me.chkAnalysisShowWarningsByDefault.Size = New System.Drawing.Size(220, 17)
         Me.grpFoldersAutomatedFileOptions.Name = "grpFoldersAutomatedFileOptions"
         Me.grpFoldersAutomatedFileOptions.Location = New System.Drawing.Point(506, 160)
-        Me.grpFoldersAutomatedFileOptions.Size = New System.Drawing.Size(232, 87)
+        Me.grpFoldersAutomatedFileOptions.Size = New System.Drawing.Size(232, 116)
         Me.chkFoldersCreateAutomatedSampleReportPDFs.Name = "chkFoldersCreateAutomatedSampleReportPDFs"
         Me.chkFoldersCreateAutomatedSampleReportPDFs.Location = New System.Drawing.Point(6, 6)
         Me.chkFoldersCreateAutomatedSampleReportPDFs.Size = New System.Drawing.Size(220, 17)
@@ -1111,13 +1111,13 @@ Partial Public NotInheritable Class OptionsForm
         Me.chkReportingCalibrationCurve.Location = New System.Drawing.Point(6, 90)
         Me.chkReportingCalibrationCurve.Size = New System.Drawing.Size(220, 17)
         Me.numChartsBPCurveMarkerIncrement.Name = "numChartsBPCurveMarkerIncrement"
-        Me.numChartsBPCurveMarkerIncrement.Location = New System.Drawing.Point(234, 479)
+        Me.numChartsBPCurveMarkerIncrement.Location = New System.Drawing.Point(474, 317)
         Me.numChartsBPCurveMarkerIncrement.Size = New System.Drawing.Size(80, 20)
         Me.lblChartsBPCurveMarkerIncrement.Name = "lblChartsBPCurveMarkerIncrement"
-        Me.lblChartsBPCurveMarkerIncrement.Location = New System.Drawing.Point(234, 503)
+        Me.lblChartsBPCurveMarkerIncrement.Location = New System.Drawing.Point(474, 341)
         Me.lblChartsBPCurveMarkerIncrement.Size = New System.Drawing.Size(150, 17)
         Me.chkAnalysisD7169IncludeFBP.Name = "chkAnalysisD7169IncludeFBP"
-        Me.chkAnalysisD7169IncludeFBP.Location = New System.Drawing.Point(246, 277)
+        Me.chkAnalysisD7169IncludeFBP.Location = New System.Drawing.Point(6, 249)
         Me.chkAnalysisD7169IncludeFBP.Size = New System.Drawing.Size(220, 17)
         Me.chkReportingTempsFandC.Name = "chkReportingTempsFandC"
         Me.chkReportingTempsFandC.Location = New System.Drawing.Point(486, 426)
@@ -1129,7 +1129,7 @@ Partial Public NotInheritable Class OptionsForm
         Me.chkChartsSetBPDistributionYScaleToSample.Location = New System.Drawing.Point(6, 6)
         Me.chkChartsSetBPDistributionYScaleToSample.Size = New System.Drawing.Size(220, 17)
         Me.rdoFilesSampleName_GCFileName_mmddyyyy.Name = "rdoFilesSampleName_GCFileName_mmddyyyy"
-        Me.rdoFilesSampleName_GCFileName_mmddyyyy.Location = New System.Drawing.Point(506, 251)
+        Me.rdoFilesSampleName_GCFileName_mmddyyyy.Location = New System.Drawing.Point(6, 216)
         Me.rdoFilesSampleName_GCFileName_mmddyyyy.Size = New System.Drawing.Size(220, 17)
         Me.chkReportingCutPointsByCarbonNumber.Name = "chkReportingCutPointsByCarbonNumber"
         Me.chkReportingCutPointsByCarbonNumber.Location = New System.Drawing.Point(486, 447)
@@ -1153,69 +1153,69 @@ Partial Public NotInheritable Class OptionsForm
         Me.rdoReportingDownloadCSVtoLIMS.Location = New System.Drawing.Point(726, 27)
         Me.rdoReportingDownloadCSVtoLIMS.Size = New System.Drawing.Size(220, 17)
         Me.chkChartsPeakBoxEndsAtChartTop.Name = "chkChartsPeakBoxEndsAtChartTop"
-        Me.chkChartsPeakBoxEndsAtChartTop.Location = New System.Drawing.Point(474, 56)
+        Me.chkChartsPeakBoxEndsAtChartTop.Location = New System.Drawing.Point(6, 141)
         Me.chkChartsPeakBoxEndsAtChartTop.Size = New System.Drawing.Size(220, 17)
         Me.tabOptions.Controls.Add(Me.pgeAnalysisSettings)
         Me.tabOptions.Controls.Add(Me.pgeChartSettings)
         Me.tabOptions.Controls.Add(Me.pgeFolderAndFileSettings)
         Me.tabOptions.Controls.Add(Me.pgeUserApplicationSettings)
         Me.tabOptions.Controls.Add(Me.pgeReportSettings)
-        Me.pgeAnalysisSettings.Controls.Add(Me.lblAnalysisMinimumRunTime)
-        Me.pgeAnalysisSettings.Controls.Add(Me.txtAnalysisBlankAndSamplePointCountDifference)
-        Me.pgeAnalysisSettings.Controls.Add(Me.lblAnalysisBlankAndSamplePointCountDifference)
-        Me.pgeAnalysisSettings.Controls.Add(Me.txtAnalysisMinimumRunTime)
+        Me.grpAnalysisProcessingOptions.Controls.Add(Me.lblAnalysisMinimumRunTime)
+        Me.grpAnalysisProcessingOptions.Controls.Add(Me.txtAnalysisBlankAndSamplePointCountDifference)
+        Me.grpAnalysisProcessingOptions.Controls.Add(Me.lblAnalysisBlankAndSamplePointCountDifference)
+        Me.grpAnalysisProcessingOptions.Controls.Add(Me.txtAnalysisMinimumRunTime)
         Me.pgeAnalysisSettings.Controls.Add(Me.btnAnalysisApplyChanges)
-        Me.pgeAnalysisSettings.Controls.Add(Me.chkAnalysisDefaultTemperatureisCelcius)
-        Me.pgeAnalysisSettings.Controls.Add(Me.chkAnalysisDefaultTemperatureisFahrenheit)
-        Me.pgeAnalysisSettings.Controls.Add(Me.chkAnalysisDoNotAllowManualSOMandEOMAdjustment)
-        Me.pgeAnalysisSettings.Controls.Add(Me.chkAnalysisManuallyRecalculateResultsAfterSOMandEOMAdjustment)
+        Me.grpAnalysisProcessingOptions.Controls.Add(Me.chkAnalysisDefaultTemperatureisCelcius)
+        Me.grpAnalysisProcessingOptions.Controls.Add(Me.chkAnalysisDefaultTemperatureisFahrenheit)
+        Me.grpAnalysisProcessingOptions.Controls.Add(Me.chkAnalysisDoNotAllowManualSOMandEOMAdjustment)
+        Me.grpAnalysisProcessingOptions.Controls.Add(Me.chkAnalysisManuallyRecalculateResultsAfterSOMandEOMAdjustment)
         Me.pgeAnalysisSettings.Controls.Add(Me.grpAnalysisDefaultProcedureFile)
         Me.pgeAnalysisSettings.Controls.Add(Me.grpAnalysisProcessingOptions)
         Me.pgeAnalysisSettings.Controls.Add(Me.grpAnalysisCodes)
-        Me.pgeAnalysisSettings.Controls.Add(Me.chkAnalysisD7169IncludeFBP)
-        Me.pgeChartSettings.Controls.Add(Me.chkChartsBlankVisibleByDefault)
-        Me.pgeChartSettings.Controls.Add(Me.lblChartsBlankLineColor)
-        Me.pgeChartSettings.Controls.Add(Me.lblChartsBlank)
-        Me.pgeChartSettings.Controls.Add(Me.lblChartsActiveRTMixLineColor)
-        Me.pgeChartSettings.Controls.Add(Me.lblChartsActiveRTMix)
-        Me.pgeChartSettings.Controls.Add(Me.lblChartsBoilingPointCurveLineColor)
-        Me.pgeChartSettings.Controls.Add(Me.lblChartsBoilingPointCurve)
-        Me.pgeChartSettings.Controls.Add(Me.lblChartsExternalStandardLineColor)
-        Me.pgeChartSettings.Controls.Add(Me.lblChartsExternalStandard)
-        Me.pgeChartSettings.Controls.Add(Me.chkChartsCorrectedSampleVisibleByDefault)
-        Me.pgeChartSettings.Controls.Add(Me.lblChartsCorrectedSampleLineColor)
-        Me.pgeChartSettings.Controls.Add(Me.lblChartsCorrectedSample)
-        Me.pgeChartSettings.Controls.Add(Me.chkChartsUncorrectedSampleVisibleByDefault)
-        Me.pgeChartSettings.Controls.Add(Me.lblChartsUncorrectedSampleLineColor)
-        Me.pgeChartSettings.Controls.Add(Me.lblChartsUncorrectedSample)
-        Me.pgeChartSettings.Controls.Add(Me.lblChartsNewSecondaryRTMixLineColor)
-        Me.pgeChartSettings.Controls.Add(Me.lblChartsNewSecondaryRTMix)
-        Me.pgeChartSettings.Controls.Add(Me.lblChartsNewPrimaryRTMixLineColor)
-        Me.pgeChartSettings.Controls.Add(Me.lblChartsNewPrimaryRTMix)
-        Me.pgeChartSettings.Controls.Add(Me.lblChartsExclusionAreaFillColor)
-        Me.pgeChartSettings.Controls.Add(Me.lblChartsExclusions)
-        Me.pgeChartSettings.Controls.Add(Me.lblChartsCutPointAreaFillColor)
-        Me.pgeChartSettings.Controls.Add(Me.lblChartsCutPoints)
-        Me.pgeChartSettings.Controls.Add(Me.lblChartsQuenchFactorAreaFillColor)
-        Me.pgeChartSettings.Controls.Add(Me.lblChartsQuench)
+        Me.grpAnalysisCodes.Controls.Add(Me.chkAnalysisD7169IncludeFBP)
+        Me.grpChartLineColors.Controls.Add(Me.chkChartsBlankVisibleByDefault)
+        Me.grpChartLineColors.Controls.Add(Me.lblChartsBlankLineColor)
+        Me.grpChartLineColors.Controls.Add(Me.lblChartsBlank)
+        Me.grpChartLineColors.Controls.Add(Me.lblChartsActiveRTMixLineColor)
+        Me.grpChartLineColors.Controls.Add(Me.lblChartsActiveRTMix)
+        Me.grpChartLineColors.Controls.Add(Me.lblChartsBoilingPointCurveLineColor)
+        Me.grpChartLineColors.Controls.Add(Me.lblChartsBoilingPointCurve)
+        Me.grpChartLineColors.Controls.Add(Me.lblChartsExternalStandardLineColor)
+        Me.grpChartLineColors.Controls.Add(Me.lblChartsExternalStandard)
+        Me.grpChartLineColors.Controls.Add(Me.chkChartsCorrectedSampleVisibleByDefault)
+        Me.grpChartLineColors.Controls.Add(Me.lblChartsCorrectedSampleLineColor)
+        Me.grpChartLineColors.Controls.Add(Me.lblChartsCorrectedSample)
+        Me.grpChartLineColors.Controls.Add(Me.chkChartsUncorrectedSampleVisibleByDefault)
+        Me.grpChartLineColors.Controls.Add(Me.lblChartsUncorrectedSampleLineColor)
+        Me.grpChartLineColors.Controls.Add(Me.lblChartsUncorrectedSample)
+        Me.grpChartLineColors.Controls.Add(Me.lblChartsNewSecondaryRTMixLineColor)
+        Me.grpChartLineColors.Controls.Add(Me.lblChartsNewSecondaryRTMix)
+        Me.grpChartLineColors.Controls.Add(Me.lblChartsNewPrimaryRTMixLineColor)
+        Me.grpChartLineColors.Controls.Add(Me.lblChartsNewPrimaryRTMix)
+        Me.grpChartLineColors.Controls.Add(Me.lblChartsExclusionAreaFillColor)
+        Me.grpChartLineColors.Controls.Add(Me.lblChartsExclusions)
+        Me.grpChartLineColors.Controls.Add(Me.lblChartsCutPointAreaFillColor)
+        Me.grpChartLineColors.Controls.Add(Me.lblChartsCutPoints)
+        Me.grpChartLineColors.Controls.Add(Me.lblChartsQuenchFactorAreaFillColor)
+        Me.grpChartLineColors.Controls.Add(Me.lblChartsQuench)
         Me.pgeChartSettings.Controls.Add(Me.Label17)
         Me.pgeChartSettings.Controls.Add(Me.Label8)
         Me.pgeChartSettings.Controls.Add(Me.Label18)
         Me.pgeChartSettings.Controls.Add(Me.grpChartsTitleOptions)
         Me.pgeChartSettings.Controls.Add(Me.grpChartLineColors)
         Me.pgeChartSettings.Controls.Add(Me.grpChartsAnnotationOptions)
-        Me.pgeChartSettings.Controls.Add(Me.lblChartsMaterialLinesColor)
-        Me.pgeChartSettings.Controls.Add(Me.lblChartsMaterial)
-        Me.pgeChartSettings.Controls.Add(Me.lblChartsPeakAreaFillColor)
-        Me.pgeChartSettings.Controls.Add(Me.Label3)
-        Me.pgeChartSettings.Controls.Add(Me.lblChartsIBPLineColor)
-        Me.pgeChartSettings.Controls.Add(Me.lblChartsIBP)
-        Me.pgeChartSettings.Controls.Add(Me.lblChartsFBPLineColor)
-        Me.pgeChartSettings.Controls.Add(Me.lblChartsFBP)
+        Me.grpChartLineColors.Controls.Add(Me.lblChartsMaterialLinesColor)
+        Me.grpChartLineColors.Controls.Add(Me.lblChartsMaterial)
+        Me.grpChartLineColors.Controls.Add(Me.lblChartsPeakAreaFillColor)
+        Me.grpChartLineColors.Controls.Add(Me.Label3)
+        Me.grpChartLineColors.Controls.Add(Me.lblChartsIBPLineColor)
+        Me.grpChartLineColors.Controls.Add(Me.lblChartsIBP)
+        Me.grpChartLineColors.Controls.Add(Me.lblChartsFBPLineColor)
+        Me.grpChartLineColors.Controls.Add(Me.lblChartsFBP)
         Me.pgeChartSettings.Controls.Add(Me.numChartsBPCurveMarkerIncrement)
         Me.pgeChartSettings.Controls.Add(Me.lblChartsBPCurveMarkerIncrement)
         Me.pgeChartSettings.Controls.Add(Me.grpBPDistribution)
-        Me.pgeChartSettings.Controls.Add(Me.chkChartsPeakBoxEndsAtChartTop)
+        Me.grpChartsAnnotationOptions.Controls.Add(Me.chkChartsPeakBoxEndsAtChartTop)
         Me.grpAnalysisDefaultProcedureFile.Controls.Add(Me.btnAnalysisSelectInitialDefaultProcedureFile)
         Me.grpAnalysisDefaultProcedureFile.Controls.Add(Me.txtAnalysislnitialDefaultProcedureFilePath)
         Me.grpAnalysisDefaultProcedureFile.Controls.Add(Me.btnAnalysisClearInitialDefaultProcedureFile)
@@ -1234,10 +1234,10 @@ Partial Public NotInheritable Class OptionsForm
         Me.pgeFolderAndFileSettings.Controls.Add(Me.grpFoldersFileNameOptions)
         Me.pgeFolderAndFileSettings.Controls.Add(Me.grpFoldersEditLocations)
         Me.pgeFolderAndFileSettings.Controls.Add(Me.Label28)
-        Me.pgeFolderAndFileSettings.Controls.Add(Me.chkFoldersCreateResultandReportSubFolders)
+        Me.grpFoldersAutomatedFileOptions.Controls.Add(Me.chkFoldersCreateResultandReportSubFolders)
         Me.pgeFolderAndFileSettings.Controls.Add(Me.btnFoldersRenameLocation)
-        Me.pgeFolderAndFileSettings.Controls.Add(Me.lblFoldersMRULimit)
-        Me.pgeFolderAndFileSettings.Controls.Add(Me.numFoldersMRULimit)
+        Me.grpFoldersAutomatedFileOptions.Controls.Add(Me.lblFoldersMRULimit)
+        Me.grpFoldersAutomatedFileOptions.Controls.Add(Me.numFoldersMRULimit)
         Me.pgeFolderAndFileSettings.Controls.Add(Me.Label46)
         Me.pgeFolderAndFileSettings.Controls.Add(Me.Label48)
         Me.pgeFolderAndFileSettings.Controls.Add(Me.btnFoldersCDFLocation)
@@ -1247,7 +1247,7 @@ Partial Public NotInheritable Class OptionsForm
         Me.pgeFolderAndFileSettings.Controls.Add(Me.Label36)
         Me.pgeFolderAndFileSettings.Controls.Add(Me.grpFoldersLogSettings)
         Me.pgeFolderAndFileSettings.Controls.Add(Me.grpFoldersAutomatedFileOptions)
-        Me.pgeFolderAndFileSettings.Controls.Add(Me.rdoFilesSampleName_GCFileName_mmddyyyy)
+        Me.grpFoldersFileNameOptions.Controls.Add(Me.rdoFilesSampleName_GCFileName_mmddyyyy)
         Me.grpFoldersLocations.Controls.Add(Me.lstFoldersLocations)
         Me.grpFoldersLocations.Controls.Add(Me.Label22)
         Me.grpChartsTitleOptions.Controls.Add(Me.chkChartsShowCDFPathOnRTMix)
