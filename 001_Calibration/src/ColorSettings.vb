@@ -51,7 +51,7 @@ Public NotInheritable Class ColorSettings
         d.HighlightColor = Read(SettingsStore.ChartSetting.PeakFillColor, ini)
         d.S = Read(SettingsStore.ChartSetting.ExcludeFillColor, ini)
         d.Z = Read(SettingsStore.ChartSetting.QuenchFillColor, ini)
-        d.CutLineColor = Read(SettingsStore.ChartSetting.CutLineColor, ini)
+        d.CutLineColor = Read(SettingsStore.ChartSetting.CutFillColor, ini)
         d.FontSize = Read(SettingsStore.ChartSetting.PeakTextSize, ini)
         d.ShowBlank = SettingsStore.GetChartByte(SettingsStore.ChartSetting.BlankVisible, ini)
         d.ShowSample = SettingsStore.GetChartByte(SettingsStore.ChartSetting.SampRawVisible, ini)
@@ -62,7 +62,7 @@ Public NotInheritable Class ColorSettings
         d.G = Read(SettingsStore.ChartSetting.G, ini)
         d.W = Read(SettingsStore.ChartSetting.W, ini)
         d.C = Read(SettingsStore.ChartSetting.C, ini)
-        d.MixColor = Read(SettingsStore.ChartSetting.MixColor, ini)
+        d.MixColor = Read(SettingsStore.ChartSetting.BPCurvePlotColor, ini)
         d.MixColorMode = SettingsStore.GetChartByte(SettingsStore.ChartSetting.MixColorMode, ini)
         d.OverlayMode = SettingsStore.GetChartByte(SettingsStore.ChartSetting.OverlayMode, ini)
         DisplayInfo = d

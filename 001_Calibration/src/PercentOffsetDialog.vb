@@ -40,9 +40,14 @@ Public NotInheritable Class PercentOffsetDialog
         _percents = values
     End Sub
 
+    ''' <summary>
+    ''' Clears the list and the saved custom points that the reporting Apply writes back to the
+    ''' procedure (the caller then leaves DocumentChanged False, so Apply does not replace them).
+    ''' </summary>
     Public Sub ResetValues()
         _percents = New List(Of Double)
         txtPercents.Clear()
+        ReportSettingsCache.SavedCustomBps = Nothing
     End Sub
 
     Public Function GetSelectedItems() As SDProcLib.CustomBPItem()
