@@ -145,6 +145,8 @@ Partial Public NotInheritable Class QcReportForm
         Me.cboPeak1.Location = New System.Drawing.Point(6, 52)
         Me.cboPeak1.Size = New System.Drawing.Size(150, 21)
         Me.Chart1.Name = "Chart1"
+        Me.Chart1.ChartAreas.Add(New System.Windows.Forms.DataVisualization.Charting.ChartArea("ChartArea1"))
+        Me.Chart1.Legends.Add(New System.Windows.Forms.DataVisualization.Charting.Legend("Legend1"))
         Me.Chart1.Location = New System.Drawing.Point(6, 77)
         Me.Chart1.Size = New System.Drawing.Size(620, 300)
         Me.grpPeak1.Name = "grpPeak1"
@@ -325,6 +327,8 @@ Partial Public NotInheritable Class QcReportForm
         Me.gridRVRF.Size = New System.Drawing.Size(480, 180)
         Me.gridRVRF.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.DataGridViewTextBoxColumn2, Me.DataGridViewTextBoxColumn3, Me.DataGridViewTextBoxColumn4, Me.DataGridViewTextBoxColumn5, Me.DataGridViewTextBoxColumn6, Me.DataGridViewTextBoxColumn7, Me.DataGridViewTextBoxColumn8, Me.DataGridViewTextBoxColumn9})
         Me.Chart2.Name = "Chart2"
+        Me.Chart2.ChartAreas.Add(New System.Windows.Forms.DataVisualization.Charting.ChartArea("ChartArea1"))
+        Me.Chart2.Legends.Add(New System.Windows.Forms.DataVisualization.Charting.Legend("Legend1"))
         Me.Chart2.Location = New System.Drawing.Point(6, 96)
         Me.Chart2.Size = New System.Drawing.Size(620, 300)
         Me.lblD7096Info.Name = "lblD7096Info"
