@@ -592,7 +592,8 @@ Partial Public NotInheritable Class CorrelationModelForm
         NumberFileIO.WriteNumbers(lstCutPointCopy, bCheckDegC, bFileError)
 
         ' On a write error the FTAM flag is cleared. On success it keeps the state the edits left.
-        If bFileError = True Then
+        ' WriteNumbers sets its flag True when the file was written.
+        If bFileError = False Then
             strErrMsg = FileWriteErrMsg
             SetD2887FTAMFlag(BooleanValues.False)
         Else : ' No problems
@@ -660,7 +661,8 @@ Partial Public NotInheritable Class CorrelationModelForm
         ' On a failed read the grid stays cleared, and the radio buttons and the FTAM flag keep
         ' their earlier state.
         Dim bIsDegC As Boolean = NumberFileIO.ReadModeFlags(bBadD2887FileRead)
-        If bBadD2887FileRead = BooleanValues.True Then
+        ' ReadModeFlags sets its flag True when the header held a valid unit code.
+        If bBadD2887FileRead = BooleanValues.False Then
             IsTemperatureInDegF = BooleanValues.False
             Return
         End If
@@ -851,10 +853,9 @@ Partial Public NotInheritable Class CorrelationModelForm
         ' Read the cut point temperatures from the file; Nothing when the file is bad
 
         Dim bReadError As Boolean = BooleanValues.False
-        ' Nothing on a read error, so callers can tell a failed read from a file with no values,
-        ' which gives an empty list.
+        ' ReadNumbers sets its flag True when a number was read; Nothing otherwise.
         Dim lstValues As List(Of Double) = NumberFileIO.ReadNumbers(bReadError, bIsDegC)
-        If bReadError = BooleanValues.True Then
+        If bReadError = BooleanValues.False Then
             Return Nothing
         Else
             Return lstValues
