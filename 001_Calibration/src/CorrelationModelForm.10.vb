@@ -359,21 +359,21 @@ Partial Public NotInheritable Class CorrelationModelForm
             Dim coefficientE As Double
             Dim coefficientF As Double
 
-            point = SettingsStore.GetRegressionDouble(index.ToString(), SettingsStore.RegressionSetting.Point, ini)
-            coefficientC = SettingsStore.GetRegressionDouble(index.ToString(), SettingsStore.RegressionSetting.CoefficientC, ini)
-            coefficientD = SettingsStore.GetRegressionDouble(index.ToString(), SettingsStore.RegressionSetting.CoefficientD, ini)
+            point = SettingsStore.GetRegressionDouble(index.ToString(), SettingsStore.RegressionSetting.PercentOff, ini)
+            coefficientC = SettingsStore.GetRegressionDouble(index.ToString(), SettingsStore.RegressionSetting.Deviation, ini)
+            coefficientD = SettingsStore.GetRegressionDouble(index.ToString(), SettingsStore.RegressionSetting.Weight, ini)
             ' Marked files take coefficients A and B from the marked settings. C to F always come
             ' from the same settings.
             If Not marked Then
-                coefficientA = SettingsStore.GetRegressionDouble(index.ToString(), SettingsStore.RegressionSetting.CoefficientA, ini)
-                coefficientB = SettingsStore.GetRegressionDouble(index.ToString(), SettingsStore.RegressionSetting.CoefficientB, ini)
+                coefficientA = SettingsStore.GetRegressionDouble(index.ToString(), SettingsStore.RegressionSetting.Predicted, ini)
+                coefficientB = SettingsStore.GetRegressionDouble(index.ToString(), SettingsStore.RegressionSetting.Residual, ini)
             Else
-                coefficientA = SettingsStore.GetRegressionDouble(index.ToString(), SettingsStore.RegressionSetting.MarkedCoefficientA, ini)
-                coefficientB = SettingsStore.GetRegressionDouble(index.ToString(), SettingsStore.RegressionSetting.MarkedCoefficientB, ini)
+                coefficientA = SettingsStore.GetRegressionDouble(index.ToString(), SettingsStore.RegressionSetting.MarkedPredicted, ini)
+                coefficientB = SettingsStore.GetRegressionDouble(index.ToString(), SettingsStore.RegressionSetting.MarkedResidual, ini)
             End If
-            coefficientE = SettingsStore.GetRegressionDouble(index.ToString(), SettingsStore.RegressionSetting.CoefficientE, ini)
-            coefficientF = SettingsStore.GetRegressionDouble(index.ToString(), SettingsStore.RegressionSetting.CoefficientF, ini)
-            Dim enabledFlag As Byte = SettingsStore.GetRegressionByte(index.ToString(), SettingsStore.RegressionSetting.Enabled, ini)
+            coefficientE = SettingsStore.GetRegressionDouble(index.ToString(), SettingsStore.RegressionSetting.Simdis_F, ini)
+            coefficientF = SettingsStore.GetRegressionDouble(index.ToString(), SettingsStore.RegressionSetting.D86_F, ini)
+            Dim enabledFlag As Byte = SettingsStore.GetRegressionByte(index.ToString(), SettingsStore.RegressionSetting.Included, ini)
 
             ' Points that are NaN or equal to the sentinel value are skipped. The list can
             ' therefore be shorter than the index range, or empty, but it is never Nothing for an

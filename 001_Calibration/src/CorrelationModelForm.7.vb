@@ -603,8 +603,8 @@ Partial Public NotInheritable Class CorrelationModelForm
             Dim deviation As Double = 0
             Dim weight As Double = 0
             percentOff = SettingsStore.GetRegressionDouble(index.ToString(), SettingsStore.RegressionSetting.PercentOff, ini)
-            simDisTemperature = SettingsStore.GetRegressionDouble(index.ToString(), SettingsStore.RegressionSetting.SimDisTemperature, ini)
-            referenceTemperature = SettingsStore.GetRegressionDouble(index.ToString(), SettingsStore.RegressionSetting.ReferenceTemperature, ini)
+            simDisTemperature = SettingsStore.GetRegressionDouble(index.ToString(), SettingsStore.RegressionSetting.Simdis_F, ini)
+            referenceTemperature = SettingsStore.GetRegressionDouble(index.ToString(), SettingsStore.RegressionSetting.D86_F, ini)
             If isMarked = True Then
                 predicted = SettingsStore.GetRegressionDouble(index.ToString(), SettingsStore.RegressionSetting.MarkedPredicted, ini)
                 residual = SettingsStore.GetRegressionDouble(index.ToString(), SettingsStore.RegressionSetting.MarkedResidual, ini)

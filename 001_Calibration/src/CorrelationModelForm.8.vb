@@ -83,36 +83,38 @@ Partial Public NotInheritable Class CorrelationModelForm
             tmpFlg = False
             ' tmpFlg is reset to False before each call, so a call that doesn't report success
             ' counts as a failure. The values are written in the fixed order time, Temp, RH, A, B,
-            ' C, D, type, whatever order they were read in above.
-            SettingsStore.SetRegressionValue((idx + 1), SettingsStore.RegressionSetting.INT32_, jtime.ToString, tmpFlg, fo)
+            ' C, D, type, whatever order they were read in above, each under its own key. The unit
+            ' line above marks the file, so A and B go under the marked keys that the readers of a
+            ' marked file read.
+            SettingsStore.SetRegressionValue((idx + 1), SettingsStore.RegressionSetting.PercentOff, jtime.ToString, tmpFlg, fo)
             If tmpFlg = False Then flg_err = True
 
             tmpFlg = False
-            SettingsStore.SetRegressionValue((idx + 1), SettingsStore.RegressionSetting.DBL, jdblTemp.ToString, tmpFlg, fo)
+            SettingsStore.SetRegressionValue((idx + 1), SettingsStore.RegressionSetting.Simdis_F, jdblTemp.ToString, tmpFlg, fo)
             If tmpFlg = False Then flg_err = True
 
             tmpFlg = False
-            SettingsStore.SetRegressionValue((idx + 1), SettingsStore.RegressionSetting.DBL, jdblRH.ToString, tmpFlg, fo)
+            SettingsStore.SetRegressionValue((idx + 1), SettingsStore.RegressionSetting.D86_F, jdblRH.ToString, tmpFlg, fo)
             If tmpFlg = False Then flg_err = True
 
             tmpFlg = False
-            SettingsStore.SetRegressionValue((idx + 1), SettingsStore.RegressionSetting.DBL, jdblCoeffA.ToString, tmpFlg, fo)
+            SettingsStore.SetRegressionValue((idx + 1), SettingsStore.RegressionSetting.MarkedPredicted, jdblCoeffA.ToString, tmpFlg, fo)
             If tmpFlg = False Then flg_err = True
 
             tmpFlg = False
-            SettingsStore.SetRegressionValue((idx + 1), SettingsStore.RegressionSetting.DBL, jdblCoeffB.ToString, tmpFlg, fo)
+            SettingsStore.SetRegressionValue((idx + 1), SettingsStore.RegressionSetting.MarkedResidual, jdblCoeffB.ToString, tmpFlg, fo)
             If tmpFlg = False Then flg_err = True
 
             tmpFlg = False
-            SettingsStore.SetRegressionValue((idx + 1), SettingsStore.RegressionSetting.DBL, jdblCoeffC.ToString, tmpFlg, fo)
+            SettingsStore.SetRegressionValue((idx + 1), SettingsStore.RegressionSetting.Deviation, jdblCoeffC.ToString, tmpFlg, fo)
             If tmpFlg = False Then flg_err = True
 
             tmpFlg = False
-            SettingsStore.SetRegressionValue((idx + 1), SettingsStore.RegressionSetting.DBL, jdblCoeffD.ToString, tmpFlg, fo)
+            SettingsStore.SetRegressionValue((idx + 1), SettingsStore.RegressionSetting.Weight, jdblCoeffD.ToString, tmpFlg, fo)
             If tmpFlg = False Then flg_err = True
 
             tmpFlg = False
-            SettingsStore.SetRegressionValue((idx + 1), SettingsStore.RegressionSetting.BYTE, jtype.ToString, tmpFlg, fo)
+            SettingsStore.SetRegressionValue((idx + 1), SettingsStore.RegressionSetting.Included, jtype.ToString, tmpFlg, fo)
             If tmpFlg = False Then flg_err = True
 
             ' Checked once per row, after all eight writes. The first failing row stops the save,

@@ -270,18 +270,18 @@ Partial Friend Module ReportWriter
             Dim coefficientA# = ResourceData.ReadDouble(150720)
             Dim coefficientB# = ResourceData.ReadDouble(150728)
 
-            time = SettingsStore.GetRegressionDouble(index.ToString, SettingsStore.RegressionSetting.W, ini)
-            lower = SettingsStore.GetRegressionDouble(index.ToString, SettingsStore.RegressionSetting.X, ini)
-            upper = SettingsStore.GetRegressionDouble(index.ToString, SettingsStore.RegressionSetting.U, ini)
+            time = SettingsStore.GetRegressionDouble(index.ToString, SettingsStore.RegressionSetting.PercentOff, ini)
+            lower = SettingsStore.GetRegressionDouble(index.ToString, SettingsStore.RegressionSetting.Simdis_F, ini)
+            upper = SettingsStore.GetRegressionDouble(index.ToString, SettingsStore.RegressionSetting.D86_F, ini)
 
             ' marked chooses the A/B coefficient pair; otherwise D/E is used.
             Select Case marked
                 Case True
-                    coefficientA = SettingsStore.GetRegressionDouble(index.ToString, SettingsStore.RegressionSetting.A, ini)
-                    coefficientB = SettingsStore.GetRegressionDouble(index.ToString, SettingsStore.RegressionSetting.B, ini)
+                    coefficientA = SettingsStore.GetRegressionDouble(index.ToString, SettingsStore.RegressionSetting.MarkedPredicted, ini)
+                    coefficientB = SettingsStore.GetRegressionDouble(index.ToString, SettingsStore.RegressionSetting.MarkedResidual, ini)
                 Case Else
-                    coefficientA = SettingsStore.GetRegressionDouble(index.ToString, SettingsStore.RegressionSetting.D, ini)
-                    coefficientB = SettingsStore.GetRegressionDouble(index.ToString, SettingsStore.RegressionSetting.E, ini)
+                    coefficientA = SettingsStore.GetRegressionDouble(index.ToString, SettingsStore.RegressionSetting.Predicted, ini)
+                    coefficientB = SettingsStore.GetRegressionDouble(index.ToString, SettingsStore.RegressionSetting.Residual, ini)
             End Select
 
             ' A slot is kept if any of the five values differs from its default. The coefficients

@@ -534,33 +534,11 @@ Public Module SettingsStore
         Simdis = 8
         D86 = 9
         AddResidualToIntercept = 10
-        A = 11
-        B = 12
-        [BYTE] = 13
-        CoefficientA = 14
-        CoefficientB = 15
-        CoefficientC = 16
-        CoefficientD = 17
-        CoefficientE = 18
-        CoefficientF = 19
-        D = 20
-        DBL = 21
         Deviation = 22
-        E = 23
-        Enabled = 24
         Included = 25
-        INT32_ = 26
-        MarkedCoefficientA = 27
-        MarkedCoefficientB = 28
         MarkedPredicted = 29
         MarkedResidual = 30
-        Point = 31
-        ReferenceTemperature = 32
-        SimDisTemperature = 33
-        U = 34
-        W = 35
         Weight = 36
-        X = 37
     End Enum
 
     Public Enum ScreenId As Integer
