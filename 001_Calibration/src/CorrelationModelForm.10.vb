@@ -518,7 +518,7 @@ Partial Public NotInheritable Class CorrelationModelForm
         If mode <> ResourceStrings.GetString(56882) And mode <> "MODEL" Then mode = ResourceStrings.GetString(56882)
 
         Dim folder As String = AppContext.AppContext.AnalysisForm.ProcedureModifiedDate
-        Dim fileName As String = AppContext.AppContext.AnalysisForm.ThirdLabel
+        Dim fileName As String = Path.GetFileName(AppContext.AppContext.AnalysisForm.ThirdLabel)
 
         If mode = "MODEL" Then fileName = fileName.Replace(ResourceStrings.GetString(64708), ResourceStrings.GetString(64717))
 

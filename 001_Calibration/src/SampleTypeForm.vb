@@ -1368,7 +1368,7 @@ Public Class SampleTypeForm
     Private Function GetReportFilePath(format As String) As String
         If format <> "*.txt" And format <> "*.csv" Then format = "*.txt"
         Dim folder As String = AppContext.AppContext.AnalysisForm.DataDirectory
-        Dim fileName As String = AppContext.AppContext.AnalysisForm.ThirdLabel
+        Dim fileName As String = Path.GetFileName(AppContext.AppContext.AnalysisForm.ThirdLabel)
         If format = "*.csv" Then
             fileName = fileName.Replace(ResourceStrings.GetString(64708), ResourceStrings.GetString(64717))
         End If
