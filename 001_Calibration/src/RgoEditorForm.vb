@@ -450,13 +450,13 @@ Public NotInheritable Class RgoEditorForm
                     Me.gridRGO.Sort(Me.gridRGO.Columns(0), System.ComponentModel.ListSortDirection.Ascending)
 
                     ' WriteRgo only appends, so the old section is taken out first. Without that,
-                    ' the file would hold two sections with this name. BB True after RemoveEntry
-                    ' stops the save before anything is written.
+                    ' the file would hold two sections with this name. RemoveEntry sets BB True when
+                    ' it rewrote the file; BB False stops the save before anything is written.
                     BB = False
                     'Remove the existing RGO from the file before writing it again.
                     Call FileEntryStore.RemoveEntry(strRGOName, BB)
 
-                    If BB = True Then
+                    If BB = False Then
                         Dim nSaveWarning As DialogResult = MessageBox.Show("Former line successfully renamed. Current lines need to be in ascending order", AppContext.AppContext.AnalysisForm.ApplicationTitle, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                     Else
                         Call WriteRgo(strRGOName, BB)
@@ -510,7 +510,7 @@ Public NotInheritable Class RgoEditorForm
                 Call FileEntryStore.RemoveEntry(CStr(lstRGOs.SelectedItem), BB)
 
                 'Rename Lines 
-                If BB = True Then
+                If BB = False Then
                     Dim nSaveWarning As DialogResult = MessageBox.Show("Line could not be renamed. Duplicate name exists.", AppContext.AppContext.AnalysisForm.ApplicationTitle, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 Else
                     Call WriteRgo(strRGOName, BB)
@@ -547,7 +547,8 @@ Public NotInheritable Class RgoEditorForm
             Dim BB As Boolean = False
             Call FileEntryStore.RemoveEntry(strRGOName, BB)
 
-            If BB = True Then
+            ' RemoveEntry sets BB True when it rewrote the file without the section.
+            If BB = False Then
                 Dim DeletionFailure As DialogResult = MessageBox.Show("Failed to delete selected RGO line. It does not exist in file.", AppContext.AppContext.AnalysisForm.ApplicationTitle, MessageBoxButtons.OK, MessageBoxIcon.Warning)
             Else
                 Call LoadRgoList()
