@@ -292,7 +292,12 @@ Friend Module ChartStyles
         Dim Fifth As Double
         Dim Label As String
         Dim AreaReject, AverageWidth, F, G, Q, Rate, SampleRate, T, Threshold, V As Double
-        Dim N As String
+        ''' <summary>The run's file name, kept under Label.</summary>
+        ReadOnly Property N As String
+            Get
+                Return Label
+            End Get
+        End Property
         Dim AnalysisColumn, AreaColumn, CheckColumn, PeakColumn As Integer
     End Structure
 
