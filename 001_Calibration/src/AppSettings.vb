@@ -224,9 +224,10 @@ Partial Public NotInheritable Class AppSettings
         Return DefaultTemperatureIsCelsius(settingsFile)
     End Function
 
-    ''' <summary>0 for Celsius, any other value for Fahrenheit.</summary>
+    ''' <summary>0 for Celsius, any other value for Fahrenheit: the stored default unit
+    ''' (AlwaysCelsius, the options page's Celsius box, 1 when checked) turned round.</summary>
     Public Shared Function TemperatureUnit(ByVal settingsFile As IniFile) As Byte
-        Return SettingsStore.GetByteByName(ResourceStrings.GetString(194401), "TemperatureUnit", settingsFile)
+        Return CByte(If(DefaultTemperatureIsCelsius(settingsFile) = 0, 1, 0))
     End Function
 
     Public Shared Property D7169SetEOMatFEt(ByVal settingsFile As IniFile) As Byte
@@ -492,9 +493,12 @@ Partial Public NotInheritable Class AppSettings
         Return GeneralEntry("SystemType")
     End Function
 
-    ''' <summary>The file holding the procedure-level user applications; Nothing when none is set.</summary>
+    ''' <summary>The current procedure's file, which holds the procedure-level user applications;
+    ''' Nothing when no procedure is loaded.</summary>
     Public Shared Function MV() As String
-        Return GeneralEntry("MV")
+        Dim host As DragonSD_AX.SDMain = AppContext.AppContext.AnalysisForm.Host
+        If IsNothing(host) OrElse IsNothing(host.CurrProc) Then Return Nothing
+        Return host.CurrProc.FileName
     End Function
 #End Region
 
