@@ -11,32 +11,32 @@ Partial Public NotInheritable Class OptionsForm
     Inherits System.Windows.Forms.Form
 
     ''' <summary>
-    ''' Reports whether a page named exactly "TabPageVersion" exists. The name match is
+    ''' Reports whether a page named exactly "pgeReportSettings" exists. The name match is
     ''' case-sensitive, and every page is scanned before returning.
     ''' </summary>
     Private Function HasTabPage() As Boolean
         Dim tsBoolean As Boolean = False
         For Each tsPage As TabPage In tabOptions.TabPages
-            If tsPage.Name = "TabPageVersion" Then
+            If tsPage.Name = "pgeReportSettings" Then
                 tsBoolean = True
             End If
         Next
         Return tsBoolean
     End Function
     ''' <summary>
-    ''' TabPageVersion must exist before this is called, because the string indexer gives Nothing
-    ''' for an unknown key. Only TextBoxes whose name starts with "LABEL", in any case, are
-    ''' recolored. It reaches those on the page and inside GroupBoxes one level down; deeper nesting
-    ''' is not visited.
+    ''' pgeReportSettings, the reporting page, must exist before this is called, because the
+    ''' string indexer gives Nothing for an unknown key. Only TextBoxes whose name starts with
+    ''' "LABEL", in any case, are recolored. It reaches those on the page and inside GroupBoxes
+    ''' one level down; deeper nesting is not visited.
     ''' </summary>
     Private Sub ApplyColorsToTab()
-        For Each tsControl As Control In tabOptions.TabPages("TabPageVersion").Controls
+        For Each tsControl As Control In tabOptions.TabPages("pgeReportSettings").Controls
             If TypeOf tsControl Is TextBox And tsControl.Name.ToUpper.StartsWith("LABEL") Then
                 tsControl.ForeColor = AppContext.AppContext.AnalysisForm.ValidForeColor
                 tsControl.BackColor = AppContext.AppContext.AnalysisForm.ValidBackColor
             End If
         Next
-        For Each tsControl As Control In tabOptions.TabPages("TabPageVersion").Controls
+        For Each tsControl As Control In tabOptions.TabPages("pgeReportSettings").Controls
             If TypeOf tsControl Is GroupBox Then
                 For Each tsControlTextBox As Control In tsControl.Controls
                     If TypeOf tsControlTextBox Is TextBox And tsControlTextBox.Name.ToUpper.StartsWith("LABEL") Then

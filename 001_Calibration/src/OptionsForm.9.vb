@@ -389,8 +389,8 @@ Partial Public NotInheritable Class OptionsForm
         _reportValues = Nothing
         _reportValues = New Dictionary(Of String, String)
 
-        ' AnalysisScope.Reporting is used directly as the tab index.
-        For Each c In tabOptions.TabPages.Item(AnalysisScope.Reporting).Controls
+        ' The reporting page is looked up by its Name, as HasModifiedSection does.
+        For Each c In tabOptions.TabPages.Item("pgeReportSettings").Controls
             'NumericUpDowns
             If TypeOf c Is NumericUpDown And c.Name.ToUpper.StartsWith("NUM") Then
                 nud = CType(c, NumericUpDown)
@@ -407,7 +407,7 @@ Partial Public NotInheritable Class OptionsForm
         Next
 
         ' Get all controls from any groupboxes
-        For Each ctl As Control In tabOptions.TabPages.Item(AnalysisScope.Reporting).Controls
+        For Each ctl As Control In tabOptions.TabPages.Item("pgeReportSettings").Controls
             If TypeOf ctl Is GroupBox Then
 
                 For Each GBctl As Control In ctl.Controls
@@ -467,7 +467,7 @@ Partial Public NotInheritable Class OptionsForm
             Exit Sub
         End If
 
-        For Each c In tabOptions.TabPages.Item(AnalysisScope.Reporting).Controls
+        For Each c In tabOptions.TabPages.Item("pgeReportSettings").Controls
             'NumericUpDowns
             If TypeOf c Is NumericUpDown And c.Name.ToUpper.StartsWith("NUM") Then
                 nud = CType(c, NumericUpDown)
@@ -483,7 +483,7 @@ Partial Public NotInheritable Class OptionsForm
             End If
         Next
         ' Get all controls from any groupboxes
-        For Each ctl As Control In tabOptions.TabPages.Item(AnalysisScope.Reporting).Controls
+        For Each ctl As Control In tabOptions.TabPages.Item("pgeReportSettings").Controls
             If TypeOf ctl Is GroupBox Then
                 For Each GBctl As Control In ctl.Controls
                     'TextBoxes
