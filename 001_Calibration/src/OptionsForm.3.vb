@@ -241,9 +241,9 @@ Partial Public NotInheritable Class OptionsForm
     End Sub
 
     Private Sub ApplyAnalysisChanges(e As Object, o As EventArgs) Handles btnAnalysisApplyChanges.Click
-        ' A True result from ConfirmProcedureSave stops the apply before anything is validated or
-        ' saved.
-        If (ConfirmProcedureSave() = CBool(True)) Then Exit Sub
+        ' A False result from ConfirmProcedureSave (the change is not allowed) stops the apply
+        ' before anything is validated or saved, as in the other sections' Apply.
+        If (ConfirmProcedureSave() = CBool(False)) Then Exit Sub
         Dim tStr1 As String = ""
         Call CollectValidationErrors(AnalysisScope.Analysis2, tStr1)
         ' Any collected validation text blocks the apply, and the whole list is shown in one
