@@ -456,8 +456,8 @@ Partial Friend Module ReportWriter
         Dim readError As Boolean = True
         Dim numbers As System.Collections.Generic.List(Of Double) = NumberFileIO.ReadNumbers(readError, scaled)
         ' A read error, a null list or an empty list all yield Nothing rather than an empty
-        ' dictionary.
-        If readError = True Then Return Nothing
+        ' dictionary. ReadNumbers sets its flag True when a number was read.
+        If readError = False Then Return Nothing
         If IsNothing(numbers) = True Then Return Nothing
         If (numbers.Count > 0) = False Then Return Nothing
 
