@@ -297,7 +297,7 @@ Partial Public NotInheritable Class OptionsForm
             If HasModifiedSection(AnalysisScope.Reporting) Then
                 UpdateApplyButton(AnalysisScope.Reporting, True)
             Else
-                UpdateApplyButton(0, False)
+                UpdateApplyButton(AnalysisScope.Reporting, False)
             End If
         End If
 
@@ -313,7 +313,7 @@ Partial Public NotInheritable Class OptionsForm
             If HasModifiedSection(AnalysisScope.Reporting) Then
                 UpdateApplyButton(AnalysisScope.Reporting, True)
             Else
-                UpdateApplyButton(0, False)
+                UpdateApplyButton(AnalysisScope.Reporting, False)
             End If
         End If
 
@@ -329,7 +329,7 @@ Partial Public NotInheritable Class OptionsForm
             If HasModifiedSection(AnalysisScope.Reporting) Then
                 UpdateApplyButton(AnalysisScope.Reporting, True)
             Else
-                UpdateApplyButton(0, False)
+                UpdateApplyButton(AnalysisScope.Reporting, False)
             End If
         End If
 
@@ -345,7 +345,7 @@ Partial Public NotInheritable Class OptionsForm
             If HasModifiedSection(AnalysisScope.Reporting) Then
                 UpdateApplyButton(AnalysisScope.Reporting, True)
             Else
-                UpdateApplyButton(0, False)
+                UpdateApplyButton(AnalysisScope.Reporting, False)
             End If
         End If
 
@@ -361,7 +361,7 @@ Partial Public NotInheritable Class OptionsForm
             If HasModifiedSection(AnalysisScope.Reporting) Then
                 UpdateApplyButton(AnalysisScope.Reporting, True)
             Else
-                UpdateApplyButton(0, False)
+                UpdateApplyButton(AnalysisScope.Reporting, False)
             End If
         End If
 
