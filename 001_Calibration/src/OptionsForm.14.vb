@@ -63,7 +63,7 @@ Partial Public NotInheritable Class OptionsForm
                 For Each ctl As Control In Me.tabOptions.TabPages.Item("pgeFolderAndFileSettings").Controls
                     If TypeOf ctl Is GroupBox Then
                         For Each child As Control In ctl.Controls
-                            If TypeOf child Is RadioButton And child.Name.ToUpper.StartsWith("RBOFOLDERS") Then
+                            If TypeOf child Is RadioButton And child.Name.ToUpper.StartsWith("RDOFILES") Then
                                 If child.Tag = True Then
                                     Return True
                                 End If
@@ -100,7 +100,7 @@ Partial Public NotInheritable Class OptionsForm
                                     Return True
                                 End If
                             End If
-                            If TypeOf child Is ComboBox And child.Name.ToUpper.StartsWith("CMBREPORTING") Then
+                            If TypeOf child Is ComboBox And child.Name.ToUpper.StartsWith("CBOREPORTING") Then
                                 If child.Tag = CommonTBD + 5 Then
                                     Return True
                                 End If
@@ -111,7 +111,7 @@ Partial Public NotInheritable Class OptionsForm
                                 End If
                             End If
 
-                            If TypeOf child Is RadioButton And child.Name.ToUpper.StartsWith("RBOREPORTING") Then
+                            If TypeOf child Is RadioButton And child.Name.ToUpper.StartsWith("RDOREPORTING") Then
                                 If child.Tag = CommonTBD + 17 Then
                                     Return True
                                 End If
