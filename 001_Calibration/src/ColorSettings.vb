@@ -32,7 +32,8 @@ Public NotInheritable Class ColorSettings
         d.estimated_amine = d.SampleColor
         d.MaterialColor = Read(SettingsStore.ChartSetting.SampleCorrPlotColor, ini)
         d.asAminePercent = d.MaterialColor
-        d.BaselineColor = Read(SettingsStore.ChartSetting.MaterialLinesColor, ini)
+        ' The boiling-point curve series (btnShowBPCurveToggle) is drawn in this colour.
+        d.BaselineColor = Read(SettingsStore.ChartSetting.BPCurvePlotColor, ini)
         d.asMaterialLines = d.BaselineColor
         d.RtMixColor = Read(SettingsStore.ChartSetting.ActiveRTMixPlotColor, ini)
         d.as_Selected_Rect_Pt = d.RtMixColor
@@ -62,7 +63,7 @@ Public NotInheritable Class ColorSettings
         d.G = Read(SettingsStore.ChartSetting.G, ini)
         d.W = Read(SettingsStore.ChartSetting.W, ini)
         d.C = Read(SettingsStore.ChartSetting.C, ini)
-        d.MixColor = Read(SettingsStore.ChartSetting.BPCurvePlotColor, ini)
+        d.MixColor = Read(SettingsStore.ChartSetting.MixColor, ini)
         d.MixColorMode = SettingsStore.GetChartByte(SettingsStore.ChartSetting.MixColorMode, ini)
         d.OverlayMode = SettingsStore.GetChartByte(SettingsStore.ChartSetting.OverlayMode, ini)
         DisplayInfo = d

@@ -625,6 +625,7 @@ Public Module SettingsStore
         SetBPDistributionYAxisScaleToSample = 37
         StopPeakRectAtChartTop = 38
         LabelBackColor = 39
+        MixColor = 40
         MixColorMode = 41
         OverlayMode = 42
         K = 43
