@@ -32,7 +32,8 @@ Public NotInheritable Class ColorSettings
         d.estimated_amine = d.SampleColor
         d.MaterialColor = Read(SettingsStore.ChartSetting.SampleCorrPlotColor, ini)
         d.asAminePercent = d.MaterialColor
-        d.BaselineColor = Read(SettingsStore.ChartSetting.MaterialLinesColor, ini)
+        ' The boiling-point curve series (btnShowBPCurveToggle) is drawn in this colour.
+        d.BaselineColor = Read(SettingsStore.ChartSetting.BPCurvePlotColor, ini)
         d.asMaterialLines = d.BaselineColor
         d.RtMixColor = Read(SettingsStore.ChartSetting.ActiveRTMixPlotColor, ini)
         d.as_Selected_Rect_Pt = d.RtMixColor
@@ -51,7 +52,7 @@ Public NotInheritable Class ColorSettings
         d.HighlightColor = Read(SettingsStore.ChartSetting.PeakFillColor, ini)
         d.S = Read(SettingsStore.ChartSetting.ExcludeFillColor, ini)
         d.Z = Read(SettingsStore.ChartSetting.QuenchFillColor, ini)
-        d.CutLineColor = Read(SettingsStore.ChartSetting.CutLineColor, ini)
+        d.CutLineColor = Read(SettingsStore.ChartSetting.CutFillColor, ini)
         d.FontSize = Read(SettingsStore.ChartSetting.PeakTextSize, ini)
         d.ShowBlank = SettingsStore.GetChartByte(SettingsStore.ChartSetting.BlankVisible, ini)
         d.ShowSample = SettingsStore.GetChartByte(SettingsStore.ChartSetting.SampRawVisible, ini)
