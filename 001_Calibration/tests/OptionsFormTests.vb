@@ -2,6 +2,8 @@ Imports System.Reflection
 Imports Calibration
 
 ' The Folders page of the options dialog, as its load step and the check box's handler run it.
+' In one collection with the other form test: Mono's WinForms builds one form at a time.
+<Collection("Forms")>
 Public Class OptionsFormTests
     Private Const Members As BindingFlags = BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public
 

@@ -1,5 +1,6 @@
 Imports Calibration
 
+<Collection("Forms")>
 Public Class StartTests
     ' The startup form is built through to its first hidden read: the splash picture's resource name.
     <Fact>
