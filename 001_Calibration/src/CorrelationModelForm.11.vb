@@ -5,15 +5,13 @@ Partial Public NotInheritable Class CorrelationModelForm
 
     ''' <summary>
     ''' Saved writes the entry-file section as RENAME does; Deleted removes it as DELETE does.
+    ''' The names the form's steps pass stand for the states that ApplyTabLayout and ApplyModeControls
+    ''' handle: the standard D86 model shows the two pages of the single model, a custom model the
+    ''' page of the multiple models; editing opens the rows as Delete does, viewing locks and greys
+    ''' the grid as Export does, no model leaves it read-only as NoEdit does, and a new model is New.
     ''' </summary>
     Private Enum FormState
         Normal
-        Editing
-        Viewing
-        NoModel
-        NewModel
-        CustomModel
-        D86Model
         SingleModel
         MultiModel
         FileMenu
@@ -28,6 +26,12 @@ Partial Public NotInheritable Class CorrelationModelForm
         Saved = RENAME
         Delete
         Deleted = Delete
+        D86Model = SingleModel
+        CustomModel = MultiModel
+        Editing = Delete
+        Viewing = Export
+        NoModel = NoEdit
+        NewModel = [New]
     End Enum
 
     ' Columns of gridCustomModel as the paste and the custom model file see them.
