@@ -134,14 +134,10 @@ Module ReportSettingsCache
     Private Sub ClearCustomBpList()
         If IsNothing(AppContext.AppContext.AnalysisForm.Host.CurrProc) Then Return
 
-        ' Only an entry at position 1 that is Nothing gets removed, and removal never takes the
-        ' count below 1.
-        Do While AppContext.AppContext.AnalysisForm.Host.CurrProc.ReportSettings.CustomBPList.Get_Count > 1
-            Dim item As SDProcLib.CustomBPItem = CType(AppContext.AppContext.AnalysisForm.Host.CurrProc.ReportSettings.CustomBPList.Get_Item(1), SDProcLib.CustomBPItem)
-            If IsNothing(item) = True Then
-                item = Nothing
-                AppContext.AppContext.AnalysisForm.Host.CurrProc.ReportSettings.CustomBPList.Remove(1)
-            End If
+        ' Every entry is removed from position 1 on (it removed only a Nothing entry, so a list of
+        ' two or more percent-offs never emptied and the loop did not end).
+        Do While AppContext.AppContext.AnalysisForm.Host.CurrProc.ReportSettings.CustomBPList.Get_Count > 0
+            AppContext.AppContext.AnalysisForm.Host.CurrProc.ReportSettings.CustomBPList.Remove(1)
         Loop
     End Sub
 
