@@ -750,8 +750,8 @@ Partial Public NotInheritable Class AnalysisForm
 
     Private Sub ShowEditorClick(sender As Object, e As EventArgs) Handles MenuCorrelationsEditor.Click, MenuReferenceGasOilEditor.Click, MenuSampleTypesEditor.Click, MenuFileViewer.Click
         If sender Is MenuCorrelationsEditor Then
+            ' Kept: CorrelationTabs holds this instance's pages, which ApplyTabLayout puts back.
             My.Forms.CorrelationModelForm.ShowDialog()
-            My.Forms.CorrelationModelForm = Nothing
         ElseIf sender Is MenuReferenceGasOilEditor Then
             My.Forms.RgoEditorForm.ShowDialog()
             My.Forms.RgoEditorForm = Nothing
