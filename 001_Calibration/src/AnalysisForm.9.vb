@@ -410,13 +410,13 @@ Partial Public NotInheritable Class AnalysisForm
 
                 If e.Button = ResourceData.ReadInt32(82484) And IsAutoCalculating = CBool(ResourceData.ReadInt32(82488)) And IsAutoReplacing = CBool(ResourceData.ReadInt32(82492)) And CurrentMode = ResourceData.ReadInt32(82496) Then
 
-                    If Chart1.Series(ResourceStrings.GetString(81877)).Points.Count > ResourceData.ReadInt32(82500) And (Not ChartStyles.RangeMarker.Start >= ResourceData.ReadDouble(82504)) = CBool(ResourceData.ReadInt32(82512)) And (Not ChartStyles.RangeMarker.End >= ResourceData.ReadDouble(82516)) = CBool(ResourceData.ReadInt32(82524)) Then
+                    If Chart1.Series(ResourceStrings.GetString(81877)).Points.Count > ResourceData.ReadInt32(82500) And (Not CurveCalculations.Coefficients.Lower >= ResourceData.ReadDouble(82504)) = CBool(ResourceData.ReadInt32(82512)) And (Not CurveCalculations.Coefficients.Upper >= ResourceData.ReadDouble(82516)) = CBool(ResourceData.ReadInt32(82524)) Then
 
                         Dim xValue As Double = Chart1.ChartAreas(ResourceData.ReadInt32(82528)).AxisX.PixelPositionToValue(e.X)
                         ' And binds tighter than Or, so this reads as (start within tolerance) Or
                         ' (end within tolerance). Either marker near the cursor is enough for the
                         ' hand cursor.
-                        If ChartStyles.RangeMarker.Start > xValue - HitTolerance And ChartStyles.RangeMarker.Start < xValue + HitTolerance Or ChartStyles.RangeMarker.End > xValue - HitTolerance And ChartStyles.RangeMarker.End < xValue + HitTolerance Then
+                        If CurveCalculations.Coefficients.Lower > xValue - HitTolerance And CurveCalculations.Coefficients.Lower < xValue + HitTolerance Or CurveCalculations.Coefficients.Upper > xValue - HitTolerance And CurveCalculations.Coefficients.Upper < xValue + HitTolerance Then
 
                             ' Near a marker but without the matching access level, the cursor is
                             ' left as it was instead of falling back to Cross.
@@ -448,7 +448,7 @@ Partial Public NotInheritable Class AnalysisForm
                     If e.X > ResourceData.ReadInt32(82552) And e.X < diff_x_max_chart Then
 
                         Dim xValue As Double = Chart1.ChartAreas(ResourceData.ReadInt32(82556)).AxisX.PixelPositionToValue(e.X)
-                        If xValue > ResourceData.ReadDouble(82560) And (Not xValue <= ChartStyles.RangeMarker.End - HitTolerance) = CBool(ResourceData.ReadInt32(82568)) Then
+                        If xValue > ResourceData.ReadDouble(82560) And (Not xValue <= CurveCalculations.Coefficients.Upper - HitTolerance) = CBool(ResourceData.ReadInt32(82568)) Then
 
                             ChartStyles.RangeMarker.Start = xValue
                             Call PlotLowerCalibrationLine(ChartStyles.RangeMarker.Start)
@@ -470,7 +470,7 @@ Partial Public NotInheritable Class AnalysisForm
 
                         Dim xValue As Double = Chart1.ChartAreas(ResourceData.ReadInt32(82592)).AxisX.PixelPositionToValue(e.X)
 
-                        If (Not xValue >= ChartStyles.RangeMarker.Start + HitTolerance) = CBool(ResourceData.ReadInt32(82596)) Then
+                        If (Not xValue >= CurveCalculations.Coefficients.Lower + HitTolerance) = CBool(ResourceData.ReadInt32(82596)) Then
 
                             ChartStyles.RangeMarker.End = xValue
                             Call PlotUpperCalibrationLine(ChartStyles.RangeMarker.End)
@@ -485,12 +485,12 @@ Partial Public NotInheritable Class AnalysisForm
 
                 If e.Button = ResourceData.ReadInt32(82600) And IsAutoCalculating = CBool(ResourceData.ReadInt32(82604)) And IsAutoReplacing = CBool(ResourceData.ReadInt32(82608)) And CurrentMode = ResourceData.ReadInt32(82612) Then
 
-                    If Chart1.Series(ResourceStrings.GetString(81877)).Points.Count > ResourceData.ReadInt32(82616) And (Not ChartStyles.LoadMarker.Start >= ResourceData.ReadDouble(82620)) = CBool(ResourceData.ReadInt32(82628)) And (Not ChartStyles.LoadMarker.End >= ResourceData.ReadDouble(82632)) = CBool(ResourceData.ReadInt32(82640)) Then
+                    If Chart1.Series(ResourceStrings.GetString(81877)).Points.Count > ResourceData.ReadInt32(82616) And (Not CurveCalculations.Coefficients.Lower >= ResourceData.ReadDouble(82620)) = CBool(ResourceData.ReadInt32(82628)) And (Not CurveCalculations.Coefficients.Upper >= ResourceData.ReadDouble(82632)) = CBool(ResourceData.ReadInt32(82640)) Then
 
                         Dim xValue As Double = Chart1.ChartAreas(ResourceData.ReadInt32(82644)).AxisX.PixelPositionToValue(e.X)
                         ' As for the range marker, And binds tighter than Or, so being near either
                         ' the start or the end of the loading marker counts as a hit.
-                        If ChartStyles.LoadMarker.Start > xValue - HitTolerance And ChartStyles.LoadMarker.Start < xValue + HitTolerance Or ChartStyles.LoadMarker.End > xValue - HitTolerance And ChartStyles.LoadMarker.End < xValue + HitTolerance Then
+                        If CurveCalculations.Coefficients.Lower > xValue - HitTolerance And CurveCalculations.Coefficients.Lower < xValue + HitTolerance Or CurveCalculations.Coefficients.Upper > xValue - HitTolerance And CurveCalculations.Coefficients.Upper < xValue + HitTolerance Then
 
                             If AppSettings.UserAccess.Level = ResourceData.ReadInt32(82648) Then
                                 Me.Cursor = Cursors.Hand
@@ -518,7 +518,7 @@ Partial Public NotInheritable Class AnalysisForm
                     If e.X > ResourceData.ReadInt32(82668) And e.X < diff_x_max_chart Then
 
                         Dim xValue As Double = Chart1.ChartAreas(ResourceData.ReadInt32(82672)).AxisX.PixelPositionToValue(e.X)
-                        If xValue > ResourceData.ReadDouble(82676) And (Not xValue <= ChartStyles.LoadMarker.End - HitTolerance) = CBool(ResourceData.ReadInt32(82684)) Then
+                        If xValue > ResourceData.ReadDouble(82676) And (Not xValue <= CurveCalculations.Coefficients.Upper - HitTolerance) = CBool(ResourceData.ReadInt32(82684)) Then
 
                             ChartStyles.LoadMarker.Start = xValue
                             ' The loading marker reuses the same calibration-line plotting
@@ -540,7 +540,7 @@ Partial Public NotInheritable Class AnalysisForm
 
                         Dim xValue As Double = Chart1.ChartAreas(ResourceData.ReadInt32(82708)).AxisX.PixelPositionToValue(e.X)
 
-                        If (Not xValue >= ChartStyles.LoadMarker.Start + HitTolerance) = CBool(ResourceData.ReadInt32(82712)) Then
+                        If (Not xValue >= CurveCalculations.Coefficients.Lower + HitTolerance) = CBool(ResourceData.ReadInt32(82712)) Then
 
                             ChartStyles.LoadMarker.End = xValue
                             Call PlotUpperCalibrationLine(ChartStyles.LoadMarker.End)
