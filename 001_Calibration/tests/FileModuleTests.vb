@@ -1,6 +1,7 @@
 Imports Calibration
 
-' The file modules that the cut-point, ISO 3924 and user-application jobs rest on, called as the forms call them.
+' The file modules that the cut-point export and import, the report file names, the user-application list and the
+' RGO check rest on, called as the forms call them.
 Public Class FileModuleTests
     Implements IDisposable
     Private ReadOnly _dir As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N"))).FullName
