@@ -301,6 +301,44 @@ Partial Friend Module ReportWriter
         Public InitialPointLine As String
         Public FinalPointLine As String
         Public CutPointLine As String
+        Public Column1 As String
+        Public Column2 As String
+        Public Column3 As String
+        Public Column4 As String
+        Public Column5 As String
+        Public Column6 As String
+        Public Column7 As String
+        Public Column8 As String
+        Public Column9 As String
+        Public Column10 As String
+        Public Column11 As String
+        Public Column12 As String
+        Public Column13 As String
+        Public Column14 As String
+        Public Column15 As String
+        Public Column16 As String
+        Public Column17 As String
+        Public Column18 As String
+        Public Column19 As String
+        Public Column20 As String
+        Public Column21 As String
+        Public Column22 As String
+        Public Column23 As String
+        Public Column24 As String
+        Public Column25 As String
+        Public Column26 As String
+        Public Column27 As String
+        Public Column28 As String
+        Public Column29 As String
+        Public Column30 As String
+        Public Column31 As String
+        Public Column32 As String
+        Public Column33 As String
+        Public Column34 As String
+        Public Column35 As String
+        Public Column36 As String
+        Public Column37 As String
+        Public Column38 As String
     End Structure
 
     Public Structure Candidate
@@ -347,6 +385,35 @@ Partial Friend Module ReportWriter
         Public ThresholdLine As String
         Public InitialPointLine As String
         Public CutPointLine As String
+        Public Column1 As String
+        Public Column2 As String
+        Public Column3 As String
+        Public Column4 As String
+        Public Column5 As String
+        Public Column6 As String
+        Public Column7 As String
+        Public Column8 As String
+        Public Column9 As String
+        Public Column10 As String
+        Public Column11 As String
+        Public Column12 As String
+        Public Column13 As String
+        Public Column14 As String
+        Public Column15 As String
+        Public Column16 As String
+        Public Column17 As String
+        Public Column18 As String
+        Public Column19 As String
+        Public Column20 As String
+        Public Column21 As String
+        Public Column22 As String
+        Public Column23 As String
+        Public Column24 As String
+        Public Column25 As String
+        Public Column26 As String
+        Public Column27 As String
+        Public Column28 As String
+        Public Column29 As String
     End Structure
 End Module
 
