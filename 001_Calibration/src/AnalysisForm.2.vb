@@ -748,6 +748,10 @@ Partial Public NotInheritable Class AnalysisForm
         RunReport(CalibrationAction.PrintBPReportPDF)
     End Sub
 
+    Private Sub OpenSdfClick(sender As Object, e As EventArgs) Handles MenuOpenSDFFile.Click
+        OpenSdfDialog()
+    End Sub
+
     Private Sub ShowEditorClick(sender As Object, e As EventArgs) Handles MenuCorrelationsEditor.Click, MenuReferenceGasOilEditor.Click, MenuSampleTypesEditor.Click, MenuFileViewer.Click
         If sender Is MenuCorrelationsEditor Then
             ' Kept: CorrelationTabs holds this instance's pages, which ApplyTabLayout puts back.

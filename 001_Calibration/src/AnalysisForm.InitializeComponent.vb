@@ -1487,7 +1487,6 @@ Partial Public NotInheritable Class AnalysisForm
         Me.RmrValue.Name = "RmrValue"
         Me.MolecularWeight.Name = "MolecularWeight"
         Me.MainMenuStrip = Me.MenuStrip1
-        AddHandler Me.MenuOpenSDFFile.Click, Sub() OpenSdfDialog()
         Me.tabDashboard.Controls.Add(Me.pgeBlankSettings)
         Me.tabDashboard.Controls.Add(Me.pgeAnalysisSettings)
         Me.tabDashboard.Controls.Add(Me.pgeCalibrationSettings)
