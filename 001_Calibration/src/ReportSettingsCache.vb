@@ -134,8 +134,7 @@ Module ReportSettingsCache
     Private Sub ClearCustomBpList()
         If IsNothing(AppContext.AppContext.AnalysisForm.Host.CurrProc) Then Return
 
-        ' Every entry is removed from position 1 on (it removed only a Nothing entry, so a list of
-        ' two or more percent-offs never emptied and the loop did not end).
+        ' The entry at position 1 is removed until the list is empty.
         Do While AppContext.AppContext.AnalysisForm.Host.CurrProc.ReportSettings.CustomBPList.Get_Count > 0
             AppContext.AppContext.AnalysisForm.Host.CurrProc.ReportSettings.CustomBPList.Remove(1)
         Loop

@@ -2,8 +2,8 @@ Imports System.Security.Cryptography
 Imports System.Text
 
 ''' <summary>
-''' The registration store. Nothing is ever registered in it: a registration is always missing and
-''' the prompt registers nothing.
+''' Stands in for the registration service, which is not part of the sources. Nothing is ever
+''' registered in it: a registration is always missing and the prompt registers nothing.
 ''' </summary>
 Friend NotInheritable Class SecureStore
 
