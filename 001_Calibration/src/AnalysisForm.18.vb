@@ -232,14 +232,14 @@ Partial Public NotInheritable Class AnalysisForm
         If GeneralHelpers.HasMatchingProcFileSuffix() Then
             WeightEntryForm.SampleWeight = ProcedureFile.SampleWeight
             WeightEntryForm.SolventWeight = ProcedureFile.SolventWeight
-            WeightEntryForm.IsReadOnly = True
+            WeightEntryForm.IsReadOnly = False
             WeightEntryForm.StartPosition = FormStartPosition.CenterScreen
             WeightEntryForm.ShowDialog()
 
         Else
-            ' IsReadOnly is cleared explicitly because the branch above sets it True on the same
-            ' form.
-            WeightEntryForm.IsReadOnly = False
+            ' IsReadOnly is set True explicitly (Continue validates and copies the boxes) because the
+            ' branch above clears it on the same form.
+            WeightEntryForm.IsReadOnly = True
 
             Dim weightFile As String = Path.GetDirectoryName(ProcedureFile.FileName) & "\" & Path.GetFileNameWithoutExtension(ProcedureFile.FileName) & ".sdi"
             Dim hasWeightFile As Boolean = False

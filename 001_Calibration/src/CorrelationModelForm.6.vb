@@ -897,8 +897,9 @@ Partial Public NotInheritable Class CorrelationModelForm
         Dim bCancelled As Boolean = BooleanValues.False
         Dim strFileName As String = ""
         PromptOpenModelFile(strFileName, bCancelled)
-        ' A cancelled dialog loads nothing, so the current model stays as it is.
-        If bCancelled = BooleanValues.True Then
+        ' PromptOpenModelFile sets its second argument True on a valid pick; a cancelled dialog
+        ' loads nothing, so the current model stays as it is.
+        If bCancelled = BooleanValues.False Then
             Return
         End If
         LoadModelFile(strFileName)
@@ -913,7 +914,7 @@ Partial Public NotInheritable Class CorrelationModelForm
         Dim bCancelled As Boolean = BooleanValues.False
         Dim strFileName As String = ""
         PromptOpenModelFile(strFileName, bCancelled)
-        If bCancelled = BooleanValues.True Then
+        If bCancelled = BooleanValues.False Then
             Return
         End If
         LoadModelFile(strFileName)

@@ -381,9 +381,10 @@ Partial Public NotInheritable Class CorrelationModelForm
         Dim intercept As Double = 0
         Dim fitOk As Boolean = False
         ComputeLinearFit(slope, intercept, fitOk)
-        If fitOk Then
+        If fitOk = False Then
             ' Slope is shown to four decimals and intercept to three, e.g. 1.23456 shows as
-            ' "1.2346" and -12.3456 as "-12.346". The labels stay empty when the fit fails.
+            ' "1.2346" and -12.3456 as "-12.346". The labels stay empty when the fit fails
+            ' (ComputeLinearFit's third argument True).
             lblSlope.Text = slope.ToString("0.0000")
             lblIntercept.Text = intercept.ToString("0.000")
         End If

@@ -48,9 +48,8 @@ Partial Public NotInheritable Class CorrelationModelForm
         ' 1 in ascending order. The sort also reorders the grid the user sees.
         gridCustomModel.Sort(gridCustomModel.Columns(1), System.ComponentModel.ListSortDirection.Ascending)
 
-        ' Count - 2 leaves out the last grid row, which the grid keeps as its blank new-row entry
-        ' when users can add rows.
-        For idx As Integer = 0 To gridCustomModel.Rows.Count - 2
+        ' Every grid row is a model row: AllowUserToAddRows is False, so there is no blank new-row entry.
+        For idx As Integer = 0 To gridCustomModel.Rows.Count - 1
             Dim tmpFlg As Boolean = False
             'Set default values
             jtime = 0
@@ -196,8 +195,8 @@ Partial Public NotInheritable Class CorrelationModelForm
     Private Sub VerifyTableValues(ByRef message As String)
         Dim errorCount As Integer = 0
 
-        ' The last grid row is left out here as well, so it is never coloured.
-        For idx As Integer = 0 To (gridCustomModel.Rows.Count - 2)
+        ' Every grid row is checked, the last one as well.
+        For idx As Integer = 0 To (gridCustomModel.Rows.Count - 1)
             If ValidateRow(idx) = False Then
                 errorCount = errorCount + 1
                 'Change the fore and back color to indicate there is a problem with the data

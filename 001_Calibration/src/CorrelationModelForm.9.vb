@@ -153,8 +153,8 @@ Partial Public NotInheritable Class CorrelationModelForm
         Dim x As Double = 0
         Dim y As Double = 0
         Dim truefalse As Boolean = False
-        ' The last grid row is never read by the fit.
-        For r As Integer = 0 To gridCustomModel.Rows.Count - 2
+        ' Every grid row is read by the fit.
+        For r As Integer = 0 To gridCustomModel.Rows.Count - 1
             ' Only rows with an empty GUIDX cell contribute to the sums. If none qualify, count
             ' stays 0 and the intercept divides 0 by 0.
             If IsNothing(gridCustomModel.Rows(r).Cells(GUIDX).Value) = True Then
