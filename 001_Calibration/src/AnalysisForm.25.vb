@@ -71,9 +71,9 @@ Partial Public NotInheritable Class AnalysisForm
                 ' The FBP warning tab is chosen only when cut points are visible and the NoB
                 ' matrix is in use. Otherwise the histogram tab is chosen.
                 If ReportWriter.HasVisibleCutPoints() And AppSettings.Definition.MatrixTypeToUse = MatrixTypes.NoB Then
-                    tabResultsAndWarnings.SelectTab("FromFBPWarningPage")
+                    tabResultsAndWarnings.SelectTab("TabWarnings")
                 Else
-                    tabResultsAndWarnings.SelectTab("FromHistogramPage")
+                    tabResultsAndWarnings.SelectTab("TabResults")
                 End If
             End If
 
