@@ -71,7 +71,7 @@ Partial Public NotInheritable Class AnalysisForm
                 Me.MenuNewProcedureFile.Visible = 0
                 Me.MenuOpenProcedureFile.Visible = 0
                 Me.btnOpenProcedure.Enabled = 0
-                Me.btnCloseProcedure.Enabled = 0
+                Me.btnCloseProcedure.Enabled = 1
                 Me.btnMakeDefaultProcedure.Enabled = 1
                 Me.btnSaveProcedure.Enabled = 1
                 Me.MenuCloseCurrentProcedure.Visible = 1
@@ -294,7 +294,7 @@ Partial Public NotInheritable Class AnalysisForm
                 Me.MenuNewProcedureFile.Visible = 0
                 Me.MenuOpenProcedureFile.Visible = 0
                 Me.btnOpenProcedure.Enabled = 0
-                Me.btnCloseProcedure.Enabled = 0
+                Me.btnCloseProcedure.Enabled = 1
                 Me.btnMakeDefaultProcedure.Enabled = 1
                 Me.btnSaveProcedure.Enabled = 1
                 Me.MenuCloseCurrentProcedure.Visible = 1
