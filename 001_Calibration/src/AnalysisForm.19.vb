@@ -312,7 +312,7 @@ Partial Public NotInheritable Class AnalysisForm
         If BaselineView.AutoNameFiles = False Then
             ' On the manual-naming path this runs before the dialog opens. A cancel returns
             ' without another busy-state call.
-            SetBusyStateTimed(True, Nothing)
+            SetBusyStateTimed(False, Nothing)
             PromptForSaveFile(newFileName, cancelled, filePath)
             If cancelled = True Then
                 Exit Sub
@@ -367,7 +367,7 @@ Partial Public NotInheritable Class AnalysisForm
 
         BuildAnalysisInfoText(CType(ResourceData.ReadInt32(91408), AnalysisViewMode))
         UpdateFileInfoFields()
-        SetBusyStateTimed(True, Nothing)
+        SetBusyStateTimed(False, Nothing)
         If LogWriter.DebugLevel = 0 Then LogWriter.WriteDebugLog(ResourceStrings.GetString(140953), False)
 
     End Sub
@@ -445,7 +445,7 @@ Partial Public NotInheritable Class AnalysisForm
         Dim cancelled As Boolean = False
         Dim newFileName As String = ""
         If BaselineView.AutoNameFiles = False Then
-            SetBusyStateTimed(True, Nothing)
+            SetBusyStateTimed(False, Nothing)
             PromptForSaveFile(newFileName, cancelled, filePath)
             If cancelled = True Then
                 Return
@@ -466,7 +466,7 @@ Partial Public NotInheritable Class AnalysisForm
         SaveCalibrantEntries(newFileName)
         BuildAnalysisInfoText(CType(ResourceData.ReadInt32(91556), AnalysisViewMode))
         UpdateFileInfoFields()
-        SetBusyStateTimed(True, Nothing)
+        SetBusyStateTimed(False, Nothing)
         If LogWriter.DebugLevel = 0 Then LogWriter.WriteDebugLog(ResourceStrings.GetString(141131), False)
 
     End Sub
@@ -536,7 +536,7 @@ Partial Public NotInheritable Class AnalysisForm
 
         SaveCalibrantEntries(fileName)
 
-        SetBusyStateTimed(True, Nothing)
+        SetBusyStateTimed(False, Nothing)
 
         If LogWriter.DebugLevel = 0 Then LogWriter.WriteDebugLog(ResourceStrings.GetString(141633), False)
 
@@ -587,7 +587,7 @@ Partial Public NotInheritable Class AnalysisForm
         lblSDFOpened.Visible = True
 
         SaveCalibrantEntries(fileName)
-        SetBusyStateTimed(True, Nothing)
+        SetBusyStateTimed(False, Nothing)
         If LogWriter.DebugLevel = 0 Then LogWriter.WriteDebugLog(ResourceStrings.GetString(141633), False)
 
     End Sub
