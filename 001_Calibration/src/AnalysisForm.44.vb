@@ -278,21 +278,29 @@ End Class
 Module AutoReplaceCalState
     Public _savedState As AutoReplaceCalSnapshot
     ''' <summary>
-    ''' AdminFlag follows the auto-replace check box of the calibration page.
+    ''' AdminFlag follows the auto-replace check box of the calibration page. It is the saved
+    ''' AutoReplaceCal, so the check box and the restore meet one value.
     ''' </summary>
     Public IsAdmin As AutoReplaceCalSnapshot
     Public Structure AutoReplaceCalSnapshot
         Public AutoReplaceCal As Boolean
-        Public AdminFlag As Boolean
+        Public Property AdminFlag As Boolean
+            Get
+                Return _savedState.AutoReplaceCal
+            End Get
+            Set(value As Boolean)
+                _savedState.AutoReplaceCal = value
+            End Set
+        End Property
     End Structure
 
     ''' <summary>
-    ''' Both save and restore return early when a procedure file is present, so the pair always
+    ''' Both save and restore return early when no procedure file is present, so the pair always
     ''' skips together. Each call overwrites the single stored snapshot, so only the last saved
     ''' value can be restored.
     ''' </summary>
     Public Sub SaveAutoReplaceCal()
-        If AppContext.AppContext.AnalysisForm.HasProcedureFile Then Return
+        If AppContext.AppContext.AnalysisForm.HasProcedureFile = False Then Return
         _savedState = New AutoReplaceCalSnapshot
         ' Only the AutoReplaceCal flag of the current procedure is captured. No other procedure
         ' setting is kept.
@@ -305,7 +313,7 @@ Module AutoReplaceCalState
     Public Sub RestoreAutoReplaceCal()
         ' This guard must stay the same as the one in SaveAutoReplaceCal, or a value could be
         ' restored that was never saved.
-        If AppContext.AppContext.AnalysisForm.HasProcedureFile Then Return
+        If AppContext.AppContext.AnalysisForm.HasProcedureFile = False Then Return
         If IsNothing(_savedState) Then Return
 
         ' The procedure gets back the flag it had when SaveAutoReplaceCal last ran.
