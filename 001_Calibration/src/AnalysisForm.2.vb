@@ -765,7 +765,7 @@ Partial Public NotInheritable Class AnalysisForm
     End Sub
 
     Private Sub HelpClick(sender As Object, e As EventArgs) Handles MenuHelpUserManual.Click
-        HelpLauncher.OpenHelp(Me)
+        HelpManager.ShowHelpForTab(Me.Name)
     End Sub
 
     ' The recent-file menus, filled when the File menu opens from the lists that the Save*Entries

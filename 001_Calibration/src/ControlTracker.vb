@@ -1,5 +1,6 @@
 ''' <summary>
-''' Opens the help topic of the form that holds a control.
+''' Keeps the control handed to HelpLauncher.OpenHelp by a form's Load; Refresh redraws it and
+''' opens no help (help is shown by F1 and Help > User manual through HelpManager.ShowHelpForTab).
 ''' </summary>
 Friend NotInheritable Class ControlTracker
     Private ReadOnly _control As Control
@@ -9,6 +10,6 @@ Friend NotInheritable Class ControlTracker
     End Sub
 
     Public Sub Refresh()
-        HelpManager.ShowHelpForTab(_control.FindForm().Name)
+        _control.Refresh()
     End Sub
 End Class
