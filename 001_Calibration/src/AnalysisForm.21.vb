@@ -10,7 +10,7 @@ Partial Public NotInheritable Class AnalysisForm
 
     '*************************************************************************************
     'TextBox validation routines
-    Private Sub FormatRestrictValue2(ByVal e As Object, ByVal o As System.EventArgs)
+    Private Sub FormatRestrictValue2(ByVal e As Object, ByVal o As System.EventArgs) Handles TxtAnalysisMinValidSampleArea.Leave
         ' CDbl would throw on non-numeric text, so it is left as typed.
         If IsNumeric(e.Text) = 0 Then Return
         ' Zero decimals rounds to a whole number, e.g. 7.6 becomes 8.

@@ -46,7 +46,7 @@ Partial Class AnalysisForm
         End If
 
         ' Max Update Percent Diff From Blank 
-        If IsNothing(AppSettings.ActiveOptions.CurrAnalysisMaxPercentUpdate) = True Then
+        If IsNothing(AppSettings.ActiveOptions.CurrAnalysisMaxPercentUpdate) = False Then
             If AppSettings.ActiveOptions.CurrAnalysisMaxPercentUpdate = 0 Then
                 txtAnalysisMaxPercentDiffFromBlank.Text = FormatNumber(AppSettings.DefaultAnalysisMethodBlankMaxPerDiff, 0, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault)
             Else
@@ -229,7 +229,7 @@ Partial Class AnalysisForm
         End If
 
         'MinValidSampleArea
-        If IsNothing(AppSettings.ActiveOptions.CurrAnalysisProcMinValidSampleArea) = True Then
+        If IsNothing(AppSettings.ActiveOptions.CurrAnalysisProcMinValidSampleArea) = False Then
             TxtAnalysisMinValidSampleArea.Text = FormatNumber(AppSettings.ActiveOptions.CurrAnalysisProcMinValidSampleArea, 0, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault)
         Else
             TxtAnalysisMinValidSampleArea.Text = FormatNumber(AppSettings.DefaultAnalysisMethodValidArea, 0, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault)

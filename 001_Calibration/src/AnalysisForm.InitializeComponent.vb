@@ -1786,7 +1786,7 @@ Partial Public NotInheritable Class AnalysisForm
         Me.splitAnalysisSettings.Panel1.Controls.Add(Me.txtAnalysisProcedureName)
         Me.splitAnalysisSettings.Panel1.Controls.Add(Me.Label4)
         Me.splitAnalysisSettings.Panel1.Controls.Add(Me.btnAnalysisApplyChanges)
-        Me.splitAnalysisSettings.Panel1.Controls.Add(Me.chkAnalysisSaveExpectedIBPandFBP)
+        Me.splitAnalysisSettings.Panel2.Controls.Add(Me.chkAnalysisSaveExpectedIBPandFBP)
         Me.splitAnalysisSettings.Panel1.Controls.Add(Me.lblAnalysisSampleType)
         Me.splitAnalysisSettings.Panel1.Controls.Add(Me.btnAnalysisSampleTypeTemperaturesToggle)
         Me.splitAnalysisSettings.Panel1.Controls.Add(Me.lblAnalysisInfo)

@@ -19,9 +19,9 @@ Partial Public NotInheritable Class AppSettings
         Public CurrAnalysisMethodName, CurrAnalysisMethodDescription, CurrAnalysisOperator As String
         Public CurrAnalysisTemperatureCelciusEnabled, CurrAnalysisCalcBaselineZeroAndSubtractEnabled, CurrAnalysisUsePeakAreas As Boolean
         Public CurrAnalysisLastSliceDefault As Integer
-        Public CurrAnalysisMaxPercentUpdate, CurrAnalysisSOMRestrictValue, CurrAnalysisSOMForceValue, CurrAnalysisEOMRestrictValue, CurrAnalysisEOMForceValue As Double
+        Public CurrAnalysisMaxPercentUpdate As Double?, CurrAnalysisSOMRestrictValue, CurrAnalysisSOMForceValue, CurrAnalysisEOMRestrictValue, CurrAnalysisEOMForceValue As Double
         Public CurrAnalysisProcExpectedIBP, CurrAnalysisProcIBPWindow, CurrAnalysisProcExpectedFBP, CurrAnalysisProcFBPWindow As Double
-        Public CurrAnalysisSlopeStartPercent, CurrAnalysisSlopeEndPercent, CurrAnalysisProcMinValidSampleArea As Double
+        Public CurrAnalysisSlopeStartPercent, CurrAnalysisSlopeEndPercent As Double, CurrAnalysisProcMinValidSampleArea As Double?
         Public CurrAnalysisResultsIbpDefinition, CurrAnalysisResultsFbpDefinition As Double
 
         ' Options of the method that the procedure does not hold.
