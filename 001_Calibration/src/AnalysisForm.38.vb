@@ -179,12 +179,12 @@ Partial Public NotInheritable Class AnalysisForm
         End If
 
         If iCurQuenchCnt = 0 And iLastQuenchCnt = 0 Then
-            SetApplyButtonState(ViewMode.QuenchingSettings, True)
+            SetApplyButtonState(ViewMode.QuenchingSettings, False)
         Else
             If iCurQuenchCnt < iLastQuenchCnt Or iCurQuenchCnt > iLastQuenchCnt Then
-                SetApplyButtonState(ViewMode.QuenchingSettings, False)
-                btnQuenchApplyChanges.Enabled = False
-                btnQuenchReloadSavedSettings.Enabled = False
+                SetApplyButtonState(ViewMode.QuenchingSettings, True)
+                btnQuenchApplyChanges.Enabled = True
+                btnQuenchReloadSavedSettings.Enabled = True
             Else
                 'If counts match...the compare to see IF the range lower-upper have a match
                 'If not (find the FIRST not-match) and these are DIFFFERENT
@@ -202,13 +202,13 @@ Partial Public NotInheritable Class AnalysisForm
                             End If
                         Next
                         If blnMatchFound = False Then
-                            SetApplyButtonState(ViewMode.QuenchingSettings, False)
-                            btnQuenchApplyChanges.Enabled = False
-                            btnQuenchReloadSavedSettings.Enabled = False
+                            SetApplyButtonState(ViewMode.QuenchingSettings, True)
+                            btnQuenchApplyChanges.Enabled = True
+                            btnQuenchReloadSavedSettings.Enabled = True
                             Exit Sub
                         End If
                     Next
-                    SetApplyButtonState(ViewMode.QuenchingSettings, True)
+                    SetApplyButtonState(ViewMode.QuenchingSettings, False)
                 End If
             End If
         End If
@@ -229,17 +229,17 @@ Partial Public NotInheritable Class AnalysisForm
             With CType(sender, CheckBox)
                 .Tag = 1
             End With
-            SetApplyButtonState(ViewMode.QuenchingSettings, False)
-            btnQuenchApplyChanges.Enabled = False
-            btnQuenchReloadSavedSettings.Enabled = False
+            SetApplyButtonState(ViewMode.QuenchingSettings, True)
+            btnQuenchApplyChanges.Enabled = True
+            btnQuenchReloadSavedSettings.Enabled = True
         End If
         If _cutPointNamesByKey.ContainsKey(sender.Name) And TypeOf (sender) Is TextBox Then
             With CType(sender, TextBox)
                 .Tag = 1
             End With
-            SetApplyButtonState(ViewMode.QuenchingSettings, False)
-            btnQuenchApplyChanges.Enabled = False
-            btnQuenchReloadSavedSettings.Enabled = False
+            SetApplyButtonState(ViewMode.QuenchingSettings, True)
+            btnQuenchApplyChanges.Enabled = True
+            btnQuenchReloadSavedSettings.Enabled = True
         End If
     End Sub
 

@@ -184,9 +184,10 @@ Partial Public NotInheritable Class AnalysisForm
         Call ClearGroupErrors(False)
         Call ApplyGroupColors(False)
 
-        ' The button takes the blank colour and is disabled, because nothing is left to apply.
+        ' The button takes the blank colour and is enabled, as clearing the exclusions does, so
+        ' the emptied list can be applied.
         btnQuenchApplyChanges.BackColor = SeriesColorBlank
-        btnQuenchApplyChanges.Enabled = 0
+        btnQuenchApplyChanges.Enabled = 1
     End Sub
 
     Private Sub ClearAutoFields(
