@@ -304,8 +304,9 @@ Partial Public NotInheritable Class AppSettings
         _codes.U = BlankAndSamplePointCountDifference(ini)
         _runLimits.MinimumRunMinutes = MinimumRunTime(ini)
         _runLimits.CalculationMode = ProcByte(SettingsStore.ProcessingSetting.AutoCalc, ini)
-        ' The results or warnings tab after a load follows the show-warnings switch.
-        _runLimits.ResultsTableMode = CType(_codes.R, ENUM_RESULTSTABLEVISIBLE_T)
+        ' The page after a load follows the switch as RefreshResultsView reads it: with R = 0 the
+        ' warnings page when there are warnings (LoadFileAndRefresh's first page, under e_ResultsTable).
+        _runLimits.ResultsTableMode = CType(If(_codes.R = 0, ENUM_RESULTSTABLEVISIBLE_T.e_ResultsTable, 0), ENUM_RESULTSTABLEVISIBLE_T)
     End Sub
 
     ''' <summary>Rereads the start-up settings (file codes and run limits).</summary>
