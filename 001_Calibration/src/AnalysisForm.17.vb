@@ -137,7 +137,7 @@ Partial Public NotInheritable Class AnalysisForm
             RunProcedureWithDialog(CalibrationAction.PrintBlankQCReportPDF, ReportWriter.GetTimestampedFilePath(ResourceStrings.GetString(136688)))
         End If
 
-        If IsNothing(ReportSettingsCache.ActiveFilter) = False AndAlso ReportSettingsCache.ActiveFilter.AutoSave Then RunProcedureWithDialog(CalibrationAction.PrintBlankQCReportPDF, FT.FileName)
+        If IsNothing(ReportSettingsCache.ActiveFilter) = False AndAlso ReportSettingsCache.ActiveFilter.AutoSave Then RunProcedureWithDialog(CalibrationAction.PrintBlankQCReportDirect, FT.FileName)
 
         FT = Nothing
 
