@@ -770,11 +770,13 @@ Partial Public NotInheritable Class AnalysisForm
 
     ' The recent-file menus, filled when the File menu opens from the lists that the Save*Entries
     ' routines keep: procedures (SaveSampleEntries, LoadProcedure), samples (SaveProcedureEntries,
-    ' LoadFileAndRefresh) and SDF files (SaveCalibrantEntries).
+    ' LoadFileAndRefresh), SDF files (SaveCalibrantEntries) and output files (SaveResultsEntries,
+    ' from the report writers).
     Private Sub FillRecentMenus(sender As Object, e As EventArgs) Handles FileMenu.DropDownOpening
         FillRecentMenu(MenuRecentProcedureFiles, LoadSampleEntries())
         FillRecentMenu(MenuRecentSampleFiles, LoadProcedureEntries())
         FillRecentMenu(MenuRecentSDFFiles, LoadCalibrantEntries())
+        FillRecentMenu(MenuRecentOutputFiles, LoadResultsEntries())
     End Sub
 
     Private Sub FillRecentMenu(ByVal menu As ToolStripMenuItem, ByVal entries As Dictionary(Of Integer, String))
@@ -794,6 +796,9 @@ Partial Public NotInheritable Class AnalysisForm
             ShowDashboard()
             LoadFileAndRefresh(item.Text, ResourceData.ReadInt32(75492) <> 0)
             HideDashboard()
+        ElseIf item.OwnerItem Is MenuRecentOutputFiles Then
+            ' The report writers' output files are text; they open in the text viewer.
+            GeneralHelpers.OpenFileInViewer(item.Text)
         Else
             OpenSdfFile(item.Text)
         End If
