@@ -518,9 +518,9 @@ Partial Public NotInheritable Class AnalysisForm
         Dim msg As String = Nothing
         Dim errorflg As Boolean = False
 
-        ' errorflg starts False, so the message is shown only if the call sets it.
+        ' The call reports success in errorflg (its IsOK), so the message is shown when it stays False.
         TryCalculateResults(msg, errorflg)
-        If errorflg = True Then
+        If errorflg = False Then
             'An Error Has Occurred, Write the Text Back to the User
             ShowMessage(msg, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End If
@@ -533,7 +533,7 @@ Partial Public NotInheritable Class AnalysisForm
         Dim errorflg As Boolean = False
 
         TryRecalculateResults(msg, errorflg)
-        If errorflg = True Then
+        If errorflg = False Then
             'An Error Has Occurred, Write the Text Back to the User
             ShowMessage(msg, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End If

@@ -609,7 +609,7 @@ Partial Public NotInheritable Class AnalysisForm
         ' After applying, the view returns to the procedure tab.
         SelectTabPage(ViewMode.Procedure)
 
-        If blnShowMessage = True Then
+        If blnShowMessage = False Then
             ShowMessage(strMessage, MessageBoxButtons.OK, MessageBoxIcon.Information)
         End If
     End Sub
@@ -625,7 +625,7 @@ Partial Public NotInheritable Class AnalysisForm
 
         RefreshAnalysis(strMessage, blnShowMessage)
 
-        If blnShowMessage = True Then
+        If blnShowMessage = False Then
             ShowMessage(strMessage, MessageBoxButtons.OK, MessageBoxIcon.Information)
         End If
 
