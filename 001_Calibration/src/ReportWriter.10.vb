@@ -149,7 +149,7 @@ Partial Module ReportWriter
         If ReportSettingsCache.ActiveFilter.IsEnabled Then
             param.Add(New Microsoft.Reporting.WinForms.ReportParameter(ResourceStrings.GetString(208676), ResourceStrings.GetString(61353)))
             param.Add(New Microsoft.Reporting.WinForms.ReportParameter(ResourceStrings.GetString(208717), ResourceStrings.GetString(61353)))
-            param.Add(New Microsoft.Reporting.WinForms.ReportParameter(ResourceStrings.GetString(208746), ResourceStrings.GetString(208795) & AnalysisForm.EstdStatus))
+            param.Add(New Microsoft.Reporting.WinForms.ReportParameter(ResourceStrings.GetString(208746), ResourceStrings.GetString(208795) & AnalysisForm.ExtraValueText))
         End If
         If ReportSettingsCache.ActiveFilter.IsEnabled = CBool(ResourceData.ReadInt32(156792)) Then
             param.Add(New Microsoft.Reporting.WinForms.ReportParameter(ResourceStrings.GetString(208676), ResourceStrings.GetString(61344)))

@@ -143,7 +143,7 @@ Partial Module ReportWriter
         If ReportSettingsCache.ActiveFilter.IsEnabled Then
             lrpc_listofRPC.Add(New ReportParameter(ResourceStrings.GetString(208676), ResourceStrings.GetString(61353)))
             lrpc_listofRPC.Add(New ReportParameter(ResourceStrings.GetString(208717), ResourceStrings.GetString(61353)))
-            lrpc_listofRPC.Add(New ReportParameter(ResourceStrings.GetString(208746), ResourceStrings.GetString(208795) & AppContext.AppContext.AnalysisForm.EstdStatus))
+            lrpc_listofRPC.Add(New ReportParameter(ResourceStrings.GetString(208746), ResourceStrings.GetString(208795) & AppContext.AppContext.AnalysisForm.ExtraValueText))
         End If
 
         If If(ReportSettingsCache.ActiveFilter.IsEnabled, 1, 0) = ResourceData.ReadInt32(157624) Then

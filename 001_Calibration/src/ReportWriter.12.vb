@@ -81,7 +81,7 @@ Partial Module ReportWriter
         If ReportSettingsCache.ActiveFilter.IsEnabled Then
             parameters.Add(New ReportParameter(ResourceStrings.GetString(208676), ResourceStrings.GetString(61353)))
             parameters.Add(New ReportParameter(ResourceStrings.GetString(208717), ResourceStrings.GetString(61353)))
-            parameters.Add(New ReportParameter(ResourceStrings.GetString(208746), ResourceStrings.GetString(208795) & AppContext.AppContext.AnalysisForm.EstdStatus))
+            parameters.Add(New ReportParameter(ResourceStrings.GetString(208746), ResourceStrings.GetString(208795) & AppContext.AppContext.AnalysisForm.ExtraValueText))
         End If
 
         If ReportSettingsCache.ActiveFilter.IsEnabled = False Then

@@ -278,7 +278,7 @@ Partial Module ReportWriter
         parameters.Add(New ReportParameter(ResourceStrings.GetString(212348), ResourceStrings.GetString(212395) & value))
         value = Nothing
 
-        parameters.Add(New ReportParameter(ResourceStrings.GetString(217855), ResourceStrings.GetString(208795) & AppContext.AppContext.AnalysisForm.ActiveRtMixStatus))
+        parameters.Add(New ReportParameter(ResourceStrings.GetString(217855), ResourceStrings.GetString(208795) & AppContext.AppContext.AnalysisForm.ExtraValueText))
 
         ' The parameter is added either way; hiding the timestamp sends an empty string instead of
         ' leaving the parameter out.
