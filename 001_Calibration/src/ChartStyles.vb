@@ -309,7 +309,28 @@ Friend Module ChartStyles
                 Return Label
             End Get
         End Property
-        Dim AnalysisColumn, AreaColumn, CheckColumn, PeakColumn As Integer
+        ' The calibration grid's columns that the peak naming reads and paints: the name, the area,
+        ' the check (IsFixed) and the peak's retention time.
+        Public ReadOnly Property AnalysisColumn As Integer
+            Get
+                Return CalibrationCalculator.ColumnKind.Name
+            End Get
+        End Property
+        Public ReadOnly Property AreaColumn As Integer
+            Get
+                Return CalibrationCalculator.ColumnKind.Area
+            End Get
+        End Property
+        Public ReadOnly Property CheckColumn As Integer
+            Get
+                Return CalibrationCalculator.ColumnKind.IsFixed
+            End Get
+        End Property
+        Public ReadOnly Property PeakColumn As Integer
+            Get
+                Return CalibrationCalculator.ColumnKind.RetentionTime
+            End Get
+        End Property
 
         ' The bounds CaptureSeriesBounds stores, under the names the overlay rescale reads:
         ' V the last raw time (Third), Q the series maximum (First), F the minimum (Second).
