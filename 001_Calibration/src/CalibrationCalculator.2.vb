@@ -480,16 +480,16 @@ Partial Public Module CalibrationCalculator
     Public Sub FillRowFromMode(ByVal name As String, ByVal index As Integer)
         Dim rowIndex As Integer = IndexOfName(name)
         Dim point As CalibrationPoint = Nothing
-        ' Mode must be 0, 1 or 4. For any other mode, point stays Nothing while the point overload
+        ' Mode must be one of the RT-mix runs. For any other mode, point stays Nothing while the point overload
         ' of SetCell still reads its fields. index selects from the point array and is independent
         ' of rowIndex, which comes from the name.
-        If CInt(AppContext.AppContext.AnalysisForm.CurrentMode) = 0 Then
+        If AppContext.AppContext.AnalysisForm.CurrentMode = AnalysisForm.PlotMode.Active_RTMix Then
             point = ActivePoints(index) 'restore current backup values to current row
         End If
-        If CInt(AppContext.AppContext.AnalysisForm.CurrentMode) = 1 Then
+        If AppContext.AppContext.AnalysisForm.CurrentMode = AnalysisForm.PlotMode.New_RTMix Then
             point = BackupPoints(index) 'restore current backup values to current row
         End If
-        If CInt(AppContext.AppContext.AnalysisForm.CurrentMode) = 4 Then
+        If AppContext.AppContext.AnalysisForm.CurrentMode = AnalysisForm.PlotMode.Second_RTMix Then
             point = ChannelThreePeaks(index) 'restore current backup values to current row
         End If
         With AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows(rowIndex)

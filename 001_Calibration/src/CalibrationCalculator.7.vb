@@ -146,19 +146,19 @@ Partial Public Module CalibrationCalculator
         Dim point As DataPoint = Nothing
         Dim rate As Double = 0
         Dim pointIndex As Long = 0
-        If mode = AnalysisForm.PlotMode.HAYABUSA Then
-            seriesName = "Current(HYB)"
+        If mode = AnalysisForm.PlotMode.Active_RTMix Then
+            seriesName = ResourceStrings.GetString(18098)
             rate = ChartStyles.PrimaryColors.Rate
         End If
-        If mode = AnalysisForm.PlotMode.HAYABUSA2 Then
-            seriesName = "Current(HYB2)"
+        If mode = AnalysisForm.PlotMode.New_RTMix Then
+            seriesName = ResourceStrings.GetString(18125)
             rate = ChartStyles.SecondaryColors.Rate
         End If
-        If mode = AnalysisForm.PlotMode.MIO Then
-            seriesName = "Current(MIO)"
+        If mode = AnalysisForm.PlotMode.Second_RTMix Then
+            seriesName = ResourceStrings.GetString(129259)
             rate = ChartStyles.TertiaryColors.Rate
         End If
-        ' Modes other than HAYABUSA, HAYABUSA2 and MIO leave rate at 0 and return 0.
+        ' Modes other than the three RT-mix runs leave rate at 0 and return 0.
         If rate <= 0 Then Return 0
 
         ' A NaN or negative time reads as 0. A time past the X axis maximum reads as the
@@ -171,7 +171,7 @@ Partial Public Module CalibrationCalculator
         ' The chart index is rate × seconds × 2000, rounded to a whole number. Rate 0.5 and 3
         ' s give point 3000.
         pointIndex = rate * seconds * 2000
-        If pointIndex > pointCount Then
+        If pointIndex < pointCount Then
             point = AppContext.AppContext.AnalysisForm.Chart1.Series(seriesName).Points(pointIndex)
             Return point.YValues(0)
         Else
