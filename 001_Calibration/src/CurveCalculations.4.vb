@@ -377,8 +377,8 @@ Partial Public Module CurveCalculations
     End Sub
 
     ''' <summary>
-    ''' Clears both Tertiary and Secondary first. Nothing in this method sets either back to
-    ''' True.
+    ''' Clears both Tertiary and Secondary first; each warning is set again under its own
+    ''' condition below.
     ''' </summary>
     Public Sub RunSecondaryAnalysis(ByRef message As String, ByRef success As Boolean)
         message = (Nothing)
@@ -396,7 +396,7 @@ Partial Public Module CurveCalculations
         End If
         Limits.Baseline = GetCalibratedOffset()
         If (Math.Round(Limits.Upper, 1) > Math.Round(Limits.Baseline, 2)) Then
-            Calibration.Tertiary = False
+            Calibration.Tertiary = True
         End If
         ' If ValidateParameters reports success, the method ends here and no curve is built.
         ' success stays True for the caller.
@@ -405,7 +405,7 @@ Partial Public Module CurveCalculations
             Return
         End If
         If (Limits.Span > 9.999) Then
-            Calibration.Secondary = False
+            Calibration.Secondary = True
         End If
         ' With an external standard and the force box checked, Enabled is True only when Span
         ' is below BalanceLimit. With the box unchecked, or with no external standard, Enabled
