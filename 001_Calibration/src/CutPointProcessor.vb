@@ -430,6 +430,16 @@ Public Module CutPointProcessor
     End Function
 
     ''' <summary>
+    ''' Turns a cut point shown by BuildCutPointItems back into the unit it is stored in: the same
+    ''' two tests pick the opposite conversion.
+    ''' </summary>
+    Public Function ToStoredCutPoint(shown As Double, useSecondary As Boolean, showFrames As Boolean) As Double
+        If useSecondary And If(showFrames, 1, 0) = ResourceData.ReadInt32(140156) Then Return GeneralHelpers.ScaleRound(shown, 4)
+        If If(useSecondary, 1, 0) = ResourceData.ReadInt32(140168) And showFrames Then Return GeneralHelpers.UnscaleRound(shown, 4)
+        Return shown
+    End Function
+
+    ''' <summary>
     ''' The value comes from interpolating at the matching point's AdjustedTime, in the unit chosen
     ''' by useSecondary.
     ''' </summary>

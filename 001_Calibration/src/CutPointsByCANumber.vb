@@ -49,6 +49,9 @@ Public NotInheritable Class CutPointsByCANumber
     End Sub
 
     Private Sub OnOk(sender As Object, e As EventArgs) Handles btnOk.Click
+        ' Read before the flags are saved: the units the rows were shown in.
+        Dim useSecondary As Boolean = AppSettings.ActiveOptions.UseSecondaryUnit
+        Dim showFrames As Boolean = CutPointProcessor.IsFlagSixEnabled()
         Dim writers() As Action(Of Boolean) = {AddressOf CutPointProcessor.SaveChannelOne, AddressOf CutPointProcessor.SaveChannelTwo,
             AddressOf CutPointProcessor.SaveChannelThree, AddressOf CutPointProcessor.SaveChannelFour,
             AddressOf CutPointProcessor.SaveChannelFive, AddressOf CutPointProcessor.SaveChannelSix}
@@ -60,8 +63,8 @@ Public NotInheritable Class CutPointsByCANumber
             Dim row As DataGridViewRow = gridCuts.Rows(rowIndex)
             Dim index As Integer = CInt(row.Cells(0).Value)
             Dim value As Double
-            If Double.TryParse(CStr(row.Cells(1).Value), value) Then CutPointProcessor.SaveIndexedDouble(index, value)
-            If Double.TryParse(CStr(row.Cells(2).Value), value) Then CutPointProcessor.SaveIndexedOffset(index, value)
+            If Double.TryParse(CStr(row.Cells(1).Value), value) Then CutPointProcessor.SaveIndexedDouble(index, CutPointProcessor.ToStoredCutPoint(value, useSecondary, showFrames))
+            If Double.TryParse(CStr(row.Cells(2).Value), value) Then CutPointProcessor.SaveIndexedOffset(index, CutPointProcessor.ToStoredCutPoint(value, useSecondary, showFrames))
         Next
     End Sub
 
