@@ -31,8 +31,9 @@ Partial Module ReportWriter
             fullPath = PathBuilder.BuildBackupPath(fullPath, fileName)
         End If
 
-        ' FileMode.Append creates the file when it is missing and positions writes at its end.
-        Dim outputStream As Stream = New FileStream(fullPath, FileMode.Append)
+        ' FileMode.Create opens the file for reading and writing, so the page that the renderer
+        ' writes here can be read back as a Metafile when it is printed (DrawNextPage).
+        Dim outputStream As Stream = New FileStream(fullPath, FileMode.Create)
 
         ' Every stream opened here is recorded in _openStreams.
         _openStreams.Add(outputStream)
