@@ -25,7 +25,7 @@ Partial Public NotInheritable Class AppSettings
         Public CurrAnalysisResultsIbpDefinition, CurrAnalysisResultsFbpDefinition As Double
 
         ' Options of the method that the procedure does not hold.
-        Public ReverseColumns, ZuluTime, IsEnabled As Boolean
+        Public ZuluTime, IsEnabled As Boolean
         Public ScaleFactor, StopTime, OptionalValue, Threshold, TargetValue As Double
         Public MaxValue, DepthValue, RangeValue, RatioValue, LoadValue, CountValue, DT_F, DT_C As Double
 
@@ -282,6 +282,12 @@ Partial Public NotInheritable Class AppSettings
             End Get
         End Property
         Public ReadOnly Property UseFahrenheit As Boolean
+            Get
+                Return Not AnalysisUseCelcius
+            End Get
+        End Property
+        ' The report tables take the Fahrenheit header pair where UseFahrenheit shows Fahrenheit.
+        Public ReadOnly Property ReverseColumns As Boolean
             Get
                 Return Not AnalysisUseCelcius
             End Get
@@ -563,8 +569,13 @@ Partial Public NotInheritable Class AppSettings
         Public Mode As Integer
     End Class
 
+    ''' <summary>The results view shows the warnings (NoB) by the settings file's show-warnings switch.</summary>
     Public NotInheritable Class MatrixDefinition
-        Public MatrixTypeToUse As MatrixTypes
+        Public ReadOnly Property MatrixTypeToUse As MatrixTypes
+            Get
+                Return CType(AppSettings.Q.R, MatrixTypes)
+            End Get
+        End Property
     End Class
 
     Public NotInheritable Class ObjectiveInfo

@@ -588,7 +588,7 @@ Partial Public Module CurveCalculations
         Dim Scale As Double
         Dim Bias As Double
         Dim Residual As Double
-        Dim Factor, Value As Double
+        Dim Value As Double
         ' The external standard values as the ESTD steps fill them (RunCommand cases 27 and 28):
         ' Intercept the start and LinearTerm the end of material, which the lower and upper
         ' calibration lines show (Q/Lower, F/Upper), QuadraticTerm the response factor, Scale the
@@ -634,6 +634,11 @@ Partial Public Module CurveCalculations
                 Return QuadraticTerm
             End Get
         End Property
+        Public ReadOnly Property Factor As Double
+            Get
+                Return QuadraticTerm
+            End Get
+        End Property
         Public ReadOnly Property SampleWeight As Double
             Get
                 Return Scale
@@ -672,7 +677,7 @@ Partial Public Module CurveCalculations
         Dim Times As List(Of Double)
         Dim Lows As List(Of Double)
         Dim Highs As List(Of Double)
-        Dim Reading, StartPercent As Double
+        Dim StartPercent As Double
         ' The curve's values under the names their readers use. InterpolateAt gives Bpf (Fahrenheit)
         ' then Bpc (Celsius), the primary unit. The IBP point (ActiveOptions.StartTime): its time
         ' StartValue, Fahrenheit EndValue, Celsius Midpoint.
@@ -845,6 +850,11 @@ Partial Public Module CurveCalculations
                 Return Duration
             End Get
         End Property
+        Public ReadOnly Property Reading As Double
+            Get
+                Return Duration
+            End Get
+        End Property
         Public ReadOnly Property M As Double
             Get
                 Return Remainder
@@ -944,9 +954,72 @@ Partial Public Module CurveCalculations
         Dim Factor As Double
         Dim [Shadows] As IEnumerable(Of Double)
         Dim Echoes As IEnumerable(Of Double)
-        Dim D, EndValue, J, PeakValue, StartValue, X As Double
-        Dim H, L, R, S, Z As List(Of Double)
-        Dim U As Integer
+        ' The curve file's columns (BuildCurveData) and the sample's totals under the names the
+        ' reports read: L the sample's times (Baselines) up to the last index U (Index), H its
+        ' readings (Samples), R the blank's (Weights, Nothing without a blank), S the readings
+        ' after the blank (Readings), Z the cumulative percents (Timestamps); X and StartValue the
+        ' total area (Scale), J and EndValue the area between the limits (Interval), D and
+        ' PeakValue the average raw reading (Ratio).
+        Public ReadOnly Property L As IEnumerable(Of Double)
+            Get
+                Return Baselines
+            End Get
+        End Property
+        Public ReadOnly Property U As Integer
+            Get
+                Return Index
+            End Get
+        End Property
+        Public ReadOnly Property H As IEnumerable(Of Double)
+            Get
+                Return Samples
+            End Get
+        End Property
+        Public ReadOnly Property R As IEnumerable(Of Double)
+            Get
+                Return Weights
+            End Get
+        End Property
+        Public ReadOnly Property S As IEnumerable(Of Double)
+            Get
+                Return Readings
+            End Get
+        End Property
+        Public ReadOnly Property Z As IEnumerable(Of Double)
+            Get
+                Return Timestamps
+            End Get
+        End Property
+        Public ReadOnly Property X As Double
+            Get
+                Return Scale
+            End Get
+        End Property
+        Public ReadOnly Property StartValue As Double
+            Get
+                Return Scale
+            End Get
+        End Property
+        Public ReadOnly Property J As Double
+            Get
+                Return Interval
+            End Get
+        End Property
+        Public ReadOnly Property EndValue As Double
+            Get
+                Return Interval
+            End Get
+        End Property
+        Public ReadOnly Property D As Double
+            Get
+                Return Ratio
+            End Get
+        End Property
+        Public ReadOnly Property PeakValue As Double
+            Get
+                Return Ratio
+            End Get
+        End Property
         ' The series under the names the chart binds read: the times (Amounts), the readings
         ' after the blank (Readings), the cumulative percents the analysis sums (Timestamps),
         ' whose presence the marker drawings wait for, and the ESTD run's times and peaks.
@@ -1005,8 +1078,8 @@ Partial Public Module CurveCalculations
         Dim Span As Double
         Dim Margin As Double
         Dim Enabled As Boolean
-        Dim Bearing, EndTime, Expected, L, LValue, M, Mean As Double
-        Dim O, Offset, OValue, Spread, StartTime, T, U As Double
+        Dim Bearing, Expected, L, Mean As Double
+        Dim O, Spread As Double
         ' Start (Lower) and end (Upper) of material under the names the saves, cut points and
         ' reports read; Observed is the end of material that the set-EOM-at-FET button compares.
         Public ReadOnly Property SomValue As Double
@@ -1062,6 +1135,50 @@ Partial Public Module CurveCalculations
         Public ReadOnly Property Observed As Double
             Get
                 Return Upper
+            End Get
+        End Property
+        Public ReadOnly Property StartTime As Double
+            Get
+                Return Lower
+            End Get
+        End Property
+        Public ReadOnly Property EndTime As Double
+            Get
+                Return Upper
+            End Get
+        End Property
+        ' The values the analysis computes under the names the reports read: T the area between
+        ' the limits (Maximum), U and Offset the material balance in percent (Span) that the
+        ' ESTD curve runs to, M the weighted result of the canister sources (Margin), OValue and
+        ' LValue the sample and solvent weights (Window, Shift).
+        Public ReadOnly Property T As Double
+            Get
+                Return Maximum
+            End Get
+        End Property
+        Public ReadOnly Property U As Double
+            Get
+                Return Span
+            End Get
+        End Property
+        Public ReadOnly Property Offset As Double
+            Get
+                Return Span
+            End Get
+        End Property
+        Public ReadOnly Property M As Double
+            Get
+                Return Margin
+            End Get
+        End Property
+        Public ReadOnly Property OValue As Double
+            Get
+                Return Window
+            End Get
+        End Property
+        Public ReadOnly Property LValue As Double
+            Get
+                Return Shift
             End Get
         End Property
     End Structure
