@@ -28,14 +28,12 @@ Partial Module ReportWriter
     End Function
 
     ''' <summary>
-    ''' Where the recovered product lies, when those values are known.
+    ''' The recovery section stays out of the files: nothing in the analysis computes the mean,
+    ''' spread or bearing that the recovered-product texts show, and the cut-point text
+    ''' (BuildCutPointText) already adds those texts where its section flags ask for them.
     ''' </summary>
     Private Function BuildRecoverySection(ByVal forExport As Boolean) As String
-        Dim text As String = FormatRoundedPairAlt()
-        Dim bearing As String = FormatUnitValueAlt()
-        If IsNothing(bearing) Then Return text
-        If IsNothing(text) Then Return bearing
-        Return text & ResourceStrings.GetString(62650) & bearing
+        Return Nothing
     End Function
 
     Private Function BuildCommentSection(ByVal forExport As Boolean) As String
