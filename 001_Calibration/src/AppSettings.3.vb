@@ -569,7 +569,8 @@ Partial Public NotInheritable Class AppSettings
         Public Mode As Integer
     End Class
 
-    ''' <summary>The results view shows the warnings (NoB) by the settings file's show-warnings switch.</summary>
+    ''' <summary>The results view shows the warnings (NoB, the switch at 0) by the settings file's show-warnings
+    ''' switch, as RefreshResultsView reads it.</summary>
     Public NotInheritable Class MatrixDefinition
         Public ReadOnly Property MatrixTypeToUse As MatrixTypes
             Get

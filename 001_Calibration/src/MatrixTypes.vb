@@ -1,3 +1,3 @@
 Public Enum MatrixTypes As Integer
-    NoB = 1
+    NoB = 0
 End Enum
