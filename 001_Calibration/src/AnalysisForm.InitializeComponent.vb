@@ -673,7 +673,8 @@ Partial Public NotInheritable Class AnalysisForm
         Me.gridCalibrationTable.Name = "gridCalibrationTable"
         Me.gridCalibrationTable.Location = New System.Drawing.Point(6, 6)
         Me.gridCalibrationTable.Size = New System.Drawing.Size(480, 180)
-        Me.gridCalibrationTable.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.Peak_Name, Me.BpFColumnProperty, Me.BpCColumnProperty, Me.RetentionTime, Me.Window, Me.Weight, Me.Volume, Me.RfValue, Me.RmrValue, Me.MolecularWeight, Me.Density, Me.Area, Me.Signal, Me.Peak_Height, Me.Peak_Width, Me.RT_at_Max_Signal, Me.IsAssigned})
+        ' In ColumnKind's order (Name 0 to IsFixed 16), by which the code indexes the cells.
+        Me.gridCalibrationTable.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.Peak_Name, Me.BpFColumnProperty, Me.BpCColumnProperty, Me.RetentionTime, Me.Weight, Me.Volume, Me.RfValue, Me.RmrValue, Me.MolecularWeight, Me.Density, Me.Area, Me.Peak_Width, Me.Window, Me.Peak_Height, Me.Signal, Me.RT_at_Max_Signal, Me.IsAssigned})
         ' The cells ColumnKind names past IsFixed (B1 to Sigma_RT), then the five columns that
         ' ApplyViewState locks and unlocks by name.
         For kind As CalibrationCalculator.ColumnKind = CalibrationCalculator.ColumnKind.B1 To CalibrationCalculator.ColumnKind.Sigma_RT
