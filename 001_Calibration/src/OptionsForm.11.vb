@@ -204,39 +204,39 @@ Partial Public NotInheritable Class OptionsForm
     Private Sub OnSortByNameClick(sender As Object, e As EventArgs) Handles btnUserApplications1.Click
         If HasModifiedSection(AnalysisScope.UserApplications) Then ApplyChanges(True)
         ' Pending edits are applied before _retryCount takes the new slot number, so they go to
-        ' the slot that was showing. Slots run from 1 to 6. The same field holds a TypeOptionLevel
+        ' the slot that was showing. Slots run from 0 to 5. The same field holds a TypeOptionLevel
         ' value in the level handlers.
-        _retryCount = 1
+        _retryCount = 0
         RefreshAllControls(1)
     End Sub
 
     Private Sub OnSortByDateClick(sender As Object, e As EventArgs) Handles btnUserApplications2.Click
         If HasModifiedSection(AnalysisScope.UserApplications) Then ApplyChanges(True)
-        _retryCount = 2
+        _retryCount = 1
         RefreshAllControls(2)
     End Sub
 
     Private Sub OnSortBySizeClick(sender As Object, e As EventArgs) Handles btnUserApplications3.Click
         If HasModifiedSection(AnalysisScope.UserApplications) Then ApplyChanges(True)
-        _retryCount = 3
+        _retryCount = 2
         RefreshAllControls(3)
     End Sub
 
     Private Sub OnSortByTypeClick(sender As Object, e As EventArgs) Handles btnUserApplications4.Click
         If HasModifiedSection(AnalysisScope.UserApplications) Then ApplyChanges(True)
-        _retryCount = 4
+        _retryCount = 3
         RefreshAllControls(4)
     End Sub
 
     Private Sub OnSortByOwnerClick(sender As Object, e As EventArgs) Handles btnUserApplications5.Click
         If HasModifiedSection(AnalysisScope.UserApplications) Then ApplyChanges(True)
-        _retryCount = 5
+        _retryCount = 4
         RefreshAllControls(5)
     End Sub
 
     Private Sub OnSortByStatusClick(sender As Object, e As EventArgs) Handles btnUserApplications6.Click
         If HasModifiedSection(AnalysisScope.UserApplications) Then ApplyChanges(True)
-        _retryCount = 6
+        _retryCount = 5
         RefreshAllControls(6)
     End Sub
 

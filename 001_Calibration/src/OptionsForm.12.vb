@@ -406,7 +406,7 @@ Partial Public NotInheritable Class OptionsForm
         _reportLabels = Nothing
         _reportLabels = New Dictionary(Of String, String)
 
-        For Each ctl As Control In Me.tabOptions.TabPages.Item(STR_OPT_USER_APPLICATIONS).Controls
+        For Each ctl As Control In Me.pgeUserApplicationSettings.Controls
             ' Debug.Print calls are dropped from builds without the DEBUG symbol.
             System.Diagnostics.Debug.Print(ctl.Name)
 

@@ -149,20 +149,20 @@ Partial Public NotInheritable Class OptionsForm
                 End If
                 Return False
             Case AnalysisScope.UserApplications
-                For Each ctl As Control In Me.tabOptions.TabPages.Item("pgeUserApplicationsSettings").Controls
+                For Each ctl As Control In Me.pgeUserApplicationSettings.Controls
                     If TypeOf ctl Is GroupBox Then
                         For Each child As Control In ctl.Controls
-                            If TypeOf child Is TextBox And child.Name.ToUpper.StartsWith("TXTAPPLICATIONS") Then
+                            If TypeOf child Is TextBox And child.Name.ToUpper.StartsWith("TXTUSERAPPLICATIONS") Then
                                 If child.Tag = ResourceData.ReadInt32(59056) Then
                                     Return True
                                 End If
                             End If
-                            If TypeOf child Is CheckBox And child.Name.ToUpper.StartsWith("CHKAPPLICATIONS") Then
+                            If TypeOf child Is CheckBox And child.Name.ToUpper.StartsWith("CHKUSERAPPLICATIONS") Then
                                 If child.Tag = ResourceData.ReadInt32(58976) Then
                                     Return True
                                 End If
                             End If
-                            If TypeOf child Is RadioButton And child.Name.ToUpper.StartsWith("RBOAPPLICATIONS") Then
+                            If TypeOf child Is RadioButton And child.Name.ToUpper.StartsWith("RDOUSERAPPLICATIONS") Then
                                 If child.Tag = ResourceData.ReadInt32(59016) Then
                                     Return True
                                 End If
@@ -170,7 +170,7 @@ Partial Public NotInheritable Class OptionsForm
                             ' Any TabControl whose name starts with this prefix is searched one
                             ' level deeper. Inside it, every TextBox, CheckBox and RadioButton in
                             ' a GroupBox on each of its pages counts, with no name filter.
-                            If TypeOf child Is TabControl And child.Name.ToUpper.StartsWith("TABCONTAPPLICATIONSDOWNLOADSERVERTYPE") Then
+                            If TypeOf child Is TabControl And child.Name.ToUpper.StartsWith("TABUSERAPPLICATIONSPARAMETERS") Then
                                 For Each serverPage As TabPage In CType(child, TabControl).TabPages
                                     For Each pageControl As Control In serverPage.Controls
                                         If TypeOf pageControl Is GroupBox Then

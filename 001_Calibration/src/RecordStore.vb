@@ -795,11 +795,10 @@ Public Module RecordStore
     End Function
 
     ''' <summary>
-    ''' Upper bounds of the record arrays. The options dialog numbers its six applications from 0 in
-    ''' some places and from 1 in others, so slots 0 to 6 exist.
+    ''' Upper bounds of the record arrays: the options dialog's six applications, slots 0 to 5.
     ''' </summary>
-    Public Const GLOBAL_MAX_SHIPS As Integer = 6
-    Public Const GLOBAL_MAX_CUTPOINT As Integer = 6
+    Public Const GLOBAL_MAX_SHIPS As Integer = 5
+    Public Const GLOBAL_MAX_CUTPOINT As Integer = 5
     ' The four parameter fields of a record.
     Public Const TL As Integer = 0
     Public Const LL As Integer = 1
