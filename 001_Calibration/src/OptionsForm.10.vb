@@ -67,7 +67,7 @@ Partial Public NotInheritable Class OptionsForm
         End With
         ' The saved custom boiling points are replaced only when the percent-off dialog reports a
         ' change; otherwise the previous list stays.
-        If My.Forms.PercentOffsetDialog.DocumentChanged Then
+        If My.Forms.PercentOffsetDialog.SelectionChanged Then
             ReportSettingsCache.SavedCustomBps = Nothing
             ReportSettingsCache.SavedCustomBps = My.Forms.PercentOffsetDialog.GetSelectedItems()
         End If

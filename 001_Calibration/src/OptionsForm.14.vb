@@ -144,7 +144,7 @@ Partial Public NotInheritable Class OptionsForm
                     Return True
                 ElseIf Me.chkReportingQCPrintESTD.Tag = CommonTBD + 1 Then
                     Return True
-                ElseIf AppContext.AppContext.PercentOffsetDialog.DocumentChanged Then
+                ElseIf AppContext.AppContext.PercentOffsetDialog.SelectionChanged Then
                     Return True
                 End If
                 Return False

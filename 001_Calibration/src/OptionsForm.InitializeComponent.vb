@@ -665,7 +665,7 @@ Partial Public NotInheritable Class OptionsForm
         Me.btnUserApplicationsClearSettings.Size = New System.Drawing.Size(110, 23)
         Me.grpReportingDefaults.Name = "grpReportingDefaults"
         Me.grpReportingDefaults.Location = New System.Drawing.Point(6, 6)
-        Me.grpReportingDefaults.Size = New System.Drawing.Size(232, 491)
+        Me.grpReportingDefaults.Size = New System.Drawing.Size(232, 603)
         Me.btnReportingSetCustomPercentOff.Name = "btnReportingSetCustomPercentOff"
         Me.btnReportingSetCustomPercentOff.Location = New System.Drawing.Point(6, 6)
         Me.btnReportingSetCustomPercentOff.Size = New System.Drawing.Size(110, 23)
@@ -731,7 +731,7 @@ Partial Public NotInheritable Class OptionsForm
         Me.numReportingPrintCopies.Size = New System.Drawing.Size(80, 20)
         Me.grpReportingOutputFileSettings.Name = "grpReportingOutputFileSettings"
         Me.grpReportingOutputFileSettings.Location = New System.Drawing.Point(246, 6)
-        Me.grpReportingOutputFileSettings.Size = New System.Drawing.Size(232, 276)
+        Me.grpReportingOutputFileSettings.Size = New System.Drawing.Size(232, 394)
         Me.chkReportingOutputStripDateTimeFromFileName.Name = "chkReportingOutputStripDateTimeFromFileName"
         Me.chkReportingOutputStripDateTimeFromFileName.Location = New System.Drawing.Point(6, 6)
         Me.chkReportingOutputStripDateTimeFromFileName.Size = New System.Drawing.Size(220, 17)
@@ -805,40 +805,40 @@ Partial Public NotInheritable Class OptionsForm
         Me.Label36.Location = New System.Drawing.Point(506, 48)
         Me.Label36.Size = New System.Drawing.Size(150, 17)
         Me.txtReportingPercentOffIncrement.Name = "txtReportingPercentOffIncrement"
-        Me.txtReportingPercentOffIncrement.Location = New System.Drawing.Point(246, 286)
+        Me.txtReportingPercentOffIncrement.Location = New System.Drawing.Point(246, 404)
         Me.txtReportingPercentOffIncrement.Size = New System.Drawing.Size(120, 20)
         Me.Label49.Name = "Label49"
-        Me.Label49.Location = New System.Drawing.Point(246, 310)
+        Me.Label49.Location = New System.Drawing.Point(246, 428)
         Me.Label49.Size = New System.Drawing.Size(150, 17)
         Me.Label43.Name = "Label43"
-        Me.Label43.Location = New System.Drawing.Point(246, 331)
+        Me.Label43.Location = New System.Drawing.Point(246, 449)
         Me.Label43.Size = New System.Drawing.Size(150, 17)
         Me.Label42.Name = "Label42"
-        Me.Label42.Location = New System.Drawing.Point(246, 352)
+        Me.Label42.Location = New System.Drawing.Point(246, 470)
         Me.Label42.Size = New System.Drawing.Size(150, 17)
         Me.Label41.Name = "Label41"
-        Me.Label41.Location = New System.Drawing.Point(246, 373)
+        Me.Label41.Location = New System.Drawing.Point(246, 491)
         Me.Label41.Size = New System.Drawing.Size(150, 17)
         Me.lblReportingCustomPercentOffsApplied.Name = "lblReportingCustomPercentOffsApplied"
-        Me.lblReportingCustomPercentOffsApplied.Location = New System.Drawing.Point(246, 394)
+        Me.lblReportingCustomPercentOffsApplied.Location = New System.Drawing.Point(246, 512)
         Me.lblReportingCustomPercentOffsApplied.Size = New System.Drawing.Size(150, 17)
         Me.btnReportingClearCustomPercentOffs.Name = "btnReportingClearCustomPercentOffs"
-        Me.btnReportingClearCustomPercentOffs.Location = New System.Drawing.Point(246, 415)
+        Me.btnReportingClearCustomPercentOffs.Location = New System.Drawing.Point(246, 533)
         Me.btnReportingClearCustomPercentOffs.Size = New System.Drawing.Size(110, 23)
         Me.Label55.Name = "Label55"
-        Me.Label55.Location = New System.Drawing.Point(246, 442)
+        Me.Label55.Location = New System.Drawing.Point(246, 560)
         Me.Label55.Size = New System.Drawing.Size(150, 17)
         Me.cboReportingOutputPercentOffResolution.Name = "cboReportingOutputPercentOffResolution"
-        Me.cboReportingOutputPercentOffResolution.Location = New System.Drawing.Point(246, 463)
+        Me.cboReportingOutputPercentOffResolution.Location = New System.Drawing.Point(6, 300)
         Me.cboReportingOutputPercentOffResolution.Size = New System.Drawing.Size(150, 21)
         Me.Label57.Name = "Label57"
-        Me.Label57.Location = New System.Drawing.Point(246, 488)
+        Me.Label57.Location = New System.Drawing.Point(246, 606)
         Me.Label57.Size = New System.Drawing.Size(150, 17)
         Me.chkReportingOutputSaveReversePercentOffsToDetailedCSV.Name = "chkReportingOutputSaveReversePercentOffsToDetailedCSV"
-        Me.chkReportingOutputSaveReversePercentOffsToDetailedCSV.Location = New System.Drawing.Point(246, 509)
+        Me.chkReportingOutputSaveReversePercentOffsToDetailedCSV.Location = New System.Drawing.Point(6, 279)
         Me.chkReportingOutputSaveReversePercentOffsToDetailedCSV.Size = New System.Drawing.Size(220, 17)
         Me.Label56.Name = "Label56"
-        Me.Label56.Location = New System.Drawing.Point(246, 530)
+        Me.Label56.Location = New System.Drawing.Point(246, 648)
         Me.Label56.Size = New System.Drawing.Size(150, 17)
         Me.Label40.Name = "Label40"
         Me.Label40.Location = New System.Drawing.Point(486, 6)
@@ -1024,16 +1024,16 @@ Partial Public NotInheritable Class OptionsForm
         Me.chkFoldersMessageLogging.Location = New System.Drawing.Point(6, 48)
         Me.chkFoldersMessageLogging.Size = New System.Drawing.Size(220, 17)
         Me.chkReportingD3828FlashCalculation.Name = "chkReportingD3828FlashCalculation"
-        Me.chkReportingD3828FlashCalculation.Location = New System.Drawing.Point(486, 138)
+        Me.chkReportingD3828FlashCalculation.Location = New System.Drawing.Point(6, 473)
         Me.chkReportingD3828FlashCalculation.Size = New System.Drawing.Size(220, 17)
         Me.chkReportingD93FlashCalculation.Name = "chkReportingD93FlashCalculation"
-        Me.chkReportingD93FlashCalculation.Location = New System.Drawing.Point(486, 159)
+        Me.chkReportingD93FlashCalculation.Location = New System.Drawing.Point(6, 494)
         Me.chkReportingD93FlashCalculation.Size = New System.Drawing.Size(220, 17)
         Me.chkReportingD56FlashCalculation.Name = "chkReportingD56FlashCalculation"
-        Me.chkReportingD56FlashCalculation.Location = New System.Drawing.Point(486, 180)
+        Me.chkReportingD56FlashCalculation.Location = New System.Drawing.Point(6, 515)
         Me.chkReportingD56FlashCalculation.Size = New System.Drawing.Size(220, 17)
         Me.chkReportingMOVCalculation.Name = "chkReportingMOVCalculation"
-        Me.chkReportingMOVCalculation.Location = New System.Drawing.Point(486, 201)
+        Me.chkReportingMOVCalculation.Location = New System.Drawing.Point(6, 536)
         Me.chkReportingMOVCalculation.Size = New System.Drawing.Size(220, 17)
         Me.Label23.Name = "Label23"
         Me.Label23.Location = New System.Drawing.Point(486, 222)
@@ -1120,7 +1120,7 @@ Partial Public NotInheritable Class OptionsForm
         Me.chkAnalysisD7169IncludeFBP.Location = New System.Drawing.Point(6, 249)
         Me.chkAnalysisD7169IncludeFBP.Size = New System.Drawing.Size(220, 17)
         Me.chkReportingTempsFandC.Name = "chkReportingTempsFandC"
-        Me.chkReportingTempsFandC.Location = New System.Drawing.Point(486, 426)
+        Me.chkReportingTempsFandC.Location = New System.Drawing.Point(6, 557)
         Me.chkReportingTempsFandC.Size = New System.Drawing.Size(220, 17)
         Me.grpBPDistribution.Name = "grpBPDistribution"
         Me.grpBPDistribution.Location = New System.Drawing.Point(474, 6)
@@ -1132,13 +1132,13 @@ Partial Public NotInheritable Class OptionsForm
         Me.rdoFilesSampleName_GCFileName_mmddyyyy.Location = New System.Drawing.Point(6, 216)
         Me.rdoFilesSampleName_GCFileName_mmddyyyy.Size = New System.Drawing.Size(220, 17)
         Me.chkReportingCutPointsByCarbonNumber.Name = "chkReportingCutPointsByCarbonNumber"
-        Me.chkReportingCutPointsByCarbonNumber.Location = New System.Drawing.Point(486, 447)
+        Me.chkReportingCutPointsByCarbonNumber.Location = New System.Drawing.Point(6, 578)
         Me.chkReportingCutPointsByCarbonNumber.Size = New System.Drawing.Size(220, 17)
         Me.chkReportingOutputStripCommaFromDateTimeFields.Name = "chkReportingOutputStripCommaFromDateTimeFields"
-        Me.chkReportingOutputStripCommaFromDateTimeFields.Location = New System.Drawing.Point(486, 468)
+        Me.chkReportingOutputStripCommaFromDateTimeFields.Location = New System.Drawing.Point(6, 258)
         Me.chkReportingOutputStripCommaFromDateTimeFields.Size = New System.Drawing.Size(220, 17)
         Me.cboReportingLegacyOutputFormat.Name = "cboReportingLegacyOutputFormat"
-        Me.cboReportingLegacyOutputFormat.Location = New System.Drawing.Point(486, 489)
+        Me.cboReportingLegacyOutputFormat.Location = New System.Drawing.Point(6, 325)
         Me.cboReportingLegacyOutputFormat.Size = New System.Drawing.Size(150, 21)
         Me.lblReportingLegacyOutputFormat.Name = "lblReportingLegacyOutputFormat"
         Me.lblReportingLegacyOutputFormat.Location = New System.Drawing.Point(486, 514)
@@ -1147,10 +1147,10 @@ Partial Public NotInheritable Class OptionsForm
         Me.btnReportingCarbonNumberCutPoints.Location = New System.Drawing.Point(486, 535)
         Me.btnReportingCarbonNumberCutPoints.Size = New System.Drawing.Size(110, 23)
         Me.rdoReportingDownloadTABtoLIMS.Name = "rdoReportingDownloadTABtoLIMS"
-        Me.rdoReportingDownloadTABtoLIMS.Location = New System.Drawing.Point(726, 6)
+        Me.rdoReportingDownloadTABtoLIMS.Location = New System.Drawing.Point(6, 350)
         Me.rdoReportingDownloadTABtoLIMS.Size = New System.Drawing.Size(220, 17)
         Me.rdoReportingDownloadCSVtoLIMS.Name = "rdoReportingDownloadCSVtoLIMS"
-        Me.rdoReportingDownloadCSVtoLIMS.Location = New System.Drawing.Point(726, 27)
+        Me.rdoReportingDownloadCSVtoLIMS.Location = New System.Drawing.Point(6, 371)
         Me.rdoReportingDownloadCSVtoLIMS.Size = New System.Drawing.Size(220, 17)
         Me.chkChartsPeakBoxEndsAtChartTop.Name = "chkChartsPeakBoxEndsAtChartTop"
         Me.chkChartsPeakBoxEndsAtChartTop.Location = New System.Drawing.Point(6, 141)
@@ -1269,9 +1269,7 @@ Partial Public NotInheritable Class OptionsForm
         Me.pgeReportSettings.Controls.Add(Me.lblReportingCustomPercentOffsApplied)
         Me.pgeReportSettings.Controls.Add(Me.btnReportingClearCustomPercentOffs)
         Me.pgeReportSettings.Controls.Add(Me.Label55)
-        Me.pgeReportSettings.Controls.Add(Me.cboReportingOutputPercentOffResolution)
         Me.pgeReportSettings.Controls.Add(Me.Label57)
-        Me.pgeReportSettings.Controls.Add(Me.chkReportingOutputSaveReversePercentOffsToDetailedCSV)
         Me.pgeReportSettings.Controls.Add(Me.Label56)
         Me.pgeReportSettings.Controls.Add(Me.Label40)
         Me.pgeReportSettings.Controls.Add(Me.Label58)
@@ -1279,21 +1277,11 @@ Partial Public NotInheritable Class OptionsForm
         Me.pgeReportSettings.Controls.Add(Me.Label59)
         Me.pgeReportSettings.Controls.Add(Me.numReportingTempPrecision)
         Me.pgeReportSettings.Controls.Add(Me.numReportingReportPrecision)
-        Me.pgeReportSettings.Controls.Add(Me.chkReportingD3828FlashCalculation)
-        Me.pgeReportSettings.Controls.Add(Me.chkReportingD93FlashCalculation)
-        Me.pgeReportSettings.Controls.Add(Me.chkReportingD56FlashCalculation)
-        Me.pgeReportSettings.Controls.Add(Me.chkReportingMOVCalculation)
         Me.pgeReportSettings.Controls.Add(Me.Label23)
         Me.pgeReportSettings.Controls.Add(Me.grpReportingAdditionalReports)
         Me.pgeReportSettings.Controls.Add(Me.grpReportingQC)
-        Me.pgeReportSettings.Controls.Add(Me.chkReportingTempsFandC)
-        Me.pgeReportSettings.Controls.Add(Me.chkReportingCutPointsByCarbonNumber)
-        Me.pgeReportSettings.Controls.Add(Me.chkReportingOutputStripCommaFromDateTimeFields)
-        Me.pgeReportSettings.Controls.Add(Me.cboReportingLegacyOutputFormat)
         Me.pgeReportSettings.Controls.Add(Me.lblReportingLegacyOutputFormat)
         Me.pgeReportSettings.Controls.Add(Me.btnReportingCarbonNumberCutPoints)
-        Me.pgeReportSettings.Controls.Add(Me.rdoReportingDownloadTABtoLIMS)
-        Me.pgeReportSettings.Controls.Add(Me.rdoReportingDownloadCSVtoLIMS)
         Me.grpFoldersFileNameOptions.Controls.Add(Me.rdoFilesyyyymmdd_hhmm_GCFileName)
         Me.grpFoldersFileNameOptions.Controls.Add(Me.rdoFilesmmddyyyy_hhmm_GCFileName)
         Me.grpFoldersFileNameOptions.Controls.Add(Me.rdoFilesmmddyyyy_GCFileName)
@@ -1372,6 +1360,12 @@ Partial Public NotInheritable Class OptionsForm
         Me.grpReportingDefaults.Controls.Add(Me.chkReportingBPvsPercentOff)
         Me.grpReportingDefaults.Controls.Add(Me.chkReportingPercentOffvsBP)
         Me.grpReportingDefaults.Controls.Add(Me.numReportingPrintCopies)
+        Me.grpReportingDefaults.Controls.Add(Me.chkReportingD3828FlashCalculation)
+        Me.grpReportingDefaults.Controls.Add(Me.chkReportingD93FlashCalculation)
+        Me.grpReportingDefaults.Controls.Add(Me.chkReportingD56FlashCalculation)
+        Me.grpReportingDefaults.Controls.Add(Me.chkReportingMOVCalculation)
+        Me.grpReportingDefaults.Controls.Add(Me.chkReportingTempsFandC)
+        Me.grpReportingDefaults.Controls.Add(Me.chkReportingCutPointsByCarbonNumber)
         Me.grpReportingOutputFileSettings.Controls.Add(Me.chkReportingOutputStripDateTimeFromFileName)
         Me.grpReportingOutputFileSettings.Controls.Add(Me.chkReportingOutputSaveForMergeAnalysis)
         Me.grpReportingOutputFileSettings.Controls.Add(Me.chkReportingOutputSaveEvery1PercentOff)
@@ -1383,6 +1377,12 @@ Partial Public NotInheritable Class OptionsForm
         Me.grpReportingOutputFileSettings.Controls.Add(Me.btnReportingSelectLIMSDownloadFolder)
         Me.grpReportingOutputFileSettings.Controls.Add(Me.txtReportingLIMSDownloadFolder)
         Me.grpReportingOutputFileSettings.Controls.Add(Me.btnReportsApplyChanges)
+        Me.grpReportingOutputFileSettings.Controls.Add(Me.chkReportingOutputStripCommaFromDateTimeFields)
+        Me.grpReportingOutputFileSettings.Controls.Add(Me.chkReportingOutputSaveReversePercentOffsToDetailedCSV)
+        Me.grpReportingOutputFileSettings.Controls.Add(Me.cboReportingOutputPercentOffResolution)
+        Me.grpReportingOutputFileSettings.Controls.Add(Me.cboReportingLegacyOutputFormat)
+        Me.grpReportingOutputFileSettings.Controls.Add(Me.rdoReportingDownloadTABtoLIMS)
+        Me.grpReportingOutputFileSettings.Controls.Add(Me.rdoReportingDownloadCSVtoLIMS)
         Me.grpParameter1FileExtension.Controls.Add(Me.txtUserApplicationsParameter1NewFileExtension)
         Me.grpParameter2FileExtension.Controls.Add(Me.Label12)
         Me.grpParameter2FileExtension.Controls.Add(Me.Label62)

@@ -1,11 +1,14 @@
 ''' <summary>
 ''' Edits the custom percent-off points of the report, one number a line. DocumentChanged tells
-''' whether OK changed them; GetSelectedItems hands them back 1-based, as ReadCustomBpItems does.
+''' whether OK changed them; SelectionChanged, whether they were changed or cleared since the
+''' dialog was made, which the reporting Apply writes back; GetSelectedItems hands them back
+''' 1-based, as ReadCustomBpItems does.
 ''' </summary>
 Public NotInheritable Class PercentOffsetDialog
     Inherits System.Windows.Forms.Form
 
     Public DocumentChanged As Boolean
+    Public SelectionChanged As Boolean
     Private _percents As List(Of Double)
 
     Friend WithEvents txtPercents As New TextBox With {.Multiline = True, .ScrollBars = ScrollBars.Vertical, .Dock = DockStyle.Fill}
@@ -36,18 +39,20 @@ Public NotInheritable Class PercentOffsetDialog
         For Each line As String In txtPercents.Lines
             If Double.TryParse(line, value) Then values.Add(value)
         Next
-        If Not values.SequenceEqual(_percents) Then DocumentChanged = True
+        If Not values.SequenceEqual(_percents) Then
+            DocumentChanged = True
+            SelectionChanged = True
+        End If
         _percents = values
     End Sub
 
     ''' <summary>
-    ''' Clears the list and the saved custom points that the reporting Apply writes back to the
-    ''' procedure (the caller then leaves DocumentChanged False, so Apply does not replace them).
+    ''' Clears the list; SelectionChanged has the reporting Apply write the empty list back.
     ''' </summary>
     Public Sub ResetValues()
         _percents = New List(Of Double)
         txtPercents.Clear()
-        ReportSettingsCache.SavedCustomBps = Nothing
+        SelectionChanged = True
     End Sub
 
     Public Function GetSelectedItems() As SDProcLib.CustomBPItem()
