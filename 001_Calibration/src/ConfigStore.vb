@@ -16,6 +16,13 @@ Friend NotInheritable Class ConfigStore
         Public Kind As String
         Public Value As String
         Public Group As String
+
+        ''' <summary>
+        ''' A copy of the set, for a baseline that later edits of the set do not reach.
+        ''' </summary>
+        Public Function Copy() As Entry
+            Return CType(MemberwiseClone(), Entry)
+        End Function
     End Class
 
     Public Enum EntryField As Integer

@@ -579,7 +579,7 @@ Partial Public NotInheritable Class OptionsForm
             If Me._folderSets.Count > c4_ZERO Then
                 _parameterMapOne = New Dictionary(Of String, ConfigStore.Entry)
                 For Each kvp As KeyValuePair(Of String, ConfigStore.Entry) In Me._folderSets
-                    _parameterMapOne.Add(kvp.Key, kvp.Value)
+                    _parameterMapOne.Add(kvp.Key, kvp.Value.Copy())
                 Next
             End If
         End If

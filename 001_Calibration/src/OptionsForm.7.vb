@@ -189,7 +189,8 @@ Partial Public NotInheritable Class OptionsForm
     ' If there are more current entries than baseline entries, something was added.
     If _parameterMapOne.Count < _folderSets.Count Then Return True
 
-    If _parameterMapOne.Count > _folderSets.Count Then Return False
+    ' Fewer current entries than baseline entries: a set was removed.
+    If _parameterMapOne.Count > _folderSets.Count Then Return True
 
     '' check keys first, values next
     Dim btest1 As Boolean = False
