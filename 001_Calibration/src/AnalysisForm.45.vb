@@ -2,10 +2,18 @@ Partial Public NotInheritable Class AnalysisForm
     Inherits System.Windows.Forms.Form
 
     ''' <summary>
-    ''' Entries kept in each recent-file list. The options dialog sets it; until then the value
-    ''' stored in the settings file is used.
+    ''' Entries kept in each recent-file list: the MRU limit of the settings file, which the
+    ''' options dialog sets.
     ''' </summary>
-    Public iMRU_DocLimit As Integer
+    Public Property iMRU_DocLimit As Integer
+        Get
+            Return SettingsStore.GetGeneralInt(SettingsStore.GeneralSetting.MRULimit, New IniFile(ActiveTitle))
+        End Get
+        Set(ByVal value As Integer)
+            Dim updated As Boolean
+            SettingsStore.SetGeneralValue(SettingsStore.GeneralSetting.MRULimit, CStr(value), updated, New IniFile(ActiveTitle))
+        End Set
+    End Property
     ' The procedure file last accepted by BrowseProcedureFile while no procedure was loaded.
     Private DK As String
     ' The dashboard tab whose selection redraws the quench ranges.
@@ -13,7 +21,6 @@ Partial Public NotInheritable Class AnalysisForm
 
     Friend ReadOnly Property MaxEntryCount As Integer
         Get
-            If iMRU_DocLimit = 0 Then iMRU_DocLimit = SettingsStore.GetGeneralInt(SettingsStore.GeneralSetting.MRULimit, New IniFile(ActiveTitle))
             Return iMRU_DocLimit
         End Get
     End Property
