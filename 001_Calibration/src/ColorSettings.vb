@@ -34,7 +34,7 @@ Public NotInheritable Class ColorSettings
         d.asAminePercent = d.MaterialColor
         ' The boiling-point curve series (btnShowBPCurveToggle) is drawn in this colour.
         d.BaselineColor = Read(SettingsStore.ChartSetting.BPCurvePlotColor, ini)
-        d.asMaterialLines = d.BaselineColor
+        d.asMaterialLines = Read(SettingsStore.ChartSetting.MaterialLinesColor, ini)
         d.RtMixColor = Read(SettingsStore.ChartSetting.ActiveRTMixPlotColor, ini)
         d.as_Selected_Rect_Pt = d.RtMixColor
         d.OverlayColor = Read(SettingsStore.ChartSetting.NewRTMixPlotColor, ini)
@@ -59,10 +59,12 @@ Public NotInheritable Class ColorSettings
         d.ShowMaterials = SettingsStore.GetChartByte(SettingsStore.ChartSetting.SampCorrVisible, ini)
         d.ShowMixture = SettingsStore.GetChartByte(SettingsStore.ChartSetting.ISTDVisible, ini)
         d.LabelBackColor = Read(SettingsStore.ChartSetting.LabelBackColor, ini)
-        d.K = Read(SettingsStore.ChartSetting.K, ini)
-        d.G = Read(SettingsStore.ChartSetting.G, ini)
-        d.W = Read(SettingsStore.ChartSetting.W, ini)
-        d.C = Read(SettingsStore.ChartSetting.C, ini)
+        ' The label colours of series that RefreshSeriesColors draws in these colours: the lower and
+        ' upper calibration lines (K), the IBP (W) and FBP (C) lines, and series 81877 (G).
+        d.K = d.RtMixColor
+        d.G = d.MixtureColor
+        d.W = d.RunOrderLabelColor
+        d.C = d.SequenceLabelColor
         d.MixColor = Read(SettingsStore.ChartSetting.MixColor, ini)
         d.MixColorMode = SettingsStore.GetChartByte(SettingsStore.ChartSetting.MixColorMode, ini)
         d.OverlayMode = SettingsStore.GetChartByte(SettingsStore.ChartSetting.OverlayMode, ini)

@@ -628,10 +628,6 @@ Public Module SettingsStore
         MixColor = 40
         MixColorMode = 41
         OverlayMode = 42
-        K = 43
-        G = 44
-        W = 45
-        C = 46
     End Enum
 
     Public Enum CutPointSetting As Integer
