@@ -76,6 +76,16 @@ Module LogWriter
             ErrorLogLevel = value
         End Set
     End Property
+    ''' <summary>
+    ''' Whether the database server of the logs was reported unavailable, which has the Options
+    ''' dialog force the logging switches. The logs here are files and no server is reported, so
+    ''' never.
+    ''' </summary>
+    Public ReadOnly Property SQL_IsSQLServerUnavailable As Boolean
+        Get
+            Return False
+        End Get
+    End Property
     Public Property g_Connection_Message_Logging As Byte
         Get
             Return bMessageLogging

@@ -217,9 +217,9 @@ Partial Public NotInheritable Class OptionsForm
         ' entries.
         If _isLoading = False Then
             If Me.chkFoldersTraceLogging.Checked = True Then
-                AppContext.AppContext.AnalysisForm.ShowMessage(SWS_MsgCode_TraceLoggingOn, MessageBoxButtons.OK, MessageBoxIcon.Information)
+                LogWriter.WriteDebugLog(SWS_MsgCode_TraceLoggingOn, True)
             Else
-                AppContext.AppContext.AnalysisForm.ShowMessage(SWS_MsgCode_TraceLoggingOff, MessageBoxButtons.OK, MessageBoxIcon.Information)
+                LogWriter.WriteDebugLog(SWS_MsgCode_TraceLoggingOff, True)
             End If
         End If
     End Sub
@@ -458,7 +458,7 @@ Partial Public NotInheritable Class OptionsForm
         Me.chkFoldersCreateAutomatedQCReportPDFs.Checked = ConfigStore.registry_GetUserSettings_aBoolean_bCreate_QC_PDFs > c4_ZERO
         Me.chkFoldersCreateAutomatedSampleReportPDFs.Checked = ConfigStore.registry_GetUserSettings_aBoolean_bCreate_Sample_PDFs > c4_ZERO
 
-        If (Not System.IO.File.Exists(AppContext.AppContext.AnalysisForm.ActiveTitle)) = Ctype(SWS_ProcessingFlags.Failure, Boolean) Then
+        If LogWriter.SQL_IsSQLServerUnavailable = Ctype(SWS_ProcessingFlags.Failure, Boolean) Then
             Me.chkFoldersMessageLogging.Checked = LogWriter.g_Connection_Message_Logging > c4_ZERO
             Me.chkFoldersTraceLogging.Checked = LogWriter.g_Connection_Trace_Logging > c4_ZERO
             Me.chkFoldersErrorLogging.Checked = LogWriter.g_Connection_Error_Logging > c4_ZERO
@@ -466,7 +466,7 @@ Partial Public NotInheritable Class OptionsForm
         ' When the server is reported unavailable, error logging is forced on and message and
         ' trace logging are forced off. All three boxes are then disabled so the user cannot
         ' change them.
-        If (Not System.IO.File.Exists(AppContext.AppContext.AnalysisForm.ActiveTitle)) = Ctype(SWS_ProcessingFlags.Success, Boolean) Then
+        If LogWriter.SQL_IsSQLServerUnavailable = Ctype(SWS_ProcessingFlags.Success, Boolean) Then
             LogWriter.g_Connection_Error_Logging = SWS_ProcessingFlags.Success
             LogWriter.g_Connection_Message_Logging = SWS_ProcessingFlags.Failure
             LogWriter.g_Connection_Trace_Logging = SWS_ProcessingFlags.Failure
