@@ -1,7 +1,7 @@
 Imports System.Reflection
 Imports Calibration
 
-' The Folders page of the options dialog, as its load step and the check box's handler run it.
+' The options dialog's pages, as their load steps and the controls' handlers run them.
 ' In one collection with the other form test: Mono's WinForms builds one form at a time.
 <Collection("Forms")>
 Public Class OptionsFormTests
@@ -17,6 +17,51 @@ Public Class OptionsFormTests
         Assert.Equal(True, box.Tag)
         Dim folders As Object = [Enum].ToObject(t.GetNestedType("AnalysisScope", Members), 2)
         Assert.True(CBool(t.GetMethod("HasModifiedSection", Members).Invoke(form, {folders})))
+        form.Dispose()
+    End Sub
+
+    <Fact>
+    Public Sub FoldersPage_EditedFolderOfAStoredSetIsSeenAsAChange()
+        Dim t As Type = Type.GetType("Calibration.OptionsForm, Calibration")
+        Dim form As Object = Activator.CreateInstance(t)
+        Dim entryType As Type = Type.GetType("Calibration.ConfigStore+Entry, Calibration")
+        Dim entry As Object = Activator.CreateInstance(entryType)
+        For Each field As String In {"Path", "Kind", "Value", "Group"}
+            entryType.GetField(field).SetValue(entry, Path.GetTempPath())
+        Next
+        Dim sets As Object = Activator.CreateInstance(GetType(Collections.Generic.Dictionary(Of ,)).MakeGenericType(GetType(String), entryType))
+        sets.Add("Lab", entry)
+        t.GetField("_folderSets", Members).SetValue(form, sets)
+        Dim list As Object = t.GetProperty("lstFoldersLocations", Members).GetValue(form)
+        list.Items.Add("Lab")
+        list.SelectedIndex = 0
+        t.GetMethod("CaptureOptionsSnapshot", Members).Invoke(form, Nothing)
+        t.GetProperty("txtFoldersProceduresLocation", Members).GetValue(form).Text = AppDomain.CurrentDomain.BaseDirectory
+        Assert.Equal(True, list.Tag)
+        form.Dispose()
+    End Sub
+
+    <Fact>
+    Public Sub DefaultMode_UserApplicationsPageIsHiddenAndItsValuesStillRecorded()
+        Dim t As Type = Type.GetType("Calibration.OptionsForm, Calibration")
+        Dim form As Object = Activator.CreateInstance(t)
+        t.GetMethod("UpdateTabVisibility", Members).Invoke(form, Nothing)
+        Assert.Equal(4, t.GetProperty("tabOptions", Members).GetValue(form).TabCount)
+        t.GetMethod("SnapshotControlValues", Members).Invoke(form, Nothing)
+        Assert.True(t.GetField("_reportLabels", Members).GetValue(form).ContainsKey("txtUserApplicationsFileName"))
+        form.Dispose()
+    End Sub
+
+    <Fact>
+    Public Sub ReportsPage_MovBoxEditIsSavedByApply()
+        Dim t As Type = Type.GetType("Calibration.OptionsForm, Calibration")
+        Dim form As Object = Activator.CreateInstance(t)
+        t.GetMethod("SnapshotControlValues2", Members).Invoke(form, Nothing)
+        Dim box As Object = t.GetProperty("chkReportingMOVCalculation", Members).GetValue(form)
+        box.Checked = Not box.Checked
+        t.GetMethod("ReadReportingOptions", Members).Invoke(form, Nothing)
+        Dim saved As Object = Type.GetType("Calibration.ReportSettingsCache, Calibration").GetField("SavedSettings").GetValue(Nothing)
+        Assert.Equal(box.Checked, CBool(saved.MovD6417))
         form.Dispose()
     End Sub
 End Class
