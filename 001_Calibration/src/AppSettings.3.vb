@@ -25,9 +25,60 @@ Partial Public NotInheritable Class AppSettings
         Public CurrAnalysisResultsIbpDefinition, CurrAnalysisResultsFbpDefinition As Double
 
         ' Options of the method that the procedure does not hold.
-        Public ZuluTime, IsEnabled As Boolean
-        Public ScaleFactor, StopTime, OptionalValue, Threshold, TargetValue As Double
-        Public MaxValue, DepthValue, RangeValue, RatioValue, LoadValue, CountValue, DT_F, DT_C As Double
+        Public ScaleFactor, OptionalValue, Threshold As Double
+        Public RatioValue, DT_F, DT_C As Double
+
+        ' The names of the detailed report (ReportWriter.9) and of the process dump
+        ' (ReportWriter.16), read as their twins read the applied settings: ZuluTime picks the
+        ' unit heading as Y does in ReportWriter.8, StopTime and TargetValue are the FBP definition
+        ' (S in ReportWriter.8 and CollectBreakpointLinesDetailed); IsEnabled, MaxValue and the
+        ' Depth/Range/Load/Count values are what WriteReport2 shows in their places (IncludeBaseline,
+        ' PointCount, LowerBound, UpperBound, StartValue, EndValue).
+        Public ReadOnly Property ZuluTime As Boolean
+            Get
+                Return AnalysisUseCelcius
+            End Get
+        End Property
+        Public ReadOnly Property IsEnabled As Boolean
+            Get
+                Return AnalysisCalculateBaslineZeroAndSubtract
+            End Get
+        End Property
+        Public ReadOnly Property StopTime As Double
+            Get
+                Return AnalysisFBPDefinition
+            End Get
+        End Property
+        Public ReadOnly Property TargetValue As Double
+            Get
+                Return AnalysisFBPDefinition
+            End Get
+        End Property
+        Public ReadOnly Property MaxValue As Double
+            Get
+                Return AnalysisCompareLastNumberOfSlices
+            End Get
+        End Property
+        Public ReadOnly Property DepthValue As Double
+            Get
+                Return LowerBound
+            End Get
+        End Property
+        Public ReadOnly Property RangeValue As Double
+            Get
+                Return UpperBound
+            End Get
+        End Property
+        Public ReadOnly Property LoadValue As Double
+            Get
+                Return AnalysisBaselineExpectedIBP
+            End Get
+        End Property
+        Public ReadOnly Property CountValue As Double
+            Get
+                Return AnalysisBaselineExpectedFBP
+            End Get
+        End Property
 
         ' The applied settings under the names the calculations read: F and UseSignalCheck the
         ' baseline-zero subtraction with its check of the last slices (CheckWindow) against the

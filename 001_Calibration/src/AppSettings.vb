@@ -55,8 +55,48 @@ Partial Public NotInheritable Class AppSettings
     Public Shared ViewOptions As New ModeInfo
     Public Shared Definition As New MatrixDefinition
     Public Shared oglb_TrajObjective As New ObjectiveInfo
-    Public Shared HasDepth, HasDepthOverride, HasRange, HasRangeOverride As Boolean
-    Public Shared HasLoad, HasLoadOverride, HasCount, HasCountOverride As Boolean
+    ' The fixed and calculated flags of the SOM, EOM, expected IBP and expected FBP under the
+    ' names of the ReportWriter.16 process dump, as its twin WriteReport2 reads them.
+    Public Shared ReadOnly Property HasDepth As Boolean
+        Get
+            Return IsLowerFixed()
+        End Get
+    End Property
+    Public Shared ReadOnly Property HasDepthOverride As Boolean
+        Get
+            Return IsLowerCalculated()
+        End Get
+    End Property
+    Public Shared ReadOnly Property HasRange As Boolean
+        Get
+            Return IsUpperFixed()
+        End Get
+    End Property
+    Public Shared ReadOnly Property HasRangeOverride As Boolean
+        Get
+            Return IsUpperCalculated()
+        End Get
+    End Property
+    Public Shared ReadOnly Property HasLoad As Boolean
+        Get
+            Return IsStartFixed()
+        End Get
+    End Property
+    Public Shared ReadOnly Property HasLoadOverride As Boolean
+        Get
+            Return IsStartCalculated()
+        End Get
+    End Property
+    Public Shared ReadOnly Property HasCount As Boolean
+        Get
+            Return IsEndFixed()
+        End Get
+    End Property
+    Public Shared ReadOnly Property HasCountOverride As Boolean
+        Get
+            Return IsEndCalculated()
+        End Get
+    End Property
     Private Shared _codes As FileCodes
     Private Shared _runLimits As RunSettings
 

@@ -588,7 +588,6 @@ Partial Public Module CurveCalculations
         Dim Scale As Double
         Dim Bias As Double
         Dim Residual As Double
-        Dim Value As Double
         ' The external standard values as the ESTD steps fill them (RunCommand cases 27 and 28):
         ' Intercept the start and LinearTerm the end of material, which the lower and upper
         ' calibration lines show (Q/Lower, F/Upper), QuadraticTerm the response factor, Scale the
@@ -650,6 +649,13 @@ Partial Public Module CurveCalculations
             End Get
         End Property
         Public ReadOnly Property TotalArea As Double
+            Get
+                Return Residual
+            End Get
+        End Property
+        ' The ESTD run's area between the limits (IntegrateArea), which WriteReport2 shows where
+        ' the sample dump (ReportWriter.16) shows the sample's (Series.Interval, SumRangeIndices).
+        Public ReadOnly Property Value As Double
             Get
                 Return Residual
             End Get
