@@ -617,7 +617,15 @@ Partial Public NotInheritable Class AppSettings
     End Class
 
     Public NotInheritable Class ModeInfo
-        Public Mode As Integer
+        Private ReadOnly _mode As Func(Of Byte)
+        Public Sub New(ByVal mode As Func(Of Byte))
+            _mode = mode
+        End Sub
+        Public ReadOnly Property Mode As Integer
+            Get
+                Return _mode()
+            End Get
+        End Property
     End Class
 
     ''' <summary>The results view shows the warnings (NoB, the switch at 0) by the settings file's show-warnings

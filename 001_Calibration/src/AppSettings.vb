@@ -51,8 +51,10 @@ Partial Public NotInheritable Class AppSettings
     Public Shared UserAccess As New AccessInfo
     Public Shared CurrentMethod As New AccessInfo
     Public Shared Instrument As New InstrumentInfo
-    Public Shared MethodOptions As New ModeInfo
-    Public Shared ViewOptions As New ModeInfo
+    ' The set-EOM-at-FET switch (Q.T) and the include-FBP switch (Q.N) under the names the EOM
+    ' button and the calibration report read.
+    Public Shared MethodOptions As New ModeInfo(Function() Q.T)
+    Public Shared ViewOptions As New ModeInfo(Function() Q.N)
     Public Shared Definition As New MatrixDefinition
     Public Shared oglb_TrajObjective As New ObjectiveInfo
     ' The fixed and calculated flags of the SOM, EOM, expected IBP and expected FBP under the

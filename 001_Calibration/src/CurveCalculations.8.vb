@@ -1084,7 +1084,7 @@ Partial Public Module CurveCalculations
         Dim Span As Double
         Dim Margin As Double
         Dim Enabled As Boolean
-        Dim Bearing, Expected, L, Mean As Double
+        Dim Bearing, L, Mean As Double
         Dim O, Spread As Double
         ' Start (Lower) and end (Upper) of material under the names the saves, cut points and
         ' reports read; Observed is the end of material that the set-EOM-at-FET button compares.
@@ -1141,6 +1141,13 @@ Partial Public Module CurveCalculations
         Public ReadOnly Property Observed As Double
             Get
                 Return Upper
+            End Get
+        End Property
+        ' The FET: the time at the BP distribution limit (GetCalibratedOffset), past which an EOM
+        ' raises the Tertiary warning.
+        Public ReadOnly Property Expected As Double
+            Get
+                Return Baseline
             End Get
         End Property
         Public ReadOnly Property StartTime As Double
