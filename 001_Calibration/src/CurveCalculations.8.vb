@@ -1224,7 +1224,29 @@ Partial Public Module CurveCalculations
                 Return Not CutPointsValid
             End Get
         End Property
-        Dim IncludePeak, IncludeRoundedPair, IncludeUnitValue, IncludeLimit As Boolean
+        ' The sections of the cut-point text (BuildCutPointText) follow the calculation's
+        ' warnings as HasVisibleCutPoints reads them, the limit section (the cut-point error text)
+        ' the failed cut-point check.
+        Public ReadOnly Property IncludePeak As Boolean
+            Get
+                Return Calibration.Q
+            End Get
+        End Property
+        Public ReadOnly Property IncludeRoundedPair As Boolean
+            Get
+                Return Calibration.V
+            End Get
+        End Property
+        Public ReadOnly Property IncludeUnitValue As Boolean
+            Get
+                Return Calibration.F
+            End Get
+        End Property
+        Public ReadOnly Property IncludeLimit As Boolean
+            Get
+                Return Calibration.T
+            End Get
+        End Property
     End Structure
 
     ''' <summary>
