@@ -588,7 +588,6 @@ Partial Public Module CurveCalculations
         Dim Scale As Double
         Dim Bias As Double
         Dim Residual As Double
-        Dim Value As Double
         ' The external standard values as the ESTD steps fill them (RunCommand cases 27 and 28):
         ' Intercept the start and LinearTerm the end of material, which the lower and upper
         ' calibration lines show (Q/Lower, F/Upper), QuadraticTerm the response factor, Scale the
@@ -650,6 +649,13 @@ Partial Public Module CurveCalculations
             End Get
         End Property
         Public ReadOnly Property TotalArea As Double
+            Get
+                Return Residual
+            End Get
+        End Property
+        ' The ESTD run's area between the limits (IntegrateArea), which WriteReport2 shows where
+        ' the sample dump (ReportWriter.16) shows the sample's (Series.Interval, SumRangeIndices).
+        Public ReadOnly Property Value As Double
             Get
                 Return Residual
             End Get
@@ -1078,7 +1084,7 @@ Partial Public Module CurveCalculations
         Dim Span As Double
         Dim Margin As Double
         Dim Enabled As Boolean
-        Dim Bearing, Expected, L, Mean As Double
+        Dim Bearing, L, Mean As Double
         Dim O, Spread As Double
         ' Start (Lower) and end (Upper) of material under the names the saves, cut points and
         ' reports read; Observed is the end of material that the set-EOM-at-FET button compares.
@@ -1135,6 +1141,13 @@ Partial Public Module CurveCalculations
         Public ReadOnly Property Observed As Double
             Get
                 Return Upper
+            End Get
+        End Property
+        ' The FET: the time at the BP distribution limit (GetCalibratedOffset), past which an EOM
+        ' raises the Tertiary warning.
+        Public ReadOnly Property Expected As Double
+            Get
+                Return Baseline
             End Get
         End Property
         Public ReadOnly Property StartTime As Double
@@ -1211,7 +1224,29 @@ Partial Public Module CurveCalculations
                 Return Not CutPointsValid
             End Get
         End Property
-        Dim IncludePeak, IncludeRoundedPair, IncludeUnitValue, IncludeLimit As Boolean
+        ' The sections of the cut-point text (BuildCutPointText) follow the calculation's
+        ' warnings as HasVisibleCutPoints reads them, the limit section (the cut-point error text)
+        ' the failed cut-point check.
+        Public ReadOnly Property IncludePeak As Boolean
+            Get
+                Return Calibration.Q
+            End Get
+        End Property
+        Public ReadOnly Property IncludeRoundedPair As Boolean
+            Get
+                Return Calibration.V
+            End Get
+        End Property
+        Public ReadOnly Property IncludeUnitValue As Boolean
+            Get
+                Return Calibration.F
+            End Get
+        End Property
+        Public ReadOnly Property IncludeLimit As Boolean
+            Get
+                Return Calibration.T
+            End Get
+        End Property
     End Structure
 
     ''' <summary>
