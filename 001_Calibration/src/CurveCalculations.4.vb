@@ -398,10 +398,10 @@ Partial Public Module CurveCalculations
         If (Math.Round(Limits.Upper, 1) > Math.Round(Limits.Baseline, 2)) Then
             Calibration.Tertiary = True
         End If
-        ' If ValidateParameters reports success, the method ends here and no curve is built.
-        ' success stays True for the caller.
+        ' If ValidateParameters reports a failure, the method ends here with its message and no
+        ' curve is built; success stays False for the caller.
         Limits.Span = ValidateParameters(message, success)
-        If (success = True) Then
+        If (success = False) Then
             Return
         End If
         If (Limits.Span > 9.999) Then
