@@ -579,15 +579,9 @@ Partial Public NotInheritable Class AnalysisForm
                     Me.btnOpenProcedure.Enabled = 0
                     Me.btnCloseProcedure.Enabled = 1
                     Me.btnMakeDefaultProcedure.Enabled = 1
-                    Me.btnSaveProcedure.Enabled = 0
-                    Me.MenuSaveCurrentProcedure.Visible = 0
+                    Me.btnSaveProcedure.Enabled = 1
+                    Me.MenuSaveCurrentProcedure.Visible = 1
                     Me.MenuSaveCurrentProcedureAs.Visible = 1
-                    ' The procedure stays loaded, so its close, make-default and save entries are
-                    ' as when it was opened, with the same suffix rule for saving in place.
-                    If GeneralHelpers.HasMatchingProcFileSuffix() = True Then
-                        Me.btnSaveProcedure.Enabled = True
-                        Me.MenuSaveCurrentProcedure.Visible = 1
-                    End If
                     Me.MenuRecentProcedureFiles.Visible = 0
                     Me.MenuOpenSampleFile.Visible = 1
                     Me.btnOpenSample.Enabled = 1
