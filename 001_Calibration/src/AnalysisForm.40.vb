@@ -163,7 +163,7 @@ Partial Public NotInheritable Class AnalysisForm
         End If
         ' Removal leaves a change pending, so Apply is enabled. Remove is disabled because the
         ' rebuilt items are all unchecked.
-        Call SetApplyButtonState(ViewMode.QuenchingSettings, 0)
+        Call SetApplyButtonState(ViewMode.QuenchingSettings, 1)
         btnQuenchApplyChanges.Enabled = 1
         btnQuenchRangeRemoveSelected.Enabled = 0
         ' The annotations are cleared and then drawn again from the list as it now stands.
