@@ -591,7 +591,8 @@ Partial Public Module CurveCalculations
         ' The external standard values as the ESTD steps fill them (RunCommand cases 27 and 28):
         ' Intercept the start and LinearTerm the end of material, which the lower and upper
         ' calibration lines show (Q/Lower, F/Upper), QuadraticTerm the response factor, Scale the
-        ' sample and Bias the solvent weight, Residual the total area.
+        ' sample and Bias the solvent weight, Residual the ESTD run's area between the limits
+        ' (IntegrateArea).
         Public Property Q As Double
             Get
                 Return Intercept
@@ -1084,8 +1085,26 @@ Partial Public Module CurveCalculations
         Dim Span As Double
         Dim Margin As Double
         Dim Enabled As Boolean
-        Dim Bearing, L, Mean As Double
-        Dim O, Spread As Double
+        Dim Bearing, Mean As Double
+        Dim Spread As Double
+        ' O and L, which the sample-weights dialog shows and sets, are the sample and solvent
+        ' weights that the calculation uses (Window, Shift).
+        Public Property O As Double
+            Get
+                Return Window
+            End Get
+            Set(value As Double)
+                Window = value
+            End Set
+        End Property
+        Public Property L As Double
+            Get
+                Return Shift
+            End Get
+            Set(value As Double)
+                Shift = value
+            End Set
+        End Property
         ' Start (Lower) and end (Upper) of material under the names the saves, cut points and
         ' reports read; Observed is the end of material that the set-EOM-at-FET button compares.
         Public ReadOnly Property SomValue As Double
