@@ -408,8 +408,9 @@ Partial Module ReportWriter
             param.Add(New Microsoft.Reporting.WinForms.ReportParameter(ResourceStrings.GetString(209906), ResourceStrings.GetString(209927) & strConv & ResourceStrings.GetString(66841)))
             param.Add(New Microsoft.Reporting.WinForms.ReportParameter(ResourceStrings.GetString(209934), ResourceStrings.GetString(209957) & strLower & ResourceStrings.GetString(66841)))
             param.Add(New Microsoft.Reporting.WinForms.ReportParameter(ResourceStrings.GetString(209966), ResourceStrings.GetString(209987) & strUpper & ResourceStrings.GetString(66841)))
-            ' Span is concatenated with & and no explicit format, unlike the limits above.
-            param.Add(New Microsoft.Reporting.WinForms.ReportParameter(ResourceStrings.GetString(209994), ResourceStrings.GetString(210019) & CurveCalculations.Limits.Span & ResourceStrings.GetString(210032)))
+            ' The canister sources' weighted result (Margin, M in the twin report) is concatenated
+            ' with & and no explicit format, unlike the limits above.
+            param.Add(New Microsoft.Reporting.WinForms.ReportParameter(ResourceStrings.GetString(209994), ResourceStrings.GetString(210019) & CurveCalculations.Limits.Margin & ResourceStrings.GetString(210032)))
 
         Else
             param.Add(New Microsoft.Reporting.WinForms.ReportParameter(ResourceStrings.GetString(209819), ResourceStrings.GetString(61344)))
