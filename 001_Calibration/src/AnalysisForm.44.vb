@@ -272,8 +272,8 @@ Partial Public NotInheritable Class AnalysisForm
 End Class
 
 ''' <summary>
-''' Holds one AutoReplaceCal value across a piece of sample work, so the procedure's setting can be
-''' put back afterwards.
+''' Holds the procedure's AutoReplaceCal while the calibration page shows it: read when an RT-mix
+''' run is loaded, set by the auto-replace check box, and written to the procedure when it is saved.
 ''' </summary>
 Module AutoReplaceCalState
     Public _savedState As AutoReplaceCalSnapshot
@@ -316,7 +316,7 @@ Module AutoReplaceCalState
         If AppContext.AppContext.AnalysisForm.HasProcedureFile = False Then Return
         If IsNothing(_savedState) Then Return
 
-        ' The procedure gets back the flag it had when SaveAutoReplaceCal last ran.
+        ' The procedure takes the flag that SaveAutoReplaceCal read, as the check box has since set it.
         AppContext.AppContext.AnalysisForm.Host.CurrProc.AutoReplaceCal = _savedState.AutoReplaceCal
     End Sub
 
