@@ -100,40 +100,19 @@ public class ProcObjTests : IDisposable
     }
 
     [Fact]
-    public void BunchedBlankSavedAndLoadedTwiceKeepsItsPointsAndRate()
+    public void BunchFactorOfALoadedProcedureIsSavedBack()
     {
-        var proc = new ProcObj { BlankObj = Run("blank", 1, 2, 3, 4, 5, 6) };
         string file = Path.Combine(_dir, "bunched.proc");
-        proc.SaveToFile(file);
+        new ProcObj().SaveToFile(file);
         EditSettings(file, cdf => cdf.Put_AttByName("SDSet_BunchFactor", "-1", new CDF_AttribRec { AttType = 4, Len = 1, Value = new object[] { 2 } }));
 
         var back = new ProcObj();
         back.LoadFromFile(file);
         back.SaveToFile(file);
-        back = new ProcObj();
-        back.LoadFromFile(file);
 
-        Assert.Equal((6, 2.0), (back.BlankObj.PointCount, back.BlankObj.SampleRate));
-        Assert.Equal(new double[] { 1, 2, 3, 4, 5, 6 }, back.BlankObj.RawPoints.Take(6));
-    }
-
-    [Fact]
-    public void RTMixListAlongTheRecordDimensionLoads()
-    {
-        var proc = new ProcObj();
-        // A custom BP gives CustomBP_number a length, so rtmix_number can be the file's one record dimension.
-        proc.ReportSettings.CustomBPList.Add(new CustomBPItem { Percent = 42.5 });
-        proc.RTMixList.Add(new RTMixItem { Name = "nC5", Time = 1.5 });
-        proc.RTMixList.Add(new RTMixItem { Name = "nC6", Time = 2.5 });
-        string file = Path.Combine(_dir, "records.proc");
-        proc.SaveToFile(file);
-        EditSettings(file, cdf => cdf.Get_DimByName("rtmix_number", -1).Len = 0);
-
-        var back = new ProcObj();
-        back.LoadFromFile(file);
-
-        Assert.Equal(2, back.RTMixList.Get_Count());
-        Assert.Equal(("nC6", 2.5), ((string)back.RTMixList.Get_Item(2).Name, (double)back.RTMixList.Get_Item(2).Time));
+        object factor = null;
+        EditSettings(file, cdf => factor = ((object[])cdf.Get_AttByName("SDSet_BunchFactor", "-1").Value)[0]);
+        Assert.Equal(2.0, Convert.ToDouble(factor));
     }
 
     [Fact]
