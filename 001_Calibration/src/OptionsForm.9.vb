@@ -20,7 +20,7 @@ Partial Public NotInheritable Class OptionsForm
             If bLIMSMode And tabOptions.TabCount = 4 Then
                 ' Add appends, so the re-added page becomes the last tab rather than returning to
                 ' index 3.
-                tabOptions.TabPages.Add(AppContext.AppContext.AnalysisForm.OptionsTabs("pgeUserApplicationsSettings"))
+                tabOptions.TabPages.Add(AppContext.AppContext.AnalysisForm.OptionsTabs("pgeReportSettings"))
             End If
 
             ' This runs on every call in LIMS mode, not only when the tab has just been re-added,

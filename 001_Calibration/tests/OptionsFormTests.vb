@@ -42,11 +42,13 @@ Public Class OptionsFormTests
     End Sub
 
     <Fact>
-    Public Sub DefaultMode_UserApplicationsPageIsHiddenAndItsValuesStillRecorded()
+    Public Sub DefaultMode_ReportingPageIsHiddenAndUserApplicationsValuesRecorded()
         Dim t As Type = Type.GetType("Calibration.OptionsForm, Calibration")
         Dim form As Object = Activator.CreateInstance(t)
         t.GetMethod("UpdateTabVisibility", Members).Invoke(form, Nothing)
-        Assert.Equal(4, t.GetProperty("tabOptions", Members).GetValue(form).TabCount)
+        Dim pages As Object = t.GetProperty("tabOptions", Members).GetValue(form).TabPages
+        Assert.Equal(4, pages.Count)
+        Assert.False(pages.ContainsKey("pgeReportSettings"))
         t.GetMethod("SnapshotControlValues", Members).Invoke(form, Nothing)
         Assert.True(t.GetField("_reportLabels", Members).GetValue(form).ContainsKey("txtUserApplicationsFileName"))
         form.Dispose()
