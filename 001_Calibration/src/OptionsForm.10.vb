@@ -71,9 +71,9 @@ Partial Public NotInheritable Class OptionsForm
             ReportSettingsCache.SavedCustomBps = Nothing
             ReportSettingsCache.SavedCustomBps = My.Forms.PercentOffsetDialog.GetSelectedItems()
         End If
-        ' Unlike the TryParse lines, CDbl throws on blank or non-numeric text, so this combo must
-        ' always hold a number.
-        If Me.cboReportingOutputPercentOffResolution.Tag = CommonTBD + 5 Then ReportSettingsCache.SavedSettings.OutputFilePctOffResolution = CDbl(Me.cboReportingOutputPercentOffResolution.Text)
+        ' The resolution is stored as the position of the selected entry, 0 to 2, as
+        ' LoadPercentOffResolutions selects it.
+        If Me.cboReportingOutputPercentOffResolution.Tag = CommonTBD + 5 Then ReportSettingsCache.SavedSettings.OutputFilePctOffResolution = Me.cboReportingOutputPercentOffResolution.SelectedIndex
         If Me.chkReportingOutputSaveReversePercentOffsToDetailedCSV.Tag = CommonTBD + 1 Then Byte.TryParse(CStr(Me.chkReportingOutputSaveReversePercentOffsToDetailedCSV.CheckState), ReportSettingsCache.SavedSettings.OutputFileSaveReversePctOffs)
         ' This setting goes to the settings file named by the active analysis title, not into
         ' ActiveFilter.

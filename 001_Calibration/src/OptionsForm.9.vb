@@ -227,7 +227,7 @@ Partial Public NotInheritable Class OptionsForm
 
         For i = 0 To cboReportingOutputPercentOffResolution.Items.Count - 1
 
-            If cboReportingOutputPercentOffResolution.Items.Item(i) = dResolution Then
+            If i = dResolution Then
                 cboReportingOutputPercentOffResolution.SelectedIndex = i
             End If
 

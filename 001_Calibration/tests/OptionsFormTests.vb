@@ -66,4 +66,19 @@ Public Class OptionsFormTests
         Assert.Equal(box.Checked, CBool(saved.MovD6417))
         form.Dispose()
     End Sub
+
+    <Fact>
+    Public Sub ReportsPage_PercentOffResolutionIsSavedAndReloadedByPosition()
+        Dim t As Type = Type.GetType("Calibration.OptionsForm, Calibration")
+        Dim form As Object = Activator.CreateInstance(t)
+        Dim load As MethodInfo = t.GetMethod("LoadPercentOffResolutions", Members)
+        load.Invoke(form, Nothing)
+        t.GetMethod("SnapshotControlValues2", Members).Invoke(form, Nothing)
+        Dim list As Object = t.GetProperty("cboReportingOutputPercentOffResolution", Members).GetValue(form)
+        list.SelectedIndex = 2
+        t.GetMethod("ReadReportingOptions", Members).Invoke(form, Nothing)
+        load.Invoke(form, Nothing)
+        Assert.Equal(2, list.SelectedIndex)
+        form.Dispose()
+    End Sub
 End Class
