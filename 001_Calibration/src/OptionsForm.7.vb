@@ -185,6 +185,7 @@ Partial Public NotInheritable Class OptionsForm
   Private Function HasFolderListChanged() As Boolean
     '' make sure _parameterMapOne exists ..
     If IsNothing(_parameterMapOne) = True Then _parameterMapOne = New Dictionary(Of String, ConfigStore.Entry)
+    If IsNothing(_folderSets) = True Then _folderSets = New Dictionary(Of String, ConfigStore.Entry)
 
     ' If there are more current entries than baseline entries, something was added.
     If _parameterMapOne.Count < _folderSets.Count Then Return True

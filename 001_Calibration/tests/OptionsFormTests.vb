@@ -42,6 +42,15 @@ Public Class OptionsFormTests
     End Sub
 
     <Fact>
+    Public Sub FoldersPage_SaveWithNoFolderSetStoredDoesNotThrow()
+        Dim t As Type = Type.GetType("Calibration.OptionsForm, Calibration")
+        Dim form As Object = Activator.CreateInstance(t)
+        t.GetMethod("CaptureOptionsSnapshot", Members).Invoke(form, Nothing)
+        t.GetMethod("SaveFormOptions", Members).Invoke(form, Nothing)
+        form.Dispose()
+    End Sub
+
+    <Fact>
     Public Sub DefaultMode_ReportingPageIsHiddenAndUserApplicationsValuesRecorded()
         Dim t As Type = Type.GetType("Calibration.OptionsForm, Calibration")
         Dim form As Object = Activator.CreateInstance(t)
