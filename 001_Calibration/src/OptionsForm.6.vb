@@ -506,10 +506,9 @@ Partial Public NotInheritable Class OptionsForm
             Next
             ' After the list is refilled nothing is selected, so setting index 0 raises
             ' SelectedIndexChanged and fills the text boxes. The second assignment then moves the
-            ' selection to c3_One, which must be a valid index for the number of loaded names or
-            ' the assignment throws.
+            ' selection to c3_One when the list has that many names; a single name stays selected.
             Me.lstFoldersLocations.SelectedIndex = c4_ZERO
-            Me.lstFoldersLocations.SelectedIndex = c3_One
+            If Me.lstFoldersLocations.Items.Count > c3_One Then Me.lstFoldersLocations.SelectedIndex = c3_One
         End If
     End Sub
 
