@@ -70,6 +70,7 @@ Partial Public NotInheritable Class OptionsForm
         If My.Forms.PercentOffsetDialog.SelectionChanged Then
             ReportSettingsCache.SavedCustomBps = Nothing
             ReportSettingsCache.SavedCustomBps = My.Forms.PercentOffsetDialog.GetSelectedItems()
+            My.Forms.PercentOffsetDialog.SelectionChanged = False
         End If
         ' The resolution is stored as the position of the selected entry, 0 to 2, as
         ' LoadPercentOffResolutions selects it.

@@ -1,7 +1,7 @@
 ''' <summary>
 ''' Edits the custom percent-off points of the report, one number a line. DocumentChanged tells
 ''' whether OK changed them; SelectionChanged, whether they were changed or cleared since the
-''' dialog was made, which the reporting Apply writes back; GetSelectedItems hands them back
+''' reporting Apply last wrote them back; GetSelectedItems hands them back
 ''' 1-based, as ReadCustomBpItems does.
 ''' </summary>
 Public NotInheritable Class PercentOffsetDialog
