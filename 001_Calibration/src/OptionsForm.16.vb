@@ -20,7 +20,6 @@ Partial Public NotInheritable Class OptionsForm
     ' Raw-data type option switched off.
     Private Const TNot As Double = 0
 
-    Private Const STR_OPT_USER_APPLICATIONS As String = "pgeUserApplicationsSettings"
     Private Const STR_CTRL_PREFIX_TABCONTROL As String = "TAB"
 
     Private Const SWS_strErrorCode_01_Proc_Folder As String = "Enter a procedures folder."
