@@ -42,11 +42,22 @@ Public Class OptionsFormTests
     End Sub
 
     <Fact>
-    Public Sub DefaultMode_UserApplicationsPageIsHiddenAndItsValuesStillRecorded()
+    Public Sub FoldersPage_SaveWithNoFolderSetStoredDoesNotThrow()
+        Dim t As Type = Type.GetType("Calibration.OptionsForm, Calibration")
+        Dim form As Object = Activator.CreateInstance(t)
+        t.GetMethod("CaptureOptionsSnapshot", Members).Invoke(form, Nothing)
+        t.GetMethod("SaveFormOptions", Members).Invoke(form, Nothing)
+        form.Dispose()
+    End Sub
+
+    <Fact>
+    Public Sub DefaultMode_ReportingPageIsHiddenAndUserApplicationsValuesRecorded()
         Dim t As Type = Type.GetType("Calibration.OptionsForm, Calibration")
         Dim form As Object = Activator.CreateInstance(t)
         t.GetMethod("UpdateTabVisibility", Members).Invoke(form, Nothing)
-        Assert.Equal(4, t.GetProperty("tabOptions", Members).GetValue(form).TabCount)
+        Dim pages As Object = t.GetProperty("tabOptions", Members).GetValue(form).TabPages
+        Assert.Equal(4, pages.Count)
+        Assert.False(pages.ContainsKey("pgeReportSettings"))
         t.GetMethod("SnapshotControlValues", Members).Invoke(form, Nothing)
         Assert.True(t.GetField("_reportLabels", Members).GetValue(form).ContainsKey("txtUserApplicationsFileName"))
         form.Dispose()
@@ -62,6 +73,21 @@ Public Class OptionsFormTests
         t.GetMethod("ReadReportingOptions", Members).Invoke(form, Nothing)
         Dim saved As Object = Type.GetType("Calibration.ReportSettingsCache, Calibration").GetField("SavedSettings").GetValue(Nothing)
         Assert.Equal(box.Checked, CBool(saved.MovD6417))
+        form.Dispose()
+    End Sub
+
+    <Fact>
+    Public Sub ReportsPage_PercentOffResolutionIsSavedAndReloadedByPosition()
+        Dim t As Type = Type.GetType("Calibration.OptionsForm, Calibration")
+        Dim form As Object = Activator.CreateInstance(t)
+        Dim load As MethodInfo = t.GetMethod("LoadPercentOffResolutions", Members)
+        load.Invoke(form, Nothing)
+        t.GetMethod("SnapshotControlValues2", Members).Invoke(form, Nothing)
+        Dim list As Object = t.GetProperty("cboReportingOutputPercentOffResolution", Members).GetValue(form)
+        list.SelectedIndex = 2
+        t.GetMethod("ReadReportingOptions", Members).Invoke(form, Nothing)
+        load.Invoke(form, Nothing)
+        Assert.Equal(2, list.SelectedIndex)
         form.Dispose()
     End Sub
 End Class
