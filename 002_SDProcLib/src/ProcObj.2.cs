@@ -142,7 +142,7 @@ namespace SDProcLib
             attName = "SDSet_BlankFileComment";
             theAttRec = _rawData.Get_AttByName(attName, Constants.nc_global.ToString());
             if (theAttRec == null) theAttRec = CreateAttRec(attName, 999, Constants.nc_char);
-            theAttRec.Len = 1;
+            theAttRec.Len = _blankFileComment.Length;
             ((object[])theAttRec.Value)[0] = _blankFileComment;
             _rawData.Put_AttByName(attName, Constants.nc_global.ToString(), theAttRec);
             theAttRec = null;
@@ -360,7 +360,7 @@ namespace SDProcLib
             attName = "SDSet_RecipAddress";
             theAttRec = _rawData.Get_AttByName(attName, Constants.nc_global.ToString());
             if (theAttRec == null) theAttRec = CreateAttRec(attName, 999, Constants.nc_char);
-            theAttRec.Len = 1;
+            theAttRec.Len = _recipAddress.Length;
             ((object[])theAttRec.Value)[0] = _recipAddress;
             _rawData.Put_AttByName(attName, Constants.nc_global.ToString(), theAttRec);
             theAttRec = null;
@@ -379,7 +379,7 @@ namespace SDProcLib
             attName = "SDSet_RTAreaFileName";
             theAttRec = _rawData.Get_AttByName(attName, Constants.nc_global.ToString());
             if (theAttRec == null) theAttRec = CreateAttRec(attName, 999, Constants.nc_char);
-            theAttRec.Len = 1;
+            theAttRec.Len = _rtAreaFileName.Length;
             ((object[])theAttRec.Value)[0] = _rtAreaFileName;
             _rawData.Put_AttByName(attName, Constants.nc_global.ToString(), theAttRec);
             theAttRec = null;
@@ -414,7 +414,7 @@ namespace SDProcLib
             attName = "SDSet_ErrorAlertAddress";
             theAttRec = _rawData.Get_AttByName(attName, Constants.nc_global.ToString());
             if (theAttRec == null) theAttRec = CreateAttRec(attName, 999, Constants.nc_char);
-            theAttRec.Len = 1;
+            theAttRec.Len = _errorAlertAddress.Length;
             ((object[])theAttRec.Value)[0] = _errorAlertAddress;
             _rawData.Put_AttByName(attName, Constants.nc_global.ToString(), theAttRec);
             theAttRec = null;
