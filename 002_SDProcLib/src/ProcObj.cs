@@ -454,11 +454,11 @@ namespace SDProcLib
             int myerr = _rawData.Output2CDF(tempFile, "cdf");
             _rawData = null;
             string tempname = Path.ChangeExtension(tempFile, ".cdf");
+            MemoryStream ms = new MemoryStream(File.ReadAllBytes(tempname));
 
             // FileMode.Create truncates any existing file of this name, so the old method file is
             // lost once this line runs, even if a later step throws.
             FileStream fs = new FileStream(fileName, FileMode.Create);
-            MemoryStream ms = new MemoryStream(File.ReadAllBytes(tempname));
 
             // One BinHeader is reused for every record. Each record is a header followed by
             // RecSize bytes, and the loader reads the records back strictly in this order:
