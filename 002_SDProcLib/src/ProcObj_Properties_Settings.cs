@@ -486,9 +486,9 @@ namespace SDProcLib
             sUid = "RepSet_WBBaseName";
             att = _rawData.Get_AttByName( sUid, Constants.nc_global.ToString( ) );
             if( att == null ) att = CreateAttRec( sUid, 999, Constants.nc_char );
-            // Unlike the model names and the LIMS folder, this string attribute always gets Len =
-            // 1, whatever the length of _wbBaseName.
-            att.Len = 1;
+            // Like the model names and the LIMS folder, this string attribute takes Len from the
+            // length of _wbBaseName.
+            att.Len = _wbBaseName.Length;
             ( ( object[] )att.Value )[ 0 ] = _wbBaseName;
             _rawData.Put_AttByName( sUid, Constants.nc_global.ToString( ), att );
 
@@ -557,8 +557,8 @@ namespace SDProcLib
             sUid = "RepSet_WBName";
             att = _rawData.Get_AttByName( sUid, Constants.nc_global.ToString( ) );
             if( att == null ) att = CreateAttRec( sUid, 999, Constants.nc_char );
-            // Like the base name, this string attribute always gets Len = 1.
-            att.Len = 1;
+            // Like the base name, this string attribute takes Len from the string's length.
+            att.Len = _wbName.Length;
             ( ( object[] )att.Value )[ 0 ] = _wbName;
             _rawData.Put_AttByName( sUid, Constants.nc_global.ToString( ), att );
 
@@ -566,9 +566,9 @@ namespace SDProcLib
             sUid = "RepSet_NewDay";
             att = _rawData.Get_AttByName( sUid, Constants.nc_global.ToString( ) );
             if( att == null ) att = CreateAttRec( sUid, 999, Constants.nc_char );
-            // This one is also created as nc_char with Len = 1, and element 0 is taken from
-            // _newDay.
-            att.Len = 1;
+            // This one is also created as nc_char, with Len from _newDay's length, and element 0
+            // is taken from _newDay.
+            att.Len = _newDay.Length;
             ( ( object[] )att.Value )[ 0 ] = _newDay;
             _rawData.Put_AttByName( sUid, Constants.nc_global.ToString( ), att );
 
