@@ -124,7 +124,7 @@ namespace netCDF_AX
                 {
                     Name(a.Name); Int(a.AttType);
                     object[] vals = a.Value as object[] ?? new[] { a.Value };
-                    byte[] x = a.AttType == NC_CHAR ? Utf8.GetBytes(Convert.ToString(vals.FirstOrDefault(), CultureInfo.InvariantCulture) ?? "")
+                    byte[] x = a.AttType == NC_CHAR ? Utf8.GetBytes((Convert.ToString(vals.FirstOrDefault(), CultureInfo.InvariantCulture) ?? "").PadRight(a.Len, '\0').Substring(0, a.Len))
                         : vals.SelectMany(v => Number(a.AttType, v)).ToArray();
                     Int(x.Length / TypeSize[a.AttType]); Bytes(x);
                 }
