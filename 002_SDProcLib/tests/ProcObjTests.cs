@@ -116,6 +116,30 @@ public class ProcObjTests : IDisposable
     }
 
     [Fact]
+    public void TextSettingsOfALoadedProcedureAreSavedWhole()
+    {
+        string file = Path.Combine(_dir, "text.proc");
+        new ProcObj().SaveToFile(file);
+        EditSettings(file, cdf =>
+        {
+            cdf.Put_AttByName("SDSet_RecipAddress", "-1", new CDF_AttribRec { AttType = 2, Len = 15, Value = new object[] { "lab@example.org" } });
+            cdf.Put_AttByName("RepSet_WBName", "-1", new CDF_AttribRec { AttType = 2, Len = 10, Value = new object[] { "Daily.xlsx" } });
+        });
+
+        var back = new ProcObj();
+        back.LoadFromFile(file);
+        back.SaveToFile(file);
+
+        string address = null, workbook = null;
+        EditSettings(file, cdf =>
+        {
+            address = (string)((object[])cdf.Get_AttByName("SDSet_RecipAddress", "-1").Value)[0];
+            workbook = (string)((object[])cdf.Get_AttByName("RepSet_WBName", "-1").Value)[0];
+        });
+        Assert.Equal(("lab@example.org", "Daily.xlsx"), (address, workbook));
+    }
+
+    [Fact]
     public void EmptyBlankAndNoRTMixRunsLeaveTheESTDRecordInItsPlace()
     {
         var proc = new ProcObj { ESTDObj = Run("estd", 1, 2) };
