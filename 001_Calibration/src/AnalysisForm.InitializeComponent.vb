@@ -1498,7 +1498,7 @@ Partial Public NotInheritable Class AnalysisForm
         Me.tabDashboard.Controls.Add(Me.pgeQuenchRanges)
         Me.tabDashboard.Controls.Add(Me.pgeBoilingPointDistribution)
         Me.tabDashboard.Controls.Add(Me.pgeFileInfo)
-        ' The pages that ApplyViewState (AnalysisForm.5.vb) looks up by name through _tabPagesByName;
+        ' The pages that ApplyViewState (AnalysisForm.MenuAndToolbarViewStates.vb) looks up by name through _tabPagesByName;
         ' ShowTabPage puts back only the pages that its cases name.
         For Each pageName As String In {"tabConvRecStats", "tabRdmsRecStats", "tabRdmsRecStatsEO", "tabBckgrdContam", "tabConvRecEstimate", "tabPrcsnVerInfFmla", "tabPrcsnVerMilkPowder", "tabPrcsnVerEO", "tabDetectionLimits", "tabChemPropIndex"}
             Me.tabDashboard.Controls.Add(New System.Windows.Forms.TabPage() With {.Name = pageName})
