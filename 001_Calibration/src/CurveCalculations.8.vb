@@ -1221,24 +1221,8 @@ Partial Public Module CurveCalculations
         Dim Tertiary As Boolean
         Dim Active As Boolean
         Dim CutPointsValid As Boolean
-        ' The calculation's warning flags under the names HasVisibleCutPoints reads; T warns of
-        ' cut points that failed their check.
-        Public ReadOnly Property Q As Boolean
-            Get
-                Return Primary
-            End Get
-        End Property
-        Public ReadOnly Property V As Boolean
-            Get
-                Return Secondary
-            End Get
-        End Property
-        Public ReadOnly Property F As Boolean
-            Get
-                Return Tertiary
-            End Get
-        End Property
-        Public ReadOnly Property T As Boolean
+        ' Warns of cut points that failed their check, as HasVisibleCutPoints reads it.
+        Public ReadOnly Property CutPointsInvalid As Boolean
             Get
                 Return Not CutPointsValid
             End Get
@@ -1248,22 +1232,22 @@ Partial Public Module CurveCalculations
         ' the failed cut-point check.
         Public ReadOnly Property IncludePeak As Boolean
             Get
-                Return Calibration.Q
+                Return Calibration.Primary
             End Get
         End Property
         Public ReadOnly Property IncludeRoundedPair As Boolean
             Get
-                Return Calibration.V
+                Return Calibration.Secondary
             End Get
         End Property
         Public ReadOnly Property IncludeUnitValue As Boolean
             Get
-                Return Calibration.F
+                Return Calibration.Tertiary
             End Get
         End Property
         Public ReadOnly Property IncludeLimit As Boolean
             Get
-                Return Calibration.T
+                Return Calibration.CutPointsInvalid
             End Get
         End Property
     End Structure

@@ -53,23 +53,23 @@ Partial Module ReportWriter
 
 
     ''' <summary>
-    ''' Returns True when any of Q, V or F is set, or when T is set while the cut-point grid has
-    ''' rows. The checks run in that order and stop at the first hit.
+    ''' Returns True when any of Primary, Secondary or Tertiary is set, or when CutPointsInvalid is
+    ''' set while the cut-point grid has rows. The checks run in that order and stop at the first hit.
     ''' </summary>
     Public Function HasVisibleCutPoints() As Boolean
 
         'Return True if more than zero warnings
 
 
-        If CurveCalculations.Calibration.Q = True Then Return CBool(1)
+        If CurveCalculations.Calibration.Primary = True Then Return CBool(1)
 
-        If CurveCalculations.Calibration.V = True Then Return CBool(1)
+        If CurveCalculations.Calibration.Secondary = True Then Return CBool(1)
 
-        If CurveCalculations.Calibration.F = True Then Return CBool(1)
+        If CurveCalculations.Calibration.Tertiary = True Then Return CBool(1)
 
         If My.Forms.AnalysisForm.gridCutPointsTable.Rows.Count > 0 Then
 
-            If CurveCalculations.Calibration.T = True Then Return CBool(1)
+            If CurveCalculations.Calibration.CutPointsInvalid = True Then Return CBool(1)
 
         End If
 
