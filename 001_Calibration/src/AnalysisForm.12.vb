@@ -74,7 +74,7 @@ Partial Public NotInheritable Class AnalysisForm
         End With
         ' The position is stored after drawing, so later redraws and reports read the line that is
         ' on screen. Whether LogFile is set decides which marker record receives it.
-        CurveCalculations.Coefficients.Q = position
+        CurveCalculations.Coefficients.Intercept = position
         If IsNothing(LogFile) Then
             ChartStyles.RangeMarker.G = position
         Else
@@ -86,7 +86,7 @@ Partial Public NotInheritable Class AnalysisForm
 
     ''' <summary>
     ''' Mirrors PlotLowerCalibrationLine for the upper calibration line. It uses series 131020 and
-    ''' prefix 131190, tests IsWithinLowerLimit, and stores the position in Coefficients.F and the
+    ''' prefix 131190, tests IsWithinLowerLimit, and stores the position in Coefficients.LinearTerm and the
     ''' marker's N field. Keep the two methods in step when changing label layout.
     ''' </summary>
     Private Sub PlotUpperCalibrationLine(ByVal position As Double)
@@ -138,8 +138,8 @@ Partial Public NotInheritable Class AnalysisForm
             .Points(ResourceData.ReadInt32(85144)).LabelBorderDashStyle = CType(ResourceData.ReadInt32(85148), ChartDashStyle)
             .Points(ResourceData.ReadInt32(85152)).LabelBackColor = ColorTranslator.FromWin32(CInt(ColorSettings.DisplayInfo.K))
         End With
-        ' Stored only after the line is drawn, mirroring Coefficients.Q for the lower line.
-        CurveCalculations.Coefficients.F = position
+        ' Stored only after the line is drawn, mirroring Coefficients.Intercept for the lower line.
+        CurveCalculations.Coefficients.LinearTerm = position
         If IsNothing(LogFile) Then
             ChartStyles.RangeMarker.N = position
         Else

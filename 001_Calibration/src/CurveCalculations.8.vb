@@ -590,25 +590,9 @@ Partial Public Module CurveCalculations
         Dim Residual As Double
         ' The external standard values as the ESTD steps fill them (RunCommand cases 27 and 28):
         ' Intercept the start and LinearTerm the end of material, which the lower and upper
-        ' calibration lines show (Q/Lower, F/Upper), QuadraticTerm the response factor, Scale the
+        ' calibration lines show (Lower, Upper), QuadraticTerm the response factor, Scale the
         ' sample and Bias the solvent weight, Residual the ESTD run's area between the limits
         ' (IntegrateArea).
-        Public Property Q As Double
-            Get
-                Return Intercept
-            End Get
-            Set(value As Double)
-                Intercept = value
-            End Set
-        End Property
-        Public Property F As Double
-            Get
-                Return LinearTerm
-            End Get
-            Set(value As Double)
-                LinearTerm = value
-            End Set
-        End Property
         Public ReadOnly Property Lower As Double
             Get
                 Return Intercept
