@@ -312,13 +312,13 @@ Partial Public NotInheritable Class AnalysisForm
             .SOMRestrictValue = ResourceData.ReadDouble(87104)
             .SOMForceTime = ResourceData.ReadInt32(87112) <> 0
             .SOMForceTemp = ResourceData.ReadInt32(87116) <> 0
-            .SOMForceValue = CurveCalculations.Limits.Q
+            .SOMForceValue = CurveCalculations.Limits.Lower
             .EOMRestrictTime = ResourceData.ReadInt32(87120) <> 0
             .EOMRestrictTemp = ResourceData.ReadInt32(87124) <> 0
             .EOMRestrictValue = ResourceData.ReadDouble(87128)
             .EOMForceTime = ResourceData.ReadInt32(87136) <> 0
             .EOMForceTemp = ResourceData.ReadInt32(87140) <> 0
-            .EOMForceValue = CurveCalculations.Limits.F
+            .EOMForceValue = CurveCalculations.Limits.Upper
             ' The file is new, so both its created and edited dates are set to now.
             .DateCreated = Date.Now
             .LastEdited = Date.Now

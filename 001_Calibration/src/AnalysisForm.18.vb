@@ -191,8 +191,8 @@ Partial Public NotInheritable Class AnalysisForm
                     ' Limits and ProcedureFile are updated only after a successful save, and
                     ' before RunCalculation, which runs with the new pair.
                     If saved Then
-                        CurveCalculations.Limits.O = sampleWeight
-                        CurveCalculations.Limits.L = solventWeight
+                        CurveCalculations.Limits.Window = sampleWeight
+                        CurveCalculations.Limits.Shift = solventWeight
                         ProcedureFile.SampleWeight = sampleWeight
                         ProcedureFile.SolventWeight = solventWeight
 
@@ -210,8 +210,8 @@ Partial Public NotInheritable Class AnalysisForm
 
             If accepted And sampleWeight > 0 And solventWeight > 0 Then
                 ResultFileIO.WriteResultLog(ProcedureFile.FileName, sampleWeight, solventWeight)
-                CurveCalculations.Limits.O = sampleWeight
-                CurveCalculations.Limits.L = solventWeight
+                CurveCalculations.Limits.Window = sampleWeight
+                CurveCalculations.Limits.Shift = solventWeight
                 ProcedureFile.SampleWeight = sampleWeight
                 ProcedureFile.SolventWeight = solventWeight
 
@@ -270,8 +270,8 @@ Partial Public NotInheritable Class AnalysisForm
                         ResultFileIO.SaveCalibrationPair(weightFile, sampleWeight, solventWeight, saved)
 
                         If saved Then
-                            CurveCalculations.Limits.O = sampleWeight
-                            CurveCalculations.Limits.L = solventWeight
+                            CurveCalculations.Limits.Window = sampleWeight
+                            CurveCalculations.Limits.Shift = solventWeight
                             ProcedureFile.SampleWeight = sampleWeight
                             ProcedureFile.SolventWeight = solventWeight
 
@@ -289,8 +289,8 @@ Partial Public NotInheritable Class AnalysisForm
 
                 If accepted And sampleWeight > 0 And solventWeight > 0 Then
                     ResultFileIO.WriteResultLog(ProcedureFile.FileName, sampleWeight, solventWeight)
-                    CurveCalculations.Limits.O = sampleWeight
-                    CurveCalculations.Limits.L = solventWeight
+                    CurveCalculations.Limits.Window = sampleWeight
+                    CurveCalculations.Limits.Shift = solventWeight
                     ProcedureFile.SampleWeight = sampleWeight
                     ProcedureFile.SolventWeight = solventWeight
 

@@ -1071,24 +1071,6 @@ Partial Public Module CurveCalculations
         Dim Enabled As Boolean
         Dim Bearing, Mean As Double
         Dim Spread As Double
-        ' O and L, which the sample-weights dialog shows and sets, are the sample and solvent
-        ' weights that the calculation uses (Window, Shift).
-        Public Property O As Double
-            Get
-                Return Window
-            End Get
-            Set(value As Double)
-                Window = value
-            End Set
-        End Property
-        Public Property L As Double
-            Get
-                Return Shift
-            End Get
-            Set(value As Double)
-                Shift = value
-            End Set
-        End Property
         ' Start (Lower) and end (Upper) of material under the names the saves, cut points and
         ' reports read; Observed is the end of material that the set-EOM-at-FET button compares.
         Public ReadOnly Property SomValue As Double
@@ -1097,11 +1079,6 @@ Partial Public Module CurveCalculations
             End Get
         End Property
         Public ReadOnly Property SomTime As Double
-            Get
-                Return Lower
-            End Get
-        End Property
-        Public ReadOnly Property Q As Double
             Get
                 Return Lower
             End Get
@@ -1122,11 +1099,6 @@ Partial Public Module CurveCalculations
             End Get
         End Property
         Public ReadOnly Property EomTime As Double
-            Get
-                Return Upper
-            End Get
-        End Property
-        Public ReadOnly Property F As Double
             Get
                 Return Upper
             End Get
@@ -1163,38 +1135,13 @@ Partial Public Module CurveCalculations
                 Return Upper
             End Get
         End Property
-        ' The values the analysis computes under the names the reports read: T the area between
-        ' the limits (Maximum), U and Offset the material balance in percent (Span) that the
-        ' ESTD curve runs to, M the weighted result of the canister sources (Margin), OValue and
-        ' LValue the sample and solvent weights (Window, Shift).
-        Public ReadOnly Property T As Double
-            Get
-                Return Maximum
-            End Get
-        End Property
-        Public ReadOnly Property U As Double
-            Get
-                Return Span
-            End Get
-        End Property
+        ' The values the analysis computes, which the reports read: Maximum the area between the
+        ' limits, Span (and Offset) the material balance in percent that the ESTD curve runs to,
+        ' Margin the weighted result of the canister sources, Window and Shift the sample and
+        ' solvent weights that the sample-weights dialog shows and sets.
         Public ReadOnly Property Offset As Double
             Get
                 Return Span
-            End Get
-        End Property
-        Public ReadOnly Property M As Double
-            Get
-                Return Margin
-            End Get
-        End Property
-        Public ReadOnly Property OValue As Double
-            Get
-                Return Window
-            End Get
-        End Property
-        Public ReadOnly Property LValue As Double
-            Get
-                Return Shift
             End Get
         End Property
     End Structure

@@ -75,7 +75,7 @@ Partial Module ReportWriter
         lrpc_listofRPC.Add(New ReportParameter(ResourceStrings.GetString(207608), ResourceStrings.GetString(207643) & lvs_thisValue))
         lvs_thisValue = vbNullString
 
-        lvs_thisValue = CurveCalculations.Limits.Q.ToString(ResourceStrings.GetString(17194)) & ResourceStrings.GetString(207680)
+        lvs_thisValue = CurveCalculations.Limits.Lower.ToString(ResourceStrings.GetString(17194)) & ResourceStrings.GetString(207680)
         lrpc_listofRPC.Add(New ReportParameter(ResourceStrings.GetString(207697), ResourceStrings.GetString(207714) & lvs_thisValue))
         lvs_thisValue = vbNullString
 
@@ -91,7 +91,7 @@ Partial Module ReportWriter
         lrpc_listofRPC.Add(New ReportParameter(ResourceStrings.GetString(207928), ResourceStrings.GetString(207955) & lvs_thisValue))
         lvs_thisValue = vbNullString
 
-        lvs_thisValue = CurveCalculations.Limits.F.ToString(ResourceStrings.GetString(17194)) & ResourceStrings.GetString(207680)
+        lvs_thisValue = CurveCalculations.Limits.Upper.ToString(ResourceStrings.GetString(17194)) & ResourceStrings.GetString(207680)
         lrpc_listofRPC.Add(New ReportParameter(ResourceStrings.GetString(208002), ResourceStrings.GetString(208019) & lvs_thisValue))
         lvs_thisValue = vbNullString
 
@@ -133,7 +133,7 @@ Partial Module ReportWriter
             lrpc_listofRPC.Add(New ReportParameter(ResourceStrings.GetString(208524), ResourceStrings.GetString(208565) & lvs_thisValue))
             lvs_thisValue = vbNullString
 
-            lvs_thisValue = CStr(CurveCalculations.Limits.U)
+            lvs_thisValue = CStr(CurveCalculations.Limits.Span)
             lrpc_listofRPC.Add(New ReportParameter(ResourceStrings.GetString(208602), ResourceStrings.GetString(208639) & lvs_thisValue))
             lvs_thisValue = vbNullString
         End If
@@ -323,7 +323,7 @@ Partial Module ReportWriter
             lrpc_listofRPC.Add(New ReportParameter(ResourceStrings.GetString(209934), ResourceStrings.GetString(209957) & tmp_m & ResourceStrings.GetString(66841)))
             lrpc_listofRPC.Add(New ReportParameter(ResourceStrings.GetString(209966), ResourceStrings.GetString(209987) & tmp_b & ResourceStrings.GetString(66841)))
             ' M is read from the limits, not from the strings filled by BuildReportStrings.
-            lrpc_listofRPC.Add(New ReportParameter(ResourceStrings.GetString(209994), ResourceStrings.GetString(210019) & CStr(CurveCalculations.Limits.M) & ResourceStrings.GetString(210032)))
+            lrpc_listofRPC.Add(New ReportParameter(ResourceStrings.GetString(209994), ResourceStrings.GetString(210019) & CStr(CurveCalculations.Limits.Margin) & ResourceStrings.GetString(210032)))
         Else
             lrpc_listofRPC.Add(New ReportParameter(ResourceStrings.GetString(209819), ResourceStrings.GetString(61344)))
         End If

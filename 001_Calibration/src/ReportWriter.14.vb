@@ -105,15 +105,15 @@ Partial Module ReportWriter
 
 
     Private Function FormatOValue() As String
-        If IsNothing(CurveCalculations.Limits.OValue) = False Then
+        If IsNothing(CurveCalculations.Limits.Window) = False Then
             ' -180.0 and a missing value both print as "INF". Any other value uses N4, e.g. 12.3
             ' becomes "12.3000" with the culture's decimal sign.
-            If CurveCalculations.Limits.OValue = -180.0 Then
+            If CurveCalculations.Limits.Window = -180.0 Then
                 Return "INF"
             Else
-                Return CurveCalculations.Limits.OValue.ToString("N4")
+                Return CurveCalculations.Limits.Window.ToString("N4")
             End If
-        ElseIf IsNothing(CurveCalculations.Limits.OValue) Then
+        ElseIf IsNothing(CurveCalculations.Limits.Window) Then
             Return "INF"
         Else
             Return Nothing
@@ -121,14 +121,14 @@ Partial Module ReportWriter
     End Function
 
     Private Function FormatLValue() As String
-        If IsNothing(CurveCalculations.Limits.LValue) = False Then
+        If IsNothing(CurveCalculations.Limits.Shift) = False Then
             ' Same rule as FormatOValue: -180.0 and a missing value print as "INF".
-            If CurveCalculations.Limits.LValue = -180.0 Then
+            If CurveCalculations.Limits.Shift = -180.0 Then
                 Return "INF"
             Else
-                Return CurveCalculations.Limits.LValue.ToString("N4")
+                Return CurveCalculations.Limits.Shift.ToString("N4")
             End If
-        ElseIf IsNothing(CurveCalculations.Limits.LValue) Then
+        ElseIf IsNothing(CurveCalculations.Limits.Shift) Then
             Return "INF"
         Else
             Return Nothing

@@ -352,15 +352,15 @@ Partial Friend Module ReportWriter
                 upper = samples(index%).Upper
                 lower = samples(index%).Lower
 
-                ' Samples above Limits.U get fixed Value and Position and skip the curve lookups;
+                ' Samples above Limits.Span get fixed Value and Position and skip the curve lookups;
                 ' this cap applies only in this source branch.
-                If time > CurveCalculations.Limits.U Then
+                If time > CurveCalculations.Limits.Span Then
                     results(index%).Level = time
                     results(index%).Value = ResourceData.ReadDouble(150984)
                     results(index%).Position = ResourceData.ReadDouble(150992)
                 End If
 
-                If time <= CurveCalculations.Limits.U = True Then
+                If time <= CurveCalculations.Limits.Span = True Then
                     offset = Math.Round(CurveCalculations.LookupOffset(time), ReportSettingsCache.ActiveFilter.HQ)
                     height = Math.Round(CurveCalculations.LookupHeight(time), ReportSettingsCache.ActiveFilter.HQ)
                     If enabled = True Then

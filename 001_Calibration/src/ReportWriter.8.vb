@@ -18,7 +18,7 @@ Partial Module ReportWriter
         Dim value4 As String = String.Empty
         Dim value5 As String = String.Empty
         Dim value6 As String = String.Empty
-        Dim limitValue As Double = CurveCalculations.Limits.M
+        Dim limitValue As Double = CurveCalculations.Limits.Margin
         Dim summary As String = String.Empty
         Dim separator As String = ResourceStrings.GetString(66361)
         If detailed = False Then separator = ResourceStrings.GetString(160659)

@@ -740,9 +740,9 @@ Partial Module ReportWriter
         If IsNothing(AppSettings.V) Then Return Nothing
         If IsNothing(AppSettings.V.SourceName) Then Return Nothing
 
-        If CurveCalculations.Limits.T = Nothing Then Return Nothing
-        ' With no source data Limits.U is also required, because it caps the upper end below.
-        If AppSettings.V.SourceName = "No Data" And CurveCalculations.Limits.U = Nothing Then Return Nothing
+        If CurveCalculations.Limits.Maximum = Nothing Then Return Nothing
+        ' With no source data Limits.Span is also required, because it caps the upper end below.
+        If AppSettings.V.SourceName = "No Data" And CurveCalculations.Limits.Span = Nothing Then Return Nothing
 
         'uses cut-point, equivalent to user-provided sigma.
         Dim Cut As Double = ReportSettingsCache.SavedSettings.PQ
@@ -768,9 +768,9 @@ Partial Module ReportWriter
             ' When enforced, any cut below 0.5 is raised to 0.5.
             If Cut < 0.5 And enforceMinimumCut = True Then Cut = 0.5
 
-            ' With no source data the upper end is capped to the whole part of Limits.U. For
+            ' With no source data the upper end is capped to the whole part of Limits.Span. For
             ' example, a U of 1234.7 lowers a BaroHigh of 2000 to 1234.
-            If AppSettings.V.SourceName = "No Data" And BaroHigh > CurveCalculations.Limits.U Then BaroHigh = Math.Floor(CurveCalculations.Limits.U)
+            If AppSettings.V.SourceName = "No Data" And BaroHigh > CurveCalculations.Limits.Span Then BaroHigh = Math.Floor(CurveCalculations.Limits.Span)
 
             'variable to hold air temperature or velocity
             Dim ProjectY As Double = 0.0

@@ -130,8 +130,8 @@ Public NotInheritable Class WeightEntryForm
         HelpLauncher.OpenHelp(Me)
         ' Any weights set before showing the dialog are replaced here; negative values show as
         ' empty boxes.
-        Me.SampleWeight = CurveCalculations.Limits.O
-        Me.SolventWeight = CurveCalculations.Limits.L
+        Me.SampleWeight = CurveCalculations.Limits.Window
+        Me.SolventWeight = CurveCalculations.Limits.Shift
 
         If Me.SampleWeight >= 0 Then
             Me.txtSampleWeight.Text = Me.SampleWeight
