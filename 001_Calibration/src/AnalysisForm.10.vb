@@ -368,11 +368,11 @@ Partial Public NotInheritable Class AnalysisForm
             If CurveCalculations.Limits.Lower > ResourceData.ReadDouble(83440) Then
                 DrawHorizontalMarker(CurveCalculations.Limits.Lower)
             End If
-            If CurveCalculations.CurrentSample.Q > ResourceData.ReadDouble(83448) Then
-                PlotMarkerLine(CurveCalculations.CurrentSample.Q)
+            If CurveCalculations.CurrentSample.IbpTime > ResourceData.ReadDouble(83448) Then
+                PlotMarkerLine(CurveCalculations.CurrentSample.IbpTime)
             End If
-            If AppSettings.ActiveOptions.SourceName <> ResourceStrings.GetString(5550) And CurveCalculations.CurrentSample.T > ResourceData.ReadDouble(83464) Then
-                PlotDistanceLabels(CurveCalculations.CurrentSample.T)
+            If AppSettings.ActiveOptions.SourceName <> ResourceStrings.GetString(5550) And CurveCalculations.CurrentSample.AltFbpTime > ResourceData.ReadDouble(83464) Then
+                PlotDistanceLabels(CurveCalculations.CurrentSample.AltFbpTime)
             End If
             If AppSettings.ActiveOptions.SourceName = ResourceStrings.GetString(5550) And CurveCalculations.CurrentSample.Offset > ResourceData.ReadDouble(83480) Then
                 PlotDistanceLabels(CurveCalculations.CurrentSample.Offset)

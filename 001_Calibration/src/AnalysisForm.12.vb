@@ -200,13 +200,13 @@ Partial Public NotInheritable Class AnalysisForm
     Public Sub RefreshMarkers()
         If IsNothing(CurveCalculations.Series.M) Then Exit Sub
         If IsNothing(CurveCalculations.CurrentSample) Then Exit Sub
-        If ChartStyles.PrimaryMarker.Q > ResourceData.ReadDouble(85172) And If(IsNothing(CurveCalculations.CurrentSample.Q), 1, 0) = ResourceData.ReadInt32(85180) Then
+        If ChartStyles.PrimaryMarker.Q > ResourceData.ReadDouble(85172) And If(IsNothing(CurveCalculations.CurrentSample.IbpTime), 1, 0) = ResourceData.ReadInt32(85180) Then
             ' R is stored before drawing, so the marker record and the line always agree.
-            ChartStyles.PrimaryMarker.R = CurveCalculations.CurrentSample.Q
+            ChartStyles.PrimaryMarker.R = CurveCalculations.CurrentSample.IbpTime
             PlotMarkerLine(ChartStyles.PrimaryMarker.R)
         End If
-        If ChartStyles.PrimaryMarker.Q > ResourceData.ReadDouble(85184) And If(IsNothing(CurveCalculations.CurrentSample.T), 1, 0) = ResourceData.ReadInt32(85192) Then
-            ChartStyles.PrimaryMarker.O = CurveCalculations.CurrentSample.T
+        If ChartStyles.PrimaryMarker.Q > ResourceData.ReadDouble(85184) And If(IsNothing(CurveCalculations.CurrentSample.AltFbpTime), 1, 0) = ResourceData.ReadInt32(85192) Then
+            ChartStyles.PrimaryMarker.O = CurveCalculations.CurrentSample.AltFbpTime
             PlotDistanceLabels(ChartStyles.PrimaryMarker.O)
         End If
     End Sub
@@ -277,9 +277,9 @@ Partial Public NotInheritable Class AnalysisForm
         End If
         Chart1.SuspendLayout()
         If AppSettings.ActiveOptions.SourceName = ResourceStrings.GetString(5550) Then
-            ' For this source the line is placed at CurrentSample.O and labelled with the sample's
-            ' own R, U and L values. The position argument and interpolation are ignored.
-            Dim samplePosition As Double = CurveCalculations.CurrentSample.O
+            ' For this source the line is placed at CurrentSample.FbpTime and labelled with the sample's
+            ' own CutPercent, FbpCelsius and FbpFahrenheit values. The position argument and interpolation are ignored.
+            Dim samplePosition As Double = CurveCalculations.CurrentSample.FbpTime
             With Chart1.Series(ResourceStrings.GetString(71452))
                 .Points.Clear()
                 .Font = labelFont
@@ -292,10 +292,10 @@ Partial Public NotInheritable Class AnalysisForm
                 .Points(ResourceData.ReadInt32(85472)).LabelBackColor = Chart1.BackColor
                 .Points(ResourceData.ReadInt32(85476)).LabelForeColor = ColorTranslator.FromWin32(CInt(ColorSettings.DisplayInfo.C))
                 If AppSettings.ActiveOptions.Y Then
-                    .Points(ResourceData.ReadInt32(85480)).Label = CurveCalculations.CurrentSample.R.ToString() & ResourceStrings.GetString(131222) & Math.Round(CurveCalculations.CurrentSample.U, ReportSettingsCache.ActiveFilter.HQ).ToString() & Chr(ResourceData.ReadInt32(85504)) & ResourceStrings.GetString(4390)
+                    .Points(ResourceData.ReadInt32(85480)).Label = CurveCalculations.CurrentSample.CutPercent.ToString() & ResourceStrings.GetString(131222) & Math.Round(CurveCalculations.CurrentSample.FbpCelsius, ReportSettingsCache.ActiveFilter.HQ).ToString() & Chr(ResourceData.ReadInt32(85504)) & ResourceStrings.GetString(4390)
                 End If
                 If If(AppSettings.ActiveOptions.Y, 1, 0) = ResourceData.ReadInt32(85512) Then
-                    .Points(ResourceData.ReadInt32(85516)).Label = CurveCalculations.CurrentSample.R.ToString() & ResourceStrings.GetString(131222) & Math.Round(CurveCalculations.CurrentSample.L, ReportSettingsCache.ActiveFilter.HQ).ToString() & Chr(ResourceData.ReadInt32(85540)) & ResourceStrings.GetString(4387)
+                    .Points(ResourceData.ReadInt32(85516)).Label = CurveCalculations.CurrentSample.CutPercent.ToString() & ResourceStrings.GetString(131222) & Math.Round(CurveCalculations.CurrentSample.FbpFahrenheit, ReportSettingsCache.ActiveFilter.HQ).ToString() & Chr(ResourceData.ReadInt32(85540)) & ResourceStrings.GetString(4387)
                 End If
                 .Points(ResourceData.ReadInt32(85548)).LabelAngle = ResourceData.ReadInt32(85552)
                 .Points(ResourceData.ReadInt32(85556)).LabelBorderDashStyle = CType(ResourceData.ReadInt32(85560), ChartDashStyle)

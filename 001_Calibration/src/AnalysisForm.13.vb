@@ -174,12 +174,12 @@ Partial Public NotInheritable Class AnalysisForm
         If IsNothing(CurveCalculations.CurrentSample) Then Exit Sub
 
         ' A sample with the stored point count is not plotted.
-        If CurveCalculations.CurrentSample.X.Count = ResourceData.ReadInt32(85992) Then Exit Sub
+        If CurveCalculations.CurrentSample.Percents.Count = ResourceData.ReadInt32(85992) Then Exit Sub
 
         'points a user made, identified by their time and position
         manualTimes = New List(Of Double)
         manualPositions = New List(Of Double)
-        For Each value As Double In CurveCalculations.CurrentSample.X
+        For Each value As Double In CurveCalculations.CurrentSample.Percents
             manualTimes.Add(value)
             manualPositions.Add(CurveCalculations.FindNextTime(value, AppSettings.ActiveOptions.Y))
         Next

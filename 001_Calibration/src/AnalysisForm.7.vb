@@ -44,7 +44,7 @@ Partial Public NotInheritable Class AnalysisForm
     If IsNothing(AppSettings.ReportSelection) Then
       Return
     End If
-    If IsNothing(CurveCalculations.CurrentSample.X) Then
+    If IsNothing(CurveCalculations.CurrentSample.Percents) Then
       ShowMessage(ResourceStrings.GetString(130040), CType(ResourceData.ReadInt32(80512), MessageBoxButtons), CType(ResourceData.ReadInt32(80516), MessageBoxIcon))
       Return
     End If

@@ -677,11 +677,6 @@ Partial Public Module CurveCalculations
                 Return StartValue
             End Get
         End Property
-        Public ReadOnly Property Q As Double
-            Get
-                Return StartValue
-            End Get
-        End Property
         Public ReadOnly Property StartTime As Double
             Get
                 Return StartValue
@@ -702,11 +697,6 @@ Partial Public Module CurveCalculations
                 Return EndValue
             End Get
         End Property
-        Public ReadOnly Property F As Double
-            Get
-                Return EndValue
-            End Get
-        End Property
         Public ReadOnly Property IbpCelsius As Double
             Get
                 Return Midpoint
@@ -722,19 +712,9 @@ Partial Public Module CurveCalculations
                 Return Midpoint
             End Get
         End Property
-        Public ReadOnly Property V As Double
-            Get
-                Return Midpoint
-            End Get
-        End Property
         ' The FBP point of BuildPrimaryCurve (ActiveOptions.EndTime): time Range, Fahrenheit MinValue,
         ' Celsius MaxValue; the alternate FBP that sources other than the cut-point one use.
         Public ReadOnly Property AltFbpTime As Double
-            Get
-                Return Range
-            End Get
-        End Property
-        Public ReadOnly Property T As Double
             Get
                 Return Range
             End Get
@@ -759,11 +739,6 @@ Partial Public Module CurveCalculations
                 Return MinValue
             End Get
         End Property
-        Public ReadOnly Property G As Double
-            Get
-                Return MinValue
-            End Get
-        End Property
         Public ReadOnly Property AltFbpCelsius As Double
             Get
                 Return MaxValue
@@ -779,19 +754,9 @@ Partial Public Module CurveCalculations
                 Return MaxValue
             End Get
         End Property
-        Public ReadOnly Property N As Double
-            Get
-                Return MaxValue
-            End Get
-        End Property
         ' The last point BuildSecondaryCurve records (the cut-point source's FBP): time LastValue,
         ' Fahrenheit LastTime, Celsius LastRate, its percent Duration and the rest Remainder.
         Public ReadOnly Property FbpTime As Double
-            Get
-                Return LastValue
-            End Get
-        End Property
-        Public ReadOnly Property O As Double
             Get
                 Return LastValue
             End Get
@@ -811,27 +776,12 @@ Partial Public Module CurveCalculations
                 Return LastTime
             End Get
         End Property
-        Public ReadOnly Property L As Double
-            Get
-                Return LastTime
-            End Get
-        End Property
         Public ReadOnly Property FbpCelsius As Double
             Get
                 Return LastRate
             End Get
         End Property
-        Public ReadOnly Property U As Double
-            Get
-                Return LastRate
-            End Get
-        End Property
         Public ReadOnly Property CutPercent As Double
-            Get
-                Return Duration
-            End Get
-        End Property
-        Public ReadOnly Property R As Double
             Get
                 Return Duration
             End Get
@@ -846,18 +796,8 @@ Partial Public Module CurveCalculations
                 Return Duration
             End Get
         End Property
-        Public ReadOnly Property M As Double
-            Get
-                Return Remainder
-            End Get
-        End Property
         ' The stepped curve: Times the percents, Highs the Celsius and Lows the Fahrenheit values.
         Public ReadOnly Property Percents As List(Of Double)
-            Get
-                Return Times
-            End Get
-        End Property
-        Public ReadOnly Property X As List(Of Double)
             Get
                 Return Times
             End Get
@@ -877,11 +817,6 @@ Partial Public Module CurveCalculations
                 Return Highs
             End Get
         End Property
-        Public ReadOnly Property Y As List(Of Double)
-            Get
-                Return Highs
-            End Get
-        End Property
         Public ReadOnly Property SecondaryValues As List(Of Double)
             Get
                 Return Lows
@@ -893,11 +828,6 @@ Partial Public Module CurveCalculations
             End Get
         End Property
         Public ReadOnly Property RawValues As List(Of Double)
-            Get
-                Return Lows
-            End Get
-        End Property
-        Public ReadOnly Property S As List(Of Double)
             Get
                 Return Lows
             End Get

@@ -129,7 +129,7 @@ Partial Module ReportWriter
             lrpc_listofRPC.Add(New ReportParameter(ResourceStrings.GetString(208448), ResourceStrings.GetString(208487) & lvs_thisValue))
             lvs_thisValue = vbNullString
 
-            lvs_thisValue = CStr(CurveCalculations.CurrentSample.R)
+            lvs_thisValue = CStr(CurveCalculations.CurrentSample.CutPercent)
             lrpc_listofRPC.Add(New ReportParameter(ResourceStrings.GetString(208524), ResourceStrings.GetString(208565) & lvs_thisValue))
             lvs_thisValue = vbNullString
 

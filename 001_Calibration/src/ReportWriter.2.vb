@@ -145,20 +145,20 @@ Partial Module ReportWriter
                     ' Percents equal to X or S take a single sample value instead of a lookup in
                     ' the X series. For one source name the S value is not written here.
                     If item.Percent = AppSettings.ActiveOptions.X Then
-                        value = FormatRounded(CurveCalculations.CurrentSample.V, decimals, ResourceData.ReadInt32(147932) <> 0)
+                        value = FormatRounded(CurveCalculations.CurrentSample.IbpCelsius, decimals, ResourceData.ReadInt32(147932) <> 0)
                         line = FormatLine(item.Percent, value, ResourceData.ReadInt32(147936) <> 0)
                         lines.Add(line)
                     End If
                     If item.Percent = AppSettings.ActiveOptions.S And AppSettings.ActiveOptions.SourceName <> ResourceStrings.GetString(5550) Then
-                        value = FormatRounded(CurveCalculations.CurrentSample.N, decimals, ResourceData.ReadInt32(147948) <> 0)
+                        value = FormatRounded(CurveCalculations.CurrentSample.AltFbpCelsius, decimals, ResourceData.ReadInt32(147948) <> 0)
                         line = FormatLine(item.Percent, value, ResourceData.ReadInt32(147952) <> 0)
                         lines.Add(line)
                     End If
                     ' For that one source name, the first breakpoint above R adds the R and M
                     ' lines and ends the loop, so no later breakpoint is reported.
-                    If AppSettings.ActiveOptions.SourceName = ResourceStrings.GetString(5550) And item.Percent > CurveCalculations.CurrentSample.R Then
-                        lines.Add(FormatLine(ResourceStrings.GetString(196616), CurveCalculations.CurrentSample.R.ToString(ResourceStrings.GetString(16511)), ResourceData.ReadInt32(147964) <> 0))
-                        lines.Add(FormatLine(ResourceStrings.GetString(170651), CurveCalculations.CurrentSample.M.ToString(ResourceStrings.GetString(16511)), ResourceData.ReadInt32(147968) <> 0))
+                    If AppSettings.ActiveOptions.SourceName = ResourceStrings.GetString(5550) And item.Percent > CurveCalculations.CurrentSample.CutPercent Then
+                        lines.Add(FormatLine(ResourceStrings.GetString(196616), CurveCalculations.CurrentSample.CutPercent.ToString(ResourceStrings.GetString(16511)), ResourceData.ReadInt32(147964) <> 0))
+                        lines.Add(FormatLine(ResourceStrings.GetString(170651), CurveCalculations.CurrentSample.Remainder.ToString(ResourceStrings.GetString(16511)), ResourceData.ReadInt32(147968) <> 0))
                         Exit For
                     End If
                     If If(item.Percent = AppSettings.ActiveOptions.X, 1, 0) = ResourceData.ReadInt32(147972) And If(item.Percent = AppSettings.ActiveOptions.S, 1, 0) = ResourceData.ReadInt32(147976) Then
@@ -168,9 +168,9 @@ Partial Module ReportWriter
                         ' the match itself, a repeated percent maps to the same point again.
                         ' Matching is exact Double equality, so a percent that differs only in its
                         ' last digits is not found.
-                        For pointIndex = startIndex To CurveCalculations.CurrentSample.X.Count - ResourceData.ReadInt32(147980) Step ResourceData.ReadInt32(147992)
-                            If CurveCalculations.CurrentSample.X(pointIndex) = item.Percent Then
-                                value = FormatRounded(CurveCalculations.CurrentSample.Y(pointIndex), decimals, ResourceData.ReadInt32(147984) <> 0)
+                        For pointIndex = startIndex To CurveCalculations.CurrentSample.Percents.Count - ResourceData.ReadInt32(147980) Step ResourceData.ReadInt32(147992)
+                            If CurveCalculations.CurrentSample.Percents(pointIndex) = item.Percent Then
+                                value = FormatRounded(CurveCalculations.CurrentSample.PrimaryValues(pointIndex), decimals, ResourceData.ReadInt32(147984) <> 0)
                                 line = FormatLine(item.Percent, value, ResourceData.ReadInt32(147988) <> 0)
                                 lines.Add(line)
                                 startIndex = pointIndex
@@ -191,25 +191,25 @@ Partial Module ReportWriter
                     Dim item As SDProcLib.CustomBPItem = ReportSettingsCache.SavedCustomBps(itemIndex)
 
                     If item.Percent = AppSettings.ActiveOptions.X Then
-                        value = FormatRounded(CurveCalculations.CurrentSample.F, decimals, ResourceData.ReadInt32(148008) <> 0)
+                        value = FormatRounded(CurveCalculations.CurrentSample.IbpFahrenheit, decimals, ResourceData.ReadInt32(148008) <> 0)
                         line = FormatLine(item.Percent, value, ResourceData.ReadInt32(148012) <> 0)
                         lines.Add(line)
                     End If
 
                     If item.Percent = AppSettings.ActiveOptions.S And AppSettings.ActiveOptions.SourceName <> ResourceStrings.GetString(5550) Then
-                        value = FormatRounded(CurveCalculations.CurrentSample.G, decimals, ResourceData.ReadInt32(148024) <> 0)
+                        value = FormatRounded(CurveCalculations.CurrentSample.AltFbpFahrenheit, decimals, ResourceData.ReadInt32(148024) <> 0)
                         line = FormatLine(item.Percent, value, ResourceData.ReadInt32(148028) <> 0)
                         lines.Add(line)
                     End If
-                    If AppSettings.ActiveOptions.SourceName = ResourceStrings.GetString(5550) And item.Percent > CurveCalculations.CurrentSample.R Then
-                        lines.Add(FormatLine(ResourceStrings.GetString(196616), CurveCalculations.CurrentSample.R.ToString(ResourceStrings.GetString(16511)), ResourceData.ReadInt32(148040) <> 0))
-                        lines.Add(FormatLine(ResourceStrings.GetString(170651), CurveCalculations.CurrentSample.M.ToString(ResourceStrings.GetString(16511)), ResourceData.ReadInt32(148044) <> 0))
+                    If AppSettings.ActiveOptions.SourceName = ResourceStrings.GetString(5550) And item.Percent > CurveCalculations.CurrentSample.CutPercent Then
+                        lines.Add(FormatLine(ResourceStrings.GetString(196616), CurveCalculations.CurrentSample.CutPercent.ToString(ResourceStrings.GetString(16511)), ResourceData.ReadInt32(148040) <> 0))
+                        lines.Add(FormatLine(ResourceStrings.GetString(170651), CurveCalculations.CurrentSample.Remainder.ToString(ResourceStrings.GetString(16511)), ResourceData.ReadInt32(148044) <> 0))
                         Exit For
                     End If
                     If If(item.Percent = AppSettings.ActiveOptions.X, 1, 0) = ResourceData.ReadInt32(148048) And If(item.Percent = AppSettings.ActiveOptions.S, 1, 0) = ResourceData.ReadInt32(148052) Then
-                        For pointIndex = startIndex To CurveCalculations.CurrentSample.X.Count - ResourceData.ReadInt32(148056) Step ResourceData.ReadInt32(148068)
-                            If CurveCalculations.CurrentSample.X(pointIndex) = item.Percent Then
-                                value = FormatRounded(CurveCalculations.CurrentSample.S(pointIndex), decimals, ResourceData.ReadInt32(148060) <> 0)
+                        For pointIndex = startIndex To CurveCalculations.CurrentSample.Percents.Count - ResourceData.ReadInt32(148056) Step ResourceData.ReadInt32(148068)
+                            If CurveCalculations.CurrentSample.Percents(pointIndex) = item.Percent Then
+                                value = FormatRounded(CurveCalculations.CurrentSample.SecondaryValues(pointIndex), decimals, ResourceData.ReadInt32(148060) <> 0)
                                 line = FormatLine(item.Percent, value, ResourceData.ReadInt32(148064) <> 0)
                                 lines.Add(line)
                                 startIndex = pointIndex
@@ -254,22 +254,22 @@ Partial Module ReportWriter
                     Dim item As SDProcLib.CustomBPItem = ReportSettingsCache.SavedCustomBps(itemIndex)
 
                     If item.Percent = AppSettings.ActiveOptions.X Then
-                        value = FormatRounded(CurveCalculations.CurrentSample.V, decimals, ResourceData.ReadInt32(148100) <> 0)
+                        value = FormatRounded(CurveCalculations.CurrentSample.IbpCelsius, decimals, ResourceData.ReadInt32(148100) <> 0)
                         line = FormatLine(item.Percent, value, ResourceData.ReadInt32(148104) <> 0)
                         lines.Add(line)
                     End If
                     If item.Percent = AppSettings.ActiveOptions.S And AppSettings.ActiveOptions.SourceName <> ResourceStrings.GetString(5550) Then
-                        value = FormatRounded(CurveCalculations.CurrentSample.N, decimals, ResourceData.ReadInt32(148116) <> 0)
+                        value = FormatRounded(CurveCalculations.CurrentSample.AltFbpCelsius, decimals, ResourceData.ReadInt32(148116) <> 0)
                         line = FormatLine(item.Percent, value, ResourceData.ReadInt32(148120) <> 0)
                         lines.Add(line)
                     End If
                     ' Stops without writing R and M here, because they are appended after the
                     ' loop.
-                    If AppSettings.ActiveOptions.SourceName = ResourceStrings.GetString(5550) And item.Percent > CurveCalculations.CurrentSample.R Then Exit For
+                    If AppSettings.ActiveOptions.SourceName = ResourceStrings.GetString(5550) And item.Percent > CurveCalculations.CurrentSample.CutPercent Then Exit For
                     If If(item.Percent = AppSettings.ActiveOptions.X, 1, 0) = ResourceData.ReadInt32(148132) And If(item.Percent = AppSettings.ActiveOptions.S, 1, 0) = ResourceData.ReadInt32(148136) Then
-                        For pointIndex = startIndex To CurveCalculations.CurrentSample.X.Count - ResourceData.ReadInt32(148140) Step ResourceData.ReadInt32(148152)
-                            If CurveCalculations.CurrentSample.X(pointIndex) = item.Percent Then
-                                value = FormatRounded(CurveCalculations.CurrentSample.Y(pointIndex), decimals, ResourceData.ReadInt32(148144) <> 0)
+                        For pointIndex = startIndex To CurveCalculations.CurrentSample.Percents.Count - ResourceData.ReadInt32(148140) Step ResourceData.ReadInt32(148152)
+                            If CurveCalculations.CurrentSample.Percents(pointIndex) = item.Percent Then
+                                value = FormatRounded(CurveCalculations.CurrentSample.PrimaryValues(pointIndex), decimals, ResourceData.ReadInt32(148144) <> 0)
                                 line = FormatLine(item.Percent, value, ResourceData.ReadInt32(148148) <> 0)
                                 lines.Add(line)
                                 startIndex = pointIndex
@@ -295,17 +295,17 @@ Partial Module ReportWriter
                         target = AppSettings.ActiveOptions.S
                         ' IndexOfValue returns a Double. CInt below rounds it to a whole number,
                         ' with halves going to the even number.
-                        found = IndexOfValue(CurveCalculations.CurrentSample.X, target)
+                        found = IndexOfValue(CurveCalculations.CurrentSample.Percents, target)
 
                         If found > ResourceData.ReadDouble(148172) Then
                             value = ""
-                            value = FormatRounded(CurveCalculations.CurrentSample.Y(CInt(found)), decimals, ResourceData.ReadInt32(148180) <> 0)
+                            value = FormatRounded(CurveCalculations.CurrentSample.PrimaryValues(CInt(found)), decimals, ResourceData.ReadInt32(148180) <> 0)
                             lines.Add(FormatLine(ResourceStrings.GetString(71452), value, ResourceData.ReadInt32(148184) <> 0))
                         End If
                     End If
 
-                    lines.Add(FormatLine(ResourceStrings.GetString(196616), CurveCalculations.CurrentSample.R.ToString(ResourceStrings.GetString(16511)), ResourceData.ReadInt32(148188) <> 0))
-                    lines.Add(FormatLine(ResourceStrings.GetString(170651), CurveCalculations.CurrentSample.M.ToString(ResourceStrings.GetString(16511)), ResourceData.ReadInt32(148192) <> 0))
+                    lines.Add(FormatLine(ResourceStrings.GetString(196616), CurveCalculations.CurrentSample.CutPercent.ToString(ResourceStrings.GetString(16511)), ResourceData.ReadInt32(148188) <> 0))
+                    lines.Add(FormatLine(ResourceStrings.GetString(170651), CurveCalculations.CurrentSample.Remainder.ToString(ResourceStrings.GetString(16511)), ResourceData.ReadInt32(148192) <> 0))
 
                 End If
 
@@ -317,20 +317,20 @@ Partial Module ReportWriter
                     Dim item As SDProcLib.CustomBPItem = ReportSettingsCache.SavedCustomBps(itemIndex)
 
                     If item.Percent = AppSettings.ActiveOptions.X Then
-                        value = FormatRounded(CurveCalculations.CurrentSample.F, decimals, ResourceData.ReadInt32(148204) <> 0)
+                        value = FormatRounded(CurveCalculations.CurrentSample.IbpFahrenheit, decimals, ResourceData.ReadInt32(148204) <> 0)
                         line = FormatLine(item.Percent, value, ResourceData.ReadInt32(148208) <> 0)
                         lines.Add(line)
                     End If
                     If item.Percent = AppSettings.ActiveOptions.S And AppSettings.ActiveOptions.SourceName <> ResourceStrings.GetString(5550) Then
-                        value = FormatRounded(CurveCalculations.CurrentSample.G, decimals, ResourceData.ReadInt32(148220) <> 0)
+                        value = FormatRounded(CurveCalculations.CurrentSample.AltFbpFahrenheit, decimals, ResourceData.ReadInt32(148220) <> 0)
                         line = FormatLine(item.Percent, value, ResourceData.ReadInt32(148224) <> 0)
                         lines.Add(line)
                     End If
-                    If AppSettings.ActiveOptions.SourceName = ResourceStrings.GetString(5550) And item.Percent > CurveCalculations.CurrentSample.R Then Exit For
+                    If AppSettings.ActiveOptions.SourceName = ResourceStrings.GetString(5550) And item.Percent > CurveCalculations.CurrentSample.CutPercent Then Exit For
                     If If(item.Percent = AppSettings.ActiveOptions.X, 1, 0) = ResourceData.ReadInt32(148236) And If(item.Percent = AppSettings.ActiveOptions.S, 1, 0) = ResourceData.ReadInt32(148240) Then
-                        For pointIndex = startIndex To CurveCalculations.CurrentSample.X.Count - ResourceData.ReadInt32(148244) Step ResourceData.ReadInt32(148256)
-                            If CurveCalculations.CurrentSample.X(pointIndex) = item.Percent Then
-                                value = FormatRounded(CurveCalculations.CurrentSample.S(pointIndex), decimals, ResourceData.ReadInt32(148248) <> 0)
+                        For pointIndex = startIndex To CurveCalculations.CurrentSample.Percents.Count - ResourceData.ReadInt32(148244) Step ResourceData.ReadInt32(148256)
+                            If CurveCalculations.CurrentSample.Percents(pointIndex) = item.Percent Then
+                                value = FormatRounded(CurveCalculations.CurrentSample.SecondaryValues(pointIndex), decimals, ResourceData.ReadInt32(148248) <> 0)
                                 line = FormatLine(item.Percent, value, ResourceData.ReadInt32(148252) <> 0)
                                 lines.Add(line)
                                 startIndex = pointIndex
@@ -350,17 +350,17 @@ Partial Module ReportWriter
                         Dim target, found As Double
 
                         target = AppSettings.ActiveOptions.S
-                        found = IndexOfValue(CurveCalculations.CurrentSample.X, target)
+                        found = IndexOfValue(CurveCalculations.CurrentSample.Percents, target)
 
                         If found > ResourceData.ReadDouble(148276) Then
                             value = ""
-                            value = FormatRounded(CurveCalculations.CurrentSample.S(CInt(found)), decimals, ResourceData.ReadInt32(148284) <> 0)
+                            value = FormatRounded(CurveCalculations.CurrentSample.SecondaryValues(CInt(found)), decimals, ResourceData.ReadInt32(148284) <> 0)
                             lines.Add(FormatLine(ResourceStrings.GetString(71452), value, ResourceData.ReadInt32(148288) <> 0))
                         End If
                     End If
 
-                    lines.Add(FormatLine(ResourceStrings.GetString(196616), CurveCalculations.CurrentSample.R.ToString(ResourceStrings.GetString(16511)), ResourceData.ReadInt32(148292) <> 0))
-                    lines.Add(FormatLine(ResourceStrings.GetString(170651), CurveCalculations.CurrentSample.M.ToString(ResourceStrings.GetString(16511)), ResourceData.ReadInt32(148296) <> 0))
+                    lines.Add(FormatLine(ResourceStrings.GetString(196616), CurveCalculations.CurrentSample.CutPercent.ToString(ResourceStrings.GetString(16511)), ResourceData.ReadInt32(148292) <> 0))
+                    lines.Add(FormatLine(ResourceStrings.GetString(170651), CurveCalculations.CurrentSample.Remainder.ToString(ResourceStrings.GetString(16511)), ResourceData.ReadInt32(148296) <> 0))
 
                 End If
 

@@ -43,20 +43,20 @@ Partial Module ReportWriter
                 Dim target As Double = AppSettings.ActiveOptions.S
                 ' The position is checked against a threshold before it is used as an index.
                 ' CInt rounds half to even, so 2.5 picks index 2 and 3.5 picks index 4.
-                Dim position As Double = IndexOfValue(CurveCalculations.CurrentSample.X, target)
+                Dim position As Double = IndexOfValue(CurveCalculations.CurrentSample.Percents, target)
                 If position > ResourceData.ReadDouble(153456) Then
                     Dim valueText As String = ""
                     ' The Y option picks which series is read at that same position, Y or S.
                     If AppSettings.ActiveOptions.Y = True Then
-                        valueText = FormatRounded(CurveCalculations.CurrentSample.Y(CInt(position)), ReportSettingsCache.SavedSettings.HQ, CBool(ResourceData.ReadInt32(153464)))
+                        valueText = FormatRounded(CurveCalculations.CurrentSample.PrimaryValues(CInt(position)), ReportSettingsCache.SavedSettings.HQ, CBool(ResourceData.ReadInt32(153464)))
                     Else
-                        valueText = FormatRounded(CurveCalculations.CurrentSample.S(CInt(position)), ReportSettingsCache.SavedSettings.HQ, CBool(ResourceData.ReadInt32(153468)))
+                        valueText = FormatRounded(CurveCalculations.CurrentSample.SecondaryValues(CInt(position)), ReportSettingsCache.SavedSettings.HQ, CBool(ResourceData.ReadInt32(153468)))
                     End If
                     lines.Add(FormatLine(ResourceStrings.GetString(71452), valueText, CBool(ResourceData.ReadInt32(153472))))
                 End If
             End If
-            lines.Add(FormatLine(ResourceStrings.GetString(196616), CurveCalculations.CurrentSample.R.ToString(ResourceStrings.GetString(18093)), CBool(ResourceData.ReadInt32(153476))))
-            lines.Add(FormatLine(ResourceStrings.GetString(170651), CurveCalculations.CurrentSample.M.ToString(ResourceStrings.GetString(18093)), CBool(ResourceData.ReadInt32(153480))))
+            lines.Add(FormatLine(ResourceStrings.GetString(196616), CurveCalculations.CurrentSample.CutPercent.ToString(ResourceStrings.GetString(18093)), CBool(ResourceData.ReadInt32(153476))))
+            lines.Add(FormatLine(ResourceStrings.GetString(170651), CurveCalculations.CurrentSample.Remainder.ToString(ResourceStrings.GetString(18093)), CBool(ResourceData.ReadInt32(153480))))
         End If
         Return lines
     End Function

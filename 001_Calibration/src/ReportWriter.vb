@@ -201,23 +201,23 @@ Partial Module ReportWriter
                 If includeBaro = True Then
                     'Baro Altitude
 
-                    valueText = FormatRounded(CurveCalculations.CurrentSample.V, decimals, False)
+                    valueText = FormatRounded(CurveCalculations.CurrentSample.IbpCelsius, decimals, False)
                     lineText = FormatLine(AppSettings.V.X.ToString, valueText, False)
                     lines.Add(lineText)
                 End If
 
                 ' An empty X makes lastIndex -1, and the loop is skipped.
-                Dim lastIndex As Integer = CurveCalculations.CurrentSample.X.Count - 1
+                Dim lastIndex As Integer = CurveCalculations.CurrentSample.Percents.Count - 1
 
                 For index = 0 To lastIndex
-                    altitude = CurveCalculations.CurrentSample.X(index)
+                    altitude = CurveCalculations.CurrentSample.Percents(index)
 
                     ' Only X values that are exact multiples of interval are listed. For example,
                     ' interval 500 lists 0, 500 and 1000 and skips 250. An interval of zero makes
                     ' Mod return NaN, so no rows are written.
                     If altitude Mod interval = 0 Then
 
-                        valueText = FormatRounded(CurveCalculations.CurrentSample.Y(index), decimals, False)
+                        valueText = FormatRounded(CurveCalculations.CurrentSample.PrimaryValues(index), decimals, False)
                         lineText = FormatLine(CStr(altitude), valueText, False)
                         lines.Add(lineText)
 
@@ -230,7 +230,7 @@ Partial Module ReportWriter
                 If includeMax = True And AppSettings.V.SourceName <> "No Data" Then
 
                     ' The max lines are left out when the source name is "No Data".
-                    valueText = FormatRounded(CurveCalculations.CurrentSample.N, decimals, False)
+                    valueText = FormatRounded(CurveCalculations.CurrentSample.AltFbpCelsius, decimals, False)
                     lineText = FormatLine(AppSettings.V.S.ToString, valueText, False)
                     lines.Add(lineText)
 
@@ -248,20 +248,20 @@ Partial Module ReportWriter
 
                         Dim maxVelocity As Double = AppSettings.V.S
 
-                        Dim position As Double = IndexOfValue(CurveCalculations.CurrentSample.X, maxVelocity)
+                        Dim position As Double = IndexOfValue(CurveCalculations.CurrentSample.Percents, maxVelocity)
 
                         If position > -1 Then
 
                             valueText = ""
-                            valueText = FormatRounded(CurveCalculations.CurrentSample.Y(position), decimals, False)
+                            valueText = FormatRounded(CurveCalculations.CurrentSample.PrimaryValues(position), decimals, False)
                             lines.Add(FormatLine("Max E", valueText, False))
 
                         End If
 
                     End If
 
-                    lines.Add(FormatLine("% Time Over Max E", CurveCalculations.CurrentSample.R.ToString("0.0"), False))
-                    lines.Add(FormatLine("Normalized Over E Area", CurveCalculations.CurrentSample.M.ToString("0.0"), False))
+                    lines.Add(FormatLine("% Time Over Max E", CurveCalculations.CurrentSample.CutPercent.ToString("0.0"), False))
+                    lines.Add(FormatLine("Normalized Over E Area", CurveCalculations.CurrentSample.Remainder.ToString("0.0"), False))
 
                 End If
 
@@ -272,21 +272,21 @@ Partial Module ReportWriter
                 If includeBaro = True Then
                     'Baro Altitude
 
-                    valueText = FormatRounded(CurveCalculations.CurrentSample.F, decimals, True)
+                    valueText = FormatRounded(CurveCalculations.CurrentSample.IbpFahrenheit, decimals, True)
                     lineText = FormatLine(AppSettings.V.X.ToString, valueText, False)
                     lines.Add(lineText)
                 End If
 
-                Dim lastIndex As Integer = CurveCalculations.CurrentSample.X.Count - 1
+                Dim lastIndex As Integer = CurveCalculations.CurrentSample.Percents.Count - 1
 
                 For index = 0 To lastIndex
-                    altitude = CurveCalculations.CurrentSample.X(index)
+                    altitude = CurveCalculations.CurrentSample.Percents(index)
 
                     ' This is the same filter as the pressure branch, but values come from S and
                     ' are rounded against the temperature bounds.
                     If altitude Mod interval = 0 Then
 
-                        valueText = FormatRounded(CurveCalculations.CurrentSample.S(index), decimals, True)
+                        valueText = FormatRounded(CurveCalculations.CurrentSample.SecondaryValues(index), decimals, True)
                         lineText = FormatLine(CStr(altitude), valueText, False)
                         lines.Add(lineText)
 
@@ -298,7 +298,7 @@ Partial Module ReportWriter
 
                 If includeMax = True And AppSettings.V.SourceName <> "No Data" Then
 
-                    valueText = FormatRounded(CurveCalculations.CurrentSample.G, decimals, True)
+                    valueText = FormatRounded(CurveCalculations.CurrentSample.AltFbpFahrenheit, decimals, True)
                     lineText = FormatLine(AppSettings.V.S.ToString, valueText, False)
                     lines.Add(lineText)
 
@@ -314,20 +314,20 @@ Partial Module ReportWriter
 
                         Dim maxVelocity As Double = AppSettings.V.S
 
-                        Dim position As Double = IndexOfValue(CurveCalculations.CurrentSample.X, maxVelocity)
+                        Dim position As Double = IndexOfValue(CurveCalculations.CurrentSample.Percents, maxVelocity)
 
                         If position > -1 Then
 
                             valueText = ""
-                            valueText = FormatRounded(CurveCalculations.CurrentSample.S(position), decimals, True)
+                            valueText = FormatRounded(CurveCalculations.CurrentSample.SecondaryValues(position), decimals, True)
                             lines.Add(FormatLine("Max E", valueText, False))
 
                         End If
 
                     End If
 
-                    lines.Add(FormatLine("% Time Over Max E", CurveCalculations.CurrentSample.R.ToString("0.0"), False))
-                    lines.Add(FormatLine("Normalized Over E Area", CurveCalculations.CurrentSample.M.ToString("0.0"), False))
+                    lines.Add(FormatLine("% Time Over Max E", CurveCalculations.CurrentSample.CutPercent.ToString("0.0"), False))
+                    lines.Add(FormatLine("Normalized Over E Area", CurveCalculations.CurrentSample.Remainder.ToString("0.0"), False))
 
                 End If
 
