@@ -155,13 +155,13 @@ Partial Public NotInheritable Class AnalysisForm
     ''' </summary>
     Public Sub RebindCurveData()
         If IsNothing(CurveCalculations.Series) Then Exit Sub
-        If IsNothing(CurveCalculations.Series.W) Then Exit Sub
-        If IsNothing(CurveCalculations.Series.TQ) Then Exit Sub
+        If IsNothing(CurveCalculations.Series.EstdTimes) Then Exit Sub
+        If IsNothing(CurveCalculations.Series.EstdReadings) Then Exit Sub
         ChartStyles.SetChartBackground(Color.White)
         Dim xValues As New List(Of Double)
         Dim yValues As New List(Of Double)
-        xValues = CurveCalculations.Series.W
-        yValues = CurveCalculations.Series.TQ
+        xValues = CurveCalculations.Series.EstdTimes
+        yValues = CurveCalculations.Series.EstdReadings
         ' The two lists are trimmed to the shorter count so every X has a Y. With 12 X values and
         ' 10 Y values, 10 points are bound.
         If yValues.Count > xValues.Count Then yValues.RemoveRange(xValues.Count, yValues.Count - xValues.Count)
@@ -195,10 +195,10 @@ Partial Public NotInheritable Class AnalysisForm
 
     ''' <summary>
     ''' Redraws the marker line and the distance labels from the current sample. It requires both
-    ''' Series.M and CurrentSample, which PlotDistanceLabels reads without checking.
+    ''' Series.Markers and CurrentSample, which PlotDistanceLabels reads without checking.
     ''' </summary>
     Public Sub RefreshMarkers()
-        If IsNothing(CurveCalculations.Series.M) Then Exit Sub
+        If IsNothing(CurveCalculations.Series.Markers) Then Exit Sub
         If IsNothing(CurveCalculations.CurrentSample) Then Exit Sub
         If ChartStyles.PrimaryMarker.Q > ResourceData.ReadDouble(85172) And If(IsNothing(CurveCalculations.CurrentSample.IbpTime), 1, 0) = ResourceData.ReadInt32(85180) Then
             ' R is stored before drawing, so the marker record and the line always agree.
@@ -217,7 +217,7 @@ Partial Public NotInheritable Class AnalysisForm
     ''' ReportWriter.FormatRounded.
     ''' </summary>
     Private Sub PlotMarkerLine(ByVal position As Double)
-        If IsNothing(CurveCalculations.Series.M) Then Exit Sub
+        If IsNothing(CurveCalculations.Series.Markers) Then Exit Sub
         Dim yTop As Double = ResourceData.ReadDouble(85196)
         Dim yBottom As Double = ResourceData.ReadDouble(85204)
         Dim labelFont As New Font(FontFamily.GenericSansSerif, ResourceData.ReadSingle(85212), CType(ResourceData.ReadInt32(85216), FontStyle))

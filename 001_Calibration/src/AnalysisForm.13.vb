@@ -169,8 +169,8 @@ Partial Public NotInheritable Class AnalysisForm
 
         ' Each object the curve needs is checked for Nothing before any point is read.
         If IsNothing(CurveCalculations.Series) Then Exit Sub
-        If IsNothing(CurveCalculations.Series.L) Then Exit Sub
-        If IsNothing(CurveCalculations.Series.Z) Then Exit Sub
+        If IsNothing(CurveCalculations.Series.Baselines) Then Exit Sub
+        If IsNothing(CurveCalculations.Series.Timestamps) Then Exit Sub
         If IsNothing(CurveCalculations.CurrentSample) Then Exit Sub
 
         ' A sample with the stored point count is not plotted.

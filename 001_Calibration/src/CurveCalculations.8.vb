@@ -875,65 +875,19 @@ Partial Public Module CurveCalculations
         Dim Factor As Double
         Dim [Shadows] As IEnumerable(Of Double)
         Dim Echoes As IEnumerable(Of Double)
-        ' The curve file's columns (BuildCurveData) and the sample's totals under the names the
-        ' reports read: L the sample's times (Baselines) up to the last index U (Index), H its
-        ' readings (Samples), R the blank's (Weights, Nothing without a blank), S the readings
-        ' after the blank (Readings), Z the cumulative percents (Timestamps); X and StartValue the
-        ' total area (Scale), J and EndValue the area between the limits (Interval), D and
-        ' PeakValue the average raw reading (Ratio).
-        Public ReadOnly Property L As IEnumerable(Of Double)
-            Get
-                Return Baselines
-            End Get
-        End Property
-        Public ReadOnly Property U As Integer
-            Get
-                Return Index
-            End Get
-        End Property
-        Public ReadOnly Property H As IEnumerable(Of Double)
-            Get
-                Return Samples
-            End Get
-        End Property
-        Public ReadOnly Property R As IEnumerable(Of Double)
-            Get
-                Return Weights
-            End Get
-        End Property
-        Public ReadOnly Property S As IEnumerable(Of Double)
-            Get
-                Return Readings
-            End Get
-        End Property
-        Public ReadOnly Property Z As IEnumerable(Of Double)
-            Get
-                Return Timestamps
-            End Get
-        End Property
-        Public ReadOnly Property X As Double
-            Get
-                Return Scale
-            End Get
-        End Property
+        ' The curve file's columns (BuildCurveData) and the sample's totals that the reports read:
+        ' Baselines the sample's times up to the last index Index, Samples its readings, Weights
+        ' the blank's (Nothing without a blank), Readings the readings after the blank, Timestamps
+        ' the cumulative percents; Scale (and StartValue) the total area, Interval (and EndValue)
+        ' the area between the limits, Ratio (and PeakValue) the average raw reading.
         Public ReadOnly Property StartValue As Double
             Get
                 Return Scale
             End Get
         End Property
-        Public ReadOnly Property J As Double
-            Get
-                Return Interval
-            End Get
-        End Property
         Public ReadOnly Property EndValue As Double
             Get
                 Return Interval
-            End Get
-        End Property
-        Public ReadOnly Property D As Double
-            Get
-                Return Ratio
             End Get
         End Property
         Public ReadOnly Property PeakValue As Double
@@ -943,7 +897,7 @@ Partial Public Module CurveCalculations
         End Property
         ' The series under the names the chart binds read: the times (Amounts), the readings
         ' after the blank (Readings), the cumulative percents the analysis sums (Timestamps),
-        ' whose presence the marker drawings wait for, and the ESTD run's times and peaks.
+        ' whose presence the marker drawings wait for, and the ESTD run's times and readings (Peaks).
         Public ReadOnly Property XValues As List(Of Double)
             Get
                 Return If(Amounts Is Nothing, Nothing, Amounts.ToList())
@@ -964,17 +918,12 @@ Partial Public Module CurveCalculations
                 Return Timestamps
             End Get
         End Property
-        Public ReadOnly Property M As IEnumerable(Of Double)
-            Get
-                Return Timestamps
-            End Get
-        End Property
-        Public ReadOnly Property W As List(Of Double)
+        Public ReadOnly Property EstdTimes As List(Of Double)
             Get
                 Return If(Intervals Is Nothing, Nothing, Intervals.ToList())
             End Get
         End Property
-        Public ReadOnly Property TQ As List(Of Double)
+        Public ReadOnly Property EstdReadings As List(Of Double)
             Get
                 Return If(Peaks Is Nothing, Nothing, Peaks.ToList())
             End Get

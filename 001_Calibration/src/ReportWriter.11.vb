@@ -63,15 +63,15 @@ Partial Module ReportWriter
         lrpc_listofRPC.Add(New ReportParameter(ResourceStrings.GetString(207354), ResourceStrings.GetString(207389) & lvs_thisValue))
         lvs_thisValue = vbNullString
 
-        lvs_thisValue = CurveCalculations.Series.X.ToString(ResourceStrings.GetString(199104))
+        lvs_thisValue = CurveCalculations.Series.Scale.ToString(ResourceStrings.GetString(199104))
         lrpc_listofRPC.Add(New ReportParameter(ResourceStrings.GetString(207436), ResourceStrings.GetString(207477) & lvs_thisValue))
         lvs_thisValue = vbNullString
 
-        lvs_thisValue = CurveCalculations.Series.J.ToString(ResourceStrings.GetString(199104))
+        lvs_thisValue = CurveCalculations.Series.Interval.ToString(ResourceStrings.GetString(199104))
         lrpc_listofRPC.Add(New ReportParameter(ResourceStrings.GetString(207524), ResourceStrings.GetString(207561) & lvs_thisValue))
         lvs_thisValue = vbNullString
 
-        lvs_thisValue = CurveCalculations.Series.D.ToString(ResourceStrings.GetString(61514))
+        lvs_thisValue = CurveCalculations.Series.Ratio.ToString(ResourceStrings.GetString(61514))
         lrpc_listofRPC.Add(New ReportParameter(ResourceStrings.GetString(207608), ResourceStrings.GetString(207643) & lvs_thisValue))
         lvs_thisValue = vbNullString
 

@@ -146,46 +146,46 @@ Partial Module ReportWriter
         Dim secondaryBuilder As New StringBuilder
         ' Without an R series the primary rows leave out the R column and use a different
         ' separator before H.
-        If IsNothing(CurveCalculations.Series.R) Then
+        If IsNothing(CurveCalculations.Series.Weights) Then
             ' The Y option picks the second interpolated value, and the first otherwise.
             If AppSettings.ActiveOptions.Y = True Then
-                ' The loop includes Series.U, so U is the last index, not the count.
-                For index = 0 To CurveCalculations.Series.U
-                    xValue = CurveCalculations.Series.L(index)
+                ' The loop includes Series.Index, so Index is the last index, not the count.
+                For index = 0 To CurveCalculations.Series.Index
+                    xValue = CurveCalculations.Series.Baselines(index)
                     CurveCalculations.InterpolateAt(xValue, firstValue, secondValue)
                     ' Math.Round uses banker's rounding, so 0.125 with 2 digits gives 0.12. HQ
                     ' must be between 0 and 15 or Math.Round throws.
                     rounded = Math.Round(secondValue, ReportSettingsCache.SavedSettings.HQ).ToString
-                    primaryBuilder.AppendLine(xValue.ToString(ResourceStrings.GetString(17194)) & ResourceStrings.GetString(66361) & rounded & ResourceStrings.GetString(205327) & CurveCalculations.Series.H(index).ToString(ResourceStrings.GetString(16516)))
-                    secondaryBuilder.AppendLine(xValue.ToString(ResourceStrings.GetString(17194)) & ResourceStrings.GetString(66361) & rounded & ResourceStrings.GetString(66361) & CurveCalculations.Series.S(index).ToString(ResourceStrings.GetString(16516)))
+                    primaryBuilder.AppendLine(xValue.ToString(ResourceStrings.GetString(17194)) & ResourceStrings.GetString(66361) & rounded & ResourceStrings.GetString(205327) & CurveCalculations.Series.Samples(index).ToString(ResourceStrings.GetString(16516)))
+                    secondaryBuilder.AppendLine(xValue.ToString(ResourceStrings.GetString(17194)) & ResourceStrings.GetString(66361) & rounded & ResourceStrings.GetString(66361) & CurveCalculations.Series.Readings(index).ToString(ResourceStrings.GetString(16516)))
                 Next
             End If
             If AppSettings.ActiveOptions.Y = False Then
-                For index = 0 To CurveCalculations.Series.U
-                    xValue = CurveCalculations.Series.L(index)
+                For index = 0 To CurveCalculations.Series.Index
+                    xValue = CurveCalculations.Series.Baselines(index)
                     CurveCalculations.InterpolateAt(xValue, firstValue, secondValue)
                     rounded = Math.Round(firstValue, ReportSettingsCache.SavedSettings.HQ).ToString
-                    primaryBuilder.AppendLine(xValue.ToString(ResourceStrings.GetString(17194)) & ResourceStrings.GetString(66361) & rounded & ResourceStrings.GetString(205327) & CurveCalculations.Series.H(index).ToString(ResourceStrings.GetString(16516)))
-                    secondaryBuilder.AppendLine(xValue.ToString(ResourceStrings.GetString(17194)) & ResourceStrings.GetString(66361) & rounded & ResourceStrings.GetString(66361) & CurveCalculations.Series.S(index).ToString(ResourceStrings.GetString(16516)))
+                    primaryBuilder.AppendLine(xValue.ToString(ResourceStrings.GetString(17194)) & ResourceStrings.GetString(66361) & rounded & ResourceStrings.GetString(205327) & CurveCalculations.Series.Samples(index).ToString(ResourceStrings.GetString(16516)))
+                    secondaryBuilder.AppendLine(xValue.ToString(ResourceStrings.GetString(17194)) & ResourceStrings.GetString(66361) & rounded & ResourceStrings.GetString(66361) & CurveCalculations.Series.Readings(index).ToString(ResourceStrings.GetString(16516)))
                 Next
             End If
         Else
             If AppSettings.ActiveOptions.Y = True Then
-                For index = 0 To CurveCalculations.Series.U
-                    xValue = CurveCalculations.Series.L(index)
+                For index = 0 To CurveCalculations.Series.Index
+                    xValue = CurveCalculations.Series.Baselines(index)
                     CurveCalculations.InterpolateAt(xValue, firstValue, secondValue)
                     rounded = Math.Round(secondValue, ReportSettingsCache.SavedSettings.HQ).ToString
-                    primaryBuilder.AppendLine(xValue.ToString(ResourceStrings.GetString(17194)) & ResourceStrings.GetString(66361) & rounded & ResourceStrings.GetString(66361) & CurveCalculations.Series.R(index).ToString(ResourceStrings.GetString(16516)) & ResourceStrings.GetString(66361) & CurveCalculations.Series.H(index).ToString(ResourceStrings.GetString(16516)))
-                    secondaryBuilder.AppendLine(xValue.ToString(ResourceStrings.GetString(17194)) & ResourceStrings.GetString(66361) & rounded & ResourceStrings.GetString(66361) & CurveCalculations.Series.S(index).ToString(ResourceStrings.GetString(16516)))
+                    primaryBuilder.AppendLine(xValue.ToString(ResourceStrings.GetString(17194)) & ResourceStrings.GetString(66361) & rounded & ResourceStrings.GetString(66361) & CurveCalculations.Series.Weights(index).ToString(ResourceStrings.GetString(16516)) & ResourceStrings.GetString(66361) & CurveCalculations.Series.Samples(index).ToString(ResourceStrings.GetString(16516)))
+                    secondaryBuilder.AppendLine(xValue.ToString(ResourceStrings.GetString(17194)) & ResourceStrings.GetString(66361) & rounded & ResourceStrings.GetString(66361) & CurveCalculations.Series.Readings(index).ToString(ResourceStrings.GetString(16516)))
                 Next
             End If
             If AppSettings.ActiveOptions.Y = False Then
-                For index = 0 To CurveCalculations.Series.U
-                    xValue = CurveCalculations.Series.L(index)
+                For index = 0 To CurveCalculations.Series.Index
+                    xValue = CurveCalculations.Series.Baselines(index)
                     CurveCalculations.InterpolateAt(xValue, firstValue, secondValue)
                     rounded = Math.Round(firstValue, ReportSettingsCache.SavedSettings.HQ).ToString
-                    primaryBuilder.AppendLine(xValue.ToString(ResourceStrings.GetString(17194)) & ResourceStrings.GetString(66361) & rounded & ResourceStrings.GetString(66361) & CurveCalculations.Series.R(index).ToString(ResourceStrings.GetString(16516)) & ResourceStrings.GetString(66361) & CurveCalculations.Series.H(index).ToString(ResourceStrings.GetString(16516)))
-                    secondaryBuilder.AppendLine(xValue.ToString(ResourceStrings.GetString(17194)) & ResourceStrings.GetString(66361) & rounded & ResourceStrings.GetString(66361) & CurveCalculations.Series.S(index).ToString(ResourceStrings.GetString(16516)))
+                    primaryBuilder.AppendLine(xValue.ToString(ResourceStrings.GetString(17194)) & ResourceStrings.GetString(66361) & rounded & ResourceStrings.GetString(66361) & CurveCalculations.Series.Weights(index).ToString(ResourceStrings.GetString(16516)) & ResourceStrings.GetString(66361) & CurveCalculations.Series.Samples(index).ToString(ResourceStrings.GetString(16516)))
+                    secondaryBuilder.AppendLine(xValue.ToString(ResourceStrings.GetString(17194)) & ResourceStrings.GetString(66361) & rounded & ResourceStrings.GetString(66361) & CurveCalculations.Series.Readings(index).ToString(ResourceStrings.GetString(16516)))
                 Next
             End If
         End If
