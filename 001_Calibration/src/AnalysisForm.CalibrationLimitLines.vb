@@ -74,7 +74,7 @@ Partial Public NotInheritable Class AnalysisForm
         End With
         ' The position is stored after drawing, so later redraws and reports read the line that is
         ' on screen. Whether LogFile is set decides which marker record receives it.
-        CurveCalculations.Coefficients.Q = position
+        CurveCalculations.Coefficients.Intercept = position
         If IsNothing(LogFile) Then
             ChartStyles.RangeMarker.G = position
         Else
@@ -86,7 +86,7 @@ Partial Public NotInheritable Class AnalysisForm
 
     ''' <summary>
     ''' Mirrors PlotLowerCalibrationLine for the upper calibration line. It uses series 131020 and
-    ''' prefix 131190, tests IsWithinLowerLimit, and stores the position in Coefficients.F and the
+    ''' prefix 131190, tests IsWithinLowerLimit, and stores the position in Coefficients.LinearTerm and the
     ''' marker's N field. Keep the two methods in step when changing label layout.
     ''' </summary>
     Private Sub PlotUpperCalibrationLine(ByVal position As Double)
@@ -138,8 +138,8 @@ Partial Public NotInheritable Class AnalysisForm
             .Points(ResourceData.ReadInt32(85144)).LabelBorderDashStyle = CType(ResourceData.ReadInt32(85148), ChartDashStyle)
             .Points(ResourceData.ReadInt32(85152)).LabelBackColor = ColorTranslator.FromWin32(CInt(ColorSettings.DisplayInfo.K))
         End With
-        ' Stored only after the line is drawn, mirroring Coefficients.Q for the lower line.
-        CurveCalculations.Coefficients.F = position
+        ' Stored only after the line is drawn, mirroring Coefficients.Intercept for the lower line.
+        CurveCalculations.Coefficients.LinearTerm = position
         If IsNothing(LogFile) Then
             ChartStyles.RangeMarker.N = position
         Else
@@ -155,13 +155,13 @@ Partial Public NotInheritable Class AnalysisForm
     ''' </summary>
     Public Sub RebindCurveData()
         If IsNothing(CurveCalculations.Series) Then Exit Sub
-        If IsNothing(CurveCalculations.Series.W) Then Exit Sub
-        If IsNothing(CurveCalculations.Series.TQ) Then Exit Sub
+        If IsNothing(CurveCalculations.Series.EstdTimes) Then Exit Sub
+        If IsNothing(CurveCalculations.Series.EstdReadings) Then Exit Sub
         ChartStyles.SetChartBackground(Color.White)
         Dim xValues As New List(Of Double)
         Dim yValues As New List(Of Double)
-        xValues = CurveCalculations.Series.W
-        yValues = CurveCalculations.Series.TQ
+        xValues = CurveCalculations.Series.EstdTimes
+        yValues = CurveCalculations.Series.EstdReadings
         ' The two lists are trimmed to the shorter count so every X has a Y. With 12 X values and
         ' 10 Y values, 10 points are bound.
         If yValues.Count > xValues.Count Then yValues.RemoveRange(xValues.Count, yValues.Count - xValues.Count)
@@ -195,18 +195,18 @@ Partial Public NotInheritable Class AnalysisForm
 
     ''' <summary>
     ''' Redraws the marker line and the distance labels from the current sample. It requires both
-    ''' Series.M and CurrentSample, which PlotDistanceLabels reads without checking.
+    ''' Series.Markers and CurrentSample, which PlotDistanceLabels reads without checking.
     ''' </summary>
     Public Sub RefreshMarkers()
-        If IsNothing(CurveCalculations.Series.M) Then Exit Sub
+        If IsNothing(CurveCalculations.Series.Markers) Then Exit Sub
         If IsNothing(CurveCalculations.CurrentSample) Then Exit Sub
-        If ChartStyles.PrimaryMarker.Q > ResourceData.ReadDouble(85172) And If(IsNothing(CurveCalculations.CurrentSample.Q), 1, 0) = ResourceData.ReadInt32(85180) Then
+        If ChartStyles.PrimaryMarker.Q > ResourceData.ReadDouble(85172) And If(IsNothing(CurveCalculations.CurrentSample.IbpTime), 1, 0) = ResourceData.ReadInt32(85180) Then
             ' R is stored before drawing, so the marker record and the line always agree.
-            ChartStyles.PrimaryMarker.R = CurveCalculations.CurrentSample.Q
+            ChartStyles.PrimaryMarker.R = CurveCalculations.CurrentSample.IbpTime
             PlotMarkerLine(ChartStyles.PrimaryMarker.R)
         End If
-        If ChartStyles.PrimaryMarker.Q > ResourceData.ReadDouble(85184) And If(IsNothing(CurveCalculations.CurrentSample.T), 1, 0) = ResourceData.ReadInt32(85192) Then
-            ChartStyles.PrimaryMarker.O = CurveCalculations.CurrentSample.T
+        If ChartStyles.PrimaryMarker.Q > ResourceData.ReadDouble(85184) And If(IsNothing(CurveCalculations.CurrentSample.AltFbpTime), 1, 0) = ResourceData.ReadInt32(85192) Then
+            ChartStyles.PrimaryMarker.O = CurveCalculations.CurrentSample.AltFbpTime
             PlotDistanceLabels(ChartStyles.PrimaryMarker.O)
         End If
     End Sub
@@ -217,7 +217,7 @@ Partial Public NotInheritable Class AnalysisForm
     ''' ReportWriter.FormatRounded.
     ''' </summary>
     Private Sub PlotMarkerLine(ByVal position As Double)
-        If IsNothing(CurveCalculations.Series.M) Then Exit Sub
+        If IsNothing(CurveCalculations.Series.Markers) Then Exit Sub
         Dim yTop As Double = ResourceData.ReadDouble(85196)
         Dim yBottom As Double = ResourceData.ReadDouble(85204)
         Dim labelFont As New Font(FontFamily.GenericSansSerif, ResourceData.ReadSingle(85212), CType(ResourceData.ReadInt32(85216), FontStyle))
@@ -277,9 +277,9 @@ Partial Public NotInheritable Class AnalysisForm
         End If
         Chart1.SuspendLayout()
         If AppSettings.ActiveOptions.SourceName = ResourceStrings.GetString(5550) Then
-            ' For this source the line is placed at CurrentSample.O and labelled with the sample's
-            ' own R, U and L values. The position argument and interpolation are ignored.
-            Dim samplePosition As Double = CurveCalculations.CurrentSample.O
+            ' For this source the line is placed at CurrentSample.FbpTime and labelled with the sample's
+            ' own CutPercent, FbpCelsius and FbpFahrenheit values. The position argument and interpolation are ignored.
+            Dim samplePosition As Double = CurveCalculations.CurrentSample.FbpTime
             With Chart1.Series(ResourceStrings.GetString(71452))
                 .Points.Clear()
                 .Font = labelFont
@@ -292,10 +292,10 @@ Partial Public NotInheritable Class AnalysisForm
                 .Points(ResourceData.ReadInt32(85472)).LabelBackColor = Chart1.BackColor
                 .Points(ResourceData.ReadInt32(85476)).LabelForeColor = ColorTranslator.FromWin32(CInt(ColorSettings.DisplayInfo.C))
                 If AppSettings.ActiveOptions.Y Then
-                    .Points(ResourceData.ReadInt32(85480)).Label = CurveCalculations.CurrentSample.R.ToString() & ResourceStrings.GetString(131222) & Math.Round(CurveCalculations.CurrentSample.U, ReportSettingsCache.ActiveFilter.HQ).ToString() & Chr(ResourceData.ReadInt32(85504)) & ResourceStrings.GetString(4390)
+                    .Points(ResourceData.ReadInt32(85480)).Label = CurveCalculations.CurrentSample.CutPercent.ToString() & ResourceStrings.GetString(131222) & Math.Round(CurveCalculations.CurrentSample.FbpCelsius, ReportSettingsCache.ActiveFilter.HQ).ToString() & Chr(ResourceData.ReadInt32(85504)) & ResourceStrings.GetString(4390)
                 End If
                 If If(AppSettings.ActiveOptions.Y, 1, 0) = ResourceData.ReadInt32(85512) Then
-                    .Points(ResourceData.ReadInt32(85516)).Label = CurveCalculations.CurrentSample.R.ToString() & ResourceStrings.GetString(131222) & Math.Round(CurveCalculations.CurrentSample.L, ReportSettingsCache.ActiveFilter.HQ).ToString() & Chr(ResourceData.ReadInt32(85540)) & ResourceStrings.GetString(4387)
+                    .Points(ResourceData.ReadInt32(85516)).Label = CurveCalculations.CurrentSample.CutPercent.ToString() & ResourceStrings.GetString(131222) & Math.Round(CurveCalculations.CurrentSample.FbpFahrenheit, ReportSettingsCache.ActiveFilter.HQ).ToString() & Chr(ResourceData.ReadInt32(85540)) & ResourceStrings.GetString(4387)
                 End If
                 .Points(ResourceData.ReadInt32(85548)).LabelAngle = ResourceData.ReadInt32(85552)
                 .Points(ResourceData.ReadInt32(85556)).LabelBorderDashStyle = CType(ResourceData.ReadInt32(85560), ChartDashStyle)

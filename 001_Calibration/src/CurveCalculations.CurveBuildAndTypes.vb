@@ -590,25 +590,9 @@ Partial Public Module CurveCalculations
         Dim Residual As Double
         ' The external standard values as the ESTD steps fill them (RunCommand cases 27 and 28):
         ' Intercept the start and LinearTerm the end of material, which the lower and upper
-        ' calibration lines show (Q/Lower, F/Upper), QuadraticTerm the response factor, Scale the
+        ' calibration lines show (Lower, Upper), QuadraticTerm the response factor, Scale the
         ' sample and Bias the solvent weight, Residual the ESTD run's area between the limits
         ' (IntegrateArea).
-        Public Property Q As Double
-            Get
-                Return Intercept
-            End Get
-            Set(value As Double)
-                Intercept = value
-            End Set
-        End Property
-        Public Property F As Double
-            Get
-                Return LinearTerm
-            End Get
-            Set(value As Double)
-                LinearTerm = value
-            End Set
-        End Property
         Public ReadOnly Property Lower As Double
             Get
                 Return Intercept
@@ -693,11 +677,6 @@ Partial Public Module CurveCalculations
                 Return StartValue
             End Get
         End Property
-        Public ReadOnly Property Q As Double
-            Get
-                Return StartValue
-            End Get
-        End Property
         Public ReadOnly Property StartTime As Double
             Get
                 Return StartValue
@@ -718,11 +697,6 @@ Partial Public Module CurveCalculations
                 Return EndValue
             End Get
         End Property
-        Public ReadOnly Property F As Double
-            Get
-                Return EndValue
-            End Get
-        End Property
         Public ReadOnly Property IbpCelsius As Double
             Get
                 Return Midpoint
@@ -738,19 +712,9 @@ Partial Public Module CurveCalculations
                 Return Midpoint
             End Get
         End Property
-        Public ReadOnly Property V As Double
-            Get
-                Return Midpoint
-            End Get
-        End Property
         ' The FBP point of BuildPrimaryCurve (ActiveOptions.EndTime): time Range, Fahrenheit MinValue,
         ' Celsius MaxValue; the alternate FBP that sources other than the cut-point one use.
         Public ReadOnly Property AltFbpTime As Double
-            Get
-                Return Range
-            End Get
-        End Property
-        Public ReadOnly Property T As Double
             Get
                 Return Range
             End Get
@@ -775,11 +739,6 @@ Partial Public Module CurveCalculations
                 Return MinValue
             End Get
         End Property
-        Public ReadOnly Property G As Double
-            Get
-                Return MinValue
-            End Get
-        End Property
         Public ReadOnly Property AltFbpCelsius As Double
             Get
                 Return MaxValue
@@ -795,19 +754,9 @@ Partial Public Module CurveCalculations
                 Return MaxValue
             End Get
         End Property
-        Public ReadOnly Property N As Double
-            Get
-                Return MaxValue
-            End Get
-        End Property
         ' The last point BuildSecondaryCurve records (the cut-point source's FBP): time LastValue,
         ' Fahrenheit LastTime, Celsius LastRate, its percent Duration and the rest Remainder.
         Public ReadOnly Property FbpTime As Double
-            Get
-                Return LastValue
-            End Get
-        End Property
-        Public ReadOnly Property O As Double
             Get
                 Return LastValue
             End Get
@@ -827,27 +776,12 @@ Partial Public Module CurveCalculations
                 Return LastTime
             End Get
         End Property
-        Public ReadOnly Property L As Double
-            Get
-                Return LastTime
-            End Get
-        End Property
         Public ReadOnly Property FbpCelsius As Double
             Get
                 Return LastRate
             End Get
         End Property
-        Public ReadOnly Property U As Double
-            Get
-                Return LastRate
-            End Get
-        End Property
         Public ReadOnly Property CutPercent As Double
-            Get
-                Return Duration
-            End Get
-        End Property
-        Public ReadOnly Property R As Double
             Get
                 Return Duration
             End Get
@@ -862,18 +796,8 @@ Partial Public Module CurveCalculations
                 Return Duration
             End Get
         End Property
-        Public ReadOnly Property M As Double
-            Get
-                Return Remainder
-            End Get
-        End Property
         ' The stepped curve: Times the percents, Highs the Celsius and Lows the Fahrenheit values.
         Public ReadOnly Property Percents As List(Of Double)
-            Get
-                Return Times
-            End Get
-        End Property
-        Public ReadOnly Property X As List(Of Double)
             Get
                 Return Times
             End Get
@@ -893,11 +817,6 @@ Partial Public Module CurveCalculations
                 Return Highs
             End Get
         End Property
-        Public ReadOnly Property Y As List(Of Double)
-            Get
-                Return Highs
-            End Get
-        End Property
         Public ReadOnly Property SecondaryValues As List(Of Double)
             Get
                 Return Lows
@@ -909,11 +828,6 @@ Partial Public Module CurveCalculations
             End Get
         End Property
         Public ReadOnly Property RawValues As List(Of Double)
-            Get
-                Return Lows
-            End Get
-        End Property
-        Public ReadOnly Property S As List(Of Double)
             Get
                 Return Lows
             End Get
@@ -961,65 +875,19 @@ Partial Public Module CurveCalculations
         Dim Factor As Double
         Dim [Shadows] As IEnumerable(Of Double)
         Dim Echoes As IEnumerable(Of Double)
-        ' The curve file's columns (BuildCurveData) and the sample's totals under the names the
-        ' reports read: L the sample's times (Baselines) up to the last index U (Index), H its
-        ' readings (Samples), R the blank's (Weights, Nothing without a blank), S the readings
-        ' after the blank (Readings), Z the cumulative percents (Timestamps); X and StartValue the
-        ' total area (Scale), J and EndValue the area between the limits (Interval), D and
-        ' PeakValue the average raw reading (Ratio).
-        Public ReadOnly Property L As IEnumerable(Of Double)
-            Get
-                Return Baselines
-            End Get
-        End Property
-        Public ReadOnly Property U As Integer
-            Get
-                Return Index
-            End Get
-        End Property
-        Public ReadOnly Property H As IEnumerable(Of Double)
-            Get
-                Return Samples
-            End Get
-        End Property
-        Public ReadOnly Property R As IEnumerable(Of Double)
-            Get
-                Return Weights
-            End Get
-        End Property
-        Public ReadOnly Property S As IEnumerable(Of Double)
-            Get
-                Return Readings
-            End Get
-        End Property
-        Public ReadOnly Property Z As IEnumerable(Of Double)
-            Get
-                Return Timestamps
-            End Get
-        End Property
-        Public ReadOnly Property X As Double
-            Get
-                Return Scale
-            End Get
-        End Property
+        ' The curve file's columns (BuildCurveData) and the sample's totals that the reports read:
+        ' Baselines the sample's times up to the last index Index, Samples its readings, Weights
+        ' the blank's (Nothing without a blank), Readings the readings after the blank, Timestamps
+        ' the cumulative percents; Scale (and StartValue) the total area, Interval (and EndValue)
+        ' the area between the limits, Ratio (and PeakValue) the average raw reading.
         Public ReadOnly Property StartValue As Double
             Get
                 Return Scale
             End Get
         End Property
-        Public ReadOnly Property J As Double
-            Get
-                Return Interval
-            End Get
-        End Property
         Public ReadOnly Property EndValue As Double
             Get
                 Return Interval
-            End Get
-        End Property
-        Public ReadOnly Property D As Double
-            Get
-                Return Ratio
             End Get
         End Property
         Public ReadOnly Property PeakValue As Double
@@ -1029,7 +897,7 @@ Partial Public Module CurveCalculations
         End Property
         ' The series under the names the chart binds read: the times (Amounts), the readings
         ' after the blank (Readings), the cumulative percents the analysis sums (Timestamps),
-        ' whose presence the marker drawings wait for, and the ESTD run's times and peaks.
+        ' whose presence the marker drawings wait for, and the ESTD run's times and readings (Peaks).
         Public ReadOnly Property XValues As List(Of Double)
             Get
                 Return If(Amounts Is Nothing, Nothing, Amounts.ToList())
@@ -1050,17 +918,12 @@ Partial Public Module CurveCalculations
                 Return Timestamps
             End Get
         End Property
-        Public ReadOnly Property M As IEnumerable(Of Double)
-            Get
-                Return Timestamps
-            End Get
-        End Property
-        Public ReadOnly Property W As List(Of Double)
+        Public ReadOnly Property EstdTimes As List(Of Double)
             Get
                 Return If(Intervals Is Nothing, Nothing, Intervals.ToList())
             End Get
         End Property
-        Public ReadOnly Property TQ As List(Of Double)
+        Public ReadOnly Property EstdReadings As List(Of Double)
             Get
                 Return If(Peaks Is Nothing, Nothing, Peaks.ToList())
             End Get
@@ -1087,24 +950,6 @@ Partial Public Module CurveCalculations
         Dim Enabled As Boolean
         Dim Bearing, Mean As Double
         Dim Spread As Double
-        ' O and L, which the sample-weights dialog shows and sets, are the sample and solvent
-        ' weights that the calculation uses (Window, Shift).
-        Public Property O As Double
-            Get
-                Return Window
-            End Get
-            Set(value As Double)
-                Window = value
-            End Set
-        End Property
-        Public Property L As Double
-            Get
-                Return Shift
-            End Get
-            Set(value As Double)
-                Shift = value
-            End Set
-        End Property
         ' Start (Lower) and end (Upper) of material under the names the saves, cut points and
         ' reports read; Observed is the end of material that the set-EOM-at-FET button compares.
         Public ReadOnly Property SomValue As Double
@@ -1113,11 +958,6 @@ Partial Public Module CurveCalculations
             End Get
         End Property
         Public ReadOnly Property SomTime As Double
-            Get
-                Return Lower
-            End Get
-        End Property
-        Public ReadOnly Property Q As Double
             Get
                 Return Lower
             End Get
@@ -1138,11 +978,6 @@ Partial Public Module CurveCalculations
             End Get
         End Property
         Public ReadOnly Property EomTime As Double
-            Get
-                Return Upper
-            End Get
-        End Property
-        Public ReadOnly Property F As Double
             Get
                 Return Upper
             End Get
@@ -1179,38 +1014,13 @@ Partial Public Module CurveCalculations
                 Return Upper
             End Get
         End Property
-        ' The values the analysis computes under the names the reports read: T the area between
-        ' the limits (Maximum), U and Offset the material balance in percent (Span) that the
-        ' ESTD curve runs to, M the weighted result of the canister sources (Margin), OValue and
-        ' LValue the sample and solvent weights (Window, Shift).
-        Public ReadOnly Property T As Double
-            Get
-                Return Maximum
-            End Get
-        End Property
-        Public ReadOnly Property U As Double
-            Get
-                Return Span
-            End Get
-        End Property
+        ' The values the analysis computes, which the reports read: Maximum the area between the
+        ' limits, Span (and Offset) the material balance in percent that the ESTD curve runs to,
+        ' Margin the weighted result of the canister sources, Window and Shift the sample and
+        ' solvent weights that the sample-weights dialog shows and sets.
         Public ReadOnly Property Offset As Double
             Get
                 Return Span
-            End Get
-        End Property
-        Public ReadOnly Property M As Double
-            Get
-                Return Margin
-            End Get
-        End Property
-        Public ReadOnly Property OValue As Double
-            Get
-                Return Window
-            End Get
-        End Property
-        Public ReadOnly Property LValue As Double
-            Get
-                Return Shift
             End Get
         End Property
     End Structure
@@ -1221,24 +1031,8 @@ Partial Public Module CurveCalculations
         Dim Tertiary As Boolean
         Dim Active As Boolean
         Dim CutPointsValid As Boolean
-        ' The calculation's warning flags under the names HasVisibleCutPoints reads; T warns of
-        ' cut points that failed their check.
-        Public ReadOnly Property Q As Boolean
-            Get
-                Return Primary
-            End Get
-        End Property
-        Public ReadOnly Property V As Boolean
-            Get
-                Return Secondary
-            End Get
-        End Property
-        Public ReadOnly Property F As Boolean
-            Get
-                Return Tertiary
-            End Get
-        End Property
-        Public ReadOnly Property T As Boolean
+        ' Warns of cut points that failed their check, as HasVisibleCutPoints reads it.
+        Public ReadOnly Property CutPointsInvalid As Boolean
             Get
                 Return Not CutPointsValid
             End Get
@@ -1248,22 +1042,22 @@ Partial Public Module CurveCalculations
         ' the failed cut-point check.
         Public ReadOnly Property IncludePeak As Boolean
             Get
-                Return Calibration.Q
+                Return Calibration.Primary
             End Get
         End Property
         Public ReadOnly Property IncludeRoundedPair As Boolean
             Get
-                Return Calibration.V
+                Return Calibration.Secondary
             End Get
         End Property
         Public ReadOnly Property IncludeUnitValue As Boolean
             Get
-                Return Calibration.F
+                Return Calibration.Tertiary
             End Get
         End Property
         Public ReadOnly Property IncludeLimit As Boolean
             Get
-                Return Calibration.T
+                Return Calibration.CutPointsInvalid
             End Get
         End Property
     End Structure

@@ -53,23 +53,23 @@ Partial Module ReportWriter
 
 
     ''' <summary>
-    ''' Returns True when any of Q, V or F is set, or when T is set while the cut-point grid has
-    ''' rows. The checks run in that order and stop at the first hit.
+    ''' Returns True when any of Primary, Secondary or Tertiary is set, or when CutPointsInvalid is
+    ''' set while the cut-point grid has rows. The checks run in that order and stop at the first hit.
     ''' </summary>
     Public Function HasVisibleCutPoints() As Boolean
 
         'Return True if more than zero warnings
 
 
-        If CurveCalculations.Calibration.Q = True Then Return CBool(1)
+        If CurveCalculations.Calibration.Primary = True Then Return CBool(1)
 
-        If CurveCalculations.Calibration.V = True Then Return CBool(1)
+        If CurveCalculations.Calibration.Secondary = True Then Return CBool(1)
 
-        If CurveCalculations.Calibration.F = True Then Return CBool(1)
+        If CurveCalculations.Calibration.Tertiary = True Then Return CBool(1)
 
         If My.Forms.AnalysisForm.gridCutPointsTable.Rows.Count > 0 Then
 
-            If CurveCalculations.Calibration.T = True Then Return CBool(1)
+            If CurveCalculations.Calibration.CutPointsInvalid = True Then Return CBool(1)
 
         End If
 
@@ -201,23 +201,23 @@ Partial Module ReportWriter
                 If includeBaro = True Then
                     'Baro Altitude
 
-                    valueText = FormatRounded(CurveCalculations.CurrentSample.V, decimals, False)
+                    valueText = FormatRounded(CurveCalculations.CurrentSample.IbpCelsius, decimals, False)
                     lineText = FormatLine(AppSettings.V.X.ToString, valueText, False)
                     lines.Add(lineText)
                 End If
 
                 ' An empty X makes lastIndex -1, and the loop is skipped.
-                Dim lastIndex As Integer = CurveCalculations.CurrentSample.X.Count - 1
+                Dim lastIndex As Integer = CurveCalculations.CurrentSample.Percents.Count - 1
 
                 For index = 0 To lastIndex
-                    altitude = CurveCalculations.CurrentSample.X(index)
+                    altitude = CurveCalculations.CurrentSample.Percents(index)
 
                     ' Only X values that are exact multiples of interval are listed. For example,
                     ' interval 500 lists 0, 500 and 1000 and skips 250. An interval of zero makes
                     ' Mod return NaN, so no rows are written.
                     If altitude Mod interval = 0 Then
 
-                        valueText = FormatRounded(CurveCalculations.CurrentSample.Y(index), decimals, False)
+                        valueText = FormatRounded(CurveCalculations.CurrentSample.PrimaryValues(index), decimals, False)
                         lineText = FormatLine(CStr(altitude), valueText, False)
                         lines.Add(lineText)
 
@@ -230,7 +230,7 @@ Partial Module ReportWriter
                 If includeMax = True And AppSettings.V.SourceName <> "No Data" Then
 
                     ' The max lines are left out when the source name is "No Data".
-                    valueText = FormatRounded(CurveCalculations.CurrentSample.N, decimals, False)
+                    valueText = FormatRounded(CurveCalculations.CurrentSample.AltFbpCelsius, decimals, False)
                     lineText = FormatLine(AppSettings.V.S.ToString, valueText, False)
                     lines.Add(lineText)
 
@@ -248,20 +248,20 @@ Partial Module ReportWriter
 
                         Dim maxVelocity As Double = AppSettings.V.S
 
-                        Dim position As Double = IndexOfValue(CurveCalculations.CurrentSample.X, maxVelocity)
+                        Dim position As Double = IndexOfValue(CurveCalculations.CurrentSample.Percents, maxVelocity)
 
                         If position > -1 Then
 
                             valueText = ""
-                            valueText = FormatRounded(CurveCalculations.CurrentSample.Y(position), decimals, False)
+                            valueText = FormatRounded(CurveCalculations.CurrentSample.PrimaryValues(position), decimals, False)
                             lines.Add(FormatLine("Max E", valueText, False))
 
                         End If
 
                     End If
 
-                    lines.Add(FormatLine("% Time Over Max E", CurveCalculations.CurrentSample.R.ToString("0.0"), False))
-                    lines.Add(FormatLine("Normalized Over E Area", CurveCalculations.CurrentSample.M.ToString("0.0"), False))
+                    lines.Add(FormatLine("% Time Over Max E", CurveCalculations.CurrentSample.CutPercent.ToString("0.0"), False))
+                    lines.Add(FormatLine("Normalized Over E Area", CurveCalculations.CurrentSample.Remainder.ToString("0.0"), False))
 
                 End If
 
@@ -272,21 +272,21 @@ Partial Module ReportWriter
                 If includeBaro = True Then
                     'Baro Altitude
 
-                    valueText = FormatRounded(CurveCalculations.CurrentSample.F, decimals, True)
+                    valueText = FormatRounded(CurveCalculations.CurrentSample.IbpFahrenheit, decimals, True)
                     lineText = FormatLine(AppSettings.V.X.ToString, valueText, False)
                     lines.Add(lineText)
                 End If
 
-                Dim lastIndex As Integer = CurveCalculations.CurrentSample.X.Count - 1
+                Dim lastIndex As Integer = CurveCalculations.CurrentSample.Percents.Count - 1
 
                 For index = 0 To lastIndex
-                    altitude = CurveCalculations.CurrentSample.X(index)
+                    altitude = CurveCalculations.CurrentSample.Percents(index)
 
                     ' This is the same filter as the pressure branch, but values come from S and
                     ' are rounded against the temperature bounds.
                     If altitude Mod interval = 0 Then
 
-                        valueText = FormatRounded(CurveCalculations.CurrentSample.S(index), decimals, True)
+                        valueText = FormatRounded(CurveCalculations.CurrentSample.SecondaryValues(index), decimals, True)
                         lineText = FormatLine(CStr(altitude), valueText, False)
                         lines.Add(lineText)
 
@@ -298,7 +298,7 @@ Partial Module ReportWriter
 
                 If includeMax = True And AppSettings.V.SourceName <> "No Data" Then
 
-                    valueText = FormatRounded(CurveCalculations.CurrentSample.G, decimals, True)
+                    valueText = FormatRounded(CurveCalculations.CurrentSample.AltFbpFahrenheit, decimals, True)
                     lineText = FormatLine(AppSettings.V.S.ToString, valueText, False)
                     lines.Add(lineText)
 
@@ -314,20 +314,20 @@ Partial Module ReportWriter
 
                         Dim maxVelocity As Double = AppSettings.V.S
 
-                        Dim position As Double = IndexOfValue(CurveCalculations.CurrentSample.X, maxVelocity)
+                        Dim position As Double = IndexOfValue(CurveCalculations.CurrentSample.Percents, maxVelocity)
 
                         If position > -1 Then
 
                             valueText = ""
-                            valueText = FormatRounded(CurveCalculations.CurrentSample.S(position), decimals, True)
+                            valueText = FormatRounded(CurveCalculations.CurrentSample.SecondaryValues(position), decimals, True)
                             lines.Add(FormatLine("Max E", valueText, False))
 
                         End If
 
                     End If
 
-                    lines.Add(FormatLine("% Time Over Max E", CurveCalculations.CurrentSample.R.ToString("0.0"), False))
-                    lines.Add(FormatLine("Normalized Over E Area", CurveCalculations.CurrentSample.M.ToString("0.0"), False))
+                    lines.Add(FormatLine("% Time Over Max E", CurveCalculations.CurrentSample.CutPercent.ToString("0.0"), False))
+                    lines.Add(FormatLine("Normalized Over E Area", CurveCalculations.CurrentSample.Remainder.ToString("0.0"), False))
 
                 End If
 
@@ -740,9 +740,9 @@ Partial Module ReportWriter
         If IsNothing(AppSettings.V) Then Return Nothing
         If IsNothing(AppSettings.V.SourceName) Then Return Nothing
 
-        If CurveCalculations.Limits.T = Nothing Then Return Nothing
-        ' With no source data Limits.U is also required, because it caps the upper end below.
-        If AppSettings.V.SourceName = "No Data" And CurveCalculations.Limits.U = Nothing Then Return Nothing
+        If CurveCalculations.Limits.Maximum = Nothing Then Return Nothing
+        ' With no source data Limits.Span is also required, because it caps the upper end below.
+        If AppSettings.V.SourceName = "No Data" And CurveCalculations.Limits.Span = Nothing Then Return Nothing
 
         'uses cut-point, equivalent to user-provided sigma.
         Dim Cut As Double = ReportSettingsCache.SavedSettings.PQ
@@ -768,9 +768,9 @@ Partial Module ReportWriter
             ' When enforced, any cut below 0.5 is raised to 0.5.
             If Cut < 0.5 And enforceMinimumCut = True Then Cut = 0.5
 
-            ' With no source data the upper end is capped to the whole part of Limits.U. For
+            ' With no source data the upper end is capped to the whole part of Limits.Span. For
             ' example, a U of 1234.7 lowers a BaroHigh of 2000 to 1234.
-            If AppSettings.V.SourceName = "No Data" And BaroHigh > CurveCalculations.Limits.U Then BaroHigh = Math.Floor(CurveCalculations.Limits.U)
+            If AppSettings.V.SourceName = "No Data" And BaroHigh > CurveCalculations.Limits.Span Then BaroHigh = Math.Floor(CurveCalculations.Limits.Span)
 
             'variable to hold air temperature or velocity
             Dim ProjectY As Double = 0.0
