@@ -61,9 +61,9 @@ Partial Public Class AnalysisForm
     Private Sub ValidateRestrictRange(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtAnalysisSOMRestrictValue.Leave
         If _suppressEvents2 = True Then Return
         If CallByName(CallByName(sender, ResourceStrings.GetString(18835), CallType.Get), ResourceStrings.GetString(105594), CallType.Get) = ResourceData.ReadInt32(94004) Then
-            ' The first case replaces the entry with AppSettings.VQ and tells the user, so the
+            ' The first case replaces the entry with AppSettings.DefaultAnalysisMethodIBPRestrictVal and tells the user, so the
             ' field is never left in this state.
-            CallByName(sender, ResourceStrings.GetString(18835), CallType.Let, FormatNumber(AppSettings.VQ, ResourceData.ReadInt32(94020), CType(ResourceData.ReadInt32(94024), TriState), CType(ResourceData.ReadInt32(94028), TriState), CType(ResourceData.ReadInt32(94032), TriState)))
+            CallByName(sender, ResourceStrings.GetString(18835), CallType.Let, FormatNumber(AppSettings.DefaultAnalysisMethodIBPRestrictVal, ResourceData.ReadInt32(94020), CType(ResourceData.ReadInt32(94024), TriState), CType(ResourceData.ReadInt32(94028), TriState), CType(ResourceData.ReadInt32(94032), TriState)))
             ShowMessage(ResourceStrings.GetString(143729), CType(ResourceData.ReadInt32(94036), MessageBoxButtons), CType(ResourceData.ReadInt32(94040), MessageBoxIcon))
             CallByName(sender, ResourceStrings.GetString(18907), CallType.Let, ValidBackColor)
             CallByName(sender, ResourceStrings.GetString(18926), CallType.Let, ValidForeColor)
@@ -101,23 +101,23 @@ Partial Public Class AnalysisForm
         End If
     End Sub
     ''' <summary>
-    ''' A change of units discards the typed value and restores AppSettings.VQ, because the old
+    ''' A change of units discards the typed value and restores AppSettings.DefaultAnalysisMethodIBPRestrictVal, because the old
     ''' number may not fit the new units' range. Select puts focus in the box, so its Leave check
     ''' runs when the user moves on.
     ''' </summary>
     Private Sub ShowRestrictValue(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboAnalysisSOMRestrictUnits.TextChanged
         If _suppressEvents2 = True Then Return
-        txtAnalysisSOMRestrictValue.Text = FormatNumber(AppSettings.VQ, ResourceData.ReadInt32(94220), CType(ResourceData.ReadInt32(94224), TriState), CType(ResourceData.ReadInt32(94228), TriState), CType(ResourceData.ReadInt32(94232), TriState))
+        txtAnalysisSOMRestrictValue.Text = FormatNumber(AppSettings.DefaultAnalysisMethodIBPRestrictVal, ResourceData.ReadInt32(94220), CType(ResourceData.ReadInt32(94224), TriState), CType(ResourceData.ReadInt32(94228), TriState), CType(ResourceData.ReadInt32(94232), TriState))
         txtAnalysisSOMRestrictValue.Select()
     End Sub
     ''' <summary>
     ''' Same rules as ValidateRestrictRange, but for the force value and its units box. The default
-    ''' here is AppSettings.TQ.
+    ''' here is AppSettings.DefaultAnalysisMethodIBPOverMaterialValue.
     ''' </summary>
     Private Sub ValidateForceInput2(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtAnalysisSOMForceValue.Leave
         If _suppressEvents2 = True Then Return
         If CallByName(CallByName(sender, ResourceStrings.GetString(18835), CallType.Get), ResourceStrings.GetString(105594), CallType.Get) = ResourceData.ReadInt32(94244) Then
-            CallByName(sender, ResourceStrings.GetString(18835), CallType.Let, FormatNumber(AppSettings.TQ, ResourceData.ReadInt32(94260), CType(ResourceData.ReadInt32(94264), TriState), CType(ResourceData.ReadInt32(94268), TriState), CType(ResourceData.ReadInt32(94272), TriState)))
+            CallByName(sender, ResourceStrings.GetString(18835), CallType.Let, FormatNumber(AppSettings.DefaultAnalysisMethodIBPOverMaterialValue, ResourceData.ReadInt32(94260), CType(ResourceData.ReadInt32(94264), TriState), CType(ResourceData.ReadInt32(94268), TriState), CType(ResourceData.ReadInt32(94272), TriState)))
             ShowMessage(ResourceStrings.GetString(143729), CType(ResourceData.ReadInt32(94276), MessageBoxButtons), CType(ResourceData.ReadInt32(94280), MessageBoxIcon))
             CallByName(sender, ResourceStrings.GetString(18907), CallType.Let, ValidBackColor)
             CallByName(sender, ResourceStrings.GetString(18926), CallType.Let, ValidForeColor)
@@ -151,12 +151,12 @@ Partial Public Class AnalysisForm
         End If
     End Sub
     ''' <summary>
-    ''' A change of force units resets the value to AppSettings.TQ and focuses the box, so the new
+    ''' A change of force units resets the value to AppSettings.DefaultAnalysisMethodIBPOverMaterialValue and focuses the box, so the new
     ''' value is checked on Leave.
     ''' </summary>
     Private Sub ShowForceValue2(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboAnalysisSOMForceUnits.TextChanged
         If _suppressEvents2 = True Then Return
-        txtAnalysisSOMForceValue.Text = FormatNumber(AppSettings.TQ, ResourceData.ReadInt32(94460), CType(ResourceData.ReadInt32(94464), TriState), CType(ResourceData.ReadInt32(94468), TriState), CType(ResourceData.ReadInt32(94472), TriState))
+        txtAnalysisSOMForceValue.Text = FormatNumber(AppSettings.DefaultAnalysisMethodIBPOverMaterialValue, ResourceData.ReadInt32(94460), CType(ResourceData.ReadInt32(94464), TriState), CType(ResourceData.ReadInt32(94468), TriState), CType(ResourceData.ReadInt32(94472), TriState))
         txtAnalysisSOMForceValue.Select()
     End Sub
 End Class

@@ -20,7 +20,7 @@ Partial Public NotInheritable Class AnalysisForm
         ' missing resource string fails only when this runs, with a MissingMemberException, not at
         ' compile time.
         If CallByName(CallByName(o_sender, ResourceStrings.GetString(18835), CallType.Get), ResourceStrings.GetString(105594), CallType.Get) = ResourceData.ReadInt32(94484) Then
-            CallByName(o_sender, ResourceStrings.GetString(18835), CallType.Let, FormatNumber(AppSettings.GQ, ResourceData.ReadInt32(94500), CType(ResourceData.ReadInt32(94504), TriState), CType(ResourceData.ReadInt32(94508), TriState), CType(ResourceData.ReadInt32(94512), TriState)))
+            CallByName(o_sender, ResourceStrings.GetString(18835), CallType.Let, FormatNumber(AppSettings.DefaultAnalysisMethodFBPRestrictVal, ResourceData.ReadInt32(94500), CType(ResourceData.ReadInt32(94504), TriState), CType(ResourceData.ReadInt32(94508), TriState), CType(ResourceData.ReadInt32(94512), TriState)))
             ShowMessage(ResourceStrings.GetString(143729), CType(ResourceData.ReadInt32(94516), MessageBoxButtons), CType(ResourceData.ReadInt32(94520), MessageBoxIcon))
 
             CallByName(o_sender, ResourceStrings.GetString(18907), CallType.Let, ValidBackColor)
@@ -65,12 +65,12 @@ Partial Public NotInheritable Class AnalysisForm
     End Sub
 
     ''' <summary>
-    ''' A unit change always discards the typed value and puts back AppSettings.GQ, because a number
+    ''' A unit change always discards the typed value and puts back AppSettings.DefaultAnalysisMethodFBPRestrictVal, because a number
     ''' valid for one unit may not be valid for the next.
     ''' </summary>
     Private Sub ShowRestrictValue2(ByVal o_sender As Object, ByVal o_e As System.EventArgs) Handles cboAnalysisEOMRestrictUnits.TextChanged
         If _suppressEvents2 = True Then Exit Sub
-        txtAnalysisEOMRestrictValue.Text = FormatNumber(AppSettings.GQ, ResourceData.ReadInt32(94700), CType(ResourceData.ReadInt32(94704), TriState), CType(ResourceData.ReadInt32(94708), TriState), CType(ResourceData.ReadInt32(94712), TriState))
+        txtAnalysisEOMRestrictValue.Text = FormatNumber(AppSettings.DefaultAnalysisMethodFBPRestrictVal, ResourceData.ReadInt32(94700), CType(ResourceData.ReadInt32(94704), TriState), CType(ResourceData.ReadInt32(94708), TriState), CType(ResourceData.ReadInt32(94712), TriState))
         ' Focus moves into the value box, so the Leave validation runs on the restored value once
         ' the user moves on.
         txtAnalysisEOMRestrictValue.Select()
@@ -78,12 +78,12 @@ Partial Public NotInheritable Class AnalysisForm
 
     ''' <summary>
     ''' Same checks and order as ValidateRestrictInput2, but with its own unit box, messages and
-    ''' bound resources, and AppSettings.NQ as the restored value.
+    ''' bound resources, and AppSettings.DefaultAnalysisMethodFBPOverMaterialValue as the restored value.
     ''' </summary>
     Private Sub ValidateForceInput(ByVal o_sender As Object, ByVal o_e As System.EventArgs) Handles txtAnalysisEOMForceValue.Leave
         If _suppressEvents2 = True Then Exit Sub
         If CallByName(CallByName(o_sender, ResourceStrings.GetString(18835), CallType.Get), ResourceStrings.GetString(105594), CallType.Get) = ResourceData.ReadInt32(94724) Then
-            CallByName(o_sender, ResourceStrings.GetString(18835), CallType.Let, FormatNumber(AppSettings.NQ, ResourceData.ReadInt32(94740), CType(ResourceData.ReadInt32(94744), TriState), CType(ResourceData.ReadInt32(94748), TriState), CType(ResourceData.ReadInt32(94752), TriState)))
+            CallByName(o_sender, ResourceStrings.GetString(18835), CallType.Let, FormatNumber(AppSettings.DefaultAnalysisMethodFBPOverMaterialValue, ResourceData.ReadInt32(94740), CType(ResourceData.ReadInt32(94744), TriState), CType(ResourceData.ReadInt32(94748), TriState), CType(ResourceData.ReadInt32(94752), TriState)))
             ShowMessage(ResourceStrings.GetString(143729), CType(ResourceData.ReadInt32(94756), MessageBoxButtons), CType(ResourceData.ReadInt32(94760), MessageBoxIcon))
 
             CallByName(o_sender, ResourceStrings.GetString(18907), CallType.Let, ValidBackColor)
@@ -124,7 +124,7 @@ Partial Public NotInheritable Class AnalysisForm
         ' The empty branch does nothing while events are suppressed.
         If _suppressEvents2 = True Then
         Else
-            txtAnalysisEOMForceValue.Text = FormatNumber(AppSettings.NQ, ResourceData.ReadInt32(94940), CType(ResourceData.ReadInt32(94944), TriState), CType(ResourceData.ReadInt32(94948), TriState), CType(ResourceData.ReadInt32(94952), TriState))
+            txtAnalysisEOMForceValue.Text = FormatNumber(AppSettings.DefaultAnalysisMethodFBPOverMaterialValue, ResourceData.ReadInt32(94940), CType(ResourceData.ReadInt32(94944), TriState), CType(ResourceData.ReadInt32(94948), TriState), CType(ResourceData.ReadInt32(94952), TriState))
             txtAnalysisEOMForceValue.Select()
         End If
     End Sub

@@ -17,10 +17,6 @@ Partial Public NotInheritable Class AppSettings
     Public Const DefaultAnalysisMethodIBPOverMaterialValue As Double = 0
     Public Const DefaultAnalysisMethodFBPRestrictVal As Double = 0
     Public Const DefaultAnalysisMethodFBPOverMaterialValue As Double = 0
-    Public Const VQ As Double = DefaultAnalysisMethodIBPRestrictVal
-    Public Const TQ As Double = DefaultAnalysisMethodIBPOverMaterialValue
-    Public Const GQ As Double = DefaultAnalysisMethodFBPRestrictVal
-    Public Const NQ As Double = DefaultAnalysisMethodFBPOverMaterialValue
     Public Const DefaultASTMStartSlopeFactor As Double = 0.0001
     Public Const DefaultASTMEndSlopeFactor As Double = 0.0001
     Public Const RestrictStartSlopePercent As Double = DefaultASTMStartSlopeFactor
