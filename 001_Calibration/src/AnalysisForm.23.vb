@@ -78,15 +78,15 @@ Partial Public Class AnalysisForm
             CallByName(sender, ResourceStrings.GetString(18907), CallType.Let, ErrorBackColor)
             CallByName(sender, ResourceStrings.GetString(18926), CallType.Let, Me.ErrorForeColor)
             MarkControlModified(sender)
-        ElseIf cboAnalysisSOMRestrictUnits.Text = ResourceStrings.GetString(144118) And CDbl(CallByName(sender, ResourceStrings.GetString(18835), CallType.Get)) < AppSettings.C Then
+        ElseIf cboAnalysisSOMRestrictUnits.Text = ResourceStrings.GetString(144118) And CDbl(CallByName(sender, ResourceStrings.GetString(18835), CallType.Get)) < AppSettings.LowestLimitTemperature Then
             ' The hint shows the actual limit between two fixed text pieces, so it follows changes
             ' to AppSettings.
-            ErrorProvider1.SetError(sender, ResourceStrings.GetString(143500) & AppSettings.C & ResourceStrings.GetString(143586))
+            ErrorProvider1.SetError(sender, ResourceStrings.GetString(143500) & AppSettings.LowestLimitTemperature & ResourceStrings.GetString(143586))
             CallByName(sender, ResourceStrings.GetString(18907), CallType.Let, ErrorBackColor)
             CallByName(sender, ResourceStrings.GetString(18926), CallType.Let, Me.ErrorForeColor)
             MarkControlModified(sender)
-        ElseIf cboAnalysisSOMRestrictUnits.Text = ResourceStrings.GetString(144118) And CDbl(CallByName(sender, ResourceStrings.GetString(18835), CallType.Get)) > AppSettings.AQ Then
-            ErrorProvider1.SetError(sender, ResourceStrings.GetString(144133) & AppSettings.AQ & ResourceStrings.GetString(143586))
+        ElseIf cboAnalysisSOMRestrictUnits.Text = ResourceStrings.GetString(144118) And CDbl(CallByName(sender, ResourceStrings.GetString(18835), CallType.Get)) > AppSettings.HighestLimitTemperature Then
+            ErrorProvider1.SetError(sender, ResourceStrings.GetString(144133) & AppSettings.HighestLimitTemperature & ResourceStrings.GetString(143586))
             CallByName(sender, ResourceStrings.GetString(18907), CallType.Let, ErrorBackColor)
             CallByName(sender, ResourceStrings.GetString(18926), CallType.Let, Me.ErrorForeColor)
             MarkControlModified(sender)
@@ -132,13 +132,13 @@ Partial Public Class AnalysisForm
             CallByName(sender, ResourceStrings.GetString(18907), CallType.Let, ErrorBackColor)
             CallByName(sender, ResourceStrings.GetString(18926), CallType.Let, Me.ErrorForeColor)
             MarkControlModified(sender)
-        ElseIf cboAnalysisSOMForceUnits.Text = ResourceStrings.GetString(144118) And CDbl(CallByName(sender, ResourceStrings.GetString(18835), CallType.Get)) < AppSettings.C Then
-            ErrorProvider1.SetError(sender, ResourceStrings.GetString(143500) & AppSettings.C & ResourceStrings.GetString(143586))
+        ElseIf cboAnalysisSOMForceUnits.Text = ResourceStrings.GetString(144118) And CDbl(CallByName(sender, ResourceStrings.GetString(18835), CallType.Get)) < AppSettings.LowestLimitTemperature Then
+            ErrorProvider1.SetError(sender, ResourceStrings.GetString(143500) & AppSettings.LowestLimitTemperature & ResourceStrings.GetString(143586))
             CallByName(sender, ResourceStrings.GetString(18907), CallType.Let, ErrorBackColor)
             CallByName(sender, ResourceStrings.GetString(18926), CallType.Let, Me.ErrorForeColor)
             MarkControlModified(sender)
-        ElseIf cboAnalysisSOMForceUnits.Text = ResourceStrings.GetString(144118) And CDbl(CallByName(sender, ResourceStrings.GetString(18835), CallType.Get)) > AppSettings.AQ Then
-            ErrorProvider1.SetError(sender, ResourceStrings.GetString(144133) & AppSettings.AQ & ResourceStrings.GetString(143586))
+        ElseIf cboAnalysisSOMForceUnits.Text = ResourceStrings.GetString(144118) And CDbl(CallByName(sender, ResourceStrings.GetString(18835), CallType.Get)) > AppSettings.HighestLimitTemperature Then
+            ErrorProvider1.SetError(sender, ResourceStrings.GetString(144133) & AppSettings.HighestLimitTemperature & ResourceStrings.GetString(143586))
             CallByName(sender, ResourceStrings.GetString(18907), CallType.Let, ErrorBackColor)
             CallByName(sender, ResourceStrings.GetString(18926), CallType.Let, Me.ErrorForeColor)
             MarkControlModified(sender)

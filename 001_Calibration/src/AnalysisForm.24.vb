@@ -41,15 +41,15 @@ Partial Public NotInheritable Class AnalysisForm
             CallByName(o_sender, ResourceStrings.GetString(18907), CallType.Let, ErrorBackColor)
             CallByName(o_sender, ResourceStrings.GetString(18926), CallType.Let, ErrorForeColor)
             Call MarkControlModified(o_sender)
-        ElseIf StrComp(cboAnalysisEOMRestrictUnits.Text, ResourceStrings.GetString(144118), If(ResourceData.ReadInt32(94600) <> 0, CompareMethod.Text, CompareMethod.Binary)) = ResourceData.ReadInt32(94604) And CDbl(CallByName(o_sender, ResourceStrings.GetString(18835), CallType.Get)) < AppSettings.C Then
+        ElseIf StrComp(cboAnalysisEOMRestrictUnits.Text, ResourceStrings.GetString(144118), If(ResourceData.ReadInt32(94600) <> 0, CompareMethod.Text, CompareMethod.Binary)) = ResourceData.ReadInt32(94604) And CDbl(CallByName(o_sender, ResourceStrings.GetString(18835), CallType.Get)) < AppSettings.LowestLimitTemperature Then
             ' The message quotes the live setting through CStr, so it always shows the bound
             ' actually applied.
-            ErrorProvider1.SetError(CType(o_sender, Control), ResourceStrings.GetString(143500) & CStr(AppSettings.C) & ResourceStrings.GetString(143586))
+            ErrorProvider1.SetError(CType(o_sender, Control), ResourceStrings.GetString(143500) & CStr(AppSettings.LowestLimitTemperature) & ResourceStrings.GetString(143586))
             CallByName(o_sender, ResourceStrings.GetString(18907), CallType.Let, ErrorBackColor)
             CallByName(o_sender, ResourceStrings.GetString(18926), CallType.Let, ErrorForeColor)
             Call MarkControlModified(o_sender)
-        ElseIf StrComp(cboAnalysisEOMRestrictUnits.Text, ResourceStrings.GetString(144118), If(ResourceData.ReadInt32(94628) <> 0, CompareMethod.Text, CompareMethod.Binary)) = ResourceData.ReadInt32(94632) And CDbl(CallByName(o_sender, ResourceStrings.GetString(18835), CallType.Get)) > AppSettings.AQ Then
-            ErrorProvider1.SetError(CType(o_sender, Control), ResourceStrings.GetString(144133) & CStr(AppSettings.AQ) & ResourceStrings.GetString(143586))
+        ElseIf StrComp(cboAnalysisEOMRestrictUnits.Text, ResourceStrings.GetString(144118), If(ResourceData.ReadInt32(94628) <> 0, CompareMethod.Text, CompareMethod.Binary)) = ResourceData.ReadInt32(94632) And CDbl(CallByName(o_sender, ResourceStrings.GetString(18835), CallType.Get)) > AppSettings.HighestLimitTemperature Then
+            ErrorProvider1.SetError(CType(o_sender, Control), ResourceStrings.GetString(144133) & CStr(AppSettings.HighestLimitTemperature) & ResourceStrings.GetString(143586))
             CallByName(o_sender, ResourceStrings.GetString(18907), CallType.Let, ErrorBackColor)
             CallByName(o_sender, ResourceStrings.GetString(18926), CallType.Let, ErrorForeColor)
             Call MarkControlModified(o_sender)
@@ -101,13 +101,13 @@ Partial Public NotInheritable Class AnalysisForm
             CallByName(o_sender, ResourceStrings.GetString(18907), CallType.Let, ErrorBackColor)
             CallByName(o_sender, ResourceStrings.GetString(18926), CallType.Let, ErrorForeColor)
             Call MarkControlModified(o_sender)
-        ElseIf StrComp(cboAnalysisEOMForceUnits.Text, ResourceStrings.GetString(144118), If(ResourceData.ReadInt32(94840) <> 0, CompareMethod.Text, CompareMethod.Binary)) = ResourceData.ReadInt32(94844) And CDbl(CallByName(o_sender, ResourceStrings.GetString(18835), CallType.Get)) < AppSettings.C Then
-            ErrorProvider1.SetError(CType(o_sender, Control), ResourceStrings.GetString(143500) & CStr(AppSettings.C) & ResourceStrings.GetString(143586))
+        ElseIf StrComp(cboAnalysisEOMForceUnits.Text, ResourceStrings.GetString(144118), If(ResourceData.ReadInt32(94840) <> 0, CompareMethod.Text, CompareMethod.Binary)) = ResourceData.ReadInt32(94844) And CDbl(CallByName(o_sender, ResourceStrings.GetString(18835), CallType.Get)) < AppSettings.LowestLimitTemperature Then
+            ErrorProvider1.SetError(CType(o_sender, Control), ResourceStrings.GetString(143500) & CStr(AppSettings.LowestLimitTemperature) & ResourceStrings.GetString(143586))
             CallByName(o_sender, ResourceStrings.GetString(18907), CallType.Let, ErrorBackColor)
             CallByName(o_sender, ResourceStrings.GetString(18926), CallType.Let, ErrorForeColor)
             Call MarkControlModified(o_sender)
-        ElseIf StrComp(cboAnalysisEOMForceUnits.Text, ResourceStrings.GetString(144118), If(ResourceData.ReadInt32(94868) <> 0, CompareMethod.Text, CompareMethod.Binary)) = ResourceData.ReadInt32(94872) And CDbl(CallByName(o_sender, ResourceStrings.GetString(18835), CallType.Get)) > AppSettings.AQ Then
-            ErrorProvider1.SetError(CType(o_sender, Control), ResourceStrings.GetString(144133) & CStr(AppSettings.AQ) & ResourceStrings.GetString(143586))
+        ElseIf StrComp(cboAnalysisEOMForceUnits.Text, ResourceStrings.GetString(144118), If(ResourceData.ReadInt32(94868) <> 0, CompareMethod.Text, CompareMethod.Binary)) = ResourceData.ReadInt32(94872) And CDbl(CallByName(o_sender, ResourceStrings.GetString(18835), CallType.Get)) > AppSettings.HighestLimitTemperature Then
+            ErrorProvider1.SetError(CType(o_sender, Control), ResourceStrings.GetString(144133) & CStr(AppSettings.HighestLimitTemperature) & ResourceStrings.GetString(143586))
             CallByName(o_sender, ResourceStrings.GetString(18907), CallType.Let, ErrorBackColor)
             CallByName(o_sender, ResourceStrings.GetString(18926), CallType.Let, ErrorForeColor)
             Call MarkControlModified(o_sender)

@@ -28,10 +28,10 @@ Partial Public NotInheritable Class AppSettings
     Private Const DefaultIbpDefinition As Double = 0.5
     Private Const DefaultFbpDefinition As Double = 99.5
     ' Lowest and highest temperature a limit may take.
-    Public Const C As Double = -100
-    Public Const AQ As Double = 1400
-    Public Const BaselineLoadTimeMin As Double = C
-    Public Const BaselineLoadTimeMax As Double = AQ
+    Public Const LowestLimitTemperature As Double = -100
+    Public Const HighestLimitTemperature As Double = 1400
+    Public Const BaselineLoadTimeMin As Double = LowestLimitTemperature
+    Public Const BaselineLoadTimeMax As Double = HighestLimitTemperature
 #End Region
 
 #Region "Working copies"
