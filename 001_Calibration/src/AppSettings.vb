@@ -98,13 +98,6 @@ Partial Public NotInheritable Class AppSettings
     Private Shared _codes As FileCodes
     Private Shared _runLimits As RunSettings
 
-    ''' <summary>The active method under its second name.</summary>
-    Public Shared ReadOnly Property V As MethodSettings
-        Get
-            Return ActiveOptions
-        End Get
-    End Property
-
     ''' <summary>
     ''' File code lists and run flags of the settings file, read anew on each use like the other
     ''' settings entries, so a save from the Options dialog is seen at once.

@@ -17,7 +17,7 @@ Partial Module ReportWriter
         ' Without a current sample nothing is refreshed, including the report.
         If IsNothing(CurveCalculations.CurrentSample) Then Exit Sub
 
-        Dim useTemperature As Boolean = AppSettings.V.Y
+        Dim useTemperature As Boolean = AppSettings.ActiveOptions.Y
 
         My.Forms.AnalysisForm.ApplySeriesColor(useTemperature)
         My.Forms.AnalysisForm.SetSeriesColor(useTemperature)
@@ -202,7 +202,7 @@ Partial Module ReportWriter
                     'Baro Altitude
 
                     valueText = FormatRounded(CurveCalculations.CurrentSample.V, decimals, False)
-                    lineText = FormatLine(AppSettings.V.X.ToString, valueText, False)
+                    lineText = FormatLine(AppSettings.ActiveOptions.X.ToString, valueText, False)
                     lines.Add(lineText)
                 End If
 
@@ -227,11 +227,11 @@ Partial Module ReportWriter
 
                 'For Max Velocity
 
-                If includeMax = True And AppSettings.V.SourceName <> "No Data" Then
+                If includeMax = True And AppSettings.ActiveOptions.SourceName <> "No Data" Then
 
                     ' The max lines are left out when the source name is "No Data".
                     valueText = FormatRounded(CurveCalculations.CurrentSample.N, decimals, False)
-                    lineText = FormatLine(AppSettings.V.S.ToString, valueText, False)
+                    lineText = FormatLine(AppSettings.ActiveOptions.S.ToString, valueText, False)
                     lines.Add(lineText)
 
                 End If
@@ -240,13 +240,13 @@ Partial Module ReportWriter
 
                 'For Max E
 
-                If includeMax = True And AppSettings.V.SourceName <> "No Data" Then
+                If includeMax = True And AppSettings.ActiveOptions.SourceName <> "No Data" Then
 
                     ' Max E is written only when Q.N is 1 and the maximum velocity value occurs
                     ' exactly in X. The time-over and area lines follow in either case.
                     If AppSettings.Q.N = 1 Then
 
-                        Dim maxVelocity As Double = AppSettings.V.S
+                        Dim maxVelocity As Double = AppSettings.ActiveOptions.S
 
                         Dim position As Double = IndexOfValue(CurveCalculations.CurrentSample.X, maxVelocity)
 
@@ -273,7 +273,7 @@ Partial Module ReportWriter
                     'Baro Altitude
 
                     valueText = FormatRounded(CurveCalculations.CurrentSample.F, decimals, True)
-                    lineText = FormatLine(AppSettings.V.X.ToString, valueText, False)
+                    lineText = FormatLine(AppSettings.ActiveOptions.X.ToString, valueText, False)
                     lines.Add(lineText)
                 End If
 
@@ -296,10 +296,10 @@ Partial Module ReportWriter
 
                 'For Max Velocity
 
-                If includeMax = True And AppSettings.V.SourceName <> "No Data" Then
+                If includeMax = True And AppSettings.ActiveOptions.SourceName <> "No Data" Then
 
                     valueText = FormatRounded(CurveCalculations.CurrentSample.G, decimals, True)
-                    lineText = FormatLine(AppSettings.V.S.ToString, valueText, False)
+                    lineText = FormatLine(AppSettings.ActiveOptions.S.ToString, valueText, False)
                     lines.Add(lineText)
 
                 End If
@@ -308,11 +308,11 @@ Partial Module ReportWriter
 
                 'For Max E
 
-                If includeMax = True And AppSettings.V.SourceName <> "No Data" Then
+                If includeMax = True And AppSettings.ActiveOptions.SourceName <> "No Data" Then
 
                     If AppSettings.Q.N = 1 Then
 
-                        Dim maxVelocity As Double = AppSettings.V.S
+                        Dim maxVelocity As Double = AppSettings.ActiveOptions.S
 
                         Dim position As Double = IndexOfValue(CurveCalculations.CurrentSample.X, maxVelocity)
 
@@ -361,11 +361,11 @@ Partial Module ReportWriter
             text = PadDecimalString(text, ReportSettingsCache.SavedSettings.HQ)
 
             ' Unlike FormatLine, this maps header names even when the source is "No Data".
-            If header = AppSettings.V.X.ToString = True Then
+            If header = AppSettings.ActiveOptions.X.ToString = True Then
 
                 header = "Baro-Altitude"
 
-            ElseIf header = AppSettings.V.S.ToString = True Then
+            ElseIf header = AppSettings.ActiveOptions.S.ToString = True Then
 
                 header = "Max Velocity"
 
@@ -416,11 +416,11 @@ Partial Module ReportWriter
 
             Else
 
-                If AppSettings.V.SourceName <> "No Data" Then
+                If AppSettings.ActiveOptions.SourceName <> "No Data" Then
 
-                    If header = AppSettings.V.X.ToString = True Then
+                    If header = AppSettings.ActiveOptions.X.ToString = True Then
                         header = "Baro-Altitude"
-                    ElseIf header = AppSettings.V.S.ToString = True Then
+                    ElseIf header = AppSettings.ActiveOptions.S.ToString = True Then
                         header = "Max Velocity"
                     End If
 
@@ -428,9 +428,9 @@ Partial Module ReportWriter
 
                     result = header & ", " & text
 
-                ElseIf AppSettings.V.SourceName = "No Data" Then
+                ElseIf AppSettings.ActiveOptions.SourceName = "No Data" Then
 
-                    If header = AppSettings.V.X.ToString = True Then header = "Baro-Altitude"
+                    If header = AppSettings.ActiveOptions.X.ToString = True Then header = "Baro-Altitude"
 
                     header = PadLabel(header, ReportSettingsCache.SavedSettings.XQ)
 
@@ -590,13 +590,13 @@ Partial Module ReportWriter
 
         Else
 
-            If result = AppSettings.V.X.ToString = True Then
+            If result = AppSettings.ActiveOptions.X.ToString = True Then
 
                 result = "Baro-Altitude"
 
             End If
 
-            If result = AppSettings.V.S.ToString = True Then
+            If result = AppSettings.ActiveOptions.S.ToString = True Then
 
                 result = "Max Velocity"
 
@@ -737,12 +737,12 @@ Partial Module ReportWriter
         If IsNothing(ReportSettingsCache.SavedSettings.YQ) Then Return Nothing
         If IsNothing(CurveCalculations.Limits) Then Return Nothing
         If IsNothing(CurveCalculations.CurrentSample) Then Return Nothing
-        If IsNothing(AppSettings.V) Then Return Nothing
-        If IsNothing(AppSettings.V.SourceName) Then Return Nothing
+        If IsNothing(AppSettings.ActiveOptions) Then Return Nothing
+        If IsNothing(AppSettings.ActiveOptions.SourceName) Then Return Nothing
 
         If CurveCalculations.Limits.T = Nothing Then Return Nothing
         ' With no source data Limits.U is also required, because it caps the upper end below.
-        If AppSettings.V.SourceName = "No Data" And CurveCalculations.Limits.U = Nothing Then Return Nothing
+        If AppSettings.ActiveOptions.SourceName = "No Data" And CurveCalculations.Limits.U = Nothing Then Return Nothing
 
         'uses cut-point, equivalent to user-provided sigma.
         Dim Cut As Double = ReportSettingsCache.SavedSettings.PQ
@@ -770,7 +770,7 @@ Partial Module ReportWriter
 
             ' With no source data the upper end is capped to the whole part of Limits.U. For
             ' example, a U of 1234.7 lowers a BaroHigh of 2000 to 1234.
-            If AppSettings.V.SourceName = "No Data" And BaroHigh > CurveCalculations.Limits.U Then BaroHigh = Math.Floor(CurveCalculations.Limits.U)
+            If AppSettings.ActiveOptions.SourceName = "No Data" And BaroHigh > CurveCalculations.Limits.U Then BaroHigh = Math.Floor(CurveCalculations.Limits.U)
 
             'variable to hold air temperature or velocity
             Dim ProjectY As Double = 0.0
