@@ -83,11 +83,11 @@ Partial Public NotInheritable Class AnalysisForm
     Private Sub ApplyNewProcedureDefaults()
         ' The settings file is opened with ActiveTitle as its argument.
         Dim SettingsFile As New IniFile(Me.ActiveTitle)
-        If AppSettings.M(SettingsFile) = ResourceData.ReadInt32(86708) Then
-            ' AppSettings.S is read twice, once for the Nothing test and once for the load, so
+        If AppSettings.AutoLoadDefaultProcedure(SettingsFile) = ResourceData.ReadInt32(86708) Then
+            ' AppSettings.DefaultProcedureFilePath is read twice, once for the Nothing test and once for the load, so
             ' both reads must return the same value.
-            If If(IsNothing(AppSettings.S(SettingsFile)), 1, 0) = ResourceData.ReadInt32(86712) Then
-                Call LoadProcedure(AppSettings.S(SettingsFile), ResourceData.ReadInt32(86720) <> 0, ResourceData.ReadInt32(86716) <> 0, ResourceData.ReadInt32(86724) <> 0)
+            If If(IsNothing(AppSettings.DefaultProcedureFilePath(SettingsFile)), 1, 0) = ResourceData.ReadInt32(86712) Then
+                Call LoadProcedure(AppSettings.DefaultProcedureFilePath(SettingsFile), ResourceData.ReadInt32(86720) <> 0, ResourceData.ReadInt32(86716) <> 0, ResourceData.ReadInt32(86724) <> 0)
                 Call SelectTabPage(CType(ResourceData.ReadInt32(86728), ViewMode))
             End If
         End If
@@ -151,9 +151,9 @@ Partial Public NotInheritable Class AnalysisForm
             If _hasPendingChanges Then AppSettings.WF()
             If IsDirty Then AppSettings.EV()
             ' XV and VT apply only when the active options source matches resource string 5550.
-            If (AppSettings.ActiveOptions.SourceName = ResourceStrings.GetString(5550)) And _backupPending Then AppSettings.XV()
-            If (AppSettings.ActiveOptions.SourceName = ResourceStrings.GetString(5550)) And CalibrationSeriesColorOn Then AppSettings.VT()
-            If _forceTempFlag Then AppSettings.YV()
+            If (AppSettings.ActiveOptions.SourceName = ResourceStrings.GetString(5550)) And _backupPending Then AppSettings.LoadProcedureOptions()
+            If (AppSettings.ActiveOptions.SourceName = ResourceStrings.GetString(5550)) And CalibrationSeriesColorOn Then AppSettings.SaveQuenchSettings()
+            If _forceTempFlag Then AppSettings.SaveRgoSettings()
             If IsLegendVisible Then AppSettings.MT()
             If _showGrid Then AutoReplaceCalState.RestoreAutoReplaceCal()
             ' With editing allowed, the mix files are cleared, the calibration file is attached,
@@ -294,9 +294,9 @@ Partial Public NotInheritable Class AnalysisForm
         If _isInitialized Then AppSettings.EF()
         If _hasPendingChanges Then AppSettings.WF()
         If IsDirty Then AppSettings.EV()
-        If (AppSettings.ActiveOptions.SourceName = ResourceStrings.GetString(5550)) And _backupPending Then AppSettings.XV()
-        If (AppSettings.ActiveOptions.SourceName = ResourceStrings.GetString(5550)) And CalibrationSeriesColorOn Then AppSettings.VT()
-        If _forceTempFlag Then AppSettings.YV()
+        If (AppSettings.ActiveOptions.SourceName = ResourceStrings.GetString(5550)) And _backupPending Then AppSettings.LoadProcedureOptions()
+        If (AppSettings.ActiveOptions.SourceName = ResourceStrings.GetString(5550)) And CalibrationSeriesColorOn Then AppSettings.SaveQuenchSettings()
+        If _forceTempFlag Then AppSettings.SaveRgoSettings()
         If IsLegendVisible Then AppSettings.MT()
         If _showGrid Then AutoReplaceCalState.RestoreAutoReplaceCal()
         If AllowEdit Then

@@ -261,10 +261,6 @@ Partial Public NotInheritable Class AppSettings
         End With
     End Sub
 
-    Public Shared Sub XV()
-        LoadProcedureOptions()
-    End Sub
-
     Public Shared Sub LoadRgoSettings()
         Dim p As SDProcLib.ProcObj = Proc()
         If p Is Nothing Then Return
@@ -277,10 +273,6 @@ Partial Public NotInheritable Class AppSettings
         Dim p As SDProcLib.ProcObj = Proc()
         If p Is Nothing OrElse ReportSelection Is Nothing OrElse ReportSelection.SelectedName Is Nothing Then Return
         p.RefOilName = ReportSelection.SelectedName
-    End Sub
-
-    Public Shared Sub YV()
-        SaveRgoSettings()
     End Sub
 
     ''' <summary>The procedure's quench ranges, filling slots 1 and up; Nothing when it has none.</summary>
@@ -321,10 +313,6 @@ Partial Public NotInheritable Class AppSettings
         p.AutoQuenchEnd = OptionState.AutoEndTime
         p.AutoQuenchThreshhold = OptionState.AutoThreshold
         p.AutoQuenchFactor = OptionState.AutoFactor
-    End Sub
-
-    Public Shared Sub VT()
-        SaveQuenchSettings()
     End Sub
 
     ''' <summary>The procedure's cut points from index 0; Nothing when it has none.</summary>
@@ -393,14 +381,6 @@ Partial Public NotInheritable Class AppSettings
     End Function
 
     Public Shared Function IsMasked(ByVal time As Double) As Boolean
-        Return IsExcluded(time)
-    End Function
-
-    Public Shared Function ZV(ByVal time As Double) As Boolean
-        Return IsExcluded(time)
-    End Function
-
-    Public Shared Function WV(ByVal time As Double) As Boolean
         Return IsExcluded(time)
     End Function
 

@@ -117,12 +117,6 @@ Partial Public NotInheritable Class AppSettings
     End Property
 
     ' The exclusion and quench ranges under the names the calculations use.
-    Public Shared ReadOnly Property N As SDProcLib.ExclusionItem()
-        Get
-            Return ExclusionItems
-        End Get
-    End Property
-
     Public Shared ReadOnly Property NoiseWindows As SDProcLib.ExclusionItem()
         Get
             Return ExclusionItems
@@ -178,10 +172,6 @@ Partial Public NotInheritable Class AppSettings
         End Set
     End Property
 
-    Public Shared Function S(ByVal settingsFile As IniFile) As String
-        Return DefaultProcedureFilePath(settingsFile)
-    End Function
-
     Public Shared Property AutoLoadDefaultProcedure(ByVal settingsFile As IniFile) As Byte
         Get
             Return ProcByte(SettingsStore.ProcessingSetting.AutoLoad, settingsFile)
@@ -190,10 +180,6 @@ Partial Public NotInheritable Class AppSettings
             SetProc(SettingsStore.ProcessingSetting.AutoLoad, CStr(value), settingsFile)
         End Set
     End Property
-
-    Public Shared Function M(ByVal settingsFile As IniFile) As Byte
-        Return AutoLoadDefaultProcedure(settingsFile)
-    End Function
 
     Public Shared Function StartupAction(ByVal settingsFile As IniFile) As Byte
         Return AutoLoadDefaultProcedure(settingsFile)
@@ -252,11 +238,6 @@ Partial Public NotInheritable Class AppSettings
             SetProc(SettingsStore.ProcessingSetting.AlwaysCelsius, CStr(value), settingsFile)
         End Set
     End Property
-
-    ''' <summary>1 when the default temperature unit is Celsius.</summary>
-    Public Shared Function U(ByVal settingsFile As IniFile) As Byte
-        Return DefaultTemperatureIsCelsius(settingsFile)
-    End Function
 
     ''' <summary>0 for Celsius, any other value for Fahrenheit: the stored default unit
     ''' (AlwaysCelsius, the options page's Celsius box, 1 when checked) turned round.</summary>

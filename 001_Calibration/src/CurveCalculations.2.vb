@@ -877,8 +877,8 @@ Partial Public Module CurveCalculations
                 End If
 
                 ' Neither call stops the step. hasError is set below whatever ZV returns.
-                If AppSettings.ZV(Coefficients.Intercept) Then AppContext.AppContext.AnalysisForm.ShowMessage(ResourceStrings.GetString(118048), CType(ResourceData.ReadInt32(65100), MessageBoxButtons), CType(ResourceData.ReadInt32(65104), MessageBoxIcon))
-                If AppSettings.ZV(Coefficients.LinearTerm) Then AppContext.AppContext.AnalysisForm.ShowMessage(ResourceStrings.GetString(118131), CType(ResourceData.ReadInt32(65108), MessageBoxButtons), CType(ResourceData.ReadInt32(65112), MessageBoxIcon))
+                If AppSettings.IsExcluded(Coefficients.Intercept) Then AppContext.AppContext.AnalysisForm.ShowMessage(ResourceStrings.GetString(118048), CType(ResourceData.ReadInt32(65100), MessageBoxButtons), CType(ResourceData.ReadInt32(65104), MessageBoxIcon))
+                If AppSettings.IsExcluded(Coefficients.LinearTerm) Then AppContext.AppContext.AnalysisForm.ShowMessage(ResourceStrings.GetString(118131), CType(ResourceData.ReadInt32(65108), MessageBoxButtons), CType(ResourceData.ReadInt32(65112), MessageBoxIcon))
 
                 hasError = ResourceData.ReadInt32(65116) <> 0
 

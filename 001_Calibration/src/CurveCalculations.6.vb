@@ -58,12 +58,12 @@ Partial Public Module CurveCalculations
         slopes = Nothing
     End Sub
     Private Sub FilterNoise()
-        If IsNothing(AppSettings.N) Then Exit Sub
+        If IsNothing(AppSettings.ExclusionItems) Then Exit Sub
         Dim filtered As New List(Of Double)
         For i As Integer = 0 To Series.Intervals.Count
             ' Each excluded reading is replaced by 0 rather than removed, so the list stays
             ' aligned with Intervals by index.
-            If AppSettings.ZV(Series.Intervals(i)) Then
+            If AppSettings.IsExcluded(Series.Intervals(i)) Then
                 filtered.Add(0)
             Else
                 filtered.Add((Series.Valleys(i)))
@@ -95,7 +95,7 @@ Partial Public Module CurveCalculations
             If slope > threshold Then
                 ' An edge counts only if WV is False for its time and it lies after
                 ' ReportTarget.V. If none qualifies, Intercept keeps that value.
-                If AppSettings.WV(Series.Intervals(i)) = Nothing And Series.Intervals(i) > AppSettings.ReportTarget.V Then
+                If AppSettings.IsExcluded(Series.Intervals(i)) = Nothing And Series.Intervals(i) > AppSettings.ReportTarget.V Then
                     Coefficients.Intercept = Series.Intervals(i)
                     Exit For
                 End If
@@ -127,7 +127,7 @@ Partial Public Module CurveCalculations
         For i As Integer = lastIndex To 0 Step -1
             Dim slope As Double = Series.Ranges(i)
             If slope > threshold Then
-                If AppSettings.WV(Series.Intervals(i)) = Nothing Then
+                If AppSettings.IsExcluded(Series.Intervals(i)) = Nothing Then
                     Coefficients.LinearTerm = Series.Intervals(i)
                     Exit For
                 End If

@@ -85,7 +85,7 @@ Public NotInheritable Class RgoEditorForm
         If AppContext.AppContext.AnalysisForm.HasProcedureFile() = False Then
             Dim Q4 As New IniFile(AppContext.AppContext.AnalysisForm.ActiveTitle)
             ' A result of 0 selects Celsius, and any other value selects Fahrenheit.
-            If AppSettings.U(Q4) = 0 Then
+            If AppSettings.DefaultTemperatureIsCelsius(Q4) = 0 Then
                 rdoDegC.Checked = True
             Else
                 rdoDegF.Checked = True

@@ -102,7 +102,7 @@ Public Class SampleTypeForm
         End If
         If AppContext.AppContext.AnalysisForm.HasProcedureFile() = False Then
             Dim ini As New IniFile(AppContext.AppContext.AnalysisForm.ActiveTitle)
-            Select Case AppSettings.U(ini)
+            Select Case AppSettings.DefaultTemperatureIsCelsius(ini)
                 Case 1 : rdoDegC.Checked = True
                 Case Else : rdoDegF.Checked = True
             End Select
