@@ -404,95 +404,95 @@ Partial Public NotInheritable Class AppSettings
         Return SettingsStore.GetMethodRange(setting, ini)
     End Function
 
-    Public Shared Function SF(ByVal ini As IniFile) As String
+    Public Shared Function D7096MaxF(ByVal ini As IniFile) As String
         Return Range(SettingsStore.ReferenceMethodRange.D7096MaxF, ini)
     End Function
 
-    Public Shared Function MQ(ByVal ini As IniFile) As String
+    Public Shared Function D2887MaxF(ByVal ini As IniFile) As String
         Return Range(SettingsStore.ReferenceMethodRange.D2887MaxF, ini)
     End Function
 
-    Public Shared Function SQ(ByVal ini As IniFile) As String
+    Public Shared Function D7798MaxF(ByVal ini As IniFile) As String
         Return Range(SettingsStore.ReferenceMethodRange.D7798MaxF, ini)
     End Function
 
-    Public Shared Function PQ(ByVal ini As IniFile) As String
+    Public Shared Function D7213MinF(ByVal ini As IniFile) As String
         Return Range(SettingsStore.ReferenceMethodRange.D7213MinF, ini)
     End Function
 
-    Public Shared Function JQ(ByVal ini As IniFile) As String
+    Public Shared Function D7213MaxF(ByVal ini As IniFile) As String
         Return Range(SettingsStore.ReferenceMethodRange.D7213MaxF, ini)
     End Function
 
-    Public Shared Function ZQ(ByVal ini As IniFile) As String
+    Public Shared Function D7500MinF(ByVal ini As IniFile) As String
         Return Range(SettingsStore.ReferenceMethodRange.D7500MinF, ini)
     End Function
 
-    Public Shared Function KQ(ByVal ini As IniFile) As String
+    Public Shared Function D7500MaxF(ByVal ini As IniFile) As String
         Return Range(SettingsStore.ReferenceMethodRange.D7500MaxF, ini)
     End Function
 
-    Public Shared Function AF(ByVal ini As IniFile) As String
+    Public Shared Function D6352MinF(ByVal ini As IniFile) As String
         Return Range(SettingsStore.ReferenceMethodRange.D6352MinF, ini)
     End Function
 
-    Public Shared Function FF(ByVal ini As IniFile) As String
+    Public Shared Function D6352MaxF(ByVal ini As IniFile) As String
         Return Range(SettingsStore.ReferenceMethodRange.D6352MaxF, ini)
     End Function
 
-    Public Shared Function YF(ByVal ini As IniFile) As String
+    Public Shared Function D7096MinComp(ByVal ini As IniFile) As String
         Return Range(SettingsStore.ReferenceMethodRange.D7096MinComp, ini)
     End Function
 
-    Public Shared Function BF(ByVal ini As IniFile) As String
+    Public Shared Function D7096MaxComp(ByVal ini As IniFile) As String
         Return Range(SettingsStore.ReferenceMethodRange.D7096MaxComp, ini)
     End Function
 
-    Public Shared Function DQ(ByVal ini As IniFile) As String
+    Public Shared Function D2887MinComp(ByVal ini As IniFile) As String
         Return Range(SettingsStore.ReferenceMethodRange.D2887MinComp, ini)
     End Function
 
-    Public Shared Function HQ(ByVal ini As IniFile) As String
+    Public Shared Function D2887MaxComp(ByVal ini As IniFile) As String
         Return Range(SettingsStore.ReferenceMethodRange.D2887MaxComp, ini)
     End Function
 
-    Public Shared Function YQ(ByVal ini As IniFile) As String
+    Public Shared Function D7798MinComp(ByVal ini As IniFile) As String
         Return Range(SettingsStore.ReferenceMethodRange.D7798MinComp, ini)
     End Function
 
-    Public Shared Function BQ(ByVal ini As IniFile) As String
+    Public Shared Function D7798MaxComp(ByVal ini As IniFile) As String
         Return Range(SettingsStore.ReferenceMethodRange.D7798MaxComp, ini)
     End Function
 
-    Public Shared Function EQ(ByVal ini As IniFile) As String
+    Public Shared Function D7213MinComp(ByVal ini As IniFile) As String
         Return Range(SettingsStore.ReferenceMethodRange.D7213MinComp, ini)
     End Function
 
-    Public Shared Function IQ(ByVal ini As IniFile) As String
+    Public Shared Function D7213MaxComp(ByVal ini As IniFile) As String
         Return Range(SettingsStore.ReferenceMethodRange.D7213MaxComp, ini)
     End Function
 
-    Public Shared Function WQ(ByVal ini As IniFile) As String
+    Public Shared Function D7500MinComp(ByVal ini As IniFile) As String
         Return Range(SettingsStore.ReferenceMethodRange.D7500MinComp, ini)
     End Function
 
-    Public Shared Function CQ(ByVal ini As IniFile) As String
+    Public Shared Function D7500MaxComp(ByVal ini As IniFile) As String
         Return Range(SettingsStore.ReferenceMethodRange.D7500MaxComp, ini)
     End Function
 
-    Public Shared Function VF(ByVal ini As IniFile) As String
+    Public Shared Function D6352MinComp(ByVal ini As IniFile) As String
         Return Range(SettingsStore.ReferenceMethodRange.D6352MinComp, ini)
     End Function
 
-    Public Shared Function TF(ByVal ini As IniFile) As String
+    Public Shared Function D6352MaxComp(ByVal ini As IniFile) As String
         Return Range(SettingsStore.ReferenceMethodRange.D6352MaxComp, ini)
     End Function
 
-    Public Shared Function [OF](ByVal ini As IniFile) As String
+    Public Shared Function D7169MinComp(ByVal ini As IniFile) As String
         Return Range(SettingsStore.ReferenceMethodRange.D7169MinComp, ini)
     End Function
 
-    Public Shared Function LF(ByVal ini As IniFile) As String
+    Public Shared Function D7169MaxComp(ByVal ini As IniFile) As String
         Return Range(SettingsStore.ReferenceMethodRange.D7169MaxComp, ini)
     End Function
 

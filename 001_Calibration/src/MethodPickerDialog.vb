@@ -34,33 +34,33 @@ Public NotInheritable Class MethodPickerDialog
         Dim otraobj As New IniFile(AppContext.AppContext.AnalysisForm.ActiveTitle)
         Select Case cboMethodDescriptionOptions.SelectedIndex
             Case 0
-                rdoD7096.Text = "DS(" & AppSettings.SF(otraobj) & Chr(128) & ")"
-                rdoD2887.Text = "DY(" & AppSettings.MQ(otraobj) & Chr(128) & ")"
-                rdoD7798.Text = "DP(" & AppSettings.SQ(otraobj) & Chr(128) & ")"
-                rdoD7213.Text = "DX(" & AppSettings.PQ(otraobj) & " - " & AppSettings.JQ(otraobj) & Chr(128) & ")"
-                rdoD7500.Text = "DX(" & AppSettings.ZQ(otraobj) & " - " & AppSettings.KQ(otraobj) & Chr(128) & ")"
-                rdoD6352.Text = "DX(" & AppSettings.AF(otraobj) & " - " & AppSettings.FF(otraobj) & Chr(128) & ")"
+                rdoD7096.Text = "DS(" & AppSettings.D7096MaxF(otraobj) & Chr(128) & ")"
+                rdoD2887.Text = "DY(" & AppSettings.D2887MaxF(otraobj) & Chr(128) & ")"
+                rdoD7798.Text = "DP(" & AppSettings.D7798MaxF(otraobj) & Chr(128) & ")"
+                rdoD7213.Text = "DX(" & AppSettings.D7213MinF(otraobj) & " - " & AppSettings.D7213MaxF(otraobj) & Chr(128) & ")"
+                rdoD7500.Text = "DX(" & AppSettings.D7500MinF(otraobj) & " - " & AppSettings.D7500MaxF(otraobj) & Chr(128) & ")"
+                rdoD6352.Text = "DX(" & AppSettings.D6352MinF(otraobj) & " - " & AppSettings.D6352MaxF(otraobj) & Chr(128) & ")"
                 rdoD7169.Text = "DD(SORTED BY DEPTH)"
 
             Case 1
                 ' CDbl throws if the stored value is not numeric, so the rounded labels need every
                 ' value read to parse as a number.
-                rdoD7096.Text = "DS(" & GeneralHelpers.UnscaleRound(CDbl(AppSettings.SF(otraobj)), 2) & Chr(128) & ")"
-                rdoD2887.Text = "DY(" & GeneralHelpers.UnscaleRound(CDbl(AppSettings.MQ(otraobj)), 2) & Chr(128) & ")"
-                rdoD7798.Text = "DP(" & GeneralHelpers.UnscaleRound(CDbl(AppSettings.SQ(otraobj)), 2) & Chr(128) & ")"
-                rdoD7213.Text = "DX(" & GeneralHelpers.UnscaleRound(CDbl(AppSettings.PQ(otraobj)), 2) & " - " & GeneralHelpers.UnscaleRound(CDbl(AppSettings.JQ(otraobj)), 2) & Chr(128) & ")"
-                rdoD7500.Text = "DX(" & GeneralHelpers.UnscaleRound(CDbl(AppSettings.ZQ(otraobj)), 2) & " - " & GeneralHelpers.UnscaleRound(CDbl(AppSettings.KQ(otraobj)), 2) & Chr(128) & ")"
-                rdoD6352.Text = "DX(" & GeneralHelpers.UnscaleRound(CDbl(AppSettings.AF(otraobj)), 2) & " - " & GeneralHelpers.UnscaleRound(CDbl(AppSettings.FF(otraobj)), 2) & Chr(128) & ")"
+                rdoD7096.Text = "DS(" & GeneralHelpers.UnscaleRound(CDbl(AppSettings.D7096MaxF(otraobj)), 2) & Chr(128) & ")"
+                rdoD2887.Text = "DY(" & GeneralHelpers.UnscaleRound(CDbl(AppSettings.D2887MaxF(otraobj)), 2) & Chr(128) & ")"
+                rdoD7798.Text = "DP(" & GeneralHelpers.UnscaleRound(CDbl(AppSettings.D7798MaxF(otraobj)), 2) & Chr(128) & ")"
+                rdoD7213.Text = "DX(" & GeneralHelpers.UnscaleRound(CDbl(AppSettings.D7213MinF(otraobj)), 2) & " - " & GeneralHelpers.UnscaleRound(CDbl(AppSettings.D7213MaxF(otraobj)), 2) & Chr(128) & ")"
+                rdoD7500.Text = "DX(" & GeneralHelpers.UnscaleRound(CDbl(AppSettings.D7500MinF(otraobj)), 2) & " - " & GeneralHelpers.UnscaleRound(CDbl(AppSettings.D7500MaxF(otraobj)), 2) & Chr(128) & ")"
+                rdoD6352.Text = "DX(" & GeneralHelpers.UnscaleRound(CDbl(AppSettings.D6352MinF(otraobj)), 2) & " - " & GeneralHelpers.UnscaleRound(CDbl(AppSettings.D6352MaxF(otraobj)), 2) & Chr(128) & ")"
                 rdoD7169.Text = "DD(SORTED BY DEPTH)"
 
             Case 2    ' BLANK SELECTION
-                rdoD7096.Text = "DS(" & AppSettings.YF(otraobj) & " - " & AppSettings.BF(otraobj)
-                rdoD2887.Text = "DY(" & AppSettings.DQ(otraobj) & " - " & AppSettings.HQ(otraobj)
-                rdoD7798.Text = "DP(" & AppSettings.YQ(otraobj) & " - " & AppSettings.BQ(otraobj)
-                rdoD7213.Text = "DP(" & AppSettings.EQ(otraobj) & " - " & AppSettings.IQ(otraobj)
-                rdoD7500.Text = "DP(" & AppSettings.WQ(otraobj) & " - " & AppSettings.CQ(otraobj)
-                rdoD6352.Text = "DP(" & AppSettings.VF(otraobj) & " - " & AppSettings.TF(otraobj)
-                rdoD7169.Text = "DP(" & AppSettings.OF(otraobj) & " - " & AppSettings.LF(otraobj)
+                rdoD7096.Text = "DS(" & AppSettings.D7096MinComp(otraobj) & " - " & AppSettings.D7096MaxComp(otraobj)
+                rdoD2887.Text = "DY(" & AppSettings.D2887MinComp(otraobj) & " - " & AppSettings.D2887MaxComp(otraobj)
+                rdoD7798.Text = "DP(" & AppSettings.D7798MinComp(otraobj) & " - " & AppSettings.D7798MaxComp(otraobj)
+                rdoD7213.Text = "DP(" & AppSettings.D7213MinComp(otraobj) & " - " & AppSettings.D7213MaxComp(otraobj)
+                rdoD7500.Text = "DP(" & AppSettings.D7500MinComp(otraobj) & " - " & AppSettings.D7500MaxComp(otraobj)
+                rdoD6352.Text = "DP(" & AppSettings.D6352MinComp(otraobj) & " - " & AppSettings.D6352MaxComp(otraobj)
+                rdoD7169.Text = "DP(" & AppSettings.D7169MinComp(otraobj) & " - " & AppSettings.D7169MaxComp(otraobj)
 
         End Select
 
