@@ -48,9 +48,9 @@ Partial Public NotInheritable Class AnalysisForm
             .AxisY2.Enabled = CType(ResourceData.ReadInt32(85820), AxisEnabled)
             .AxisY2.LabelStyle.Enabled = ResourceData.ReadInt32(85824) <> 0
             .AxisY2.Interval = ResourceData.ReadDouble(85828)
-            ' AppSettings.UV() is appended to the title on each configuration, so the secondary
+            ' AppSettings.GetUnitLabel() is appended to the title on each configuration, so the secondary
             ' axis title follows the current setting.
-            .AxisY2.Title = ResourceStrings.GetString(131293) & AppSettings.UV()
+            .AxisY2.Title = ResourceStrings.GetString(131293) & AppSettings.GetUnitLabel()
             .AxisY2.MajorGrid.Enabled = ResourceData.ReadInt32(85836) <> 0
             ' Only the secondary Y axis labels get this font; the primary axes keep the chart
             ' default.

@@ -147,14 +147,14 @@ Partial Public NotInheritable Class AnalysisForm
             End If
 
             'Store all pending changes
-            If _isInitialized Then AppSettings.EF()
-            If _hasPendingChanges Then AppSettings.WF()
-            If IsDirty Then AppSettings.EV()
+            If _isInitialized Then AppSettings.SaveBlankSettings()
+            If _hasPendingChanges Then AppSettings.SaveMethodSettings()
+            If IsDirty Then AppSettings.SaveExclusionItems()
             ' XV and VT apply only when the active options source matches resource string 5550.
             If (AppSettings.ActiveOptions.SourceName = ResourceStrings.GetString(5550)) And _backupPending Then AppSettings.LoadProcedureOptions()
             If (AppSettings.ActiveOptions.SourceName = ResourceStrings.GetString(5550)) And CalibrationSeriesColorOn Then AppSettings.SaveQuenchSettings()
             If _forceTempFlag Then AppSettings.SaveRgoSettings()
-            If IsLegendVisible Then AppSettings.MT()
+            If IsLegendVisible Then AppSettings.SaveCutPoints()
             If _showGrid Then AutoReplaceCalState.RestoreAutoReplaceCal()
             ' With editing allowed, the mix files are cleared, the calibration file is attached,
             ' and the time of the calibration update is stamped on the procedure before it is
@@ -291,13 +291,13 @@ Partial Public NotInheritable Class AnalysisForm
         End If
 
         'Store all pending changes
-        If _isInitialized Then AppSettings.EF()
-        If _hasPendingChanges Then AppSettings.WF()
-        If IsDirty Then AppSettings.EV()
+        If _isInitialized Then AppSettings.SaveBlankSettings()
+        If _hasPendingChanges Then AppSettings.SaveMethodSettings()
+        If IsDirty Then AppSettings.SaveExclusionItems()
         If (AppSettings.ActiveOptions.SourceName = ResourceStrings.GetString(5550)) And _backupPending Then AppSettings.LoadProcedureOptions()
         If (AppSettings.ActiveOptions.SourceName = ResourceStrings.GetString(5550)) And CalibrationSeriesColorOn Then AppSettings.SaveQuenchSettings()
         If _forceTempFlag Then AppSettings.SaveRgoSettings()
-        If IsLegendVisible Then AppSettings.MT()
+        If IsLegendVisible Then AppSettings.SaveCutPoints()
         If _showGrid Then AutoReplaceCalState.RestoreAutoReplaceCal()
         If AllowEdit Then
             CalibrationCalculator.ClearMixFiles()

@@ -435,8 +435,8 @@ Partial Public NotInheritable Class AnalysisForm
             Exit Sub
         End Try
         Lines = Nothing
-        Dim Names() As String = CalibrationCalculator.FilterNames(AppSettings.HT(), ResourceData.ReadInt32(97960) <> 0)
-        Dim OtherNames() As String = CalibrationCalculator.FilterNames(AppSettings.HT(), ResourceData.ReadInt32(97964) <> 0)
+        Dim Names() As String = CalibrationCalculator.FilterNames(AppSettings.ActiveMethodName(), ResourceData.ReadInt32(97960) <> 0)
+        Dim OtherNames() As String = CalibrationCalculator.FilterNames(AppSettings.ActiveMethodName(), ResourceData.ReadInt32(97964) <> 0)
         Dim Message As String = Nothing
         Dim Response As DialogResult = CType(ResourceData.ReadInt32(97968), DialogResult)
         ' When both name lists are empty, the user only gets a message and no picker dialog opens.

@@ -119,7 +119,7 @@ Partial Public NotInheritable Class AppSettings
     End Sub
 
     ''' <summary>Stores the blank settings into the procedure.</summary>
-    Public Shared Sub EF()
+    Public Shared Sub SaveBlankSettings()
         Dim p As SDProcLib.ProcObj = Proc()
         If p Is Nothing OrElse DisplayOptions Is Nothing Then Return
         With DisplayOptions
@@ -134,7 +134,7 @@ Partial Public NotInheritable Class AppSettings
     End Sub
 
     ''' <summary>Stores the applied analysis settings into the procedure.</summary>
-    Public Shared Sub WF()
+    Public Shared Sub SaveMethodSettings()
         Dim p As SDProcLib.ProcObj = Proc()
         If p Is Nothing OrElse ActiveOptions Is Nothing Then Return
         With ActiveOptions
@@ -194,7 +194,7 @@ Partial Public NotInheritable Class AppSettings
     End Sub
 
     ''' <summary>Stores the exclusion ranges into the procedure.</summary>
-    Public Shared Sub EV()
+    Public Shared Sub SaveExclusionItems()
         Dim p As SDProcLib.ProcObj = Proc()
         If p Is Nothing Then Return
         p.Exclusions = New netCDF_AX.Collection
@@ -336,7 +336,7 @@ Partial Public NotInheritable Class AppSettings
     End Sub
 
     ''' <summary>Stores the applied cut points into the procedure.</summary>
-    Public Shared Sub MT()
+    Public Shared Sub SaveCutPoints()
         Dim p As SDProcLib.ProcObj = Proc()
         If p Is Nothing Then Return
         p.CutPoints = New netCDF_AX.Collection
@@ -587,44 +587,40 @@ Partial Public NotInheritable Class AppSettings
     End Function
 
     ''' <summary>The temperature unit of the active method.</summary>
-    Public Shared Function UV() As String
+    Public Shared Function GetUnitLabel() As String
         If ActiveOptions IsNot Nothing AndAlso ActiveOptions.AnalysisUseCelcius Then Return ResourceStrings.GetString(4390)
         Return ResourceStrings.GetString(4387)
     End Function
 
-    Public Shared Function GetUnitLabel() As String
-        Return UV()
-    End Function
-
     Public Shared Function GetUnitsLabel() As String
-        Return UV()
+        Return GetUnitLabel()
     End Function
 
     Public Shared Function GetUnitSuffix() As String
-        Return " " & UV()
+        Return " " & GetUnitLabel()
     End Function
 
     ''' <summary>The active method, which names the column of the component table to use.</summary>
-    Public Shared Function HT() As String
+    Public Shared Function ActiveMethodName() As String
         If ActiveOptions Is Nothing Then Return Nothing
         Return ActiveOptions.SourceName
     End Function
 
     Public Shared Function GetTableFileName() As String
-        Return HT()
+        Return ActiveMethodName()
     End Function
 
     Public Shared Function GetTablePath() As String
-        Return HT()
+        Return ActiveMethodName()
     End Function
 
     ''' <summary>The expected IBP as text; Nothing when none is set.</summary>
-    Public Shared Function CV() As String
+    Public Shared Function ExpectedIbpText() As String
         If ActiveOptions Is Nothing OrElse ActiveOptions.AnalysisBaselineExpectedIBP <= 0 Then Return Nothing
         Return ActiveOptions.AnalysisBaselineExpectedIBP.ToString
     End Function
 
-    Public Shared Function OT() As String
+    Public Shared Function ExpectedFbpText() As String
         If ActiveOptions Is Nothing OrElse ActiveOptions.AnalysisBaselineExpectedFBP <= 0 Then Return Nothing
         Return ActiveOptions.AnalysisBaselineExpectedFBP.ToString
     End Function

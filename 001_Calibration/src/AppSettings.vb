@@ -513,7 +513,7 @@ Partial Public NotInheritable Class AppSettings
 
     ''' <summary>The current procedure's file, which holds the procedure-level user applications;
     ''' Nothing when no procedure is loaded.</summary>
-    Public Shared Function MV() As String
+    Public Shared Function CurrentProcedureFile() As String
         Dim host As DragonSD_AX.SDMain = AppContext.AppContext.AnalysisForm.Host
         If IsNothing(host) OrElse IsNothing(host.CurrProc) Then Return Nothing
         Return host.CurrProc.FileName

@@ -310,7 +310,7 @@ Partial Public NotInheritable Class OptionsForm
 
     ''' <summary>
     ''' Writes the same fields as SaveUserApplicationSettings, but to RecordStore.SecondaryRecords
-    ''' and to the file from AppSettings.MV(). Keep the two field lists in step.
+    ''' and to the file from AppSettings.CurrentProcedureFile(). Keep the two field lists in step.
     ''' </summary>
     Private Sub SaveUserApplicationFileSettings()
 
@@ -319,8 +319,8 @@ Partial Public NotInheritable Class OptionsForm
 
       Else
 
-        Dim RegToUse As String = AppSettings.MV()
-        ' Without a file name from AppSettings.MV(), nothing is written, not even the in-memory
+        Dim RegToUse As String = AppSettings.CurrentProcedureFile()
+        ' Without a file name from AppSettings.CurrentProcedureFile(), nothing is written, not even the in-memory
         ' record.
         If IsNothing(RegToUse) Then Return
 
@@ -558,7 +558,7 @@ Partial Public NotInheritable Class OptionsForm
     ''' <summary>
     ''' Deletes entry _retryCount. When _isDirty, it clears the PrimaryRecords element and the key
     ''' in the file at AppContext.AppContext.AnalysisForm.ActiveTitle. Otherwise it removes the key from the file given by
-    ''' AppSettings.MV().
+    ''' AppSettings.CurrentProcedureFile().
     ''' </summary>
     Private Sub WriteUserApplicationEntry()
 
@@ -587,7 +587,7 @@ Partial Public NotInheritable Class OptionsForm
         End If
 
         Dim REG As IniFile = Nothing
-        Dim RegToUse As String = AppSettings.MV()
+        Dim RegToUse As String = AppSettings.CurrentProcedureFile()
         Dim RegFilePath As String = Nothing
         Dim VarExists As Boolean = CBool(ResourceData.ReadInt32(59368))
 

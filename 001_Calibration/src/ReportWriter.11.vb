@@ -550,7 +550,7 @@ Partial Module ReportWriter
         Dim lvb_R As Boolean = ResourceData.ReadInt32(158096) <> 0
         Dim lvb_S As Boolean = ResourceData.ReadInt32(158100) <> 0
         Dim mdrvScale As Double = ResourceData.ReadDouble(158104)
-        Dim ln_dUnits As String = AppSettings.UV()
+        Dim ln_dUnits As String = AppSettings.GetUnitLabel()
         ' The stored default scale is replaced when Y is set, and again when the second Y test
         ' matches. When both hold, the second assignment wins.
         If AppSettings.ActiveOptions.Y Then mdrvScale = ResourceData.ReadDouble(158112)

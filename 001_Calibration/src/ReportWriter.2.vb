@@ -75,7 +75,7 @@ Partial Module ReportWriter
     ''' </summary>
     Private Function FormatDetailLine(ByVal name As String, ByVal nameWidth As Integer, ByVal cp1 As String, ByVal cp2 As String, ByVal time1 As String, ByVal time2 As String, ByVal percent As String) As String
 
-        Dim unit As String = AppSettings.UV()
+        Dim unit As String = AppSettings.GetUnitLabel()
 
         If name.Length < nameWidth Then name &= Space(nameWidth - name.Length)
 
@@ -102,7 +102,7 @@ Partial Module ReportWriter
     ''' puts no unit after cp2 and uses one closing text for every source.
     ''' </summary>
     Private Function FormatSummaryLine(ByVal name As String, ByVal nameWidth As Integer, ByVal cp1 As String, ByVal cp2 As String, ByVal time1 As String, ByVal time2 As String, ByVal percent As String) As String
-        Dim unit As String = AppSettings.UV()
+        Dim unit As String = AppSettings.GetUnitLabel()
 
         If name.Length < nameWidth Then name &= Space(nameWidth - name.Length)
 
@@ -409,17 +409,17 @@ Partial Module ReportWriter
 #Region "Window Template"
 
     ''' <summary>
-    ''' Returns the stored value or a fixed fallback text, chosen by whether AppSettings.CV()
+    ''' Returns the stored value or a fixed fallback text, chosen by whether AppSettings.ExpectedIbpText()
     ''' returned Nothing.
     ''' </summary>
     Public Function GetPrimaryValue() As String
-        Dim value As String = AppSettings.CV()
+        Dim value As String = AppSettings.ExpectedIbpText()
         If If(IsNothing(value), 1, 0) = ResourceData.ReadInt32(148336) Then Return value
         Return ResourceStrings.GetString(26761)
     End Function
 
     Public Function GetSecondaryValue() As String
-        Dim value As String = AppSettings.OT()
+        Dim value As String = AppSettings.ExpectedFbpText()
         If If(IsNothing(value), 1, 0) = ResourceData.ReadInt32(148340) Then Return value
         Return ResourceStrings.GetString(26761)
     End Function
@@ -730,7 +730,7 @@ Partial Module ReportWriter
     Private Function BuildSummaryText(ByVal rows() As ResultRow) As String
 
         Dim text As String = Nothing
-        Dim unit As String = AppSettings.UV()
+        Dim unit As String = AppSettings.GetUnitLabel()
 
         text = ResourceStrings.GetString(196794).PadRight(ResourceData.ReadInt32(148872)) & ResourceStrings.GetString(66766) & unit.PadRight(ResourceData.ReadInt32(148884)) & ResourceStrings.GetString(55345) & unit & ResourceStrings.GetString(62650)
 

@@ -133,7 +133,7 @@ Partial Module ReportWriter
 
         result = Nothing
 
-        unitName = AppSettings.UV()
+        unitName = AppSettings.GetUnitLabel()
 
         result = ResourceStrings.GetString(196794).PadRight(ResourceData.ReadInt32(149292)) & ResourceStrings.GetString(66766) & unitName.PadRight(ResourceData.ReadInt32(149304)) & ResourceStrings.GetString(55277) _
                                         & unitName & ResourceStrings.GetString(62650)

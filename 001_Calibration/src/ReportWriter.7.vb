@@ -354,7 +354,7 @@ Partial Module ReportWriter
     ''' </summary>
     Private Function BuildDetailSection(rows() As ResultRow, sourceName As String, isExport As Boolean) As Object
         Dim text As String = String.Empty
-        Dim unitLabel As String = AppSettings.UV()
+        Dim unitLabel As String = AppSettings.GetUnitLabel()
         Dim level As Double = ResourceData.ReadDouble(154032)
         Dim value As Double = ResourceData.ReadDouble(154040)
         Dim position As Double = ResourceData.ReadDouble(154048)

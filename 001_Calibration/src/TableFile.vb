@@ -256,13 +256,13 @@ Public Module TableFile
         Dim factorIndex As Integer = FindColumnIndex(ResourceStrings.GetString(32406))
         If factorIndex < 0 Then Return Nothing
         '----------
-        Dim stateIndex As Integer = FindColumnIndex(AppSettings.HT()) 'get index of the mode column
+        Dim stateIndex As Integer = FindColumnIndex(AppSettings.ActiveMethodName()) 'get index of the mode column
         '----------
-        If (stateIndex = -1 And AppSettings.HT() = ResourceStrings.GetString(28794)) Then
+        If (stateIndex = -1 And AppSettings.ActiveMethodName() = ResourceStrings.GetString(28794)) Then
             stateIndex = FindColumnIndex(ResourceStrings.GetString(28777))
         End If
         '----------
-        If (stateIndex = -1 And AppSettings.HT() = ResourceStrings.GetString(190881)) Then
+        If (stateIndex = -1 And AppSettings.ActiveMethodName() = ResourceStrings.GetString(190881)) Then
             stateIndex = FindColumnIndex(ResourceStrings.GetString(28760))
         End If
         '----------
@@ -409,13 +409,13 @@ Public Module TableFile
         Dim flagIndex As Integer = FindColumnIndex(ResourceStrings.GetString(28322))
         If flagIndex < 0 Then Return Nothing
         '----------
-        Dim stateIndex As Integer = FindColumnIndex(AppSettings.HT()) 'get index of the mode column
+        Dim stateIndex As Integer = FindColumnIndex(AppSettings.ActiveMethodName()) 'get index of the mode column
         '----------
-        If (stateIndex = -1 And AppSettings.HT() = ResourceStrings.GetString(28794)) Then
+        If (stateIndex = -1 And AppSettings.ActiveMethodName() = ResourceStrings.GetString(28794)) Then
             stateIndex = FindColumnIndex(ResourceStrings.GetString(28777))
         End If
         '----------
-        If (stateIndex = -1 And AppSettings.HT() = ResourceStrings.GetString(190881)) Then
+        If (stateIndex = -1 And AppSettings.ActiveMethodName() = ResourceStrings.GetString(190881)) Then
             stateIndex = FindColumnIndex(ResourceStrings.GetString(28760))
         End If
         '----------
@@ -494,13 +494,13 @@ Public Module TableFile
         Dim flagIndex As Integer = FindColumnIndex(ResourceStrings.GetString(28322))
         If flagIndex < 0 Then Return Nothing
         '----------
-        Dim stateIndex As Integer = FindColumnIndex(AppSettings.HT()) 'get index of the mode column
+        Dim stateIndex As Integer = FindColumnIndex(AppSettings.ActiveMethodName()) 'get index of the mode column
         '----------
-        If (stateIndex = -1 And AppSettings.HT() = ResourceStrings.GetString(28794)) Then
+        If (stateIndex = -1 And AppSettings.ActiveMethodName() = ResourceStrings.GetString(28794)) Then
             stateIndex = FindColumnIndex(ResourceStrings.GetString(28777))
         End If
         '----------
-        If (stateIndex = -1 And AppSettings.HT() = ResourceStrings.GetString(190881)) Then
+        If (stateIndex = -1 And AppSettings.ActiveMethodName() = ResourceStrings.GetString(190881)) Then
             stateIndex = FindColumnIndex(ResourceStrings.GetString(28760))
         End If
         '----------
