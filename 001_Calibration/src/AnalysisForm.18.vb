@@ -509,14 +509,14 @@ Partial Public NotInheritable Class AnalysisForm
     ''' </summary>
     Private Function MatchesPrimaryFilter(ByVal fileName As String) As Boolean
         '' limits exist
-        If IsNothing(AppSettings.Q) Then
+        If IsNothing(AppSettings.FileCodeSettings) Then
             '' default
             Return False
-        ElseIf IsNothing(AppSettings.Q.H) Then
+        ElseIf IsNothing(AppSettings.FileCodeSettings.H) Then
             '' default 
             Return False
         Else
-            Dim filterText As String = AppSettings.Q.H
+            Dim filterText As String = AppSettings.FileCodeSettings.H
             Dim names() As String = filterText.Split(CChar("^"))
             '' file exists in limit
             For index As Integer = 0 To names.GetUpperBound(0)
@@ -529,14 +529,14 @@ Partial Public NotInheritable Class AnalysisForm
 
     Private Function MatchesSecondaryFilter(ByVal fileName As String) As Boolean
         '' limits exist
-        If IsNothing(AppSettings.Q) Then
+        If IsNothing(AppSettings.FileCodeSettings) Then
             '' default
             Return False
-        ElseIf IsNothing(AppSettings.Q.M) Then
+        ElseIf IsNothing(AppSettings.FileCodeSettings.M) Then
             '' default 
             Return False
         Else
-            Dim filterText As String = AppSettings.Q.M
+            Dim filterText As String = AppSettings.FileCodeSettings.M
             Dim names() As String = filterText.Split(CChar("^"))
             '' file exists in limit
             For index As Integer = 0 To names.GetUpperBound(0)
@@ -549,14 +549,14 @@ Partial Public NotInheritable Class AnalysisForm
 
     Private Function MatchesTertiaryFilter(ByVal fileName As String) As Boolean
         '' limits exist
-        If IsNothing(AppSettings.Q) Then
+        If IsNothing(AppSettings.FileCodeSettings) Then
             '' default
             Return False
-        ElseIf IsNothing(AppSettings.Q.D) Then
+        ElseIf IsNothing(AppSettings.FileCodeSettings.D) Then
             '' default 
             Return False
         Else
-            Dim filterText As String = AppSettings.Q.D
+            Dim filterText As String = AppSettings.FileCodeSettings.D
             Dim names() As String = filterText.Split(CChar("^"))
             '' file exists in limit
             For index As Integer = 0 To names.GetUpperBound(0)
@@ -572,14 +572,14 @@ Partial Public NotInheritable Class AnalysisForm
     ''' </summary>
     Private Function MatchesExcludeFilter(ByVal fileName As String) As Boolean
         '' limits exist
-        If IsNothing(AppSettings.Q) Then
+        If IsNothing(AppSettings.FileCodeSettings) Then
             '' default
             Return False
-        ElseIf IsNothing(AppSettings.Q.X) Then
+        ElseIf IsNothing(AppSettings.FileCodeSettings.X) Then
             '' default 
             Return False
         Else
-            Dim filterText As String = AppSettings.Q.X
+            Dim filterText As String = AppSettings.FileCodeSettings.X
             Dim names() As String = filterText.Split(CChar("^"))
             '' file exists in limit
             For index As Integer = 0 To names.GetUpperBound(0)
@@ -596,19 +596,19 @@ Partial Public NotInheritable Class AnalysisForm
     ''' </summary>
     Private Function MatchesBothFilters(ByVal fileName As String) As Boolean
         '' limits exist
-        If IsNothing(AppSettings.Q) Then
+        If IsNothing(AppSettings.FileCodeSettings) Then
             '' default
             Return False
-        ElseIf IsNothing(AppSettings.Q.X) Then
+        ElseIf IsNothing(AppSettings.FileCodeSettings.X) Then
             '' default 
             Return False
-        ElseIf IsNothing(AppSettings.Q.H) Then
+        ElseIf IsNothing(AppSettings.FileCodeSettings.H) Then
             '' default 
             Return False
         Else
-            Dim limitText As String = AppSettings.Q.X
+            Dim limitText As String = AppSettings.FileCodeSettings.X
             Dim limitNames() As String = limitText.Split(CChar("^"))
-            Dim baselineText As String = AppSettings.Q.H
+            Dim baselineText As String = AppSettings.FileCodeSettings.H
             Dim baselineNames() As String = baselineText.Split(CChar("^"))
             Dim inLimit As Boolean = False
             Dim inBaseline As Boolean = False

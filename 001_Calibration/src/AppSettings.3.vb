@@ -633,7 +633,7 @@ Partial Public NotInheritable Class AppSettings
     Public NotInheritable Class MatrixDefinition
         Public ReadOnly Property MatrixTypeToUse As MatrixTypes
             Get
-                Return CType(AppSettings.Q.R, MatrixTypes)
+                Return CType(AppSettings.FileCodeSettings.R, MatrixTypes)
             End Get
         End Property
     End Class

@@ -47,10 +47,10 @@ Partial Public NotInheritable Class AppSettings
     Public Shared UserAccess As New AccessInfo
     Public Shared CurrentMethod As New AccessInfo
     Public Shared Instrument As New InstrumentInfo
-    ' The set-EOM-at-FET switch (Q.T) and the include-FBP switch (Q.N) under the names the EOM
+    ' The set-EOM-at-FET switch (FileCodeSettings.T) and the include-FBP switch (FileCodeSettings.N) under the names the EOM
     ' button and the calibration report read.
-    Public Shared MethodOptions As New ModeInfo(Function() Q.T)
-    Public Shared ViewOptions As New ModeInfo(Function() Q.N)
+    Public Shared MethodOptions As New ModeInfo(Function() FileCodeSettings.T)
+    Public Shared ViewOptions As New ModeInfo(Function() FileCodeSettings.N)
     Public Shared Definition As New MatrixDefinition
     Public Shared oglb_TrajObjective As New ObjectiveInfo
     ' The fixed and calculated flags of the SOM, EOM, expected IBP and expected FBP under the
@@ -102,7 +102,7 @@ Partial Public NotInheritable Class AppSettings
     ''' File code lists and run flags of the settings file, read anew on each use like the other
     ''' settings entries, so a save from the Options dialog is seen at once.
     ''' </summary>
-    Public Shared ReadOnly Property Q As FileCodes
+    Public Shared ReadOnly Property FileCodeSettings As FileCodes
         Get
             LoadRunSettings()
             Return _codes
