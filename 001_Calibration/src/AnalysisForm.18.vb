@@ -512,11 +512,11 @@ Partial Public NotInheritable Class AnalysisForm
         If IsNothing(AppSettings.FileCodeSettings) Then
             '' default
             Return False
-        ElseIf IsNothing(AppSettings.FileCodeSettings.H) Then
+        ElseIf IsNothing(AppSettings.FileCodeSettings.ReferenceCodes) Then
             '' default 
             Return False
         Else
-            Dim filterText As String = AppSettings.FileCodeSettings.H
+            Dim filterText As String = AppSettings.FileCodeSettings.ReferenceCodes
             Dim names() As String = filterText.Split(CChar("^"))
             '' file exists in limit
             For index As Integer = 0 To names.GetUpperBound(0)
@@ -532,11 +532,11 @@ Partial Public NotInheritable Class AnalysisForm
         If IsNothing(AppSettings.FileCodeSettings) Then
             '' default
             Return False
-        ElseIf IsNothing(AppSettings.FileCodeSettings.M) Then
+        ElseIf IsNothing(AppSettings.FileCodeSettings.BlankCodes) Then
             '' default 
             Return False
         Else
-            Dim filterText As String = AppSettings.FileCodeSettings.M
+            Dim filterText As String = AppSettings.FileCodeSettings.BlankCodes
             Dim names() As String = filterText.Split(CChar("^"))
             '' file exists in limit
             For index As Integer = 0 To names.GetUpperBound(0)
@@ -552,11 +552,11 @@ Partial Public NotInheritable Class AnalysisForm
         If IsNothing(AppSettings.FileCodeSettings) Then
             '' default
             Return False
-        ElseIf IsNothing(AppSettings.FileCodeSettings.D) Then
+        ElseIf IsNothing(AppSettings.FileCodeSettings.RTMixCodes) Then
             '' default 
             Return False
         Else
-            Dim filterText As String = AppSettings.FileCodeSettings.D
+            Dim filterText As String = AppSettings.FileCodeSettings.RTMixCodes
             Dim names() As String = filterText.Split(CChar("^"))
             '' file exists in limit
             For index As Integer = 0 To names.GetUpperBound(0)
@@ -575,11 +575,11 @@ Partial Public NotInheritable Class AnalysisForm
         If IsNothing(AppSettings.FileCodeSettings) Then
             '' default
             Return False
-        ElseIf IsNothing(AppSettings.FileCodeSettings.X) Then
+        ElseIf IsNothing(AppSettings.FileCodeSettings.ESTDCodes) Then
             '' default 
             Return False
         Else
-            Dim filterText As String = AppSettings.FileCodeSettings.X
+            Dim filterText As String = AppSettings.FileCodeSettings.ESTDCodes
             Dim names() As String = filterText.Split(CChar("^"))
             '' file exists in limit
             For index As Integer = 0 To names.GetUpperBound(0)
@@ -599,16 +599,16 @@ Partial Public NotInheritable Class AnalysisForm
         If IsNothing(AppSettings.FileCodeSettings) Then
             '' default
             Return False
-        ElseIf IsNothing(AppSettings.FileCodeSettings.X) Then
+        ElseIf IsNothing(AppSettings.FileCodeSettings.ESTDCodes) Then
             '' default 
             Return False
-        ElseIf IsNothing(AppSettings.FileCodeSettings.H) Then
+        ElseIf IsNothing(AppSettings.FileCodeSettings.ReferenceCodes) Then
             '' default 
             Return False
         Else
-            Dim limitText As String = AppSettings.FileCodeSettings.X
+            Dim limitText As String = AppSettings.FileCodeSettings.ESTDCodes
             Dim limitNames() As String = limitText.Split(CChar("^"))
-            Dim baselineText As String = AppSettings.FileCodeSettings.H
+            Dim baselineText As String = AppSettings.FileCodeSettings.ReferenceCodes
             Dim baselineNames() As String = baselineText.Split(CChar("^"))
             Dim inLimit As Boolean = False
             Dim inBaseline As Boolean = False

@@ -570,14 +570,13 @@ Partial Public NotInheritable Class AppSettings
     End Class
 
     ''' <summary>
-    ''' File codes ("^"-separated) and run flags of the settings file: H reference, M blank, D RT
-    ''' mix and X ESTD codes; T set EOM at FET, N include FBP, R show warnings, U the allowed point
-    ''' count difference between blank and sample.
+    ''' File codes ("^"-separated) and run flags of the settings file; BlankSamplePointDifference
+    ''' is the allowed point count difference between blank and sample.
     ''' </summary>
     Public NotInheritable Class FileCodes
-        Public H, M, D, X As String
-        Public T, N, R As Byte
-        Public U As Integer
+        Public ReferenceCodes, BlankCodes, RTMixCodes, ESTDCodes As String
+        Public SetEOMatFET, IncludeFBP, ShowWarningsByDefault As Byte
+        Public BlankSamplePointDifference As Integer
     End Class
 
     Public NotInheritable Class RunSettings
@@ -633,7 +632,7 @@ Partial Public NotInheritable Class AppSettings
     Public NotInheritable Class MatrixDefinition
         Public ReadOnly Property MatrixTypeToUse As MatrixTypes
             Get
-                Return CType(AppSettings.FileCodeSettings.R, MatrixTypes)
+                Return CType(AppSettings.FileCodeSettings.ShowWarningsByDefault, MatrixTypes)
             End Get
         End Property
     End Class

@@ -47,10 +47,10 @@ Partial Public NotInheritable Class AppSettings
     Public Shared UserAccess As New AccessInfo
     Public Shared CurrentMethod As New AccessInfo
     Public Shared Instrument As New InstrumentInfo
-    ' The set-EOM-at-FET switch (FileCodeSettings.T) and the include-FBP switch (FileCodeSettings.N) under the names the EOM
+    ' The set-EOM-at-FET switch (FileCodeSettings.SetEOMatFET) and the include-FBP switch (FileCodeSettings.IncludeFBP) under the names the EOM
     ' button and the calibration report read.
-    Public Shared MethodOptions As New ModeInfo(Function() FileCodeSettings.T)
-    Public Shared ViewOptions As New ModeInfo(Function() FileCodeSettings.N)
+    Public Shared MethodOptions As New ModeInfo(Function() FileCodeSettings.SetEOMatFET)
+    Public Shared ViewOptions As New ModeInfo(Function() FileCodeSettings.IncludeFBP)
     Public Shared Definition As New MatrixDefinition
     Public Shared oglb_TrajObjective As New ObjectiveInfo
     ' The fixed and calculated flags of the SOM, EOM, expected IBP and expected FBP under the
@@ -306,19 +306,19 @@ Partial Public NotInheritable Class AppSettings
         Dim path As String = AppContext.AppContext.AnalysisForm.ActiveTitle
         If String.IsNullOrEmpty(path) Then Return
         Dim ini As New IniFile(path)
-        _codes.H = ReferenceCodes(ini)
-        _codes.M = BlankCodes(ini)
-        _codes.D = RTMixCodes(ini)
-        _codes.X = ESTDCodes(ini)
-        _codes.T = D7169SetEOMatFEt(ini)
-        _codes.N = D7169IncludeFBP(ini)
-        _codes.R = ShowWarningsByDefault(ini)
-        _codes.U = BlankAndSamplePointCountDifference(ini)
+        _codes.ReferenceCodes = ReferenceCodes(ini)
+        _codes.BlankCodes = BlankCodes(ini)
+        _codes.RTMixCodes = RTMixCodes(ini)
+        _codes.ESTDCodes = ESTDCodes(ini)
+        _codes.SetEOMatFET = D7169SetEOMatFEt(ini)
+        _codes.IncludeFBP = D7169IncludeFBP(ini)
+        _codes.ShowWarningsByDefault = ShowWarningsByDefault(ini)
+        _codes.BlankSamplePointDifference = BlankAndSamplePointCountDifference(ini)
         _runLimits.MinimumRunMinutes = MinimumRunTime(ini)
         _runLimits.CalculationMode = ProcByte(SettingsStore.ProcessingSetting.AutoCalc, ini)
-        ' The page after a load follows the switch as RefreshResultsView reads it: with R = 0 the
+        ' The page after a load follows the switch as RefreshResultsView reads it: with ShowWarningsByDefault = 0 the
         ' warnings page when there are warnings (LoadFileAndRefresh's first page, under e_ResultsTable).
-        _runLimits.ResultsTableMode = CType(If(_codes.R = 0, ENUM_RESULTSTABLEVISIBLE_T.e_ResultsTable, 0), ENUM_RESULTSTABLEVISIBLE_T)
+        _runLimits.ResultsTableMode = CType(If(_codes.ShowWarningsByDefault = 0, ENUM_RESULTSTABLEVISIBLE_T.e_ResultsTable, 0), ENUM_RESULTSTABLEVISIBLE_T)
     End Sub
 
     ''' <summary>Rereads the start-up settings (file codes and run limits).</summary>

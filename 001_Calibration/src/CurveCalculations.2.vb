@@ -890,7 +890,7 @@ Partial Public Module CurveCalculations
 
                     ' Thresholds and Baseline are re-solved only when Q.T matches a stored value.
                     ' Otherwise RunSecondaryAnalysis uses the limits already held.
-                    If AppSettings.FileCodeSettings.T = ResourceData.ReadInt32(65128) Then
+                    If AppSettings.FileCodeSettings.SetEOMatFET = ResourceData.ReadInt32(65128) Then
                         SolveIbpThreshold(ResourceData.ReadInt32(65132) <> 0)
                         SolveFbpThreshold(ResourceData.ReadInt32(65136) <> 0)
                         Limits.Baseline = GetCalibratedOffset()
@@ -904,7 +904,7 @@ Partial Public Module CurveCalculations
 
                     ProcessPrimary()
 
-                    If AppSettings.FileCodeSettings.T = ResourceData.ReadInt32(65148) Then
+                    If AppSettings.FileCodeSettings.SetEOMatFET = ResourceData.ReadInt32(65148) Then
                         SolveIbpThreshold(ResourceData.ReadInt32(65152) <> 0)
                         SolveFbpThreshold(ResourceData.ReadInt32(65156) <> 0)
                     End If
@@ -924,7 +924,7 @@ Partial Public Module CurveCalculations
 
                     ' Same as the previous case but with CheckCount and CheckMatch first. A failed
                     ' check exits before any threshold changes.
-                    If AppSettings.FileCodeSettings.T = ResourceData.ReadInt32(65176) Then
+                    If AppSettings.FileCodeSettings.SetEOMatFET = ResourceData.ReadInt32(65176) Then
                         SolveIbpThreshold(ResourceData.ReadInt32(65180) <> 0)
                         SolveFbpThreshold(ResourceData.ReadInt32(65184) <> 0)
                         Limits.Baseline = GetCalibratedOffset()
@@ -941,7 +941,7 @@ Partial Public Module CurveCalculations
                     If If(CheckCount(message), 1, 0) = ResourceData.ReadInt32(65196) Then Exit Sub
                     If If(CheckMatch(message), 1, 0) = ResourceData.ReadInt32(65200) Then Exit Sub
 
-                    If AppSettings.FileCodeSettings.T = ResourceData.ReadInt32(65204) Then
+                    If AppSettings.FileCodeSettings.SetEOMatFET = ResourceData.ReadInt32(65204) Then
                         SolveIbpThreshold(ResourceData.ReadInt32(65208) <> 0)
                         SolveFbpThreshold(ResourceData.ReadInt32(65212) <> 0)
                     End If

@@ -248,7 +248,7 @@ Partial Public Module CurveCalculations
         End If
         ' The check passes only when the spread is within Q.U. On failure the message is kept
         ' for display; on success it is cleared.
-        If Math.Abs(Series.Length - Series.Index) > AppSettings.FileCodeSettings.U Then Return False
+        If Math.Abs(Series.Length - Series.Index) > AppSettings.FileCodeSettings.BlankSamplePointDifference Then Return False
         message = Nothing
         Return True
     End Function
@@ -259,7 +259,7 @@ Partial Public Module CurveCalculations
             message = Nothing
             Return False
         End If
-        If Math.Abs(Series.Length - Series.Rank) > AppSettings.FileCodeSettings.U Then Return False
+        If Math.Abs(Series.Length - Series.Rank) > AppSettings.FileCodeSettings.BlankSamplePointDifference Then Return False
         message = Nothing
         Return True
     End Function

@@ -284,11 +284,11 @@ Partial Module ReportWriter
 
                 ' The S value is found by searching X for S rather than taken from a sample field.
                 ' It is labelled with a fixed text instead of its percent. It is added only when
-                ' AppSettings.FileCodeSettings.N has one stored value and the found position passes the bound
+                ' AppSettings.FileCodeSettings.IncludeFBP has one stored value and the found position passes the bound
                 ' check. R and M are appended whether or not that line was written.
                 If AppSettings.ActiveOptions.SourceName = ResourceStrings.GetString(5550) Then
 
-                    If AppSettings.FileCodeSettings.N = ResourceData.ReadInt32(148168) Then
+                    If AppSettings.FileCodeSettings.IncludeFBP = ResourceData.ReadInt32(148168) Then
 
                         Dim target, found As Double
 
@@ -345,7 +345,7 @@ Partial Module ReportWriter
 
                 If AppSettings.ActiveOptions.SourceName = ResourceStrings.GetString(5550) Then
 
-                    If AppSettings.FileCodeSettings.N = ResourceData.ReadInt32(148272) Then
+                    If AppSettings.FileCodeSettings.IncludeFBP = ResourceData.ReadInt32(148272) Then
 
                         Dim target, found As Double
 

@@ -39,7 +39,7 @@ Partial Module ReportWriter
         ' comparison method comes from a stored flag, so case sensitivity is not fixed in
         ' code.
         If StrComp(AppSettings.ActiveOptions.SourceName, ResourceStrings.GetString(5550), If(CBool(ResourceData.ReadInt32(153444)), CompareMethod.Text, CompareMethod.Binary)) = ResourceData.ReadInt32(153448) Then
-            If AppSettings.FileCodeSettings.N = ResourceData.ReadInt32(153452) Then
+            If AppSettings.FileCodeSettings.IncludeFBP = ResourceData.ReadInt32(153452) Then
                 Dim target As Double = AppSettings.ActiveOptions.S
                 ' The position is checked against a threshold before it is used as an index.
                 ' CInt rounds half to even, so 2.5 picks index 2 and 3.5 picks index 4.

@@ -38,7 +38,7 @@ Partial Module ReportWriter
 
         ' And does not short-circuit, so HasVisibleCutPoints runs even when Q.R is nonzero. The
         ' warnings tab is chosen only when there is something to warn about and Q.R is 0.
-        If HasVisibleCutPoints() = True And AppSettings.FileCodeSettings.R = 0 Then
+        If HasVisibleCutPoints() = True And AppSettings.FileCodeSettings.ShowWarningsByDefault = 0 Then
 
             My.Forms.AnalysisForm.tabResultsAndWarnings.SelectTab("tabWarnings")
         Else
@@ -244,7 +244,7 @@ Partial Module ReportWriter
 
                     ' Max E is written only when Q.N is 1 and the maximum velocity value occurs
                     ' exactly in X. The time-over and area lines follow in either case.
-                    If AppSettings.FileCodeSettings.N = 1 Then
+                    If AppSettings.FileCodeSettings.IncludeFBP = 1 Then
 
                         Dim maxVelocity As Double = AppSettings.ActiveOptions.S
 
@@ -310,7 +310,7 @@ Partial Module ReportWriter
 
                 If includeMax = True And AppSettings.ActiveOptions.SourceName <> "No Data" Then
 
-                    If AppSettings.FileCodeSettings.N = 1 Then
+                    If AppSettings.FileCodeSettings.IncludeFBP = 1 Then
 
                         Dim maxVelocity As Double = AppSettings.ActiveOptions.S
 
