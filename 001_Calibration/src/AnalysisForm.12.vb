@@ -52,19 +52,19 @@ Partial Public NotInheritable Class AnalysisForm
             ' 4390, or the primary value with unit 4387. The limit check chooses the colour:
             ' white, or yellow in the blocks that compare it with a number. These blocks are not
             ' chained with Else, so a later match overwrites an earlier label.
-            If AppSettings.ActiveOptions.Y And CurveCalculations.IsWithinUpperLimit(position, ResourceData.ReadInt32(84836) <> 0) Then
+            If AppSettings.ActiveOptions.AnalysisUseCelcius And CurveCalculations.IsWithinUpperLimit(position, ResourceData.ReadInt32(84836) <> 0) Then
                 .Points(ResourceData.ReadInt32(84840)).Label = ResourceStrings.GetString(131169) & secondaryText & Chr(ResourceData.ReadInt32(84844)) & ResourceStrings.GetString(4390)
                 .Points(ResourceData.ReadInt32(84848)).LabelForeColor = Color.White
             End If
-            If If(AppSettings.ActiveOptions.Y, 1, 0) = ResourceData.ReadInt32(84852) And CurveCalculations.IsWithinUpperLimit(position, ResourceData.ReadInt32(84856) <> 0) Then
+            If If(AppSettings.ActiveOptions.AnalysisUseCelcius, 1, 0) = ResourceData.ReadInt32(84852) And CurveCalculations.IsWithinUpperLimit(position, ResourceData.ReadInt32(84856) <> 0) Then
                 .Points(ResourceData.ReadInt32(84860)).Label = ResourceStrings.GetString(131169) & primaryText & Chr(ResourceData.ReadInt32(84864)) & ResourceStrings.GetString(4387)
                 .Points(ResourceData.ReadInt32(84868)).LabelForeColor = Color.White
             End If
-            If AppSettings.ActiveOptions.Y And If(CurveCalculations.IsWithinUpperLimit(position, ResourceData.ReadInt32(84872) <> 0), 1, 0) = ResourceData.ReadInt32(84876) Then
+            If AppSettings.ActiveOptions.AnalysisUseCelcius And If(CurveCalculations.IsWithinUpperLimit(position, ResourceData.ReadInt32(84872) <> 0), 1, 0) = ResourceData.ReadInt32(84876) Then
                 .Points(ResourceData.ReadInt32(84880)).Label = ResourceStrings.GetString(131169) & secondaryText & Chr(ResourceData.ReadInt32(84884)) & ResourceStrings.GetString(4390)
                 .Points(ResourceData.ReadInt32(84888)).LabelForeColor = Color.Yellow
             End If
-            If If(AppSettings.ActiveOptions.Y, 1, 0) = ResourceData.ReadInt32(84892) And If(CurveCalculations.IsWithinUpperLimit(position, ResourceData.ReadInt32(84896) <> 0), 1, 0) = ResourceData.ReadInt32(84900) Then
+            If If(AppSettings.ActiveOptions.AnalysisUseCelcius, 1, 0) = ResourceData.ReadInt32(84892) And If(CurveCalculations.IsWithinUpperLimit(position, ResourceData.ReadInt32(84896) <> 0), 1, 0) = ResourceData.ReadInt32(84900) Then
                 .Points(ResourceData.ReadInt32(84904)).Label = ResourceStrings.GetString(131169) & primaryText & Chr(ResourceData.ReadInt32(84908)) & ResourceStrings.GetString(4387)
                 .Points(ResourceData.ReadInt32(84912)).LabelForeColor = Color.Yellow
             End If
@@ -118,19 +118,19 @@ Partial Public NotInheritable Class AnalysisForm
             CurveCalculations.InterpolateAt(Math.Round(position, ResourceData.ReadInt32(85052)), primaryValue, secondaryValue)
             Dim primaryText As String = Math.Round(primaryValue, ReportSettingsCache.ActiveFilter.HQ).ToString()
             Dim secondaryText As String = Math.Round(secondaryValue, ReportSettingsCache.ActiveFilter.HQ).ToString()
-            If AppSettings.ActiveOptions.Y And CurveCalculations.IsWithinLowerLimit(position, ResourceData.ReadInt32(85056) <> 0) Then
+            If AppSettings.ActiveOptions.AnalysisUseCelcius And CurveCalculations.IsWithinLowerLimit(position, ResourceData.ReadInt32(85056) <> 0) Then
                 .Points(ResourceData.ReadInt32(85060)).Label = ResourceStrings.GetString(131190) & secondaryText & Chr(ResourceData.ReadInt32(85064)) & ResourceStrings.GetString(4390)
                 .Points(ResourceData.ReadInt32(85068)).LabelForeColor = Color.White
             End If
-            If If(AppSettings.ActiveOptions.Y, 1, 0) = ResourceData.ReadInt32(85072) And CurveCalculations.IsWithinLowerLimit(position, ResourceData.ReadInt32(85076) <> 0) Then
+            If If(AppSettings.ActiveOptions.AnalysisUseCelcius, 1, 0) = ResourceData.ReadInt32(85072) And CurveCalculations.IsWithinLowerLimit(position, ResourceData.ReadInt32(85076) <> 0) Then
                 .Points(ResourceData.ReadInt32(85080)).Label = ResourceStrings.GetString(131190) & primaryText & Chr(ResourceData.ReadInt32(85084)) & ResourceStrings.GetString(4387)
                 .Points(ResourceData.ReadInt32(85088)).LabelForeColor = Color.White
             End If
-            If AppSettings.ActiveOptions.Y And If(CurveCalculations.IsWithinLowerLimit(position, ResourceData.ReadInt32(85092) <> 0), 1, 0) = ResourceData.ReadInt32(85096) Then
+            If AppSettings.ActiveOptions.AnalysisUseCelcius And If(CurveCalculations.IsWithinLowerLimit(position, ResourceData.ReadInt32(85092) <> 0), 1, 0) = ResourceData.ReadInt32(85096) Then
                 .Points(ResourceData.ReadInt32(85100)).Label = ResourceStrings.GetString(131190) & secondaryText & Chr(ResourceData.ReadInt32(85104)) & ResourceStrings.GetString(4390)
                 .Points(ResourceData.ReadInt32(85108)).LabelForeColor = Color.Yellow
             End If
-            If If(AppSettings.ActiveOptions.Y, 1, 0) = ResourceData.ReadInt32(85112) And If(CurveCalculations.IsWithinLowerLimit(position, ResourceData.ReadInt32(85116) <> 0), 1, 0) = ResourceData.ReadInt32(85120) Then
+            If If(AppSettings.ActiveOptions.AnalysisUseCelcius, 1, 0) = ResourceData.ReadInt32(85112) And If(CurveCalculations.IsWithinLowerLimit(position, ResourceData.ReadInt32(85116) <> 0), 1, 0) = ResourceData.ReadInt32(85120) Then
                 .Points(ResourceData.ReadInt32(85124)).Label = ResourceStrings.GetString(131190) & primaryText & Chr(ResourceData.ReadInt32(85128)) & ResourceStrings.GetString(4387)
                 .Points(ResourceData.ReadInt32(85132)).LabelForeColor = Color.Yellow
             End If
@@ -246,7 +246,7 @@ Partial Public NotInheritable Class AnalysisForm
             Dim primaryValue As Double = ResourceData.ReadDouble(85296)
             Dim secondaryValue As Double = ResourceData.ReadDouble(85304)
             CurveCalculations.InterpolateAt(position, primaryValue, secondaryValue)
-            If AppSettings.ActiveOptions.Y Then
+            If AppSettings.ActiveOptions.AnalysisUseCelcius Then
                 .Points(ResourceData.ReadInt32(85316)).Label = ResourceStrings.GetString(131211) & ReportWriter.FormatRounded(secondaryValue, ReportSettingsCache.ActiveFilter.HQ, ResourceData.ReadInt32(85320) <> 0) & Chr(ResourceData.ReadInt32(85324)) & ResourceStrings.GetString(4390)
             Else
                 .Points(ResourceData.ReadInt32(85328)).Label = ResourceStrings.GetString(131211) & ReportWriter.FormatRounded(primaryValue, ReportSettingsCache.ActiveFilter.HQ, ResourceData.ReadInt32(85332) <> 0) & Chr(ResourceData.ReadInt32(85336)) & ResourceStrings.GetString(4387)
@@ -291,10 +291,10 @@ Partial Public NotInheritable Class AnalysisForm
                 .Points(ResourceData.ReadInt32(85464)).LabelBorderDashStyle = CType(ResourceData.ReadInt32(85468), ChartDashStyle)
                 .Points(ResourceData.ReadInt32(85472)).LabelBackColor = Chart1.BackColor
                 .Points(ResourceData.ReadInt32(85476)).LabelForeColor = ColorTranslator.FromWin32(CInt(ColorSettings.DisplayInfo.C))
-                If AppSettings.ActiveOptions.Y Then
+                If AppSettings.ActiveOptions.AnalysisUseCelcius Then
                     .Points(ResourceData.ReadInt32(85480)).Label = CurveCalculations.CurrentSample.R.ToString() & ResourceStrings.GetString(131222) & Math.Round(CurveCalculations.CurrentSample.U, ReportSettingsCache.ActiveFilter.HQ).ToString() & Chr(ResourceData.ReadInt32(85504)) & ResourceStrings.GetString(4390)
                 End If
-                If If(AppSettings.ActiveOptions.Y, 1, 0) = ResourceData.ReadInt32(85512) Then
+                If If(AppSettings.ActiveOptions.AnalysisUseCelcius, 1, 0) = ResourceData.ReadInt32(85512) Then
                     .Points(ResourceData.ReadInt32(85516)).Label = CurveCalculations.CurrentSample.R.ToString() & ResourceStrings.GetString(131222) & Math.Round(CurveCalculations.CurrentSample.L, ReportSettingsCache.ActiveFilter.HQ).ToString() & Chr(ResourceData.ReadInt32(85540)) & ResourceStrings.GetString(4387)
                 End If
                 .Points(ResourceData.ReadInt32(85548)).LabelAngle = ResourceData.ReadInt32(85552)
@@ -325,8 +325,8 @@ Partial Public NotInheritable Class AnalysisForm
                 ' decimals.
                 primaryValue = Math.Round(primaryValue, ReportSettingsCache.ActiveFilter.HQ)
                 secondaryValue = Math.Round(secondaryValue, ReportSettingsCache.ActiveFilter.HQ)
-                If AppSettings.ActiveOptions.Y Then .Points(ResourceData.ReadInt32(85632)).Label = ResourceStrings.GetString(131247) & secondaryValue.ToString() & Chr(ResourceData.ReadInt32(85636)) & ResourceStrings.GetString(4390)
-                If If(AppSettings.ActiveOptions.Y, 1, 0) = ResourceData.ReadInt32(85640) Then .Points(ResourceData.ReadInt32(85644)).Label = ResourceStrings.GetString(131247) & primaryValue.ToString() & Chr(ResourceData.ReadInt32(85648)) & ResourceStrings.GetString(4387)
+                If AppSettings.ActiveOptions.AnalysisUseCelcius Then .Points(ResourceData.ReadInt32(85632)).Label = ResourceStrings.GetString(131247) & secondaryValue.ToString() & Chr(ResourceData.ReadInt32(85636)) & ResourceStrings.GetString(4390)
+                If If(AppSettings.ActiveOptions.AnalysisUseCelcius, 1, 0) = ResourceData.ReadInt32(85640) Then .Points(ResourceData.ReadInt32(85644)).Label = ResourceStrings.GetString(131247) & primaryValue.ToString() & Chr(ResourceData.ReadInt32(85648)) & ResourceStrings.GetString(4387)
                 .Points(ResourceData.ReadInt32(85652)).LabelAngle = ResourceData.ReadInt32(85656)
                 .Points(ResourceData.ReadInt32(85660)).LabelBorderDashStyle = CType(ResourceData.ReadInt32(85664), ChartDashStyle)
                 .Points(ResourceData.ReadInt32(85668)).LabelBackColor = Chart1.BackColor

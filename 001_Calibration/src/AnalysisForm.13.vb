@@ -116,12 +116,12 @@ Partial Public NotInheritable Class AnalysisForm
             If IsNumeric(gridCalibrationTable.Rows(ctr).Cells(ResourceData.ReadInt32(85904)).Value) Then _
             timePrev = CType(gridCalibrationTable.Rows(ctr).Cells(ResourceData.ReadInt32(85908)).Value, Double)
 
-            If AppSettings.ActiveOptions.Y And IsNumeric(gridCalibrationTable.Rows(ctr).Cells(ResourceData.ReadInt32(85912)).Value) Then _
+            If AppSettings.ActiveOptions.AnalysisUseCelcius And IsNumeric(gridCalibrationTable.Rows(ctr).Cells(ResourceData.ReadInt32(85912)).Value) Then _
             posPrev = CType(gridCalibrationTable.Rows(ctr).Cells(ResourceData.ReadInt32(85916)).Value, Double)
 
             ' This check and the one above can read different columns depending on
-            ' ActiveOptions.Y. When both hold, this later assignment wins.
-            If If(AppSettings.ActiveOptions.Y, 1, 0) = ResourceData.ReadInt32(85920) And IsNumeric(gridCalibrationTable.Rows(ctr).Cells(ResourceData.ReadInt32(85924)).Value) Then _
+            ' ActiveOptions.AnalysisUseCelcius. When both hold, this later assignment wins.
+            If If(AppSettings.ActiveOptions.AnalysisUseCelcius, 1, 0) = ResourceData.ReadInt32(85920) And IsNumeric(gridCalibrationTable.Rows(ctr).Cells(ResourceData.ReadInt32(85924)).Value) Then _
             posPrev = CType(gridCalibrationTable.Rows(ctr).Cells(ResourceData.ReadInt32(85928)).Value, Double)
 
             ' A point is added only when both NaN tests match their stored expectations. That
@@ -181,7 +181,7 @@ Partial Public NotInheritable Class AnalysisForm
         manualPositions = New List(Of Double)
         For Each value As Double In CurveCalculations.CurrentSample.X
             manualTimes.Add(value)
-            manualPositions.Add(CurveCalculations.FindNextTime(value, AppSettings.ActiveOptions.Y))
+            manualPositions.Add(CurveCalculations.FindNextTime(value, AppSettings.ActiveOptions.AnalysisUseCelcius))
         Next
 
         'remove last point

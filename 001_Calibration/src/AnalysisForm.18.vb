@@ -42,10 +42,10 @@ Partial Public NotInheritable Class AnalysisForm
         ReadBaselineValues(baselineFile, expectedIbp, ibpWindow, expectedFbp, fbpWindow, units, found)
 
         If found Then
-            ' Conversion runs only when ActiveOptions.Y is on. The unit read from the file decides
+            ' Conversion runs only when ActiveOptions.AnalysisUseCelcius is on. The unit read from the file decides
             ' which direction is used.
-            If AppSettings.ActiveOptions.Y And units.ToUpper = "C" Then convertCelsius = True
-            If AppSettings.ActiveOptions.Y = True And units.ToUpper = "F" Then convertFahrenheit = True
+            If AppSettings.ActiveOptions.AnalysisUseCelcius And units.ToUpper = "C" Then convertCelsius = True
+            If AppSettings.ActiveOptions.AnalysisUseCelcius = True And units.ToUpper = "F" Then convertFahrenheit = True
 
             If units.ToUpper = "C" And convertCelsius Then
                 expectedIbp = GeneralHelpers.UnscaleRound(expectedIbp, 1)

@@ -30,8 +30,8 @@ Partial Public NotInheritable Class AppSettings
 
         ' The names of the detailed report (ReportWriter.9) and of the process dump
         ' (ReportWriter.16), read as their twins read the applied settings: ZuluTime picks the
-        ' unit heading as Y does in ReportWriter.8, StopTime and TargetValue are the FBP definition
-        ' (S in ReportWriter.8 and CollectBreakpointLinesDetailed); IsEnabled, MaxValue and the
+        ' unit heading as AnalysisUseCelcius does in ReportWriter.8, StopTime and TargetValue are the FBP definition
+        ' (AnalysisFBPDefinition in ReportWriter.8 and CollectBreakpointLinesDetailed); IsEnabled, MaxValue and the
         ' Depth/Range/Load/Count values are what WriteReport2 shows in their places (IncludeBaseline,
         ' PointCount, LowerBound, UpperBound, StartValue, EndValue).
         Public ReadOnly Property ZuluTime As Boolean
@@ -80,17 +80,12 @@ Partial Public NotInheritable Class AppSettings
             End Get
         End Property
 
-        ' The applied settings under the names the calculations read: F and UseSignalCheck the
+        ' The applied settings under the names the calculations read: UseSignalCheck the
         ' baseline-zero subtraction with its check of the last slices (CheckWindow) against the
         ' blank (SignalFactor, the maximum percent difference); UseBpc, UseCorrectedSeries and
-        ' DataIsTiming the Celsius unit; Z the minimum valid sample area; StartTime and EndTime
+        ' DataIsTiming the Celsius unit; StartTime and EndTime
         ' the IBP and FBP definitions (percent off) that the curve runs between, RangeLimit the
         ' last of them.
-        Public ReadOnly Property F As Boolean
-            Get
-                Return AnalysisCalculateBaslineZeroAndSubtract
-            End Get
-        End Property
         Public ReadOnly Property UseSignalCheck As Boolean
             Get
                 Return AnalysisCalculateBaslineZeroAndSubtract
@@ -119,11 +114,6 @@ Partial Public NotInheritable Class AppSettings
         Public ReadOnly Property DataIsTiming As Boolean
             Get
                 Return AnalysisUseCelcius
-            End Get
-        End Property
-        Public ReadOnly Property Z As Double
-            Get
-                Return AnalysisMinValidSampleArea
             End Get
         End Property
         Public ReadOnly Property StartTime As Double
@@ -202,36 +192,6 @@ Partial Public NotInheritable Class AppSettings
                 Return AnalysisEOMForceValue
             End Get
         End Property
-        Public ReadOnly Property TQ As Boolean
-            Get
-                Return SOMRestrictTime
-            End Get
-        End Property
-        Public ReadOnly Property VQ As Boolean
-            Get
-                Return SOMRestrictTemp
-            End Get
-        End Property
-        Public ReadOnly Property GQ As Double
-            Get
-                Return SOMRestrictValue
-            End Get
-        End Property
-        Public ReadOnly Property O As Boolean
-            Get
-                Return EOMRestrictTime
-            End Get
-        End Property
-        Public ReadOnly Property R As Boolean
-            Get
-                Return EOMRestrictTemp
-            End Get
-        End Property
-        Public ReadOnly Property L As Double
-            Get
-                Return EOMRestrictValue
-            End Get
-        End Property
         Public ReadOnly Property IbpValue As Double
             Get
                 Return SOMForceValue
@@ -292,11 +252,6 @@ Partial Public NotInheritable Class AppSettings
                 Return AnalysisBaselineExpectedFBP
             End Get
         End Property
-        Public ReadOnly Property Y As Boolean
-            Get
-                Return AnalysisUseCelcius
-            End Get
-        End Property
         Public ReadOnly Property TemperatureFlag As Boolean
             Get
                 Return AnalysisUseCelcius
@@ -343,11 +298,6 @@ Partial Public NotInheritable Class AppSettings
                 Return Not AnalysisUseCelcius
             End Get
         End Property
-        Public ReadOnly Property X As Double
-            Get
-                Return AnalysisIBPDefinition
-            End Get
-        End Property
         Public ReadOnly Property InitialPercent As Double
             Get
                 Return AnalysisIBPDefinition
@@ -361,11 +311,6 @@ Partial Public NotInheritable Class AppSettings
         Public ReadOnly Property RangeStart As Double
             Get
                 Return AnalysisIBPDefinition
-            End Get
-        End Property
-        Public ReadOnly Property S As Double
-            Get
-                Return AnalysisFBPDefinition
             End Get
         End Property
         Public ReadOnly Property FinalPercent As Double
@@ -383,19 +328,9 @@ Partial Public NotInheritable Class AppSettings
                 Return AnalysisFBPDefinition
             End Get
         End Property
-        Public ReadOnly Property C As Double
-            Get
-                Return AnalysisSlopeStartPercent
-            End Get
-        End Property
         Public ReadOnly Property IbpThreshold As Double
             Get
                 Return AnalysisSlopeStartPercent
-            End Get
-        End Property
-        Public ReadOnly Property W As Double
-            Get
-                Return AnalysisSlopeEndPercent
             End Get
         End Property
         Public ReadOnly Property FbpThreshold As Double

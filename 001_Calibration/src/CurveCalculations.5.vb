@@ -11,7 +11,7 @@ Partial Public Module CurveCalculations
             Return 0
         Else
             Dim lastIndex As Integer = AppContext.AppContext.AnalysisForm.ProcedureFile.PeakCount
-            If AppSettings.ActiveOptions.TQ = 0 And AppSettings.ActiveOptions.VQ = 0 Then
+            If AppSettings.ActiveOptions.SOMRestrictTime = 0 And AppSettings.ActiveOptions.SOMRestrictTemp = 0 Then
                 Dim peak As New SDFileLib.PeakItem
                 peak = AppContext.AppContext.AnalysisForm.ProcedureFile.Peaks(0)
                 If Double.IsNaN(peak.Time) Then
@@ -24,7 +24,7 @@ Partial Public Module CurveCalculations
                 Else
                     Return 0
                 End If
-            ElseIf AppSettings.ActiveOptions.TQ Then
+            ElseIf AppSettings.ActiveOptions.SOMRestrictTime Then
                 ' Returns the start of the first peak in order whose start exceeds GQ. Peaks with
                 ' a NaN start are skipped.
                 For index = 0 To lastIndex
@@ -33,13 +33,13 @@ Partial Public Module CurveCalculations
                     If Double.IsNaN(peak.PeakStart) Then
                         Continue For
                     End If
-                    If peak.PeakStart > AppSettings.ActiveOptions.GQ Then
+                    If peak.PeakStart > AppSettings.ActiveOptions.SOMRestrictValue Then
                         found = 1
                         Return peak.PeakStart
                     End If
                 Next
                 Return 0
-            ElseIf AppSettings.ActiveOptions.VQ Then
+            ElseIf AppSettings.ActiveOptions.SOMRestrictTemp Then
                 For index = 0 To lastIndex
                     Dim peak As New SDFileLib.PeakItem
                     peak = AppContext.AppContext.AnalysisForm.ProcedureFile.Peaks(index)
@@ -51,10 +51,10 @@ Partial Public Module CurveCalculations
                     ' start, not against the time. Y selects the high output instead of the low
                     ' one.
                     InterpolateAt(peak.PeakStart, lowValue, highValue)
-                    If AppSettings.ActiveOptions.Y = 0 And lowValue > AppSettings.ActiveOptions.GQ Then
+                    If AppSettings.ActiveOptions.AnalysisUseCelcius = 0 And lowValue > AppSettings.ActiveOptions.SOMRestrictValue Then
                         found = 1
                         Return peak.PeakStart
-                    ElseIf AppSettings.ActiveOptions.Y And highValue > AppSettings.ActiveOptions.GQ Then
+                    ElseIf AppSettings.ActiveOptions.AnalysisUseCelcius And highValue > AppSettings.ActiveOptions.SOMRestrictValue Then
                         found = 1
                         Return peak.PeakStart
                     End If
@@ -81,7 +81,7 @@ Partial Public Module CurveCalculations
             Return 0
         Else
             Dim lastIndex As Integer = AppContext.AppContext.AnalysisForm.ProcedureFile.PeakCount
-            If AppSettings.ActiveOptions.O = 0 And AppSettings.ActiveOptions.R = 0 Then
+            If AppSettings.ActiveOptions.EOMRestrictTime = 0 And AppSettings.ActiveOptions.EOMRestrictTemp = 0 Then
                 Dim peak As New SDFileLib.PeakItem
                 peak = AppContext.AppContext.AnalysisForm.ProcedureFile.Peaks(lastIndex)
                 If Double.IsNaN(peak.Time) Then
@@ -95,7 +95,7 @@ Partial Public Module CurveCalculations
             Else
                 ' When O is set it scans backward from the last peak. If that scan finds nothing
                 ' and R is also set, the R scan runs next.
-                If AppSettings.ActiveOptions.O Then
+                If AppSettings.ActiveOptions.EOMRestrictTime Then
                     For index = lastIndex To 0 Step -1
                         Dim peak As New SDFileLib.PeakItem
                         peak = AppContext.AppContext.AnalysisForm.ProcedureFile.Peaks(index)
@@ -103,13 +103,13 @@ Partial Public Module CurveCalculations
                             Continue For
                         End If
                         ' Returns the end of the last peak whose end lies below L.
-                        If peak.PeakEnd < AppSettings.ActiveOptions.L Then
+                        If peak.PeakEnd < AppSettings.ActiveOptions.EOMRestrictValue Then
                             found = 1
                             Return peak.PeakEnd
                         End If
                     Next
                 End If
-                If AppSettings.ActiveOptions.R Then
+                If AppSettings.ActiveOptions.EOMRestrictTemp Then
                     For index = lastIndex To 0 Step -1
                         Dim peak As New SDFileLib.PeakItem
                         peak = AppContext.AppContext.AnalysisForm.ProcedureFile.Peaks(index)
@@ -118,10 +118,10 @@ Partial Public Module CurveCalculations
                         End If
                         Dim lowValue As Double = -1, highValue As Double = -1
                         InterpolateAt(peak.PeakEnd, lowValue, highValue)
-                        If AppSettings.ActiveOptions.Y = 0 And lowValue < AppSettings.ActiveOptions.L Then
+                        If AppSettings.ActiveOptions.AnalysisUseCelcius = 0 And lowValue < AppSettings.ActiveOptions.EOMRestrictValue Then
                             found = 1
                             Return peak.PeakEnd
-                        ElseIf AppSettings.ActiveOptions.Y And highValue < AppSettings.ActiveOptions.L Then
+                        ElseIf AppSettings.ActiveOptions.AnalysisUseCelcius And highValue < AppSettings.ActiveOptions.EOMRestrictValue Then
                             found = 1
                             Return peak.PeakEnd
                         End If
@@ -380,16 +380,16 @@ Partial Public Module CurveCalculations
     End Function
 
     Private Function BuildRangeMessage(ByRef message As String) As Boolean
-        message = "The weight of the collect is " & Math.Round(Series.Margins.Sum, 8) & " g, which is above the collect criteria of " & AppSettings.ActiveOptions.Z & " g. Aborting TGA integration."
+        message = "The weight of the collect is " & Math.Round(Series.Margins.Sum, 8) & " g, which is above the collect criteria of " & AppSettings.ActiveOptions.AnalysisMinValidSampleArea & " g. Aborting TGA integration."
         ' Returns False and keeps the message when the sum is below Z. Returns True and clears the
         ' message when the sum is at or above Z, so equality counts as True.
-        If Series.Margins.Sum < AppSettings.ActiveOptions.Z Then : Return 0 : Else : message = Nothing : Return 1 : End If
+        If Series.Margins.Sum < AppSettings.ActiveOptions.AnalysisMinValidSampleArea Then : Return 0 : Else : message = Nothing : Return 1 : End If
     End Function
 
     Private Function BuildSeriesMessage(ByRef message As String) As Boolean
-        message = "The change in mass is " & Math.Round(Series.Interval, 8) & " g, which is above the collect criteria of " & AppSettings.ActiveOptions.Z & " g. Aborting TGA integration."
+        message = "The change in mass is " & Math.Round(Series.Interval, 8) & " g, which is above the collect criteria of " & AppSettings.ActiveOptions.AnalysisMinValidSampleArea & " g. Aborting TGA integration."
         ' Same rule as BuildRangeMessage, applied to Interval instead of the summed margins.
-        If Series.Interval < AppSettings.ActiveOptions.Z Then : Return 0 : Else : message = Nothing : Return 1 : End If
+        If Series.Interval < AppSettings.ActiveOptions.AnalysisMinValidSampleArea Then : Return 0 : Else : message = Nothing : Return 1 : End If
     End Function
 
     Private Function GetCalibratedOffset() As Double

@@ -28,7 +28,7 @@ Partial Public Module CurveCalculations
         ' The baseline must be known before ClampResiduals, which subtracts it from every
         ' reading.
         Series.Weight = AverageBaseline(useFirst)
-        If AppSettings.ActiveOptions.F Then
+        If AppSettings.ActiveOptions.AnalysisCalculateBaslineZeroAndSubtract Then
             Series.Peaks = ClampResiduals()
         Else
             Series.Peaks = Series.Deltas
@@ -89,7 +89,7 @@ Partial Public Module CurveCalculations
         End If
         ' The slope threshold is a percentage of the total filtered signal. A sum of 1000 with
         ' C = 5 gives 50.
-        Dim threshold As Double = Series.Valleys.Sum * AppSettings.ActiveOptions.C / 100
+        Dim threshold As Double = Series.Valleys.Sum * AppSettings.ActiveOptions.AnalysisSlopeStartPercent / 100
         For i As Integer = 0 To Series.Intervals.Count
             Dim slope As Double = Series.Ranges(i)
             If slope > threshold Then
@@ -113,7 +113,7 @@ Partial Public Module CurveCalculations
         Else
             duration = AppContext.AppContext.AnalysisForm.LogFile.PointCount / (AppContext.AppContext.AnalysisForm.LogFile.SampleRate * 0.5)
         End If
-        Dim threshold As Double = Series.Valleys.Sum * AppSettings.ActiveOptions.W / 100
+        Dim threshold As Double = Series.Valleys.Sum * AppSettings.ActiveOptions.AnalysisSlopeEndPercent / 100
         ' This is the fallback right edge, 15 before the computed duration, used when no slope
         ' from the end exceeds the threshold.
         Coefficients.LinearTerm = duration - 15
@@ -462,9 +462,9 @@ Partial Public Module CurveCalculations
         If IsNothing(CurrentSample) Then Return 2279
         ' The X and S times have stored values. S is used only when the source is not
         ' "Levels". Other times must match a stored time exactly.
-        If time = AppSettings.ActiveOptions.X Then
+        If time = AppSettings.ActiveOptions.AnalysisIBPDefinition Then
             Return CurrentSample.EndValue
-        ElseIf time = AppSettings.ActiveOptions.S And AppSettings.ActiveOptions.SourceName <> "Levels" Then
+        ElseIf time = AppSettings.ActiveOptions.AnalysisFBPDefinition And AppSettings.ActiveOptions.SourceName <> "Levels" Then
             Return CurrentSample.MinValue
         End If
         For i As Integer = 0 To CurrentSample.Times.Count - 1
@@ -476,9 +476,9 @@ Partial Public Module CurveCalculations
     End Function
     Public Function LookupOffset(ByVal time As Double) As Double
         If IsNothing(CurrentSample) Then Return 2281
-        If time = AppSettings.ActiveOptions.X Then
+        If time = AppSettings.ActiveOptions.AnalysisIBPDefinition Then
             Return CurrentSample.Midpoint
-        ElseIf time = AppSettings.ActiveOptions.S And AppSettings.ActiveOptions.SourceName <> "Levels" Then
+        ElseIf time = AppSettings.ActiveOptions.AnalysisFBPDefinition And AppSettings.ActiveOptions.SourceName <> "Levels" Then
             Return CurrentSample.MaxValue
         End If
         For i As Integer = 0 To CurrentSample.Times.Count - 1

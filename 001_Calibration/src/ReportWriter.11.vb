@@ -79,7 +79,7 @@ Partial Module ReportWriter
         lrpc_listofRPC.Add(New ReportParameter(ResourceStrings.GetString(207697), ResourceStrings.GetString(207714) & lvs_thisValue))
         lvs_thisValue = vbNullString
 
-        lvs_thisValue = AppSettings.ActiveOptions.C.ToString(ResourceStrings.GetString(207761)) & ResourceStrings.GetString(66841)
+        lvs_thisValue = AppSettings.ActiveOptions.AnalysisSlopeStartPercent.ToString(ResourceStrings.GetString(207761)) & ResourceStrings.GetString(66841)
         lrpc_listofRPC.Add(New ReportParameter(ResourceStrings.GetString(207766), ResourceStrings.GetString(207801) & lvs_thisValue))
         lvs_thisValue = vbNullString
 
@@ -95,7 +95,7 @@ Partial Module ReportWriter
         lrpc_listofRPC.Add(New ReportParameter(ResourceStrings.GetString(208002), ResourceStrings.GetString(208019) & lvs_thisValue))
         lvs_thisValue = vbNullString
 
-        lvs_thisValue = AppSettings.ActiveOptions.W.ToString(ResourceStrings.GetString(207761)) & ResourceStrings.GetString(66841)
+        lvs_thisValue = AppSettings.ActiveOptions.AnalysisSlopeEndPercent.ToString(ResourceStrings.GetString(207761)) & ResourceStrings.GetString(66841)
         lrpc_listofRPC.Add(New ReportParameter(ResourceStrings.GetString(208056), ResourceStrings.GetString(208091) & lvs_thisValue))
         lvs_thisValue = vbNullString
 
@@ -155,7 +155,7 @@ Partial Module ReportWriter
         If ReportSettingsCache.ActiveFilter.H Then lrpc_listofRPC.Add(New ReportParameter(ResourceStrings.GetString(208806), ResourceStrings.GetString(61353)))
 
         ' The whole sentence is the value, with no separate label.
-        lvs_thisValue = ResourceStrings.GetString(205582) & CStr(AppSettings.ActiveOptions.X) & ResourceStrings.GetString(208853) & CStr(AppSettings.ActiveOptions.S) & ResourceStrings.GetString(66841)
+        lvs_thisValue = ResourceStrings.GetString(205582) & CStr(AppSettings.ActiveOptions.AnalysisIBPDefinition) & ResourceStrings.GetString(208853) & CStr(AppSettings.ActiveOptions.AnalysisFBPDefinition) & ResourceStrings.GetString(66841)
         lrpc_listofRPC.Add(New ReportParameter(ResourceStrings.GetString(208872), lvs_thisValue))
 
         Dim primaryLines As List(Of String)
@@ -239,7 +239,7 @@ Partial Module ReportWriter
 
             ' Count is read only inside the null test. Keep that nesting, because Count on
             ' Nothing throws.
-            Dim ptsToPlot_A As List(Of String) = BuildCutPointLines(AppSettings.ActiveOptions.Y, ReportSettingsCache.ActiveFilter.HQ, ResourceData.ReadInt32(157804) <> 0)
+            Dim ptsToPlot_A As List(Of String) = BuildCutPointLines(AppSettings.ActiveOptions.AnalysisUseCelcius, ReportSettingsCache.ActiveFilter.HQ, ResourceData.ReadInt32(157804) <> 0)
             If If(IsNothing(ptsToPlot_A), 1, 0) = ResourceData.ReadInt32(157808) Then
                 If ptsToPlot_A.Count > ResourceData.ReadInt32(157812) Then
                     ' Same split as the breakpoint slices, into four parts instead of five.
@@ -247,25 +247,25 @@ Partial Module ReportWriter
                     Dim evenNumA As Integer = CInt((ptsToPlot_A.Count - ResourceData.ReadInt32(157816)) / ResourceData.ReadDouble(157820))
                     Dim st As Integer = ResourceData.ReadInt32(157828)
                     Dim nd As Integer = evenNumA
-                    lvs_thisValue = FormatNumericRows(ptsToPlot_A, AppSettings.ActiveOptions.Y, st, nd)
+                    lvs_thisValue = FormatNumericRows(ptsToPlot_A, AppSettings.ActiveOptions.AnalysisUseCelcius, st, nd)
                     lrpc_listofRPC.Add(New ReportParameter(ResourceStrings.GetString(209284), lvs_thisValue))
                     lvs_thisValue = vbNullString
 
                     st = nd + ResourceData.ReadInt32(157832)
                     nd = st + evenNumA
-                    lvs_thisValue = FormatNumericRows(ptsToPlot_A, AppSettings.ActiveOptions.Y, st, nd)
+                    lvs_thisValue = FormatNumericRows(ptsToPlot_A, AppSettings.ActiveOptions.AnalysisUseCelcius, st, nd)
                     lrpc_listofRPC.Add(New ReportParameter(ResourceStrings.GetString(209333), lvs_thisValue))
                     lvs_thisValue = vbNullString
 
                     st = nd + ResourceData.ReadInt32(157836)
                     nd = st + evenNumA
-                    lvs_thisValue = FormatNumericRows(ptsToPlot_A, AppSettings.ActiveOptions.Y, st, nd)
+                    lvs_thisValue = FormatNumericRows(ptsToPlot_A, AppSettings.ActiveOptions.AnalysisUseCelcius, st, nd)
                     lrpc_listofRPC.Add(New ReportParameter(ResourceStrings.GetString(209382), lvs_thisValue))
                     lvs_thisValue = vbNullString
 
                     st = nd + ResourceData.ReadInt32(157840)
                     nd = st + evenNumA
-                    lvs_thisValue = FormatNumericRows(ptsToPlot_A, AppSettings.ActiveOptions.Y, st, nd)
+                    lvs_thisValue = FormatNumericRows(ptsToPlot_A, AppSettings.ActiveOptions.AnalysisUseCelcius, st, nd)
                     lrpc_listofRPC.Add(New ReportParameter(ResourceStrings.GetString(209431), lvs_thisValue))
                     lvs_thisValue = vbNullString
                 End If
@@ -366,8 +366,8 @@ Partial Module ReportWriter
                 If If(IsNothing(lva_List), 1, 0) = ResourceData.ReadInt32(157940) Then
                     lrpc_listofRPC.Add(New ReportParameter(ResourceStrings.GetString(210041), ResourceStrings.GetString(61353)))
                     valueToplot = RenderSummaryTable(lva_List)
-                    lvo_tmpReadOnly = BuildLookup(lva_List, AppSettings.ActiveOptions.Y)
-                    FP = FormatGrid(lvo_tmpReadOnly, AppSettings.ActiveOptions.Y)
+                    lvo_tmpReadOnly = BuildLookup(lva_List, AppSettings.ActiveOptions.AnalysisUseCelcius)
+                    FP = FormatGrid(lvo_tmpReadOnly, AppSettings.ActiveOptions.AnalysisUseCelcius)
                     lvs_combined = valueToplot & ResourceStrings.GetString(62650) & FP
                     lrpc_listofRPC.Add(New ReportParameter(ResourceStrings.GetString(210200), lvs_combined))
                     lb_centerInYards = ResourceData.ReadInt32(157944) <> 0
@@ -553,15 +553,15 @@ Partial Module ReportWriter
         Dim ln_dUnits As String = AppSettings.GetUnitLabel()
         ' The stored default scale is replaced when Y is set, and again when the second Y test
         ' matches. When both hold, the second assignment wins.
-        If AppSettings.ActiveOptions.Y Then mdrvScale = ResourceData.ReadDouble(158112)
-        If If(AppSettings.ActiveOptions.Y, 1, 0) = ResourceData.ReadInt32(158120) Then mdrvScale = ResourceData.ReadDouble(158124)
+        If AppSettings.ActiveOptions.AnalysisUseCelcius Then mdrvScale = ResourceData.ReadDouble(158112)
+        If If(AppSettings.ActiveOptions.AnalysisUseCelcius, 1, 0) = ResourceData.ReadInt32(158120) Then mdrvScale = ResourceData.ReadDouble(158124)
         ' Math.Round with a digit count rounds half to even, so 0.125 rounded to two places
         ' gives 0.12. The digit count must be 0 to 15, or ArgumentOutOfRangeException is
         ' thrown.
-        Dim rss As Double = Math.Round(CurveCalculations.ComputeEuclideanDistance(AppSettings.ActiveOptions.Y, lvb_R), ResourceData.ReadInt32(158132))
+        Dim rss As Double = Math.Round(CurveCalculations.ComputeEuclideanDistance(AppSettings.ActiveOptions.AnalysisUseCelcius, lvb_R), ResourceData.ReadInt32(158132))
 
         If ReportSettingsCache.ActiveFilter.O Then
-            Dim ln_lineValue As Double = CurveCalculations.ComputeModelHigh(AppSettings.ActiveOptions.Y, lvb_S)
+            Dim ln_lineValue As Double = CurveCalculations.ComputeModelHigh(AppSettings.ActiveOptions.AnalysisUseCelcius, lvb_S)
             ' Three outcomes, repeated for the O, L and U lines. With R and S set and the rss
             ' test passing, the computed line value and the first note are shown. With R set
             ' and rss above the scale, fixed text 204054 and the second note are shown.
@@ -590,7 +590,7 @@ Partial Module ReportWriter
 
         If ReportSettingsCache.ActiveFilter.L Then
             ' Same three outcomes as the O line, using the model maximum.
-            Dim ln_lineValue As Double = CurveCalculations.ComputeModelMax(AppSettings.ActiveOptions.Y, lvb_S)
+            Dim ln_lineValue As Double = CurveCalculations.ComputeModelMax(AppSettings.ActiveOptions.AnalysisUseCelcius, lvb_S)
             If lvb_R And If(Not (rss <= mdrvScale), 1, 0) = ResourceData.ReadInt32(158208) And lvb_S Then
                 lrpc_listofRPC.Add(New ReportParameter(ResourceStrings.GetString(211145), ResourceStrings.GetString(61353)))
                 lrpc_listofRPC.Add(New ReportParameter(ResourceStrings.GetString(211180), ln_lineValue.ToString(ResourceStrings.GetString(16511)) & ln_dUnits))
@@ -609,7 +609,7 @@ Partial Module ReportWriter
 
         If ReportSettingsCache.ActiveFilter.U Then
             ' Same three outcomes as the O line, using the model slope.
-            Dim ln_lineValue As Double = CurveCalculations.ComputeModelSlope(AppSettings.ActiveOptions.Y, lvb_S)
+            Dim ln_lineValue As Double = CurveCalculations.ComputeModelSlope(AppSettings.ActiveOptions.AnalysisUseCelcius, lvb_S)
             If lvb_R And If(Not (rss <= mdrvScale), 1, 0) = ResourceData.ReadInt32(158280) And lvb_S Then
                 lrpc_listofRPC.Add(New ReportParameter(ResourceStrings.GetString(211207), ResourceStrings.GetString(61353)))
                 lrpc_listofRPC.Add(New ReportParameter(ResourceStrings.GetString(211246), ln_lineValue.ToString(ResourceStrings.GetString(16511)) & ln_dUnits))

@@ -144,12 +144,12 @@ Partial Module ReportWriter
 
                     ' Percents equal to X or S take a single sample value instead of a lookup in
                     ' the X series. For one source name the S value is not written here.
-                    If item.Percent = AppSettings.ActiveOptions.X Then
+                    If item.Percent = AppSettings.ActiveOptions.AnalysisIBPDefinition Then
                         value = FormatRounded(CurveCalculations.CurrentSample.V, decimals, ResourceData.ReadInt32(147932) <> 0)
                         line = FormatLine(item.Percent, value, ResourceData.ReadInt32(147936) <> 0)
                         lines.Add(line)
                     End If
-                    If item.Percent = AppSettings.ActiveOptions.S And AppSettings.ActiveOptions.SourceName <> ResourceStrings.GetString(5550) Then
+                    If item.Percent = AppSettings.ActiveOptions.AnalysisFBPDefinition And AppSettings.ActiveOptions.SourceName <> ResourceStrings.GetString(5550) Then
                         value = FormatRounded(CurveCalculations.CurrentSample.N, decimals, ResourceData.ReadInt32(147948) <> 0)
                         line = FormatLine(item.Percent, value, ResourceData.ReadInt32(147952) <> 0)
                         lines.Add(line)
@@ -161,7 +161,7 @@ Partial Module ReportWriter
                         lines.Add(FormatLine(ResourceStrings.GetString(170651), CurveCalculations.CurrentSample.M.ToString(ResourceStrings.GetString(16511)), ResourceData.ReadInt32(147968) <> 0))
                         Exit For
                     End If
-                    If If(item.Percent = AppSettings.ActiveOptions.X, 1, 0) = ResourceData.ReadInt32(147972) And If(item.Percent = AppSettings.ActiveOptions.S, 1, 0) = ResourceData.ReadInt32(147976) Then
+                    If If(item.Percent = AppSettings.ActiveOptions.AnalysisIBPDefinition, 1, 0) = ResourceData.ReadInt32(147972) And If(item.Percent = AppSettings.ActiveOptions.AnalysisFBPDefinition, 1, 0) = ResourceData.ReadInt32(147976) Then
                         ' The search resumes at the last matched position and never goes back.
                         ' Saved breakpoints must therefore follow the order of X: a percent found
                         ' earlier in X than the previous match gets no line. Because startIndex is
@@ -190,13 +190,13 @@ Partial Module ReportWriter
 
                     Dim item As SDProcLib.CustomBPItem = ReportSettingsCache.SavedCustomBps(itemIndex)
 
-                    If item.Percent = AppSettings.ActiveOptions.X Then
+                    If item.Percent = AppSettings.ActiveOptions.AnalysisIBPDefinition Then
                         value = FormatRounded(CurveCalculations.CurrentSample.F, decimals, ResourceData.ReadInt32(148008) <> 0)
                         line = FormatLine(item.Percent, value, ResourceData.ReadInt32(148012) <> 0)
                         lines.Add(line)
                     End If
 
-                    If item.Percent = AppSettings.ActiveOptions.S And AppSettings.ActiveOptions.SourceName <> ResourceStrings.GetString(5550) Then
+                    If item.Percent = AppSettings.ActiveOptions.AnalysisFBPDefinition And AppSettings.ActiveOptions.SourceName <> ResourceStrings.GetString(5550) Then
                         value = FormatRounded(CurveCalculations.CurrentSample.G, decimals, ResourceData.ReadInt32(148024) <> 0)
                         line = FormatLine(item.Percent, value, ResourceData.ReadInt32(148028) <> 0)
                         lines.Add(line)
@@ -206,7 +206,7 @@ Partial Module ReportWriter
                         lines.Add(FormatLine(ResourceStrings.GetString(170651), CurveCalculations.CurrentSample.M.ToString(ResourceStrings.GetString(16511)), ResourceData.ReadInt32(148044) <> 0))
                         Exit For
                     End If
-                    If If(item.Percent = AppSettings.ActiveOptions.X, 1, 0) = ResourceData.ReadInt32(148048) And If(item.Percent = AppSettings.ActiveOptions.S, 1, 0) = ResourceData.ReadInt32(148052) Then
+                    If If(item.Percent = AppSettings.ActiveOptions.AnalysisIBPDefinition, 1, 0) = ResourceData.ReadInt32(148048) And If(item.Percent = AppSettings.ActiveOptions.AnalysisFBPDefinition, 1, 0) = ResourceData.ReadInt32(148052) Then
                         For pointIndex = startIndex To CurveCalculations.CurrentSample.X.Count - ResourceData.ReadInt32(148056) Step ResourceData.ReadInt32(148068)
                             If CurveCalculations.CurrentSample.X(pointIndex) = item.Percent Then
                                 value = FormatRounded(CurveCalculations.CurrentSample.S(pointIndex), decimals, ResourceData.ReadInt32(148060) <> 0)
@@ -253,12 +253,12 @@ Partial Module ReportWriter
 
                     Dim item As SDProcLib.CustomBPItem = ReportSettingsCache.SavedCustomBps(itemIndex)
 
-                    If item.Percent = AppSettings.ActiveOptions.X Then
+                    If item.Percent = AppSettings.ActiveOptions.AnalysisIBPDefinition Then
                         value = FormatRounded(CurveCalculations.CurrentSample.V, decimals, ResourceData.ReadInt32(148100) <> 0)
                         line = FormatLine(item.Percent, value, ResourceData.ReadInt32(148104) <> 0)
                         lines.Add(line)
                     End If
-                    If item.Percent = AppSettings.ActiveOptions.S And AppSettings.ActiveOptions.SourceName <> ResourceStrings.GetString(5550) Then
+                    If item.Percent = AppSettings.ActiveOptions.AnalysisFBPDefinition And AppSettings.ActiveOptions.SourceName <> ResourceStrings.GetString(5550) Then
                         value = FormatRounded(CurveCalculations.CurrentSample.N, decimals, ResourceData.ReadInt32(148116) <> 0)
                         line = FormatLine(item.Percent, value, ResourceData.ReadInt32(148120) <> 0)
                         lines.Add(line)
@@ -266,7 +266,7 @@ Partial Module ReportWriter
                     ' Stops without writing R and M here, because they are appended after the
                     ' loop.
                     If AppSettings.ActiveOptions.SourceName = ResourceStrings.GetString(5550) And item.Percent > CurveCalculations.CurrentSample.R Then Exit For
-                    If If(item.Percent = AppSettings.ActiveOptions.X, 1, 0) = ResourceData.ReadInt32(148132) And If(item.Percent = AppSettings.ActiveOptions.S, 1, 0) = ResourceData.ReadInt32(148136) Then
+                    If If(item.Percent = AppSettings.ActiveOptions.AnalysisIBPDefinition, 1, 0) = ResourceData.ReadInt32(148132) And If(item.Percent = AppSettings.ActiveOptions.AnalysisFBPDefinition, 1, 0) = ResourceData.ReadInt32(148136) Then
                         For pointIndex = startIndex To CurveCalculations.CurrentSample.X.Count - ResourceData.ReadInt32(148140) Step ResourceData.ReadInt32(148152)
                             If CurveCalculations.CurrentSample.X(pointIndex) = item.Percent Then
                                 value = FormatRounded(CurveCalculations.CurrentSample.Y(pointIndex), decimals, ResourceData.ReadInt32(148144) <> 0)
@@ -292,7 +292,7 @@ Partial Module ReportWriter
 
                         Dim target, found As Double
 
-                        target = AppSettings.ActiveOptions.S
+                        target = AppSettings.ActiveOptions.AnalysisFBPDefinition
                         ' IndexOfValue returns a Double. CInt below rounds it to a whole number,
                         ' with halves going to the even number.
                         found = IndexOfValue(CurveCalculations.CurrentSample.X, target)
@@ -316,18 +316,18 @@ Partial Module ReportWriter
 
                     Dim item As SDProcLib.CustomBPItem = ReportSettingsCache.SavedCustomBps(itemIndex)
 
-                    If item.Percent = AppSettings.ActiveOptions.X Then
+                    If item.Percent = AppSettings.ActiveOptions.AnalysisIBPDefinition Then
                         value = FormatRounded(CurveCalculations.CurrentSample.F, decimals, ResourceData.ReadInt32(148204) <> 0)
                         line = FormatLine(item.Percent, value, ResourceData.ReadInt32(148208) <> 0)
                         lines.Add(line)
                     End If
-                    If item.Percent = AppSettings.ActiveOptions.S And AppSettings.ActiveOptions.SourceName <> ResourceStrings.GetString(5550) Then
+                    If item.Percent = AppSettings.ActiveOptions.AnalysisFBPDefinition And AppSettings.ActiveOptions.SourceName <> ResourceStrings.GetString(5550) Then
                         value = FormatRounded(CurveCalculations.CurrentSample.G, decimals, ResourceData.ReadInt32(148220) <> 0)
                         line = FormatLine(item.Percent, value, ResourceData.ReadInt32(148224) <> 0)
                         lines.Add(line)
                     End If
                     If AppSettings.ActiveOptions.SourceName = ResourceStrings.GetString(5550) And item.Percent > CurveCalculations.CurrentSample.R Then Exit For
-                    If If(item.Percent = AppSettings.ActiveOptions.X, 1, 0) = ResourceData.ReadInt32(148236) And If(item.Percent = AppSettings.ActiveOptions.S, 1, 0) = ResourceData.ReadInt32(148240) Then
+                    If If(item.Percent = AppSettings.ActiveOptions.AnalysisIBPDefinition, 1, 0) = ResourceData.ReadInt32(148236) And If(item.Percent = AppSettings.ActiveOptions.AnalysisFBPDefinition, 1, 0) = ResourceData.ReadInt32(148240) Then
                         For pointIndex = startIndex To CurveCalculations.CurrentSample.X.Count - ResourceData.ReadInt32(148244) Step ResourceData.ReadInt32(148256)
                             If CurveCalculations.CurrentSample.X(pointIndex) = item.Percent Then
                                 value = FormatRounded(CurveCalculations.CurrentSample.S(pointIndex), decimals, ResourceData.ReadInt32(148248) <> 0)
@@ -349,7 +349,7 @@ Partial Module ReportWriter
 
                         Dim target, found As Double
 
-                        target = AppSettings.ActiveOptions.S
+                        target = AppSettings.ActiveOptions.AnalysisFBPDefinition
                         found = IndexOfValue(CurveCalculations.CurrentSample.X, target)
 
                         If found > ResourceData.ReadDouble(148276) Then
@@ -548,7 +548,7 @@ Partial Module ReportWriter
 
             ' Option Y shows the offset and rounds with Math.Round. Otherwise the height is shown
             ' and GeneralHelpers.ScaleRound is used.
-            If AppSettings.ActiveOptions.Y Then
+            If AppSettings.ActiveOptions.AnalysisUseCelcius Then
 
                 shown = offset
                 rounded = Math.Round(evaluated, ReportSettingsCache.SavedSettings.HQ)

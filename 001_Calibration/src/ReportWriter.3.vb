@@ -31,7 +31,7 @@ Partial Module ReportWriter
         scaledValue = ResourceData.ReadDouble(149008)
         scaledPosition = ResourceData.ReadDouble(149016)
 
-        If AppSettings.ActiveOptions.Y = True Then
+        If AppSettings.ActiveOptions.AnalysisUseCelcius = True Then
 
             result = ResourceStrings.GetString(196794).PadRight(ResourceData.ReadInt32(149032)) & ResourceStrings.GetString(196811) & firstHeader.PadRight(ResourceData.ReadInt32(149044)) & ResourceStrings.GetString(196826) _
                                & firstHeader.PadRight(ResourceData.ReadInt32(149056)) & ResourceStrings.GetString(196811) & secondHeader.PadRight(ResourceData.ReadInt32(149068)) & ResourceStrings.GetString(196826) _
@@ -79,7 +79,7 @@ Partial Module ReportWriter
         ' This block runs after the first one and assigns result rather than appending to it. If
         ' both option checks pass, only this table survives. It swaps the two header pairs and
         ' uses UnscaleRound where the first block uses ScaleRound.
-        If If(AppSettings.ActiveOptions.Y, 1, 0) = ResourceData.ReadInt32(149152) Then
+        If If(AppSettings.ActiveOptions.AnalysisUseCelcius, 1, 0) = ResourceData.ReadInt32(149152) Then
 
             result = ResourceStrings.GetString(196794).PadRight(ResourceData.ReadInt32(149164)) & ResourceStrings.GetString(196811) & secondHeader.PadRight(ResourceData.ReadInt32(149176)) & ResourceStrings.GetString(196826) _
                           & secondHeader.PadRight(ResourceData.ReadInt32(149188)) & ResourceStrings.GetString(196811) & firstHeader.PadRight(ResourceData.ReadInt32(149200)) & ResourceStrings.GetString(196826) _
@@ -201,7 +201,7 @@ Partial Module ReportWriter
         scaledValue = ResourceData.ReadDouble(149428)
         scaledPosition = ResourceData.ReadDouble(149436)
 
-        If AppSettings.ActiveOptions.Y = True Then
+        If AppSettings.ActiveOptions.AnalysisUseCelcius = True Then
 
             result = ResourceStrings.GetString(196794).PadRight(ResourceData.ReadInt32(149452)) & ResourceStrings.GetString(196811) & firstHeader.PadRight(ResourceData.ReadInt32(149464)) & ResourceStrings.GetString(196835) _
                                & firstHeader.PadRight(ResourceData.ReadInt32(149476)) & ResourceStrings.GetString(196811) & secondHeader.PadRight(ResourceData.ReadInt32(149488)) & ResourceStrings.GetString(196835) _
@@ -244,7 +244,7 @@ Partial Module ReportWriter
         ' This block also reassigns result, so it replaces the first block's table when both
         ' option checks pass. The headers are swapped and positions go through UnscaleRound
         ' instead of ScaleRound.
-        If If(AppSettings.ActiveOptions.Y, 1, 0) = ResourceData.ReadInt32(149572) Then
+        If If(AppSettings.ActiveOptions.AnalysisUseCelcius, 1, 0) = ResourceData.ReadInt32(149572) Then
 
             result = ResourceStrings.GetString(196794).PadRight(ResourceData.ReadInt32(149584)) & ResourceStrings.GetString(196811) & secondHeader.PadRight(ResourceData.ReadInt32(149596)) & ResourceStrings.GetString(196835) _
                          & secondHeader.PadRight(ResourceData.ReadInt32(149608)) & ResourceStrings.GetString(196811) & firstHeader.PadRight(ResourceData.ReadInt32(149620)) & ResourceStrings.GetString(196835) _
@@ -373,7 +373,7 @@ Partial Module ReportWriter
             ' Under the Y option the shown value is the offset and positions go through
             ' UnscaleRound. The render functions then apply ScaleRound to those positions under
             ' the same option.
-            If AppSettings.ActiveOptions.Y = True Then
+            If AppSettings.ActiveOptions.AnalysisUseCelcius = True Then
                 shown = offset
                 rounded = GeneralHelpers.UnscaleRound(evaluated, ReportSettingsCache.SavedSettings.HQ)
             Else

@@ -373,21 +373,21 @@ Partial Friend Module ReportWriter
                     ' when Y is set, height otherwise. The scaled value is only rounded when Y and
                     ' enabled differ, goes through ScaleRound when both are False and through
                     ' UnscaleRound when both are True.
-                    If AppSettings.ActiveOptions.Y And enabled = False Then
+                    If AppSettings.ActiveOptions.AnalysisUseCelcius And enabled = False Then
                         chosen = offset
                         result = Math.Round(scaled, ReportSettingsCache.ActiveFilter.HQ)
                     End If
-                    If AppSettings.ActiveOptions.Y = False And enabled Then
+                    If AppSettings.ActiveOptions.AnalysisUseCelcius = False And enabled Then
                         chosen = height
                         result = Math.Round(scaled, ReportSettingsCache.ActiveFilter.HQ)
                     End If
 
-                    If AppSettings.ActiveOptions.Y = False And enabled = False Then
+                    If AppSettings.ActiveOptions.AnalysisUseCelcius = False And enabled = False Then
                         chosen = height
                         result = GeneralHelpers.ScaleRound(scaled, ReportSettingsCache.ActiveFilter.HQ)
                     End If
 
-                    If AppSettings.ActiveOptions.Y And enabled Then
+                    If AppSettings.ActiveOptions.AnalysisUseCelcius And enabled Then
                         chosen = offset
                         result = GeneralHelpers.UnscaleRound(scaled, ReportSettingsCache.ActiveFilter.HQ)
                     End If
@@ -420,21 +420,21 @@ Partial Friend Module ReportWriter
                     scaled = CurveCalculations.ScaleNormalized(time, upper, lower)
                 End If
 
-                If AppSettings.ActiveOptions.Y And enabled = False Then
+                If AppSettings.ActiveOptions.AnalysisUseCelcius And enabled = False Then
                     chosen = offset
                     result = Math.Round(scaled, ReportSettingsCache.ActiveFilter.HQ)
                 End If
-                If AppSettings.ActiveOptions.Y = False And enabled Then
+                If AppSettings.ActiveOptions.AnalysisUseCelcius = False And enabled Then
                     chosen = height
                     result = Math.Round(scaled, ReportSettingsCache.ActiveFilter.HQ)
                 End If
 
-                If AppSettings.ActiveOptions.Y = False And enabled = False Then
+                If AppSettings.ActiveOptions.AnalysisUseCelcius = False And enabled = False Then
                     chosen = height
                     result = GeneralHelpers.ScaleRound(scaled, ReportSettingsCache.ActiveFilter.HQ)
                 End If
 
-                If AppSettings.ActiveOptions.Y And enabled Then
+                If AppSettings.ActiveOptions.AnalysisUseCelcius And enabled Then
                     chosen = offset
                     result = GeneralHelpers.UnscaleRound(scaled, ReportSettingsCache.ActiveFilter.HQ)
                 End If

@@ -16,23 +16,23 @@ Partial Module ReportWriter
             If If(selected, 1, 0) = ResourceData.ReadInt32(153400) Then
                 ' The order of these assignments matters: a later matching condition
                 ' overwrites the list built here.
-                If ReportSettingsCache.SavedSettings.Y = True Then lines = BuildSeriesLabels(AppSettings.ActiveOptions.Y, CBool(ResourceData.ReadInt32(153404)), CBool(ResourceData.ReadInt32(153408)), ResourceData.ReadDouble(153412), ReportSettingsCache.SavedSettings.HQ)
-                If ReportSettingsCache.SavedSettings.P = True Then lines = BuildAxisLabels(AppSettings.ActiveOptions.Y, ReportSettingsCache.SavedSettings.HQ)
+                If ReportSettingsCache.SavedSettings.Y = True Then lines = BuildSeriesLabels(AppSettings.ActiveOptions.AnalysisUseCelcius, CBool(ResourceData.ReadInt32(153404)), CBool(ResourceData.ReadInt32(153408)), ResourceData.ReadDouble(153412), ReportSettingsCache.SavedSettings.HQ)
+                If ReportSettingsCache.SavedSettings.P = True Then lines = BuildAxisLabels(AppSettings.ActiveOptions.AnalysisUseCelcius, ReportSettingsCache.SavedSettings.HQ)
                 If If(ReportSettingsCache.SavedSettings.Y, 1, 0) = ResourceData.ReadInt32(153420) And If(ReportSettingsCache.SavedSettings.P, 1, 0) = ResourceData.ReadInt32(153424) Then
                     ' With no saved custom boiling points the series labels are used;
                     ' otherwise percent rows take their place.
                     If IsNothing(ReportSettingsCache.SavedCustomBps) = True Then
-                        lines = BuildSeriesLabels(AppSettings.ActiveOptions.Y, CBool(ResourceData.ReadInt32(153428)), CBool(ResourceData.ReadInt32(153432)), ReportSettingsCache.SavedSettings.SQ, ReportSettingsCache.SavedSettings.HQ)
+                        lines = BuildSeriesLabels(AppSettings.ActiveOptions.AnalysisUseCelcius, CBool(ResourceData.ReadInt32(153428)), CBool(ResourceData.ReadInt32(153432)), ReportSettingsCache.SavedSettings.SQ, ReportSettingsCache.SavedSettings.HQ)
                     Else
-                        lines = BuildPercentRows(AppSettings.ActiveOptions.Y, ReportSettingsCache.SavedSettings.HQ)
+                        lines = BuildPercentRows(AppSettings.ActiveOptions.AnalysisUseCelcius, ReportSettingsCache.SavedSettings.HQ)
                     End If
                 End If
             End If
         Else
             If IsNothing(ReportSettingsCache.SavedCustomBps) = True Then
-                lines = BuildSeriesLabels(AppSettings.ActiveOptions.Y, CBool(ResourceData.ReadInt32(153436)), CBool(ResourceData.ReadInt32(153440)), ReportSettingsCache.SavedSettings.SQ, ReportSettingsCache.SavedSettings.HQ)
+                lines = BuildSeriesLabels(AppSettings.ActiveOptions.AnalysisUseCelcius, CBool(ResourceData.ReadInt32(153436)), CBool(ResourceData.ReadInt32(153440)), ReportSettingsCache.SavedSettings.SQ, ReportSettingsCache.SavedSettings.HQ)
             Else
-                lines = BuildPercentRows(AppSettings.ActiveOptions.Y, ReportSettingsCache.SavedSettings.HQ)
+                lines = BuildPercentRows(AppSettings.ActiveOptions.AnalysisUseCelcius, ReportSettingsCache.SavedSettings.HQ)
             End If
         End If
         ' The extra value lines are appended only when the active source name matches. The
@@ -40,14 +40,14 @@ Partial Module ReportWriter
         ' code.
         If StrComp(AppSettings.ActiveOptions.SourceName, ResourceStrings.GetString(5550), If(CBool(ResourceData.ReadInt32(153444)), CompareMethod.Text, CompareMethod.Binary)) = ResourceData.ReadInt32(153448) Then
             If AppSettings.FileCodeSettings.IncludeFBP = ResourceData.ReadInt32(153452) Then
-                Dim target As Double = AppSettings.ActiveOptions.S
+                Dim target As Double = AppSettings.ActiveOptions.AnalysisFBPDefinition
                 ' The position is checked against a threshold before it is used as an index.
                 ' CInt rounds half to even, so 2.5 picks index 2 and 3.5 picks index 4.
                 Dim position As Double = IndexOfValue(CurveCalculations.CurrentSample.X, target)
                 If position > ResourceData.ReadDouble(153456) Then
                     Dim valueText As String = ""
                     ' The Y option picks which series is read at that same position, Y or S.
-                    If AppSettings.ActiveOptions.Y = True Then
+                    If AppSettings.ActiveOptions.AnalysisUseCelcius = True Then
                         valueText = FormatRounded(CurveCalculations.CurrentSample.Y(CInt(position)), ReportSettingsCache.SavedSettings.HQ, CBool(ResourceData.ReadInt32(153464)))
                     Else
                         valueText = FormatRounded(CurveCalculations.CurrentSample.S(CInt(position)), ReportSettingsCache.SavedSettings.HQ, CBool(ResourceData.ReadInt32(153468)))
@@ -397,7 +397,7 @@ Partial Module ReportWriter
             text &= ResourceStrings.GetString(62650)
             text &= ResourceStrings.GetString(202525)
             text = text & quote & unitLabel & quote & ResourceStrings.GetString(66361) & quote & ResourceStrings.GetString(28167) & quote & ResourceStrings.GetString(62650)
-            Dim lookup As Dictionary(Of Double, Double) = BuildLookup(rows, AppSettings.ActiveOptions.Y)
+            Dim lookup As Dictionary(Of Double, Double) = BuildLookup(rows, AppSettings.ActiveOptions.AnalysisUseCelcius)
             If If(IsNothing(lookup), 1, 0) = ResourceData.ReadInt32(154340) Then
                 ' A Dictionary(Of Double, Double) holds at most one NaN key, because
                 ' Double.Equals treats NaN as equal to itself. That entry, if present, is
@@ -421,9 +421,9 @@ Partial Module ReportWriter
         End If
         If StrComp(ReportSettingsCache.SavedSettings.UQ, ResourceStrings.GetString(111689), If(CBool(ResourceData.ReadInt32(154400)), CompareMethod.Text, CompareMethod.Binary)) = ResourceData.ReadInt32(154404) And If(IsNothing(rows), 1, 0) = ResourceData.ReadInt32(154408) And If(isExport, 1, 0) = ResourceData.ReadInt32(154412) Then
             text &= ResourceStrings.GetString(62650)
-            Dim lookup As Dictionary(Of Double, Double) = BuildLookup(rows, AppSettings.ActiveOptions.Y)
+            Dim lookup As Dictionary(Of Double, Double) = BuildLookup(rows, AppSettings.ActiveOptions.AnalysisUseCelcius)
             If If(IsNothing(lookup), 1, 0) = ResourceData.ReadInt32(154416) Then
-                Dim tableText As String = FormatTable(lookup, AppSettings.ActiveOptions.Y)
+                Dim tableText As String = FormatTable(lookup, AppSettings.ActiveOptions.AnalysisUseCelcius)
                 text &= tableText
             End If
         End If

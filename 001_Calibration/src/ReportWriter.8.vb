@@ -148,7 +148,7 @@ Partial Module ReportWriter
         ' separator before H.
         If IsNothing(CurveCalculations.Series.R) Then
             ' The Y option picks the second interpolated value, and the first otherwise.
-            If AppSettings.ActiveOptions.Y = True Then
+            If AppSettings.ActiveOptions.AnalysisUseCelcius = True Then
                 ' The loop includes Series.U, so U is the last index, not the count.
                 For index = 0 To CurveCalculations.Series.U
                     xValue = CurveCalculations.Series.L(index)
@@ -160,7 +160,7 @@ Partial Module ReportWriter
                     secondaryBuilder.AppendLine(xValue.ToString(ResourceStrings.GetString(17194)) & ResourceStrings.GetString(66361) & rounded & ResourceStrings.GetString(66361) & CurveCalculations.Series.S(index).ToString(ResourceStrings.GetString(16516)))
                 Next
             End If
-            If AppSettings.ActiveOptions.Y = False Then
+            If AppSettings.ActiveOptions.AnalysisUseCelcius = False Then
                 For index = 0 To CurveCalculations.Series.U
                     xValue = CurveCalculations.Series.L(index)
                     CurveCalculations.InterpolateAt(xValue, firstValue, secondValue)
@@ -170,7 +170,7 @@ Partial Module ReportWriter
                 Next
             End If
         Else
-            If AppSettings.ActiveOptions.Y = True Then
+            If AppSettings.ActiveOptions.AnalysisUseCelcius = True Then
                 For index = 0 To CurveCalculations.Series.U
                     xValue = CurveCalculations.Series.L(index)
                     CurveCalculations.InterpolateAt(xValue, firstValue, secondValue)
@@ -179,7 +179,7 @@ Partial Module ReportWriter
                     secondaryBuilder.AppendLine(xValue.ToString(ResourceStrings.GetString(17194)) & ResourceStrings.GetString(66361) & rounded & ResourceStrings.GetString(66361) & CurveCalculations.Series.S(index).ToString(ResourceStrings.GetString(16516)))
                 Next
             End If
-            If AppSettings.ActiveOptions.Y = False Then
+            If AppSettings.ActiveOptions.AnalysisUseCelcius = False Then
                 For index = 0 To CurveCalculations.Series.U
                     xValue = CurveCalculations.Series.L(index)
                     CurveCalculations.InterpolateAt(xValue, firstValue, secondValue)
@@ -235,9 +235,9 @@ Partial Module ReportWriter
         If IsNothing(curveText) = False And isPrimaryMode = True Then
             builder.AppendLine(ResourceStrings.GetString(199951))
             builder.AppendLine(ResourceStrings.GetString(205338))
-            builder.AppendLine(ResourceStrings.GetString(205441) & AppSettings.ActiveOptions.X.ToString & ResourceStrings.GetString(66841))
-            builder.AppendLine(ResourceStrings.GetString(205454) & AppSettings.ActiveOptions.S.ToString & ResourceStrings.GetString(66841))
-            If AppSettings.ActiveOptions.Y = True Then
+            builder.AppendLine(ResourceStrings.GetString(205441) & AppSettings.ActiveOptions.AnalysisIBPDefinition.ToString & ResourceStrings.GetString(66841))
+            builder.AppendLine(ResourceStrings.GetString(205454) & AppSettings.ActiveOptions.AnalysisFBPDefinition.ToString & ResourceStrings.GetString(66841))
+            If AppSettings.ActiveOptions.AnalysisUseCelcius = True Then
                 builder.AppendLine(ResourceStrings.GetString(205467))
             Else
                 builder.AppendLine(ResourceStrings.GetString(205498))
@@ -249,8 +249,8 @@ Partial Module ReportWriter
         If IsNothing(curveText) = False And isPrimaryMode = False Then
             builder.AppendLine(ResourceStrings.GetString(62650))
             builder.AppendLine(ResourceStrings.GetString(205529))
-            builder.AppendLine(ResourceStrings.GetString(205582) & AppSettings.ActiveOptions.X.ToString & ResourceStrings.GetString(66841))
-            builder.AppendLine(ResourceStrings.GetString(205595) & AppSettings.ActiveOptions.S.ToString & ResourceStrings.GetString(66841))
+            builder.AppendLine(ResourceStrings.GetString(205582) & AppSettings.ActiveOptions.AnalysisIBPDefinition.ToString & ResourceStrings.GetString(66841))
+            builder.AppendLine(ResourceStrings.GetString(205595) & AppSettings.ActiveOptions.AnalysisFBPDefinition.ToString & ResourceStrings.GetString(66841))
             builder.Append(curveText)
         End If
 

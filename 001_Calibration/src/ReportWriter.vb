@@ -17,7 +17,7 @@ Partial Module ReportWriter
         ' Without a current sample nothing is refreshed, including the report.
         If IsNothing(CurveCalculations.CurrentSample) Then Exit Sub
 
-        Dim useTemperature As Boolean = AppSettings.ActiveOptions.Y
+        Dim useTemperature As Boolean = AppSettings.ActiveOptions.AnalysisUseCelcius
 
         My.Forms.AnalysisForm.ApplySeriesColor(useTemperature)
         My.Forms.AnalysisForm.SetSeriesColor(useTemperature)
@@ -202,7 +202,7 @@ Partial Module ReportWriter
                     'Baro Altitude
 
                     valueText = FormatRounded(CurveCalculations.CurrentSample.V, decimals, False)
-                    lineText = FormatLine(AppSettings.ActiveOptions.X.ToString, valueText, False)
+                    lineText = FormatLine(AppSettings.ActiveOptions.AnalysisIBPDefinition.ToString, valueText, False)
                     lines.Add(lineText)
                 End If
 
@@ -231,7 +231,7 @@ Partial Module ReportWriter
 
                     ' The max lines are left out when the source name is "No Data".
                     valueText = FormatRounded(CurveCalculations.CurrentSample.N, decimals, False)
-                    lineText = FormatLine(AppSettings.ActiveOptions.S.ToString, valueText, False)
+                    lineText = FormatLine(AppSettings.ActiveOptions.AnalysisFBPDefinition.ToString, valueText, False)
                     lines.Add(lineText)
 
                 End If
@@ -246,7 +246,7 @@ Partial Module ReportWriter
                     ' exactly in X. The time-over and area lines follow in either case.
                     If AppSettings.FileCodeSettings.IncludeFBP = 1 Then
 
-                        Dim maxVelocity As Double = AppSettings.ActiveOptions.S
+                        Dim maxVelocity As Double = AppSettings.ActiveOptions.AnalysisFBPDefinition
 
                         Dim position As Double = IndexOfValue(CurveCalculations.CurrentSample.X, maxVelocity)
 
@@ -273,7 +273,7 @@ Partial Module ReportWriter
                     'Baro Altitude
 
                     valueText = FormatRounded(CurveCalculations.CurrentSample.F, decimals, True)
-                    lineText = FormatLine(AppSettings.ActiveOptions.X.ToString, valueText, False)
+                    lineText = FormatLine(AppSettings.ActiveOptions.AnalysisIBPDefinition.ToString, valueText, False)
                     lines.Add(lineText)
                 End If
 
@@ -299,7 +299,7 @@ Partial Module ReportWriter
                 If includeMax = True And AppSettings.ActiveOptions.SourceName <> "No Data" Then
 
                     valueText = FormatRounded(CurveCalculations.CurrentSample.G, decimals, True)
-                    lineText = FormatLine(AppSettings.ActiveOptions.S.ToString, valueText, False)
+                    lineText = FormatLine(AppSettings.ActiveOptions.AnalysisFBPDefinition.ToString, valueText, False)
                     lines.Add(lineText)
 
                 End If
@@ -312,7 +312,7 @@ Partial Module ReportWriter
 
                     If AppSettings.FileCodeSettings.IncludeFBP = 1 Then
 
-                        Dim maxVelocity As Double = AppSettings.ActiveOptions.S
+                        Dim maxVelocity As Double = AppSettings.ActiveOptions.AnalysisFBPDefinition
 
                         Dim position As Double = IndexOfValue(CurveCalculations.CurrentSample.X, maxVelocity)
 
@@ -361,11 +361,11 @@ Partial Module ReportWriter
             text = PadDecimalString(text, ReportSettingsCache.SavedSettings.HQ)
 
             ' Unlike FormatLine, this maps header names even when the source is "No Data".
-            If header = AppSettings.ActiveOptions.X.ToString = True Then
+            If header = AppSettings.ActiveOptions.AnalysisIBPDefinition.ToString = True Then
 
                 header = "Baro-Altitude"
 
-            ElseIf header = AppSettings.ActiveOptions.S.ToString = True Then
+            ElseIf header = AppSettings.ActiveOptions.AnalysisFBPDefinition.ToString = True Then
 
                 header = "Max Velocity"
 
@@ -418,9 +418,9 @@ Partial Module ReportWriter
 
                 If AppSettings.ActiveOptions.SourceName <> "No Data" Then
 
-                    If header = AppSettings.ActiveOptions.X.ToString = True Then
+                    If header = AppSettings.ActiveOptions.AnalysisIBPDefinition.ToString = True Then
                         header = "Baro-Altitude"
-                    ElseIf header = AppSettings.ActiveOptions.S.ToString = True Then
+                    ElseIf header = AppSettings.ActiveOptions.AnalysisFBPDefinition.ToString = True Then
                         header = "Max Velocity"
                     End If
 
@@ -430,7 +430,7 @@ Partial Module ReportWriter
 
                 ElseIf AppSettings.ActiveOptions.SourceName = "No Data" Then
 
-                    If header = AppSettings.ActiveOptions.X.ToString = True Then header = "Baro-Altitude"
+                    If header = AppSettings.ActiveOptions.AnalysisIBPDefinition.ToString = True Then header = "Baro-Altitude"
 
                     header = PadLabel(header, ReportSettingsCache.SavedSettings.XQ)
 
@@ -590,13 +590,13 @@ Partial Module ReportWriter
 
         Else
 
-            If result = AppSettings.ActiveOptions.X.ToString = True Then
+            If result = AppSettings.ActiveOptions.AnalysisIBPDefinition.ToString = True Then
 
                 result = "Baro-Altitude"
 
             End If
 
-            If result = AppSettings.ActiveOptions.S.ToString = True Then
+            If result = AppSettings.ActiveOptions.AnalysisFBPDefinition.ToString = True Then
 
                 result = "Max Velocity"
 

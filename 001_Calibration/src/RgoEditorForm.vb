@@ -74,7 +74,7 @@ Public NotInheritable Class RgoEditorForm
         ' Exactly one of this block and the next runs, depending on BQ.KNQ(). Each checks one unit
         ' button.
         If AppContext.AppContext.AnalysisForm.HasProcedureFile() Then
-            If AppSettings.ActiveOptions.Y Then
+            If AppSettings.ActiveOptions.AnalysisUseCelcius Then
                 rdoDegC.Checked = True
             Else
                 rdoDegF.Checked = True
@@ -297,15 +297,15 @@ Public NotInheritable Class RgoEditorForm
 
         'Replace the Destroyed and Disabled entries with their configured values
         If gridRGO.Rows(e.RowIndex).Cells(e.ColumnIndex).Value.ToString = "Destroyed" Then
-            If AppSettings.ActiveOptions.X = 0 Then gridRGO.Rows(e.RowIndex).Cells(e.ColumnIndex).Value = 100.0
-            If AppSettings.ActiveOptions.X > 0 Then gridRGO.Rows(e.RowIndex).Cells(e.ColumnIndex).Value = AppSettings.ActiveOptions.X
+            If AppSettings.ActiveOptions.AnalysisIBPDefinition = 0 Then gridRGO.Rows(e.RowIndex).Cells(e.ColumnIndex).Value = 100.0
+            If AppSettings.ActiveOptions.AnalysisIBPDefinition > 0 Then gridRGO.Rows(e.RowIndex).Cells(e.ColumnIndex).Value = AppSettings.ActiveOptions.AnalysisIBPDefinition
         End If
 
         ' Same rule with option S: 0 gives 100.0, a positive S gives S, a negative S leaves the
         ' text.
         If gridRGO.Rows(e.RowIndex).Cells(e.ColumnIndex).Value.ToString = "Disabled" Then
-            If AppSettings.ActiveOptions.S = 0 Then gridRGO.Rows(e.RowIndex).Cells(e.ColumnIndex).Value = 100.0
-            If AppSettings.ActiveOptions.S > 0 Then gridRGO.Rows(e.RowIndex).Cells(e.ColumnIndex).Value = AppSettings.ActiveOptions.S
+            If AppSettings.ActiveOptions.AnalysisFBPDefinition = 0 Then gridRGO.Rows(e.RowIndex).Cells(e.ColumnIndex).Value = 100.0
+            If AppSettings.ActiveOptions.AnalysisFBPDefinition > 0 Then gridRGO.Rows(e.RowIndex).Cells(e.ColumnIndex).Value = AppSettings.ActiveOptions.AnalysisFBPDefinition
         End If
 
     End Sub
@@ -895,12 +895,12 @@ Public NotInheritable Class RgoEditorForm
             ' match. Destroyed and Disabled become numbers here, as in CellEndEdit. Other values
             ' go through CDbl, so the sort below is numeric.
             If myLine(q).Name.ToString.ToUpper = "Destroyed" Then
-                If AppSettings.ActiveOptions.X = 0 Then Me.gridRGO.Rows(dataGridRow).Cells(0).Value = 100.0
-                If AppSettings.ActiveOptions.X > 0 Then Me.gridRGO.Rows(dataGridRow).Cells(0).Value = AppSettings.ActiveOptions.X
+                If AppSettings.ActiveOptions.AnalysisIBPDefinition = 0 Then Me.gridRGO.Rows(dataGridRow).Cells(0).Value = 100.0
+                If AppSettings.ActiveOptions.AnalysisIBPDefinition > 0 Then Me.gridRGO.Rows(dataGridRow).Cells(0).Value = AppSettings.ActiveOptions.AnalysisIBPDefinition
 
             ElseIf myLine(q).Name.ToString.ToUpper = "Disabled" Then
-                If AppSettings.ActiveOptions.S = 0 Then Me.gridRGO.Rows(dataGridRow).Cells(0).Value = 100.0
-                If AppSettings.ActiveOptions.S > 0 Then Me.gridRGO.Rows(dataGridRow).Cells(0).Value = AppSettings.ActiveOptions.S
+                If AppSettings.ActiveOptions.AnalysisFBPDefinition = 0 Then Me.gridRGO.Rows(dataGridRow).Cells(0).Value = 100.0
+                If AppSettings.ActiveOptions.AnalysisFBPDefinition > 0 Then Me.gridRGO.Rows(dataGridRow).Cells(0).Value = AppSettings.ActiveOptions.AnalysisFBPDefinition
 
             Else
                 Me.gridRGO.Rows(dataGridRow).Cells(0).Value = CDbl(myLine(q).Name)

@@ -95,7 +95,7 @@ Public Class SampleTypeForm
         If LogWriter.R = 1 Then LogWriter.WriteDebugLog(ResourceStrings.GetString(76819), False)
         HelpLauncher.OpenHelp(Me)
         If AppContext.AppContext.AnalysisForm.HasProcedureFile() Then
-            If AppSettings.ActiveOptions.Y Then
+            If AppSettings.ActiveOptions.AnalysisUseCelcius Then
                 rdoDegC.Checked = True
             Else : rdoDegF.Checked = True
             End If
