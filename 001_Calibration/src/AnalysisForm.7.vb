@@ -54,7 +54,7 @@ Partial Public NotInheritable Class AnalysisForm
     Dim slf As Boolean = Me.Chart1.Series.Item(ResourceStrings.GetString(126302)).Enabled
     Dim cfu As Boolean = Me.Chart1.Series.Item(ResourceStrings.GetString(126323)).Enabled
 
-    If If(ReportSettingsCache.ActiveFilter.I, 1, 0) = ResourceData.ReadInt32(80520) Then
+    If If(ReportSettingsCache.ActiveFilter.ShowMaterialLines, 1, 0) = ResourceData.ReadInt32(80520) Then
       Me.Chart1.Series.Item(ResourceStrings.GetString(126281)).Enabled = ResourceData.ReadInt32(80524) <> 0
       Me.Chart1.Series.Item(ResourceStrings.GetString(126302)).Enabled = ResourceData.ReadInt32(80528) <> 0
     Else
@@ -62,7 +62,7 @@ Partial Public NotInheritable Class AnalysisForm
       Me.Chart1.Series.Item(ResourceStrings.GetString(126302)).Enabled = ResourceData.ReadInt32(80536) <> 0
     End If
 
-    If If(ReportSettingsCache.ActiveFilter.M, 1, 0) = ResourceData.ReadInt32(80540) Then
+    If If(ReportSettingsCache.ActiveFilter.PlotBp, 1, 0) = ResourceData.ReadInt32(80540) Then
       Me.Chart1.Series.Item(ResourceStrings.GetString(126323)).Enabled = ResourceData.ReadInt32(80544) <> 0
     Else
       Me.Chart1.Series.Item(ResourceStrings.GetString(126323)).Enabled = ResourceData.ReadInt32(80548) <> 0

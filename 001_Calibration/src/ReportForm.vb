@@ -20,7 +20,7 @@ Public Class ReportForm
 
                 ' The first slot has two layouts: NQ picks the alternate one, which uses a
                 ' different parameter builder.
-                If ReportSettingsCache.ActiveFilter.NQ = True Then Call RefreshAlternateReport() Else Call RefreshStandardReport()
+                If ReportSettingsCache.ActiveFilter.ReportTempFandC = True Then Call RefreshAlternateReport() Else Call RefreshStandardReport()
 
             Case ReportSettingsCache.SettingSlot.Second
                 Call RefreshSummaryReport()
@@ -57,7 +57,7 @@ Public Class ReportForm
 
         ' Only the standard and alternate layouts take their copy count from the filter; the
         ' others always print one copy.
-        ReportViewer1.PrinterSettings.Copies = ReportSettingsCache.ActiveFilter.DQ
+        ReportViewer1.PrinterSettings.Copies = ReportSettingsCache.ActiveFilter.NumCopies
 
         Dim Pg As PageSettings = CreatePageSettings()
 
@@ -81,7 +81,7 @@ Public Class ReportForm
 
         ReportViewer1.LocalReport.SetParameters(ReportWriter.BuildParameters)
 
-        ReportViewer1.PrinterSettings.Copies = ReportSettingsCache.ActiveFilter.DQ
+        ReportViewer1.PrinterSettings.Copies = ReportSettingsCache.ActiveFilter.NumCopies
 
         Dim Pg As PageSettings = CreatePageSettings()
 

@@ -374,13 +374,8 @@ Module ReportSettingsCache
                 Return TempPrecision
             End Get
         End Property
-        ' XQ, TimeDecimals, DecimalColumn, LabelWidth: the report precision: the digits of the percent and
+        ' TimeDecimals, DecimalColumn, LabelWidth: the report precision: the digits of the percent and
         ' amount columns, paired with the temperature digits.
-        Public ReadOnly Property XQ As Integer
-            Get
-                Return ReportPrecision
-            End Get
-        End Property
         Public ReadOnly Property TimeDecimals As Integer
             Get
                 Return ReportPrecision
@@ -396,23 +391,13 @@ Module ReportSettingsCache
                 Return ReportPrecision
             End Get
         End Property
-        ' CopyCount, DQ: the copies to print.
+        ' CopyCount: the copies to print.
         Public ReadOnly Property CopyCount As Integer
             Get
                 Return NumCopies
             End Get
         End Property
-        Public ReadOnly Property DQ As Integer
-            Get
-                Return NumCopies
-            End Get
-        End Property
-        ' SQ, LimitValue, StartValue: the percent-off increment of the BP listings.
-        Public ReadOnly Property SQ As Double
-            Get
-                Return ReportPercOff
-            End Get
-        End Property
+        ' LimitValue, StartValue: the percent-off increment of the BP listings.
         Public ReadOnly Property LimitValue As Double
             Get
                 Return ReportPercOff
@@ -423,52 +408,19 @@ Module ReportSettingsCache
                 Return ReportPercOff
             End Get
         End Property
-        ' PQ: the reverse percent-off temperature interval (the step, never 0).
-        Public ReadOnly Property PQ As Double
-            Get
-                Return RevInterval
-            End Get
-        End Property
-        ' BQ: the reverse percent-off initial value.
-        Public ReadOnly Property BQ As Double
-            Get
-                Return RevInit
-            End Get
-        End Property
-        ' YQ: the reverse percent-off final value.
-        Public ReadOnly Property YQ As Double
-            Get
-                Return RevFinal
-            End Get
-        End Property
-        ' UQ, ResultsSource: the D86 correlation model of the results table.
-        Public ReadOnly Property UQ As String
-            Get
-                Return D86Model
-            End Get
-        End Property
+        ' ResultsSource: the D86 correlation model of the results table.
         Public ReadOnly Property ResultsSource As String
             Get
                 Return D86Model
             End Get
         End Property
-        ' LQ, ShortResultsSource: the D1160 correlation model of the short results table.
-        Public ReadOnly Property LQ As String
-            Get
-                Return D1160Model
-            End Get
-        End Property
+        ' ShortResultsSource: the D1160 correlation model of the short results table.
         Public ReadOnly Property ShortResultsSource As String
             Get
                 Return D1160Model
             End Get
         End Property
-        ' MQ, BackupDirectory, ExportPrefix: the LIMS download folder the reports are copied to.
-        Public ReadOnly Property MQ As String
-            Get
-                Return LimsExportFolder
-            End Get
-        End Property
+        ' BackupDirectory, ExportPrefix: the LIMS download folder the reports are copied to.
         Public ReadOnly Property BackupDirectory As String
             Get
                 Return LimsExportFolder
@@ -479,155 +431,85 @@ Module ReportSettingsCache
                 Return LimsExportFolder
             End Get
         End Property
-        ' T, IncludeResults: the D86 correlation results.
-        Public ReadOnly Property T As Boolean
-            Get
-                Return D86Report
-            End Get
-        End Property
+        ' IncludeResults: the D86 correlation results.
         Public ReadOnly Property IncludeResults As Boolean
             Get
                 Return D86Report
             End Get
         End Property
-        ' V, IncludeShortResults: the D1160 correlation results.
-        Public ReadOnly Property V As Boolean
-            Get
-                Return D1160Report
-            End Get
-        End Property
+        ' IncludeShortResults: the D1160 correlation results.
         Public ReadOnly Property IncludeShortResults As Boolean
             Get
                 Return D1160Report
             End Get
         End Property
-        ' N, IncludeRangeCheck: the NOACK calculation.
-        Public ReadOnly Property N As Boolean
-            Get
-                Return NoAck
-            End Get
-        End Property
+        ' IncludeRangeCheck: the NOACK calculation.
         Public ReadOnly Property IncludeRangeCheck As Boolean
             Get
                 Return NoAck
             End Get
         End Property
-        ' R, IncludeLimitCheck: the MOV (D6417) calculation.
-        Public ReadOnly Property R As Boolean
-            Get
-                Return MovD6417
-            End Get
-        End Property
+        ' IncludeLimitCheck: the MOV (D6417) calculation.
         Public ReadOnly Property IncludeLimitCheck As Boolean
             Get
                 Return MovD6417
             End Get
         End Property
-        ' O, IncludeModelHigh: the D56 flash point.
-        Public ReadOnly Property O As Boolean
-            Get
-                Return FlashD56
-            End Get
-        End Property
+        ' IncludeModelHigh: the D56 flash point.
         Public ReadOnly Property IncludeModelHigh As Boolean
             Get
                 Return FlashD56
             End Get
         End Property
-        ' L, IncludeModelMax: the D93 flash point.
-        Public ReadOnly Property L As Boolean
-            Get
-                Return FlashD93
-            End Get
-        End Property
+        ' IncludeModelMax: the D93 flash point.
         Public ReadOnly Property IncludeModelMax As Boolean
             Get
                 Return FlashD93
             End Get
         End Property
-        ' U, IncludeModelSlope: the D3828 flash point.
-        Public ReadOnly Property U As Boolean
-            Get
-                Return FlashD3828
-            End Get
-        End Property
+        ' IncludeModelSlope: the D3828 flash point.
         Public ReadOnly Property IncludeModelSlope As Boolean
             Get
                 Return FlashD3828
             End Get
         End Property
-        ' H, IncludeCharts: the percent off vs BP pages.
-        Public ReadOnly Property H As Boolean
-            Get
-                Return PrintSimDis
-            End Get
-        End Property
+        ' IncludeCharts: the percent off vs BP pages.
         Public ReadOnly Property IncludeCharts As Boolean
             Get
                 Return PrintSimDis
             End Get
         End Property
-        ' X, IncludeCutPoints: the BP vs percent off pages (the reverse percent offs).
-        Public ReadOnly Property X As Boolean
-            Get
-                Return PrintSimDis2
-            End Get
-        End Property
+        ' IncludeCutPoints: the BP vs percent off pages (the reverse percent offs).
         Public ReadOnly Property IncludeCutPoints As Boolean
             Get
                 Return PrintSimDis2
             End Get
         End Property
-        ' F, IncludeCutPointReport: the cut points.
-        Public ReadOnly Property F As Boolean
-            Get
-                Return CutPointsReport
-            End Get
-        End Property
+        ' IncludeCutPointReport: the cut points.
         Public ReadOnly Property IncludeCutPointReport As Boolean
             Get
                 Return CutPointsReport
             End Get
         End Property
-        ' RQ, IncludeSecondaryReport: the cut points by carbon number.
-        Public ReadOnly Property RQ As Boolean
-            Get
-                Return CarbonNumberDistributionWeight
-            End Get
-        End Property
+        ' IncludeSecondaryReport: the cut points by carbon number.
         Public ReadOnly Property IncludeSecondaryReport As Boolean
             Get
                 Return CarbonNumberDistributionWeight
             End Get
         End Property
-        ' GQ, IncludeImages: the chromatogram image.
-        Public ReadOnly Property GQ As Boolean
-            Get
-                Return PlotGraph
-            End Get
-        End Property
+        ' IncludeImages: the chromatogram image.
         Public ReadOnly Property IncludeImages As Boolean
             Get
                 Return PlotGraph
             End Get
         End Property
-        ' I, ShowBaseline: the material lines of the chart image.
-        Public ReadOnly Property I As Boolean
-            Get
-                Return ShowMaterialLines
-            End Get
-        End Property
+        ' ShowBaseline: the material lines of the chart image.
         Public ReadOnly Property ShowBaseline As Boolean
             Get
                 Return ShowMaterialLines
             End Get
         End Property
-        ' M, ShowReference: the SimDis curve of the chart image.
-        Public ReadOnly Property M As Boolean
-            Get
-                Return PlotBp
-            End Get
-        End Property
+        ' ShowReference: the SimDis curve of the chart image.
         Public ReadOnly Property ShowReference As Boolean
             Get
                 Return PlotBp
@@ -679,21 +561,10 @@ Module ReportSettingsCache
                 Return ReferenceQc
             End Get
         End Property
-        ' AuditEnabled, NQ: temperatures in F and C: the second report layout.
+        ' AuditEnabled: temperatures in F and C: the second report layout.
         Public ReadOnly Property AuditEnabled As Boolean
             Get
                 Return ReportTempFandC
-            End Get
-        End Property
-        Public ReadOnly Property NQ As Boolean
-            Get
-                Return ReportTempFandC
-            End Get
-        End Property
-        ' AQ: the date and time left out of the output file names.
-        Public ReadOnly Property AQ As Boolean
-            Get
-                Return StripTextDateTime
             End Get
         End Property
         ' NormalizeTime: the commas taken out of the date and time fields.
@@ -724,18 +595,6 @@ Module ReportSettingsCache
         Public ReadOnly Property IncludeCurve As Boolean
             Get
                 Return StoreSigBp
-            End Get
-        End Property
-        ' Y: the output file at every 1 percent off.
-        Public ReadOnly Property Y As Boolean
-            Get
-                Return ReportBpEveryOnePercent
-            End Get
-        End Property
-        ' P: the output file for merge analysis.
-        Public ReadOnly Property P As Boolean
-            Get
-                Return ReportBpForMerge
             End Get
         End Property
     End Structure

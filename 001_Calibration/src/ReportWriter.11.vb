@@ -152,7 +152,7 @@ Partial Module ReportWriter
         End If
 
         ' The H section further down can add this switch again with the 61344 value.
-        If ReportSettingsCache.ActiveFilter.H Then lrpc_listofRPC.Add(New ReportParameter(ResourceStrings.GetString(208806), ResourceStrings.GetString(61353)))
+        If ReportSettingsCache.ActiveFilter.PrintSimDis Then lrpc_listofRPC.Add(New ReportParameter(ResourceStrings.GetString(208806), ResourceStrings.GetString(61353)))
 
         ' The whole sentence is the value, with no separate label.
         lvs_thisValue = ResourceStrings.GetString(205582) & CStr(AppSettings.ActiveOptions.AnalysisIBPDefinition) & ResourceStrings.GetString(208853) & CStr(AppSettings.ActiveOptions.AnalysisFBPDefinition) & ResourceStrings.GetString(66841)
@@ -164,8 +164,8 @@ Partial Module ReportWriter
         ' stored flags; otherwise they come from the saved breakpoints. Either way
         ' primaryLines must not be Nothing, because its Count is read below with no guard.
         If IsNothing(ReportSettingsCache.SavedCustomBps) Then
-            primaryLines = BuildReportLines(ResourceData.ReadInt32(157652) <> 0, ResourceData.ReadInt32(157656) <> 0, ResourceData.ReadInt32(157660) <> 0, ReportSettingsCache.ActiveFilter.SQ, ReportSettingsCache.ActiveFilter.HQ)
-            secondaryLines = BuildReportLines(ResourceData.ReadInt32(157664) <> 0, ResourceData.ReadInt32(157668) <> 0, ResourceData.ReadInt32(157672) <> 0, ReportSettingsCache.ActiveFilter.SQ, ReportSettingsCache.ActiveFilter.HQ)
+            primaryLines = BuildReportLines(ResourceData.ReadInt32(157652) <> 0, ResourceData.ReadInt32(157656) <> 0, ResourceData.ReadInt32(157660) <> 0, ReportSettingsCache.ActiveFilter.ReportPercOff, ReportSettingsCache.ActiveFilter.HQ)
+            secondaryLines = BuildReportLines(ResourceData.ReadInt32(157664) <> 0, ResourceData.ReadInt32(157668) <> 0, ResourceData.ReadInt32(157672) <> 0, ReportSettingsCache.ActiveFilter.ReportPercOff, ReportSettingsCache.ActiveFilter.HQ)
         Else
             primaryLines = CollectBreakpointLinesDetailed(ResourceData.ReadInt32(157676) <> 0, ReportSettingsCache.ActiveFilter.HQ)
             secondaryLines = CollectBreakpointLinesDetailed(ResourceData.ReadInt32(157680) <> 0, ReportSettingsCache.ActiveFilter.HQ)
@@ -228,13 +228,13 @@ Partial Module ReportWriter
 
         ' When H matches the stored value, the H switch and the switch above both get another
         ' entry with the 61344 value, after the entries already added.
-        If If(ReportSettingsCache.ActiveFilter.H, 1, 0) = ResourceData.ReadInt32(157796) Then
+        If If(ReportSettingsCache.ActiveFilter.PrintSimDis, 1, 0) = ResourceData.ReadInt32(157796) Then
             lrpc_listofRPC.Add(New ReportParameter(ResourceStrings.GetString(208806), ResourceStrings.GetString(61344)))
             lrpc_listofRPC.Add(New ReportParameter(ResourceStrings.GetString(209168), ResourceStrings.GetString(61344)))
         End If
 
-        If ReportSettingsCache.ActiveFilter.X Then
-            If If(ReportSettingsCache.ActiveFilter.H, 1, 0) = ResourceData.ReadInt32(157800) Then lrpc_listofRPC.Add(New ReportParameter(ResourceStrings.GetString(209168), ResourceStrings.GetString(61344)))
+        If ReportSettingsCache.ActiveFilter.PrintSimDis2 Then
+            If If(ReportSettingsCache.ActiveFilter.PrintSimDis, 1, 0) = ResourceData.ReadInt32(157800) Then lrpc_listofRPC.Add(New ReportParameter(ResourceStrings.GetString(209168), ResourceStrings.GetString(61344)))
             lrpc_listofRPC.Add(New ReportParameter(ResourceStrings.GetString(209223), ResourceStrings.GetString(61353)))
 
             ' Count is read only inside the null test. Keep that nesting, because Count on
@@ -274,16 +274,16 @@ Partial Module ReportWriter
 
         ' This second test on X can add the 209223 switch with the 61344 value even after the
         ' X section has added it.
-        If If(ReportSettingsCache.ActiveFilter.X, 1, 0) = ResourceData.ReadInt32(157844) Then lrpc_listofRPC.Add(New ReportParameter(ResourceStrings.GetString(209223), ResourceStrings.GetString(61344)))
+        If If(ReportSettingsCache.ActiveFilter.PrintSimDis2, 1, 0) = ResourceData.ReadInt32(157844) Then lrpc_listofRPC.Add(New ReportParameter(ResourceStrings.GetString(209223), ResourceStrings.GetString(61344)))
 
         ' firstReport is built only when F is set. The three tests below choose combinedReport
         ' by which of the two parts are empty. If none of them matches, combinedReport stays
         ' empty and the switch gets the 61344 value.
-        If ReportSettingsCache.ActiveFilter.F Or ReportSettingsCache.ActiveFilter.RQ Then
+        If ReportSettingsCache.ActiveFilter.CutPointsReport Or ReportSettingsCache.ActiveFilter.CarbonNumberDistributionWeight Then
             Dim firstReport As String = String.Empty
             Dim secondReport As String = String.Empty
             Dim combinedReport As String = String.Empty
-            If ReportSettingsCache.ActiveFilter.F Then firstReport = BuildCutPointReport(ResourceData.ReadInt32(157848) <> 0)
+            If ReportSettingsCache.ActiveFilter.CutPointsReport Then firstReport = BuildCutPointReport(ResourceData.ReadInt32(157848) <> 0)
             If If(String.IsNullOrEmpty(firstReport), 1, 0) = ResourceData.ReadInt32(157852) And If(String.IsNullOrEmpty(secondReport), 1, 0) = ResourceData.ReadInt32(157856) Then combinedReport = firstReport & ResourceStrings.GetString(209627) & secondReport
             If String.IsNullOrEmpty(firstReport) And If(String.IsNullOrEmpty(secondReport), 1, 0) = ResourceData.ReadInt32(157860) Then combinedReport = ResourceStrings.GetString(209694) & secondReport
             If If(String.IsNullOrEmpty(firstReport), 1, 0) = ResourceData.ReadInt32(157864) And String.IsNullOrEmpty(secondReport) Then combinedReport = firstReport
@@ -299,7 +299,7 @@ Partial Module ReportWriter
         End If
 
         ' Can add the 61344 value for 209753 after the block above has already added one.
-        If If(ReportSettingsCache.ActiveFilter.F, 1, 0) = ResourceData.ReadInt32(157872) And If(ReportSettingsCache.ActiveFilter.RQ, 1, 0) = ResourceData.ReadInt32(157876) Then lrpc_listofRPC.Add(New ReportParameter(ResourceStrings.GetString(209753), ResourceStrings.GetString(61344)))
+        If If(ReportSettingsCache.ActiveFilter.CutPointsReport, 1, 0) = ResourceData.ReadInt32(157872) And If(ReportSettingsCache.ActiveFilter.CarbonNumberDistributionWeight, 1, 0) = ResourceData.ReadInt32(157876) Then lrpc_listofRPC.Add(New ReportParameter(ResourceStrings.GetString(209753), ResourceStrings.GetString(61344)))
 
         ' Also case-insensitive under Option Compare Text. The temporaries start empty, so
         ' BuildReportStrings is handed defined strings.
@@ -330,7 +330,7 @@ Partial Module ReportWriter
 
         ' 210041 is added here first on every path. Each UQ case below can add it again
         ' according to whether results were found, so the last entry reflects that case.
-        If If(ReportSettingsCache.ActiveFilter.T, 1, 0) = ResourceData.ReadInt32(157904) Then
+        If If(ReportSettingsCache.ActiveFilter.D86Report, 1, 0) = ResourceData.ReadInt32(157904) Then
             lrpc_listofRPC.Add(New ReportParameter(ResourceStrings.GetString(210041), ResourceStrings.GetString(61344)))
         Else
             lrpc_listofRPC.Add(New ReportParameter(ResourceStrings.GetString(210041), ResourceStrings.GetString(61353)))
@@ -339,7 +339,7 @@ Partial Module ReportWriter
         ' UQ is compared with each case string under Option Compare Text. Each named case sets
         ' the heading 210090 and looks up results from a fixed source. When results are found
         ' it adds the table 210200 and sets the flag read by the second GQ switch.
-        Select Case ReportSettingsCache.ActiveFilter.UQ
+        Select Case ReportSettingsCache.ActiveFilter.D86Model
 
             Case ResourceStrings.GetString(111662)
                 lrpc_listofRPC.Add(New ReportParameter(ResourceStrings.GetString(210090), ResourceStrings.GetString(210147)))
@@ -412,9 +412,9 @@ Partial Module ReportWriter
             ' Any other UQ is handled as a path source. The heading shows UQ itself rather
             ' than a looked-up name.
             Case Else
-                Dim lvs_validEventName As String = BuildDataPath(ReportSettingsCache.ActiveFilter.UQ)
+                Dim lvs_validEventName As String = BuildDataPath(ReportSettingsCache.ActiveFilter.D86Model)
                 If If(IsNothing(lvs_validEventName), 1, 0) = ResourceData.ReadInt32(157980) Then
-                    lrpc_listofRPC.Add(New ReportParameter(ResourceStrings.GetString(210090), ResourceStrings.GetString(210385) & ReportSettingsCache.ActiveFilter.UQ))
+                    lrpc_listofRPC.Add(New ReportParameter(ResourceStrings.GetString(210090), ResourceStrings.GetString(210385) & ReportSettingsCache.ActiveFilter.D86Model))
                     Dim lva_List As ResultRow() = ResolveResults(CType(ResourceData.ReadInt32(157984), DataSource))
 
                     If If(IsNothing(lva_List), 1, 0) = ResourceData.ReadInt32(157988) Then
@@ -432,7 +432,7 @@ Partial Module ReportWriter
 
         ' Same pattern as the UQ section: a default switch first, which the LQ cases may add
         ' again.
-        If If(ReportSettingsCache.ActiveFilter.V, 1, 0) = ResourceData.ReadInt32(157996) Then
+        If If(ReportSettingsCache.ActiveFilter.D1160Report, 1, 0) = ResourceData.ReadInt32(157996) Then
             lrpc_listofRPC.Add(New ReportParameter(ResourceStrings.GetString(210414), ResourceStrings.GetString(61344)))
         Else
             lrpc_listofRPC.Add(New ReportParameter(ResourceStrings.GetString(210414), ResourceStrings.GetString(61353)))
@@ -440,7 +440,7 @@ Partial Module ReportWriter
 
         ' Only two cases here. Results go through RenderFullTable rather than the summary, and
         ' a hit sets the flag read by the third GQ switch.
-        Select Case ReportSettingsCache.ActiveFilter.LQ
+        Select Case ReportSettingsCache.ActiveFilter.D1160Model
 
             Case ResourceStrings.GetString(111639)
                 Dim lvo_res As String = GetSampleNameOrNull()
@@ -464,13 +464,13 @@ Partial Module ReportWriter
                 End If
 
             Case Else
-                Dim lvs_validEventName As String = BuildAltPath(ReportSettingsCache.ActiveFilter.LQ)
+                Dim lvs_validEventName As String = BuildAltPath(ReportSettingsCache.ActiveFilter.D1160Model)
                 If If(IsNothing(lvs_validEventName), 1, 0) = ResourceData.ReadInt32(158024) Then
-                    lrpc_listofRPC.Add(New ReportParameter(ResourceStrings.GetString(210467), ResourceStrings.GetString(210385) & ReportSettingsCache.ActiveFilter.LQ))
+                    lrpc_listofRPC.Add(New ReportParameter(ResourceStrings.GetString(210467), ResourceStrings.GetString(210385) & ReportSettingsCache.ActiveFilter.D1160Model))
 
                     ' This is the only branch that loads results by the LQ value itself rather
                     ' than by a fixed DataSource.
-                    Dim lva_List As ResultRow() = LoadResultsFromSource(ReportSettingsCache.ActiveFilter.LQ)
+                    Dim lva_List As ResultRow() = LoadResultsFromSource(ReportSettingsCache.ActiveFilter.D1160Model)
                     If If(IsNothing(lva_List), 1, 0) = ResourceData.ReadInt32(158028) Then
                         lrpc_listofRPC.Add(New ReportParameter(ResourceStrings.GetString(210414), ResourceStrings.GetString(61353)))
                         lrpc_listofRPC.Add(New ReportParameter(ResourceStrings.GetString(210528), RenderFullTable(lva_List)))
@@ -488,7 +488,7 @@ Partial Module ReportWriter
         ' When it is narrow, the sum is shown if it is above a stored threshold, and a fixed
         ' text if it equals a second stored value. If neither holds, 210583 gets no entry from
         ' this block.
-        If ReportSettingsCache.ActiveFilter.N Then
+        If ReportSettingsCache.ActiveFilter.NoAck Then
             Dim lvb_checkStatus As Boolean = CurveCalculations.IsNarrowRange()
             If lvb_checkStatus Then
                 If If(lvb_checkStatus, 1, 0) = ResourceData.ReadInt32(158036) Then
@@ -507,18 +507,18 @@ Partial Module ReportWriter
                         lrpc_listofRPC.Add(New ReportParameter(ResourceStrings.GetString(210612), ResourceStrings.GetString(210653)))
                     End If
 
-                    If If(ReportSettingsCache.ActiveFilter.N, 1, 0) = ResourceData.ReadInt32(158056) Then lrpc_listofRPC.Add(New ReportParameter(ResourceStrings.GetString(210583), ResourceStrings.GetString(61344)))
+                    If If(ReportSettingsCache.ActiveFilter.NoAck, 1, 0) = ResourceData.ReadInt32(158056) Then lrpc_listofRPC.Add(New ReportParameter(ResourceStrings.GetString(210583), ResourceStrings.GetString(61344)))
                 End If
             Else
                 lrpc_listofRPC.Add(New ReportParameter(ResourceStrings.GetString(210583), ResourceStrings.GetString(61353)))
                 lrpc_listofRPC.Add(New ReportParameter(ResourceStrings.GetString(210612), ResourceStrings.GetString(210718)))
             End If
         End If
-        If If(ReportSettingsCache.ActiveFilter.N, 1, 0) = ResourceData.ReadInt32(158060) Then lrpc_listofRPC.Add(New ReportParameter(ResourceStrings.GetString(210583), ResourceStrings.GetString(61344)))
+        If If(ReportSettingsCache.ActiveFilter.NoAck, 1, 0) = ResourceData.ReadInt32(158060) Then lrpc_listofRPC.Add(New ReportParameter(ResourceStrings.GetString(210583), ResourceStrings.GetString(61344)))
 
         ' Mirrors the N section without the equality branch. A value at or below the threshold
         ' adds nothing here apart from the stored-flag test.
-        If ReportSettingsCache.ActiveFilter.R Then
+        If ReportSettingsCache.ActiveFilter.MovD6417 Then
             Dim lvbn_checkStatus As Boolean = CurveCalculations.IsWithinLimits()
             If lvbn_checkStatus Then
                 If If(lvbn_checkStatus, 1, 0) = ResourceData.ReadInt32(158064) Then
@@ -527,7 +527,7 @@ Partial Module ReportWriter
                         lrpc_listofRPC.Add(New ReportParameter(ResourceStrings.GetString(210835), ResourceStrings.GetString(61353)))
                         lrpc_listofRPC.Add(New ReportParameter(ResourceStrings.GetString(210860), ln_yAxisPlacement.ToString(ResourceStrings.GetString(16511)) & ResourceStrings.GetString(199587)))
                     End If
-                    If If(ReportSettingsCache.ActiveFilter.R, 1, 0) = ResourceData.ReadInt32(158076) Then lrpc_listofRPC.Add(New ReportParameter(ResourceStrings.GetString(210835), ResourceStrings.GetString(61344)))
+                    If If(ReportSettingsCache.ActiveFilter.MovD6417, 1, 0) = ResourceData.ReadInt32(158076) Then lrpc_listofRPC.Add(New ReportParameter(ResourceStrings.GetString(210835), ResourceStrings.GetString(61344)))
                 End If
             Else
                 lrpc_listofRPC.Add(New ReportParameter(ResourceStrings.GetString(210835), ResourceStrings.GetString(61353)))
@@ -535,11 +535,11 @@ Partial Module ReportWriter
             End If
         End If
 
-        If If(ReportSettingsCache.ActiveFilter.R, 1, 0) = ResourceData.ReadInt32(158080) Then lrpc_listofRPC.Add(New ReportParameter(ResourceStrings.GetString(210835), ResourceStrings.GetString(61344)))
+        If If(ReportSettingsCache.ActiveFilter.MovD6417, 1, 0) = ResourceData.ReadInt32(158080) Then lrpc_listofRPC.Add(New ReportParameter(ResourceStrings.GetString(210835), ResourceStrings.GetString(61344)))
 
         ' The 210984 and 211023 pair follows O, L and U together. One combination of the three
         ' sends 61344 for both, and any other sends 61353.
-        If If(ReportSettingsCache.ActiveFilter.O, 1, 0) = ResourceData.ReadInt32(158084) And If(ReportSettingsCache.ActiveFilter.L, 1, 0) = ResourceData.ReadInt32(158088) And If(ReportSettingsCache.ActiveFilter.U, 1, 0) = ResourceData.ReadInt32(158092) Then
+        If If(ReportSettingsCache.ActiveFilter.FlashD56, 1, 0) = ResourceData.ReadInt32(158084) And If(ReportSettingsCache.ActiveFilter.FlashD93, 1, 0) = ResourceData.ReadInt32(158088) And If(ReportSettingsCache.ActiveFilter.FlashD3828, 1, 0) = ResourceData.ReadInt32(158092) Then
             lrpc_listofRPC.Add(New ReportParameter(ResourceStrings.GetString(210984), ResourceStrings.GetString(61344)))
             lrpc_listofRPC.Add(New ReportParameter(ResourceStrings.GetString(211023), ResourceStrings.GetString(61344)))
         Else
@@ -560,7 +560,7 @@ Partial Module ReportWriter
         ' thrown.
         Dim rss As Double = Math.Round(CurveCalculations.ComputeEuclideanDistance(AppSettings.ActiveOptions.AnalysisUseCelcius, lvb_R), ResourceData.ReadInt32(158132))
 
-        If ReportSettingsCache.ActiveFilter.O Then
+        If ReportSettingsCache.ActiveFilter.FlashD56 Then
             Dim ln_lineValue As Double = CurveCalculations.ComputeModelHigh(AppSettings.ActiveOptions.AnalysisUseCelcius, lvb_S)
             ' Three outcomes, repeated for the O, L and U lines. With R and S set and the rss
             ' test passing, the computed line value and the first note are shown. With R set
@@ -586,9 +586,9 @@ Partial Module ReportWriter
         End If
 
         ' Can add the off entry after the O section has already added one.
-        If If(ReportSettingsCache.ActiveFilter.O, 1, 0) = ResourceData.ReadInt32(158204) Then lrpc_listofRPC.Add(New ReportParameter(ResourceStrings.GetString(211052), ResourceStrings.GetString(61344)))
+        If If(ReportSettingsCache.ActiveFilter.FlashD56, 1, 0) = ResourceData.ReadInt32(158204) Then lrpc_listofRPC.Add(New ReportParameter(ResourceStrings.GetString(211052), ResourceStrings.GetString(61344)))
 
-        If ReportSettingsCache.ActiveFilter.L Then
+        If ReportSettingsCache.ActiveFilter.FlashD93 Then
             ' Same three outcomes as the O line, using the model maximum.
             Dim ln_lineValue As Double = CurveCalculations.ComputeModelMax(AppSettings.ActiveOptions.AnalysisUseCelcius, lvb_S)
             If lvb_R And If(Not (rss <= mdrvScale), 1, 0) = ResourceData.ReadInt32(158208) And lvb_S Then
@@ -605,9 +605,9 @@ Partial Module ReportWriter
         End If
 
         ' Can add the off entry after the L section has already added one.
-        If If(ReportSettingsCache.ActiveFilter.L, 1, 0) = ResourceData.ReadInt32(158276) Then lrpc_listofRPC.Add(New ReportParameter(ResourceStrings.GetString(211145), ResourceStrings.GetString(61344)))
+        If If(ReportSettingsCache.ActiveFilter.FlashD93, 1, 0) = ResourceData.ReadInt32(158276) Then lrpc_listofRPC.Add(New ReportParameter(ResourceStrings.GetString(211145), ResourceStrings.GetString(61344)))
 
-        If ReportSettingsCache.ActiveFilter.U Then
+        If ReportSettingsCache.ActiveFilter.FlashD3828 Then
             ' Same three outcomes as the O line, using the model slope.
             Dim ln_lineValue As Double = CurveCalculations.ComputeModelSlope(AppSettings.ActiveOptions.AnalysisUseCelcius, lvb_S)
             If lvb_R And If(Not (rss <= mdrvScale), 1, 0) = ResourceData.ReadInt32(158280) And lvb_S Then
@@ -624,11 +624,11 @@ Partial Module ReportWriter
         End If
 
         ' Can add the off entry after the U section has already added one.
-        If If(ReportSettingsCache.ActiveFilter.U, 1, 0) = ResourceData.ReadInt32(158348) Then lrpc_listofRPC.Add(New ReportParameter(ResourceStrings.GetString(211207), ResourceStrings.GetString(61344)))
+        If If(ReportSettingsCache.ActiveFilter.FlashD3828, 1, 0) = ResourceData.ReadInt32(158348) Then lrpc_listofRPC.Add(New ReportParameter(ResourceStrings.GetString(211207), ResourceStrings.GetString(61344)))
 
         ' When GQ matches the stored value, all four GQ switches get 61344. When GQ is set,
         ' the block below adds them again.
-        If If(ReportSettingsCache.ActiveFilter.GQ, 1, 0) = ResourceData.ReadInt32(158352) Then
+        If If(ReportSettingsCache.ActiveFilter.PlotGraph, 1, 0) = ResourceData.ReadInt32(158352) Then
             lrpc_listofRPC.Add(New ReportParameter(ResourceStrings.GetString(211277), ResourceStrings.GetString(61344)))
             lrpc_listofRPC.Add(New ReportParameter(ResourceStrings.GetString(211344), ResourceStrings.GetString(61344)))
             lrpc_listofRPC.Add(New ReportParameter(ResourceStrings.GetString(211451), ResourceStrings.GetString(61344)))
@@ -637,7 +637,7 @@ Partial Module ReportWriter
 
         ' The three switches below copy the flags set earlier, so those flags must be final by
         ' this point.
-        If ReportSettingsCache.ActiveFilter.GQ Then
+        If ReportSettingsCache.ActiveFilter.PlotGraph Then
             lrpc_listofRPC.Add(New ReportParameter(ResourceStrings.GetString(211277), ResourceStrings.GetString(61353)))
             lrpc_listofRPC.Add(New ReportParameter(ResourceStrings.GetString(211645), ResourceStrings.GetString(208795) & AppContext.AppContext.AnalysisForm.ExtraValueText))
 

@@ -649,8 +649,8 @@ Partial Module ReportWriter
     End Function
 
     ''' <summary>
-    ''' Picks where result rows come from. One source value uses SavedSettings.UQ with LoadResults,
-    ''' the other uses SavedSettings.LQ with LoadResultsFromSource. rows stays Nothing when source
+    ''' Picks where result rows come from. One source value uses SavedSettings.D86Model with LoadResults,
+    ''' the other uses SavedSettings.D1160Model with LoadResultsFromSource. rows stays Nothing when source
     ''' matches neither value or a lookup returns nothing.
     ''' </summary>
     Public Function ResolveResults(ByVal source As DataSource) As Object
@@ -659,7 +659,7 @@ Partial Module ReportWriter
 
         If source = ResourceData.ReadInt32(148812) Then
 
-            Select Case ReportSettingsCache.SavedSettings.UQ
+            Select Case ReportSettingsCache.SavedSettings.D86Model
 
                 ' Both keys load the first computed table, so they give the same rows.
                 Case ResourceStrings.GetString(111662), ResourceStrings.GetString(111689)
@@ -685,10 +685,10 @@ Partial Module ReportWriter
 
                     ' The path is built here only for the Nothing check, and LoadResults builds it
                     ' again from the same key.
-                    Dim dataPath As String = BuildDataPath(ReportSettingsCache.SavedSettings.UQ)
+                    Dim dataPath As String = BuildDataPath(ReportSettingsCache.SavedSettings.D86Model)
 
                     If If(IsNothing(dataPath), 1, 0) = ResourceData.ReadInt32(148840) Then
-                        rows = LoadResults(ReportSettingsCache.SavedSettings.UQ)
+                        rows = LoadResults(ReportSettingsCache.SavedSettings.D86Model)
                     End If
 
             End Select
@@ -697,7 +697,7 @@ Partial Module ReportWriter
 
         If source = ResourceData.ReadInt32(148844) Then
 
-            Select Case ReportSettingsCache.SavedSettings.LQ
+            Select Case ReportSettingsCache.SavedSettings.D1160Model
 
                 Case ResourceStrings.GetString(111639)
                     Dim sampleName As String = GetSampleNameOrNull()
@@ -709,10 +709,10 @@ Partial Module ReportWriter
                     End If
 
                 Case Else
-                    Dim altPath As String = BuildAltPath(ReportSettingsCache.SavedSettings.LQ)
+                    Dim altPath As String = BuildAltPath(ReportSettingsCache.SavedSettings.D1160Model)
 
                     If If(IsNothing(altPath), 1, 0) = ResourceData.ReadInt32(148860) Then
-                        rows = LoadResultsFromSource(ReportSettingsCache.SavedSettings.LQ)
+                        rows = LoadResultsFromSource(ReportSettingsCache.SavedSettings.D1160Model)
 
                     End If
             End Select

@@ -470,7 +470,7 @@ Partial Friend Module ReportWriter
 
                 number = Math.Round(number, ReportSettingsCache.ActiveFilter.HQ)
                 If Double.IsNaN(result#) = False Then
-                    result# = Math.Round(result#, ReportSettingsCache.ActiveFilter.XQ)
+                    result# = Math.Round(result#, ReportSettingsCache.ActiveFilter.ReportPrecision)
                     ' Keys are rounded to HQ digits before Add, so two input numbers that round to
                     ' the same key make Dictionary.Add throw ArgumentException.
                     lookup.Add(number, result#)
@@ -577,7 +577,7 @@ Partial Friend Module ReportWriter
                 text$ &= PadDecimalString(position#.ToString, ReportSettingsCache.ActiveFilter.HQ) & ResourceStrings.GetString(62650)
                 Continue For
             End If
-            text$ &= PadDecimalString(position#.ToString, ReportSettingsCache.ActiveFilter.HQ).PadRight(10) & PadLabel(level#.ToString, ReportSettingsCache.ActiveFilter.XQ) & ResourceStrings.GetString(62650)
+            text$ &= PadDecimalString(position#.ToString, ReportSettingsCache.ActiveFilter.HQ).PadRight(10) & PadLabel(level#.ToString, ReportSettingsCache.ActiveFilter.ReportPrecision) & ResourceStrings.GetString(62650)
         Next
 
         Return text$
@@ -629,7 +629,7 @@ Partial Friend Module ReportWriter
                 text$ &= ResourceStrings.GetString(62650)
                 Continue For
             End If
-            text$ &= PadLabel(level#.ToString, ReportSettingsCache.ActiveFilter.XQ) & ResourceStrings.GetString(62650)
+            text$ &= PadLabel(level#.ToString, ReportSettingsCache.ActiveFilter.ReportPrecision) & ResourceStrings.GetString(62650)
         Next
 
         Return text$

@@ -16,13 +16,13 @@ Partial Module ReportWriter
             If If(selected, 1, 0) = ResourceData.ReadInt32(153400) Then
                 ' The order of these assignments matters: a later matching condition
                 ' overwrites the list built here.
-                If ReportSettingsCache.SavedSettings.Y = True Then lines = BuildSeriesLabels(AppSettings.ActiveOptions.AnalysisUseCelcius, CBool(ResourceData.ReadInt32(153404)), CBool(ResourceData.ReadInt32(153408)), ResourceData.ReadDouble(153412), ReportSettingsCache.SavedSettings.HQ)
-                If ReportSettingsCache.SavedSettings.P = True Then lines = BuildAxisLabels(AppSettings.ActiveOptions.AnalysisUseCelcius, ReportSettingsCache.SavedSettings.HQ)
-                If If(ReportSettingsCache.SavedSettings.Y, 1, 0) = ResourceData.ReadInt32(153420) And If(ReportSettingsCache.SavedSettings.P, 1, 0) = ResourceData.ReadInt32(153424) Then
+                If ReportSettingsCache.SavedSettings.ReportBpEveryOnePercent = True Then lines = BuildSeriesLabels(AppSettings.ActiveOptions.AnalysisUseCelcius, CBool(ResourceData.ReadInt32(153404)), CBool(ResourceData.ReadInt32(153408)), ResourceData.ReadDouble(153412), ReportSettingsCache.SavedSettings.HQ)
+                If ReportSettingsCache.SavedSettings.ReportBpForMerge = True Then lines = BuildAxisLabels(AppSettings.ActiveOptions.AnalysisUseCelcius, ReportSettingsCache.SavedSettings.HQ)
+                If If(ReportSettingsCache.SavedSettings.ReportBpEveryOnePercent, 1, 0) = ResourceData.ReadInt32(153420) And If(ReportSettingsCache.SavedSettings.ReportBpForMerge, 1, 0) = ResourceData.ReadInt32(153424) Then
                     ' With no saved custom boiling points the series labels are used;
                     ' otherwise percent rows take their place.
                     If IsNothing(ReportSettingsCache.SavedCustomBps) = True Then
-                        lines = BuildSeriesLabels(AppSettings.ActiveOptions.AnalysisUseCelcius, CBool(ResourceData.ReadInt32(153428)), CBool(ResourceData.ReadInt32(153432)), ReportSettingsCache.SavedSettings.SQ, ReportSettingsCache.SavedSettings.HQ)
+                        lines = BuildSeriesLabels(AppSettings.ActiveOptions.AnalysisUseCelcius, CBool(ResourceData.ReadInt32(153428)), CBool(ResourceData.ReadInt32(153432)), ReportSettingsCache.SavedSettings.ReportPercOff, ReportSettingsCache.SavedSettings.HQ)
                     Else
                         lines = BuildPercentRows(AppSettings.ActiveOptions.AnalysisUseCelcius, ReportSettingsCache.SavedSettings.HQ)
                     End If
@@ -30,7 +30,7 @@ Partial Module ReportWriter
             End If
         Else
             If IsNothing(ReportSettingsCache.SavedCustomBps) = True Then
-                lines = BuildSeriesLabels(AppSettings.ActiveOptions.AnalysisUseCelcius, CBool(ResourceData.ReadInt32(153436)), CBool(ResourceData.ReadInt32(153440)), ReportSettingsCache.SavedSettings.SQ, ReportSettingsCache.SavedSettings.HQ)
+                lines = BuildSeriesLabels(AppSettings.ActiveOptions.AnalysisUseCelcius, CBool(ResourceData.ReadInt32(153436)), CBool(ResourceData.ReadInt32(153440)), ReportSettingsCache.SavedSettings.ReportPercOff, ReportSettingsCache.SavedSettings.HQ)
             Else
                 lines = BuildPercentRows(AppSettings.ActiveOptions.AnalysisUseCelcius, ReportSettingsCache.SavedSettings.HQ)
             End If
@@ -126,7 +126,7 @@ Partial Module ReportWriter
         Dim merged As CutPointItem() = Nothing
         ' secondary is never filled here, so the merge only ever sees the primary cut points
         ' or Nothing.
-        If ReportSettingsCache.SavedSettings.F = True Then primary = AppContext.AppContext.AnalysisForm.ReadCutPointsFromGrid()
+        If ReportSettingsCache.SavedSettings.CutPointsReport = True Then primary = AppContext.AppContext.AnalysisForm.ReadCutPointsFromGrid()
         merged = MergeCutPoints(primary, secondary)
         If IsNothing(merged) Then Return Nothing
         Dim result As String = Nothing
@@ -182,7 +182,7 @@ Partial Module ReportWriter
         Dim primary As CutPointItem() = Nothing
         Dim secondary As CutPointItem() = Nothing
         Dim merged As CutPointItem() = Nothing
-        If ReportSettingsCache.SavedSettings.F = True Then primary = AppContext.AppContext.AnalysisForm.ReadCutPointsFromGrid()
+        If ReportSettingsCache.SavedSettings.CutPointsReport = True Then primary = AppContext.AppContext.AnalysisForm.ReadCutPointsFromGrid()
         merged = MergeCutPoints(primary, secondary)
         If IsNothing(merged) Then Return Nothing
         Dim result As String = Nothing
@@ -294,19 +294,19 @@ Partial Module ReportWriter
     ''' rows makes the whole report Nothing.
     ''' </summary>
     Private Function BuildReport(isExport As Boolean) As String
-        If If(ReportSettingsCache.SavedSettings.T, 1, 0) = ResourceData.ReadInt32(153964) Then Return Nothing
+        If If(ReportSettingsCache.SavedSettings.D86Report, 1, 0) = ResourceData.ReadInt32(153964) Then Return Nothing
         Dim rows() As ResultRow = Nothing
         Dim sourceName As String = Nothing
         Dim settingsFile As IniFile
         Dim modelName, report As String
-        Dim fileType As String = ReportSettingsCache.SavedSettings.UQ
+        Dim fileType As String = ReportSettingsCache.SavedSettings.D86Model
         ' Both of these file types compute rows in memory instead of loading them. The
         ' comparison method of each StrComp comes from a stored flag.
         If StrComp(fileType, ResourceStrings.GetString(111662), If(CBool(ResourceData.ReadInt32(153968)), CompareMethod.Text, CompareMethod.Binary)) = 0 OrElse StrComp(fileType, ResourceStrings.GetString(111689), If(CBool(ResourceData.ReadInt32(153972)), CompareMethod.Text, CompareMethod.Binary)) = 0 Then
-            sourceName = ReportSettingsCache.SavedSettings.UQ
+            sourceName = ReportSettingsCache.SavedSettings.D86Model
             rows = ComputeResultRows()
         ElseIf StrComp(fileType, ResourceStrings.GetString(111756), If(CBool(ResourceData.ReadInt32(153976)), CompareMethod.Text, CompareMethod.Binary)) = 0 Then
-            sourceName = ReportSettingsCache.SavedSettings.UQ
+            sourceName = ReportSettingsCache.SavedSettings.D86Model
             rows = LoadEntries()
         ElseIf StrComp(fileType, ResourceStrings.GetString(111639), If(CBool(ResourceData.ReadInt32(153980)), CompareMethod.Text, CompareMethod.Binary)) = 0 Then
             ' For this file type the source name is looked up from the current sample name
@@ -320,10 +320,10 @@ Partial Module ReportWriter
                 End If
             End If
         Else
-            Dim dataPath As String = BuildDataPath(ReportSettingsCache.SavedSettings.UQ)
+            Dim dataPath As String = BuildDataPath(ReportSettingsCache.SavedSettings.D86Model)
             If If(IsNothing(dataPath), 1, 0) = ResourceData.ReadInt32(153992) Then
-                sourceName = ReportSettingsCache.SavedSettings.UQ
-                rows = LoadResults(ReportSettingsCache.SavedSettings.UQ)
+                sourceName = ReportSettingsCache.SavedSettings.D86Model
+                rows = LoadResults(ReportSettingsCache.SavedSettings.D86Model)
             End If
         End If
         If IsNothing(rows) Then Return Nothing
@@ -393,7 +393,7 @@ Partial Module ReportWriter
         ' The lookup table is added only for this one file type, and its export and display
         ' forms are written by different code. Export lines are built inline here; display
         ' form is delegated to FormatTable.
-        If StrComp(ReportSettingsCache.SavedSettings.UQ, ResourceStrings.GetString(111689), If(CBool(ResourceData.ReadInt32(154288)), CompareMethod.Text, CompareMethod.Binary)) = ResourceData.ReadInt32(154292) And If(IsNothing(rows), 1, 0) = ResourceData.ReadInt32(154296) And isExport Then
+        If StrComp(ReportSettingsCache.SavedSettings.D86Model, ResourceStrings.GetString(111689), If(CBool(ResourceData.ReadInt32(154288)), CompareMethod.Text, CompareMethod.Binary)) = ResourceData.ReadInt32(154292) And If(IsNothing(rows), 1, 0) = ResourceData.ReadInt32(154296) And isExport Then
             text &= ResourceStrings.GetString(62650)
             text &= ResourceStrings.GetString(202525)
             text = text & quote & unitLabel & quote & ResourceStrings.GetString(66361) & quote & ResourceStrings.GetString(28167) & quote & ResourceStrings.GetString(62650)
@@ -414,12 +414,12 @@ Partial Module ReportWriter
                     Else
                         ' Keys are padded using the HQ setting and amounts using the XQ
                         ' setting, so the two columns are formatted independently.
-                        text &= quote & PadDecimalString(key.ToString, ReportSettingsCache.SavedSettings.HQ) & quote & ResourceStrings.GetString(66361) & quote & PadLabel(amount.ToString, ReportSettingsCache.SavedSettings.XQ) & quote & ResourceStrings.GetString(62650)
+                        text &= quote & PadDecimalString(key.ToString, ReportSettingsCache.SavedSettings.HQ) & quote & ResourceStrings.GetString(66361) & quote & PadLabel(amount.ToString, ReportSettingsCache.SavedSettings.ReportPrecision) & quote & ResourceStrings.GetString(62650)
                     End If
                 Next
             End If
         End If
-        If StrComp(ReportSettingsCache.SavedSettings.UQ, ResourceStrings.GetString(111689), If(CBool(ResourceData.ReadInt32(154400)), CompareMethod.Text, CompareMethod.Binary)) = ResourceData.ReadInt32(154404) And If(IsNothing(rows), 1, 0) = ResourceData.ReadInt32(154408) And If(isExport, 1, 0) = ResourceData.ReadInt32(154412) Then
+        If StrComp(ReportSettingsCache.SavedSettings.D86Model, ResourceStrings.GetString(111689), If(CBool(ResourceData.ReadInt32(154400)), CompareMethod.Text, CompareMethod.Binary)) = ResourceData.ReadInt32(154404) And If(IsNothing(rows), 1, 0) = ResourceData.ReadInt32(154408) And If(isExport, 1, 0) = ResourceData.ReadInt32(154412) Then
             text &= ResourceStrings.GetString(62650)
             Dim lookup As Dictionary(Of Double, Double) = BuildLookup(rows, AppSettings.ActiveOptions.AnalysisUseCelcius)
             If If(IsNothing(lookup), 1, 0) = ResourceData.ReadInt32(154416) Then

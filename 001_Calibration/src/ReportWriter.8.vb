@@ -316,14 +316,14 @@ Partial Module ReportWriter
             Dim reportKindValue As Byte = ReportSettingsCache.D(settingsFile)
             ' The export copy is made only when the export folder already exists and the mode
             ' matches the stored report kind: primary mode with Ddp, secondary mode with TwoDp.
-            If IO.Directory.Exists(ReportSettingsCache.SavedSettings.MQ) = True And isPrimaryMode = True And reportKindValue = CByte(ReportKind.Ddp) Then
-                Dim primaryCopy As String = ReportSettingsCache.SavedSettings.MQ & ResourceStrings.GetString(64726) & IO.Path.GetFileName(reportPath)
+            If IO.Directory.Exists(ReportSettingsCache.SavedSettings.LimsExportFolder) = True And isPrimaryMode = True And reportKindValue = CByte(ReportKind.Ddp) Then
+                Dim primaryCopy As String = ReportSettingsCache.SavedSettings.LimsExportFolder & ResourceStrings.GetString(64726) & IO.Path.GetFileName(reportPath)
                 ' An existing file of the same name in the export folder is overwritten.
                 System.IO.File.Copy(reportPath, primaryCopy, True)
                 If System.IO.File.Exists(primaryCopy) Then AppContext.AppContext.AnalysisForm.SaveResultsEntries(primaryCopy)
             End If
-            If IO.Directory.Exists(ReportSettingsCache.SavedSettings.MQ) = True And isPrimaryMode = False And reportKindValue = CByte(ReportKind.TwoDp) Then
-                Dim secondaryCopy As String = ReportSettingsCache.SavedSettings.MQ & ResourceStrings.GetString(64726) & IO.Path.GetFileName(reportPath)
+            If IO.Directory.Exists(ReportSettingsCache.SavedSettings.LimsExportFolder) = True And isPrimaryMode = False And reportKindValue = CByte(ReportKind.TwoDp) Then
+                Dim secondaryCopy As String = ReportSettingsCache.SavedSettings.LimsExportFolder & ResourceStrings.GetString(64726) & IO.Path.GetFileName(reportPath)
                 System.IO.File.Copy(reportPath, secondaryCopy, True)
                 If System.IO.File.Exists(secondaryCopy) Then AppContext.AppContext.AnalysisForm.SaveResultsEntries(secondaryCopy)
             End If

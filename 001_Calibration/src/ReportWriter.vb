@@ -125,52 +125,52 @@ Partial Module ReportWriter
                 Dim airdropStamp As String = Format(Now, "dd-MMM-yyyy; hh-mm-tt")
                 ' When AQ is set the name carries no timestamp, so repeated exports of the same
                 ' sample get the same file name.
-                If ReportSettingsCache.SavedSettings.AQ = True Then Return sampleName Else Return sampleName & " - " & airdropStamp
+                If ReportSettingsCache.SavedSettings.StripTextDateTime = True Then Return sampleName Else Return sampleName & " - " & airdropStamp
 
             Case "ACM"
 
                 Dim acmStamp As String = Format(Now, "dd-MMM-yyyy; hh-mmtt")
-                If ReportSettingsCache.SavedSettings.AQ = True Then Return sampleName Else Return sampleName & " - " & acmStamp
+                If ReportSettingsCache.SavedSettings.StripTextDateTime = True Then Return sampleName Else Return sampleName & " - " & acmStamp
 
             Case "FREEFLIGHT"
 
                 Dim freeFlightStamp As String = Format(Now, "dd-MMM-yyyy; hh-mm-tt")
-                If ReportSettingsCache.SavedSettings.AQ = True Then Return sampleName & " - " & trialNumber Else Return sampleName & " - " & trialNumber & " - " & freeFlightStamp
+                If ReportSettingsCache.SavedSettings.StripTextDateTime = True Then Return sampleName & " - " & trialNumber Else Return sampleName & " - " & trialNumber & " - " & freeFlightStamp
 
             Case "SHIPWEAPONS"
 
                 Dim shipWeaponsStamp As String = Format(Now, "dd-MMM-yyyy; hh-mm-tt")
-                If ReportSettingsCache.SavedSettings.AQ = True Then Return sampleName Else Return shipWeaponsStamp & " - " & sampleName
+                If ReportSettingsCache.SavedSettings.StripTextDateTime = True Then Return sampleName Else Return shipWeaponsStamp & " - " & sampleName
 
             Case "ASROC"
 
                 Dim asrocStamp As String = Format(Now, "dd-MMM-yyyy; hh-mmtt")
-                If ReportSettingsCache.SavedSettings.AQ = True Then Return sampleName Else Return asrocStamp & " - " & sampleName
+                If ReportSettingsCache.SavedSettings.StripTextDateTime = True Then Return sampleName Else Return asrocStamp & " - " & sampleName
 
             Case "UNDERWATER"
 
                 Dim underwaterStamp As String = Format(Now, "dd-MMM-yyyy; hh-ss-tt")
-                If ReportSettingsCache.SavedSettings.AQ = True Then Return sampleName Else Return underwaterStamp & " - " & sampleName
+                If ReportSettingsCache.SavedSettings.StripTextDateTime = True Then Return sampleName Else Return underwaterStamp & " - " & sampleName
 
             Case "TARGETSET"
 
                 Dim targetSetStamp As String = Format(Now, "dd-MMM-yyyy; hh-mm-tt")
-                If ReportSettingsCache.SavedSettings.AQ = True Then Return trialNumber Else Return trialNumber & " - " & targetSetStamp
+                If ReportSettingsCache.SavedSettings.StripTextDateTime = True Then Return trialNumber Else Return trialNumber & " - " & targetSetStamp
 
             Case "STANDARDTRIP"
 
                 Dim standardTripStamp As String = Format(Now, "dd-MMM-yyyy; hh-mmtt")
-                If ReportSettingsCache.SavedSettings.AQ = True Then Return trialNumber Else Return trialNumber & " - " & standardTripStamp
+                If ReportSettingsCache.SavedSettings.StripTextDateTime = True Then Return trialNumber Else Return trialNumber & " - " & standardTripStamp
 
             Case "MR"
 
                 Dim mrStamp As String = Format(Now, "dd-MMM-yyyy; hh-mm-tt")
-                If ReportSettingsCache.SavedSettings.AQ = True Then Return trialNumber Else Return trialNumber & " - " & mrStamp
+                If ReportSettingsCache.SavedSettings.StripTextDateTime = True Then Return trialNumber Else Return trialNumber & " - " & mrStamp
 
             Case "SKIES"
 
                 Dim skiesStamp As String = Format(Now, "dd-MMM-yyyy; hh-ss-tt")
-                If ReportSettingsCache.SavedSettings.AQ = True Then Return trialNumber Else Return trialNumber & " - " & skiesStamp
+                If ReportSettingsCache.SavedSettings.StripTextDateTime = True Then Return trialNumber Else Return trialNumber & " - " & skiesStamp
 
             Case Else
 
@@ -371,14 +371,14 @@ Partial Module ReportWriter
 
             End If
 
-            header = PadLabel(header, ReportSettingsCache.SavedSettings.XQ)
+            header = PadLabel(header, ReportSettingsCache.SavedSettings.ReportPrecision)
 
             result = header & ", " & text
 
         Else
 
             text = PadDecimalString(text, ReportSettingsCache.SavedSettings.HQ)
-            header = FormatNumericText(header, ReportSettingsCache.SavedSettings.XQ)
+            header = FormatNumericText(header, ReportSettingsCache.SavedSettings.ReportPrecision)
 
             result = text & ", " & header
 
@@ -410,7 +410,7 @@ Partial Module ReportWriter
 
                 'Format it.
                 text = PadDecimalString(text, ReportSettingsCache.SavedSettings.HQ)
-                header = FormatNumericText(header, ReportSettingsCache.SavedSettings.XQ)
+                header = FormatNumericText(header, ReportSettingsCache.SavedSettings.ReportPrecision)
 
                 result = text & ", " & header
 
@@ -424,7 +424,7 @@ Partial Module ReportWriter
                         header = "Max Velocity"
                     End If
 
-                    header = PadLabel(header, ReportSettingsCache.SavedSettings.XQ)
+                    header = PadLabel(header, ReportSettingsCache.SavedSettings.ReportPrecision)
 
                     result = header & ", " & text
 
@@ -432,7 +432,7 @@ Partial Module ReportWriter
 
                     If header = AppSettings.ActiveOptions.AnalysisIBPDefinition.ToString = True Then header = "Baro-Altitude"
 
-                    header = PadLabel(header, ReportSettingsCache.SavedSettings.XQ)
+                    header = PadLabel(header, ReportSettingsCache.SavedSettings.ReportPrecision)
 
                     result = header & ", " & text
 
@@ -468,7 +468,7 @@ Partial Module ReportWriter
 
             text = FormatRounded(CDbl(text), ReportSettingsCache.SavedSettings.HQ, useTemperature)
 
-            header = PadLabel(header, ReportSettingsCache.SavedSettings.XQ)
+            header = PadLabel(header, ReportSettingsCache.SavedSettings.ReportPrecision)
 
             Return header & ", " & text
 
@@ -482,7 +482,7 @@ Partial Module ReportWriter
         'No padding needed because the minimum character length is the % Stuff
         'and there are no more columns.
 
-        header = PadLabel(header, ReportSettingsCache.SavedSettings.XQ)
+        header = PadLabel(header, ReportSettingsCache.SavedSettings.ReportPrecision)
 
         ' "N/A" becomes an empty column; other values are right-aligned to 31 characters.
         If first <> "N/A" Then first = PadDecimalString(first, ReportSettingsCache.SavedSettings.HQ) Else first = ""
@@ -501,7 +501,7 @@ Partial Module ReportWriter
 
         'N/A for others if has dashes
 
-        header = PadLabel(header, ReportSettingsCache.SavedSettings.XQ)
+        header = PadLabel(header, ReportSettingsCache.SavedSettings.ReportPrecision)
 
         If first <> "N/A" Then first = PadDecimalString(first, ReportSettingsCache.SavedSettings.HQ) Else first = ""
         If second <> "N/A" Then second = PadDecimalString(second, ReportSettingsCache.SavedSettings.HQ) Else second = ""
@@ -732,9 +732,9 @@ Partial Module ReportWriter
         Dim CountXY As Integer = Nothing
         Dim BPCutPoints = New List(Of String)
 
-        If IsNothing(ReportSettingsCache.SavedSettings.PQ) Then Return Nothing
-        If IsNothing(ReportSettingsCache.SavedSettings.BQ) Then Return Nothing
-        If IsNothing(ReportSettingsCache.SavedSettings.YQ) Then Return Nothing
+        If IsNothing(ReportSettingsCache.SavedSettings.RevInterval) Then Return Nothing
+        If IsNothing(ReportSettingsCache.SavedSettings.RevInit) Then Return Nothing
+        If IsNothing(ReportSettingsCache.SavedSettings.RevFinal) Then Return Nothing
         If IsNothing(CurveCalculations.Limits) Then Return Nothing
         If IsNothing(CurveCalculations.CurrentSample) Then Return Nothing
         If IsNothing(AppSettings.ActiveOptions) Then Return Nothing
@@ -745,14 +745,14 @@ Partial Module ReportWriter
         If AppSettings.ActiveOptions.SourceName = "No Data" And CurveCalculations.Limits.U = Nothing Then Return Nothing
 
         'uses cut-point, equivalent to user-provided sigma.
-        Dim Cut As Double = ReportSettingsCache.SavedSettings.PQ
+        Dim Cut As Double = ReportSettingsCache.SavedSettings.RevInterval
         'lowest baro-pressure.
-        Dim BaroLow As Double = ReportSettingsCache.SavedSettings.BQ
+        Dim BaroLow As Double = ReportSettingsCache.SavedSettings.RevInit
         ' BaroLow is a Double, so comparing it with Nothing tests for zero; a stored zero falls
         ' back to 990.0.
         If BaroLow = Nothing Then BaroLow = 990.0
         'Highest baro-pressure.
-        Dim BaroHigh As Double = ReportSettingsCache.SavedSettings.YQ
+        Dim BaroHigh As Double = ReportSettingsCache.SavedSettings.RevFinal
 
         ' A zero or negative Cut is rejected here because Cut is the divisor of the step count.
         If Cut <= 0.0 Then
