@@ -379,7 +379,7 @@ Partial Public NotInheritable Class AnalysisForm
   Friend Sub ResetChartStyle()
     If LogWriter.R = ResourceData.ReadInt32(80972) Then LogWriter.WriteDebugLog(ResourceStrings.GetString(130960), ResourceData.ReadInt32(80976) <> 0)
     CurrentMode = CType(ResourceData.ReadInt32(80980), PlotMode)
-    ColorSettings.XQ()
+    ColorSettings.ReloadDisplayInfo()
     ChartStyles.BuildSeries()
     ChartStyles.ApplyToggleColors()
     ChartStyles.ConfigureChartAreas()

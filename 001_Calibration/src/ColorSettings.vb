@@ -1,7 +1,7 @@
 ''' <summary>
 ''' The chart colours and display switches of the settings file (SettingsStore.ChartSetting). The
 ''' parameterized properties read and write one entry each time; DisplayInfo holds the values that
-''' XQ last loaded for drawing. Colours are Win32 COLORREF integers.
+''' ReloadDisplayInfo last loaded for drawing. Colours are Win32 COLORREF integers.
 ''' </summary>
 Public NotInheritable Class ColorSettings
 
@@ -22,7 +22,7 @@ Public NotInheritable Class ColorSettings
     ''' Reloads DisplayInfo from the settings file of the main window. Entries that no option names
     ''' are read under the field's own name.
     ''' </summary>
-    Public Shared Sub XQ()
+    Public Shared Sub ReloadDisplayInfo()
         Dim ini As New IniFile(My.Forms.AnalysisForm.ActiveTitle)
         Dim d As New DisplaySettings
         d.BlankColor = Read(SettingsStore.ChartSetting.BlankPlotColor, ini)

@@ -22,7 +22,7 @@ Partial Public NotInheritable Class OptionsForm
 
         ' Runs only after SaveChartSettingsFromControls has written the file and before the
         ' controls are reloaded from it, so these calls see the newly saved values.
-        ColorSettings.XQ()
+        ColorSettings.ReloadDisplayInfo()
 
         AppContext.AppContext.AnalysisForm.ResetChartStyle()
         AppContext.AppContext.AnalysisForm.RefreshSeriesColors()
