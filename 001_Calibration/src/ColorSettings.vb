@@ -175,7 +175,7 @@ Public NotInheritable Class ColorSettings
         End Set
     End Property
 
-    Public Shared Property VQ(ByVal ini As IniFile) As Integer
+    Public Shared Property BPCurveMarkerIncrement(ByVal ini As IniFile) As Integer
         Get
             Return Read(SettingsStore.ChartSetting.BPCurveMarkerIncrement, ini)
         End Get
@@ -247,7 +247,7 @@ Public NotInheritable Class ColorSettings
         End Set
     End Property
 
-    Public Shared Property TQ(ByVal ini As IniFile) As Byte
+    Public Shared Property BlankVisible(ByVal ini As IniFile) As Byte
         Get
             Return SettingsStore.GetChartByte(SettingsStore.ChartSetting.BlankVisible, ini)
         End Get
@@ -256,7 +256,7 @@ Public NotInheritable Class ColorSettings
         End Set
     End Property
 
-    Public Shared Property GQ(ByVal ini As IniFile) As Byte
+    Public Shared Property RawSampleVisible(ByVal ini As IniFile) As Byte
         Get
             Return SettingsStore.GetChartByte(SettingsStore.ChartSetting.SampRawVisible, ini)
         End Get
@@ -265,7 +265,7 @@ Public NotInheritable Class ColorSettings
         End Set
     End Property
 
-    Public Shared Property NQ(ByVal ini As IniFile) As Byte
+    Public Shared Property CorrectedSampleVisible(ByVal ini As IniFile) As Byte
         Get
             Return SettingsStore.GetChartByte(SettingsStore.ChartSetting.SampCorrVisible, ini)
         End Get

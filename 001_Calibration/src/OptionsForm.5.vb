@@ -71,7 +71,7 @@ Partial Public NotInheritable Class OptionsForm
         lblChartsBlankLineColor.BackColor = ColorTranslator.FromWin32(CInt(ColorSettings.F(blank)))
         ' The stored integer is cast straight to CheckState (0 Unchecked, 1 Checked, 2
         ' Indeterminate); setting any other value throws InvalidEnumArgumentException.
-        chkChartsBlankVisibleByDefault.CheckState = CType(ColorSettings.TQ(blank), CheckState)
+        chkChartsBlankVisibleByDefault.CheckState = CType(ColorSettings.BlankVisible(blank), CheckState)
 
         lblChartsActiveRTMixLineColor.BackColor = ColorTranslator.FromWin32(CInt(ColorSettings.V(blank)))
 
@@ -80,10 +80,10 @@ Partial Public NotInheritable Class OptionsForm
         lblChartsNewSecondaryRTMixLineColor.BackColor = ColorTranslator.FromWin32(CInt(ColorSettings.G(blank)))
 
         lblChartsUncorrectedSampleLineColor.BackColor = ColorTranslator.FromWin32(CInt(ColorSettings.N(blank)))
-        chkChartsUncorrectedSampleVisibleByDefault.CheckState = CType(ColorSettings.GQ(blank), CheckState)
+        chkChartsUncorrectedSampleVisibleByDefault.CheckState = CType(ColorSettings.RawSampleVisible(blank), CheckState)
 
         lblChartsCorrectedSampleLineColor.BackColor = ColorTranslator.FromWin32(CInt(ColorSettings.R(blank)))
-        chkChartsCorrectedSampleVisibleByDefault.CheckState = CType(ColorSettings.NQ(blank), CheckState)
+        chkChartsCorrectedSampleVisibleByDefault.CheckState = CType(ColorSettings.CorrectedSampleVisible(blank), CheckState)
 
         lblChartsExternalStandardLineColor.BackColor = ColorTranslator.FromWin32(CInt(ColorSettings.L(blank)))
         lblChartsBoilingPointCurveLineColor.BackColor = ColorTranslator.FromWin32(CInt(ColorSettings.U(blank)))
@@ -91,7 +91,7 @@ Partial Public NotInheritable Class OptionsForm
         ' NumericUpDown.Value throws ArgumentOutOfRangeException if the stored number is outside
         ' the control's Minimum to Maximum.
         numChartsPeakTextSize.Value = ColorSettings.C(blank)
-        numChartsBPCurveMarkerIncrement.Value = CDec(ColorSettings.VQ(blank))
+        numChartsBPCurveMarkerIncrement.Value = CDec(ColorSettings.BPCurveMarkerIncrement(blank))
 
         lblChartsPeakAreaFillColor.BackColor = ColorTranslator.FromWin32(CInt(ColorSettings.M(blank)))
         lblChartsExclusionAreaFillColor.BackColor = ColorTranslator.FromWin32(CInt(ColorSettings.X(blank)))
@@ -288,7 +288,7 @@ Partial Public NotInheritable Class OptionsForm
         ' The property is passed ByRef, so Visual Basic writes the result back even when TryParse
         ' fails, and a failed parse stores 0.
         If numChartsPeakTextSize.Tag = ResourceData.ReadInt32(54232) Then Integer.TryParse(numChartsPeakTextSize.Text, CType(ResourceData.ReadInt32(54240), NumberStyles), CultureInfo.InvariantCulture, ColorSettings.C(chartDefaults))
-        If numChartsBPCurveMarkerIncrement.Tag = ResourceData.ReadInt32(54244) Then Integer.TryParse(numChartsBPCurveMarkerIncrement.Text, CType(ResourceData.ReadInt32(54252), NumberStyles), CultureInfo.InvariantCulture, ColorSettings.VQ(chartDefaults))
+        If numChartsBPCurveMarkerIncrement.Tag = ResourceData.ReadInt32(54244) Then Integer.TryParse(numChartsBPCurveMarkerIncrement.Text, CType(ResourceData.ReadInt32(54252), NumberStyles), CultureInfo.InvariantCulture, ColorSettings.BPCurveMarkerIncrement(chartDefaults))
         If lblChartsPeakAreaFillColor.Tag = ResourceData.ReadInt32(54256) Then ColorSettings.M(chartDefaults) = ColorTranslator.ToWin32(lblChartsPeakAreaFillColor.BackColor)
         If lblChartsExclusionAreaFillColor.Tag = ResourceData.ReadInt32(54264) Then ColorSettings.X(chartDefaults) = ColorTranslator.ToWin32(lblChartsExclusionAreaFillColor.BackColor)
         If lblChartsCutPointAreaFillColor.Tag = ResourceData.ReadInt32(54272) Then ColorSettings.P(chartDefaults) = ColorTranslator.ToWin32(lblChartsCutPointAreaFillColor.BackColor)
@@ -299,9 +299,9 @@ Partial Public NotInheritable Class OptionsForm
         If chkChartsShowCDFPathOnRTMix.Tag = ResourceData.ReadInt32(54296) Then Byte.TryParse(CStr(chkChartsShowCDFPathOnRTMix.CheckState), ColorSettings.UQ(chartDefaults))
         If chkChartsShowCDFPathOnSample.Tag = ResourceData.ReadInt32(54304) Then Byte.TryParse(CStr(chkChartsShowCDFPathOnSample.CheckState), ColorSettings.DQ(chartDefaults))
         If chkChartsSetBPDistributionYScaleToSample.Tag = ResourceData.ReadInt32(54312) Then Byte.TryParse(CStr(chkChartsSetBPDistributionYScaleToSample.CheckState), ColorSettings.MQ(chartDefaults))
-        If chkChartsBlankVisibleByDefault.Tag = ResourceData.ReadInt32(54320) Then Byte.TryParse(CStr(chkChartsBlankVisibleByDefault.CheckState), ColorSettings.TQ(chartDefaults))
-        If chkChartsUncorrectedSampleVisibleByDefault.Tag = ResourceData.ReadInt32(54328) Then Byte.TryParse(CStr(chkChartsUncorrectedSampleVisibleByDefault.CheckState), ColorSettings.GQ(chartDefaults))
-        If chkChartsCorrectedSampleVisibleByDefault.Tag = ResourceData.ReadInt32(54336) Then Byte.TryParse(CStr(chkChartsCorrectedSampleVisibleByDefault.CheckState), ColorSettings.NQ(chartDefaults))
+        If chkChartsBlankVisibleByDefault.Tag = ResourceData.ReadInt32(54320) Then Byte.TryParse(CStr(chkChartsBlankVisibleByDefault.CheckState), ColorSettings.BlankVisible(chartDefaults))
+        If chkChartsUncorrectedSampleVisibleByDefault.Tag = ResourceData.ReadInt32(54328) Then Byte.TryParse(CStr(chkChartsUncorrectedSampleVisibleByDefault.CheckState), ColorSettings.RawSampleVisible(chartDefaults))
+        If chkChartsCorrectedSampleVisibleByDefault.Tag = ResourceData.ReadInt32(54336) Then Byte.TryParse(CStr(chkChartsCorrectedSampleVisibleByDefault.CheckState), ColorSettings.CorrectedSampleVisible(chartDefaults))
         If chkChartsPeakBoxEndsAtChartTop.Tag = ResourceData.ReadInt32(54344) Then Byte.TryParse(CStr(chkChartsPeakBoxEndsAtChartTop.CheckState), ColorSettings.HQ(chartDefaults))
 
         chartDefaults = Nothing
