@@ -42,10 +42,10 @@ Partial Public NotInheritable Class AnalysisForm
         ReadBaselineValues(baselineFile, expectedIbp, ibpWindow, expectedFbp, fbpWindow, units, found)
 
         If found Then
-            ' Conversion runs only when ActiveOptions.Y is on. The unit read from the file decides
+            ' Conversion runs only when ActiveOptions.AnalysisUseCelcius is on. The unit read from the file decides
             ' which direction is used.
-            If AppSettings.ActiveOptions.Y And units.ToUpper = "C" Then convertCelsius = True
-            If AppSettings.ActiveOptions.Y = True And units.ToUpper = "F" Then convertFahrenheit = True
+            If AppSettings.ActiveOptions.AnalysisUseCelcius And units.ToUpper = "C" Then convertCelsius = True
+            If AppSettings.ActiveOptions.AnalysisUseCelcius = True And units.ToUpper = "F" Then convertFahrenheit = True
 
             If units.ToUpper = "C" And convertCelsius Then
                 expectedIbp = GeneralHelpers.UnscaleRound(expectedIbp, 1)
@@ -509,14 +509,14 @@ Partial Public NotInheritable Class AnalysisForm
     ''' </summary>
     Private Function MatchesPrimaryFilter(ByVal fileName As String) As Boolean
         '' limits exist
-        If IsNothing(AppSettings.Q) Then
+        If IsNothing(AppSettings.FileCodeSettings) Then
             '' default
             Return False
-        ElseIf IsNothing(AppSettings.Q.H) Then
+        ElseIf IsNothing(AppSettings.FileCodeSettings.ReferenceCodes) Then
             '' default 
             Return False
         Else
-            Dim filterText As String = AppSettings.Q.H
+            Dim filterText As String = AppSettings.FileCodeSettings.ReferenceCodes
             Dim names() As String = filterText.Split(CChar("^"))
             '' file exists in limit
             For index As Integer = 0 To names.GetUpperBound(0)
@@ -529,14 +529,14 @@ Partial Public NotInheritable Class AnalysisForm
 
     Private Function MatchesSecondaryFilter(ByVal fileName As String) As Boolean
         '' limits exist
-        If IsNothing(AppSettings.Q) Then
+        If IsNothing(AppSettings.FileCodeSettings) Then
             '' default
             Return False
-        ElseIf IsNothing(AppSettings.Q.M) Then
+        ElseIf IsNothing(AppSettings.FileCodeSettings.BlankCodes) Then
             '' default 
             Return False
         Else
-            Dim filterText As String = AppSettings.Q.M
+            Dim filterText As String = AppSettings.FileCodeSettings.BlankCodes
             Dim names() As String = filterText.Split(CChar("^"))
             '' file exists in limit
             For index As Integer = 0 To names.GetUpperBound(0)
@@ -549,14 +549,14 @@ Partial Public NotInheritable Class AnalysisForm
 
     Private Function MatchesTertiaryFilter(ByVal fileName As String) As Boolean
         '' limits exist
-        If IsNothing(AppSettings.Q) Then
+        If IsNothing(AppSettings.FileCodeSettings) Then
             '' default
             Return False
-        ElseIf IsNothing(AppSettings.Q.D) Then
+        ElseIf IsNothing(AppSettings.FileCodeSettings.RTMixCodes) Then
             '' default 
             Return False
         Else
-            Dim filterText As String = AppSettings.Q.D
+            Dim filterText As String = AppSettings.FileCodeSettings.RTMixCodes
             Dim names() As String = filterText.Split(CChar("^"))
             '' file exists in limit
             For index As Integer = 0 To names.GetUpperBound(0)
@@ -572,14 +572,14 @@ Partial Public NotInheritable Class AnalysisForm
     ''' </summary>
     Private Function MatchesExcludeFilter(ByVal fileName As String) As Boolean
         '' limits exist
-        If IsNothing(AppSettings.Q) Then
+        If IsNothing(AppSettings.FileCodeSettings) Then
             '' default
             Return False
-        ElseIf IsNothing(AppSettings.Q.X) Then
+        ElseIf IsNothing(AppSettings.FileCodeSettings.ESTDCodes) Then
             '' default 
             Return False
         Else
-            Dim filterText As String = AppSettings.Q.X
+            Dim filterText As String = AppSettings.FileCodeSettings.ESTDCodes
             Dim names() As String = filterText.Split(CChar("^"))
             '' file exists in limit
             For index As Integer = 0 To names.GetUpperBound(0)
@@ -596,19 +596,19 @@ Partial Public NotInheritable Class AnalysisForm
     ''' </summary>
     Private Function MatchesBothFilters(ByVal fileName As String) As Boolean
         '' limits exist
-        If IsNothing(AppSettings.Q) Then
+        If IsNothing(AppSettings.FileCodeSettings) Then
             '' default
             Return False
-        ElseIf IsNothing(AppSettings.Q.X) Then
+        ElseIf IsNothing(AppSettings.FileCodeSettings.ESTDCodes) Then
             '' default 
             Return False
-        ElseIf IsNothing(AppSettings.Q.H) Then
+        ElseIf IsNothing(AppSettings.FileCodeSettings.ReferenceCodes) Then
             '' default 
             Return False
         Else
-            Dim limitText As String = AppSettings.Q.X
+            Dim limitText As String = AppSettings.FileCodeSettings.ESTDCodes
             Dim limitNames() As String = limitText.Split(CChar("^"))
-            Dim baselineText As String = AppSettings.Q.H
+            Dim baselineText As String = AppSettings.FileCodeSettings.ReferenceCodes
             Dim baselineNames() As String = baselineText.Split(CChar("^"))
             Dim inLimit As Boolean = False
             Dim inBaseline As Boolean = False

@@ -17,10 +17,6 @@ Partial Public NotInheritable Class AppSettings
     Public Const DefaultAnalysisMethodIBPOverMaterialValue As Double = 0
     Public Const DefaultAnalysisMethodFBPRestrictVal As Double = 0
     Public Const DefaultAnalysisMethodFBPOverMaterialValue As Double = 0
-    Public Const VQ As Double = DefaultAnalysisMethodIBPRestrictVal
-    Public Const TQ As Double = DefaultAnalysisMethodIBPOverMaterialValue
-    Public Const GQ As Double = DefaultAnalysisMethodFBPRestrictVal
-    Public Const NQ As Double = DefaultAnalysisMethodFBPOverMaterialValue
     Public Const DefaultASTMStartSlopeFactor As Double = 0.0001
     Public Const DefaultASTMEndSlopeFactor As Double = 0.0001
     Public Const RestrictStartSlopePercent As Double = DefaultASTMStartSlopeFactor
@@ -32,10 +28,10 @@ Partial Public NotInheritable Class AppSettings
     Private Const DefaultIbpDefinition As Double = 0.5
     Private Const DefaultFbpDefinition As Double = 99.5
     ' Lowest and highest temperature a limit may take.
-    Public Const C As Double = -100
-    Public Const AQ As Double = 1400
-    Public Const BaselineLoadTimeMin As Double = C
-    Public Const BaselineLoadTimeMax As Double = AQ
+    Public Const LowestLimitTemperature As Double = -100
+    Public Const HighestLimitTemperature As Double = 1400
+    Public Const BaselineLoadTimeMin As Double = LowestLimitTemperature
+    Public Const BaselineLoadTimeMax As Double = HighestLimitTemperature
 #End Region
 
 #Region "Working copies"
@@ -51,10 +47,10 @@ Partial Public NotInheritable Class AppSettings
     Public Shared UserAccess As New AccessInfo
     Public Shared CurrentMethod As New AccessInfo
     Public Shared Instrument As New InstrumentInfo
-    ' The set-EOM-at-FET switch (Q.T) and the include-FBP switch (Q.N) under the names the EOM
+    ' The set-EOM-at-FET switch (FileCodeSettings.SetEOMatFET) and the include-FBP switch (FileCodeSettings.IncludeFBP) under the names the EOM
     ' button and the calibration report read.
-    Public Shared MethodOptions As New ModeInfo(Function() Q.T)
-    Public Shared ViewOptions As New ModeInfo(Function() Q.N)
+    Public Shared MethodOptions As New ModeInfo(Function() FileCodeSettings.SetEOMatFET)
+    Public Shared ViewOptions As New ModeInfo(Function() FileCodeSettings.IncludeFBP)
     Public Shared Definition As New MatrixDefinition
     Public Shared oglb_TrajObjective As New ObjectiveInfo
     ' The fixed and calculated flags of the SOM, EOM, expected IBP and expected FBP under the
@@ -102,18 +98,11 @@ Partial Public NotInheritable Class AppSettings
     Private Shared _codes As FileCodes
     Private Shared _runLimits As RunSettings
 
-    ''' <summary>The active method under its second name.</summary>
-    Public Shared ReadOnly Property V As MethodSettings
-        Get
-            Return ActiveOptions
-        End Get
-    End Property
-
     ''' <summary>
     ''' File code lists and run flags of the settings file, read anew on each use like the other
     ''' settings entries, so a save from the Options dialog is seen at once.
     ''' </summary>
-    Public Shared ReadOnly Property Q As FileCodes
+    Public Shared ReadOnly Property FileCodeSettings As FileCodes
         Get
             LoadRunSettings()
             Return _codes
@@ -128,12 +117,6 @@ Partial Public NotInheritable Class AppSettings
     End Property
 
     ' The exclusion and quench ranges under the names the calculations use.
-    Public Shared ReadOnly Property N As SDProcLib.ExclusionItem()
-        Get
-            Return ExclusionItems
-        End Get
-    End Property
-
     Public Shared ReadOnly Property NoiseWindows As SDProcLib.ExclusionItem()
         Get
             Return ExclusionItems
@@ -189,10 +172,6 @@ Partial Public NotInheritable Class AppSettings
         End Set
     End Property
 
-    Public Shared Function S(ByVal settingsFile As IniFile) As String
-        Return DefaultProcedureFilePath(settingsFile)
-    End Function
-
     Public Shared Property AutoLoadDefaultProcedure(ByVal settingsFile As IniFile) As Byte
         Get
             Return ProcByte(SettingsStore.ProcessingSetting.AutoLoad, settingsFile)
@@ -201,10 +180,6 @@ Partial Public NotInheritable Class AppSettings
             SetProc(SettingsStore.ProcessingSetting.AutoLoad, CStr(value), settingsFile)
         End Set
     End Property
-
-    Public Shared Function M(ByVal settingsFile As IniFile) As Byte
-        Return AutoLoadDefaultProcedure(settingsFile)
-    End Function
 
     Public Shared Function StartupAction(ByVal settingsFile As IniFile) As Byte
         Return AutoLoadDefaultProcedure(settingsFile)
@@ -263,11 +238,6 @@ Partial Public NotInheritable Class AppSettings
             SetProc(SettingsStore.ProcessingSetting.AlwaysCelsius, CStr(value), settingsFile)
         End Set
     End Property
-
-    ''' <summary>1 when the default temperature unit is Celsius.</summary>
-    Public Shared Function U(ByVal settingsFile As IniFile) As Byte
-        Return DefaultTemperatureIsCelsius(settingsFile)
-    End Function
 
     ''' <summary>0 for Celsius, any other value for Fahrenheit: the stored default unit
     ''' (AlwaysCelsius, the options page's Celsius box, 1 when checked) turned round.</summary>
@@ -336,19 +306,19 @@ Partial Public NotInheritable Class AppSettings
         Dim path As String = AppContext.AppContext.AnalysisForm.ActiveTitle
         If String.IsNullOrEmpty(path) Then Return
         Dim ini As New IniFile(path)
-        _codes.H = ReferenceCodes(ini)
-        _codes.M = BlankCodes(ini)
-        _codes.D = RTMixCodes(ini)
-        _codes.X = ESTDCodes(ini)
-        _codes.T = D7169SetEOMatFEt(ini)
-        _codes.N = D7169IncludeFBP(ini)
-        _codes.R = ShowWarningsByDefault(ini)
-        _codes.U = BlankAndSamplePointCountDifference(ini)
+        _codes.ReferenceCodes = ReferenceCodes(ini)
+        _codes.BlankCodes = BlankCodes(ini)
+        _codes.RTMixCodes = RTMixCodes(ini)
+        _codes.ESTDCodes = ESTDCodes(ini)
+        _codes.SetEOMatFET = D7169SetEOMatFEt(ini)
+        _codes.IncludeFBP = D7169IncludeFBP(ini)
+        _codes.ShowWarningsByDefault = ShowWarningsByDefault(ini)
+        _codes.BlankSamplePointDifference = BlankAndSamplePointCountDifference(ini)
         _runLimits.MinimumRunMinutes = MinimumRunTime(ini)
         _runLimits.CalculationMode = ProcByte(SettingsStore.ProcessingSetting.AutoCalc, ini)
-        ' The page after a load follows the switch as RefreshResultsView reads it: with R = 0 the
+        ' The page after a load follows the switch as RefreshResultsView reads it: with ShowWarningsByDefault = 0 the
         ' warnings page when there are warnings (LoadFileAndRefresh's first page, under e_ResultsTable).
-        _runLimits.ResultsTableMode = CType(If(_codes.R = 0, ENUM_RESULTSTABLEVISIBLE_T.e_ResultsTable, 0), ENUM_RESULTSTABLEVISIBLE_T)
+        _runLimits.ResultsTableMode = CType(If(_codes.ShowWarningsByDefault = 0, ENUM_RESULTSTABLEVISIBLE_T.e_ResultsTable, 0), ENUM_RESULTSTABLEVISIBLE_T)
     End Sub
 
     ''' <summary>Rereads the start-up settings (file codes and run limits).</summary>
@@ -434,95 +404,95 @@ Partial Public NotInheritable Class AppSettings
         Return SettingsStore.GetMethodRange(setting, ini)
     End Function
 
-    Public Shared Function SF(ByVal ini As IniFile) As String
+    Public Shared Function D7096MaxF(ByVal ini As IniFile) As String
         Return Range(SettingsStore.ReferenceMethodRange.D7096MaxF, ini)
     End Function
 
-    Public Shared Function MQ(ByVal ini As IniFile) As String
+    Public Shared Function D2887MaxF(ByVal ini As IniFile) As String
         Return Range(SettingsStore.ReferenceMethodRange.D2887MaxF, ini)
     End Function
 
-    Public Shared Function SQ(ByVal ini As IniFile) As String
+    Public Shared Function D7798MaxF(ByVal ini As IniFile) As String
         Return Range(SettingsStore.ReferenceMethodRange.D7798MaxF, ini)
     End Function
 
-    Public Shared Function PQ(ByVal ini As IniFile) As String
+    Public Shared Function D7213MinF(ByVal ini As IniFile) As String
         Return Range(SettingsStore.ReferenceMethodRange.D7213MinF, ini)
     End Function
 
-    Public Shared Function JQ(ByVal ini As IniFile) As String
+    Public Shared Function D7213MaxF(ByVal ini As IniFile) As String
         Return Range(SettingsStore.ReferenceMethodRange.D7213MaxF, ini)
     End Function
 
-    Public Shared Function ZQ(ByVal ini As IniFile) As String
+    Public Shared Function D7500MinF(ByVal ini As IniFile) As String
         Return Range(SettingsStore.ReferenceMethodRange.D7500MinF, ini)
     End Function
 
-    Public Shared Function KQ(ByVal ini As IniFile) As String
+    Public Shared Function D7500MaxF(ByVal ini As IniFile) As String
         Return Range(SettingsStore.ReferenceMethodRange.D7500MaxF, ini)
     End Function
 
-    Public Shared Function AF(ByVal ini As IniFile) As String
+    Public Shared Function D6352MinF(ByVal ini As IniFile) As String
         Return Range(SettingsStore.ReferenceMethodRange.D6352MinF, ini)
     End Function
 
-    Public Shared Function FF(ByVal ini As IniFile) As String
+    Public Shared Function D6352MaxF(ByVal ini As IniFile) As String
         Return Range(SettingsStore.ReferenceMethodRange.D6352MaxF, ini)
     End Function
 
-    Public Shared Function YF(ByVal ini As IniFile) As String
+    Public Shared Function D7096MinComp(ByVal ini As IniFile) As String
         Return Range(SettingsStore.ReferenceMethodRange.D7096MinComp, ini)
     End Function
 
-    Public Shared Function BF(ByVal ini As IniFile) As String
+    Public Shared Function D7096MaxComp(ByVal ini As IniFile) As String
         Return Range(SettingsStore.ReferenceMethodRange.D7096MaxComp, ini)
     End Function
 
-    Public Shared Function DQ(ByVal ini As IniFile) As String
+    Public Shared Function D2887MinComp(ByVal ini As IniFile) As String
         Return Range(SettingsStore.ReferenceMethodRange.D2887MinComp, ini)
     End Function
 
-    Public Shared Function HQ(ByVal ini As IniFile) As String
+    Public Shared Function D2887MaxComp(ByVal ini As IniFile) As String
         Return Range(SettingsStore.ReferenceMethodRange.D2887MaxComp, ini)
     End Function
 
-    Public Shared Function YQ(ByVal ini As IniFile) As String
+    Public Shared Function D7798MinComp(ByVal ini As IniFile) As String
         Return Range(SettingsStore.ReferenceMethodRange.D7798MinComp, ini)
     End Function
 
-    Public Shared Function BQ(ByVal ini As IniFile) As String
+    Public Shared Function D7798MaxComp(ByVal ini As IniFile) As String
         Return Range(SettingsStore.ReferenceMethodRange.D7798MaxComp, ini)
     End Function
 
-    Public Shared Function EQ(ByVal ini As IniFile) As String
+    Public Shared Function D7213MinComp(ByVal ini As IniFile) As String
         Return Range(SettingsStore.ReferenceMethodRange.D7213MinComp, ini)
     End Function
 
-    Public Shared Function IQ(ByVal ini As IniFile) As String
+    Public Shared Function D7213MaxComp(ByVal ini As IniFile) As String
         Return Range(SettingsStore.ReferenceMethodRange.D7213MaxComp, ini)
     End Function
 
-    Public Shared Function WQ(ByVal ini As IniFile) As String
+    Public Shared Function D7500MinComp(ByVal ini As IniFile) As String
         Return Range(SettingsStore.ReferenceMethodRange.D7500MinComp, ini)
     End Function
 
-    Public Shared Function CQ(ByVal ini As IniFile) As String
+    Public Shared Function D7500MaxComp(ByVal ini As IniFile) As String
         Return Range(SettingsStore.ReferenceMethodRange.D7500MaxComp, ini)
     End Function
 
-    Public Shared Function VF(ByVal ini As IniFile) As String
+    Public Shared Function D6352MinComp(ByVal ini As IniFile) As String
         Return Range(SettingsStore.ReferenceMethodRange.D6352MinComp, ini)
     End Function
 
-    Public Shared Function TF(ByVal ini As IniFile) As String
+    Public Shared Function D6352MaxComp(ByVal ini As IniFile) As String
         Return Range(SettingsStore.ReferenceMethodRange.D6352MaxComp, ini)
     End Function
 
-    Public Shared Function [OF](ByVal ini As IniFile) As String
+    Public Shared Function D7169MinComp(ByVal ini As IniFile) As String
         Return Range(SettingsStore.ReferenceMethodRange.D7169MinComp, ini)
     End Function
 
-    Public Shared Function LF(ByVal ini As IniFile) As String
+    Public Shared Function D7169MaxComp(ByVal ini As IniFile) As String
         Return Range(SettingsStore.ReferenceMethodRange.D7169MaxComp, ini)
     End Function
 
@@ -543,7 +513,7 @@ Partial Public NotInheritable Class AppSettings
 
     ''' <summary>The current procedure's file, which holds the procedure-level user applications;
     ''' Nothing when no procedure is loaded.</summary>
-    Public Shared Function MV() As String
+    Public Shared Function CurrentProcedureFile() As String
         Dim host As DragonSD_AX.SDMain = AppContext.AppContext.AnalysisForm.Host
         If IsNothing(host) OrElse IsNothing(host.CurrProc) Then Return Nothing
         Return host.CurrProc.FileName

@@ -1,7 +1,7 @@
 ''' <summary>
 ''' The chart colours and display switches of the settings file (SettingsStore.ChartSetting). The
 ''' parameterized properties read and write one entry each time; DisplayInfo holds the values that
-''' XQ last loaded for drawing. Colours are Win32 COLORREF integers.
+''' ReloadDisplayInfo last loaded for drawing. Colours are Win32 COLORREF integers.
 ''' </summary>
 Public NotInheritable Class ColorSettings
 
@@ -22,7 +22,7 @@ Public NotInheritable Class ColorSettings
     ''' Reloads DisplayInfo from the settings file of the main window. Entries that no option names
     ''' are read under the field's own name.
     ''' </summary>
-    Public Shared Sub XQ()
+    Public Shared Sub ReloadDisplayInfo()
         Dim ini As New IniFile(My.Forms.AnalysisForm.ActiveTitle)
         Dim d As New DisplaySettings
         d.BlankColor = Read(SettingsStore.ChartSetting.BlankPlotColor, ini)
@@ -175,7 +175,7 @@ Public NotInheritable Class ColorSettings
         End Set
     End Property
 
-    Public Shared Property VQ(ByVal ini As IniFile) As Integer
+    Public Shared Property BPCurveMarkerIncrement(ByVal ini As IniFile) As Integer
         Get
             Return Read(SettingsStore.ChartSetting.BPCurveMarkerIncrement, ini)
         End Get
@@ -247,7 +247,7 @@ Public NotInheritable Class ColorSettings
         End Set
     End Property
 
-    Public Shared Property TQ(ByVal ini As IniFile) As Byte
+    Public Shared Property BlankVisible(ByVal ini As IniFile) As Byte
         Get
             Return SettingsStore.GetChartByte(SettingsStore.ChartSetting.BlankVisible, ini)
         End Get
@@ -256,7 +256,7 @@ Public NotInheritable Class ColorSettings
         End Set
     End Property
 
-    Public Shared Property GQ(ByVal ini As IniFile) As Byte
+    Public Shared Property RawSampleVisible(ByVal ini As IniFile) As Byte
         Get
             Return SettingsStore.GetChartByte(SettingsStore.ChartSetting.SampRawVisible, ini)
         End Get
@@ -265,7 +265,7 @@ Public NotInheritable Class ColorSettings
         End Set
     End Property
 
-    Public Shared Property NQ(ByVal ini As IniFile) As Byte
+    Public Shared Property CorrectedSampleVisible(ByVal ini As IniFile) As Byte
         Get
             Return SettingsStore.GetChartByte(SettingsStore.ChartSetting.SampCorrVisible, ini)
         End Get

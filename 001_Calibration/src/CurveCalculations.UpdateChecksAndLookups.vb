@@ -28,7 +28,7 @@ Partial Public Module CurveCalculations
         ' The baseline must be known before ClampResiduals, which subtracts it from every
         ' reading.
         Series.Weight = AverageBaseline(useFirst)
-        If AppSettings.ActiveOptions.F Then
+        If AppSettings.ActiveOptions.AnalysisCalculateBaslineZeroAndSubtract Then
             Series.Peaks = ClampResiduals()
         Else
             Series.Peaks = Series.Deltas
@@ -58,12 +58,12 @@ Partial Public Module CurveCalculations
         slopes = Nothing
     End Sub
     Private Sub FilterNoise()
-        If IsNothing(AppSettings.N) Then Exit Sub
+        If IsNothing(AppSettings.ExclusionItems) Then Exit Sub
         Dim filtered As New List(Of Double)
         For i As Integer = 0 To Series.Intervals.Count
             ' Each excluded reading is replaced by 0 rather than removed, so the list stays
             ' aligned with Intervals by index.
-            If AppSettings.ZV(Series.Intervals(i)) Then
+            If AppSettings.IsExcluded(Series.Intervals(i)) Then
                 filtered.Add(0)
             Else
                 filtered.Add((Series.Valleys(i)))
@@ -89,13 +89,13 @@ Partial Public Module CurveCalculations
         End If
         ' The slope threshold is a percentage of the total filtered signal. A sum of 1000 with
         ' C = 5 gives 50.
-        Dim threshold As Double = Series.Valleys.Sum * AppSettings.ActiveOptions.C / 100
+        Dim threshold As Double = Series.Valleys.Sum * AppSettings.ActiveOptions.AnalysisSlopeStartPercent / 100
         For i As Integer = 0 To Series.Intervals.Count
             Dim slope As Double = Series.Ranges(i)
             If slope > threshold Then
                 ' An edge counts only if WV is False for its time and it lies after
                 ' ReportTarget.V. If none qualifies, Intercept keeps that value.
-                If AppSettings.WV(Series.Intervals(i)) = Nothing And Series.Intervals(i) > AppSettings.ReportTarget.V Then
+                If AppSettings.IsExcluded(Series.Intervals(i)) = Nothing And Series.Intervals(i) > AppSettings.ReportTarget.V Then
                     Coefficients.Intercept = Series.Intervals(i)
                     Exit For
                 End If
@@ -113,7 +113,7 @@ Partial Public Module CurveCalculations
         Else
             duration = AppContext.AppContext.AnalysisForm.LogFile.PointCount / (AppContext.AppContext.AnalysisForm.LogFile.SampleRate * 0.5)
         End If
-        Dim threshold As Double = Series.Valleys.Sum * AppSettings.ActiveOptions.W / 100
+        Dim threshold As Double = Series.Valleys.Sum * AppSettings.ActiveOptions.AnalysisSlopeEndPercent / 100
         ' This is the fallback right edge, 15 before the computed duration, used when no slope
         ' from the end exceeds the threshold.
         Coefficients.LinearTerm = duration - 15
@@ -127,7 +127,7 @@ Partial Public Module CurveCalculations
         For i As Integer = lastIndex To 0 Step -1
             Dim slope As Double = Series.Ranges(i)
             If slope > threshold Then
-                If AppSettings.WV(Series.Intervals(i)) = Nothing Then
+                If AppSettings.IsExcluded(Series.Intervals(i)) = Nothing Then
                     Coefficients.LinearTerm = Series.Intervals(i)
                     Exit For
                 End If
@@ -248,7 +248,7 @@ Partial Public Module CurveCalculations
         End If
         ' The check passes only when the spread is within Q.U. On failure the message is kept
         ' for display; on success it is cleared.
-        If Math.Abs(Series.Length - Series.Index) > AppSettings.Q.U Then Return False
+        If Math.Abs(Series.Length - Series.Index) > AppSettings.FileCodeSettings.BlankSamplePointDifference Then Return False
         message = Nothing
         Return True
     End Function
@@ -259,7 +259,7 @@ Partial Public Module CurveCalculations
             message = Nothing
             Return False
         End If
-        If Math.Abs(Series.Length - Series.Rank) > AppSettings.Q.U Then Return False
+        If Math.Abs(Series.Length - Series.Rank) > AppSettings.FileCodeSettings.BlankSamplePointDifference Then Return False
         message = Nothing
         Return True
     End Function
@@ -462,9 +462,9 @@ Partial Public Module CurveCalculations
         If IsNothing(CurrentSample) Then Return 2279
         ' The X and S times have stored values. S is used only when the source is not
         ' "Levels". Other times must match a stored time exactly.
-        If time = AppSettings.ActiveOptions.X Then
+        If time = AppSettings.ActiveOptions.AnalysisIBPDefinition Then
             Return CurrentSample.EndValue
-        ElseIf time = AppSettings.ActiveOptions.S And AppSettings.ActiveOptions.SourceName <> "Levels" Then
+        ElseIf time = AppSettings.ActiveOptions.AnalysisFBPDefinition And AppSettings.ActiveOptions.SourceName <> "Levels" Then
             Return CurrentSample.MinValue
         End If
         For i As Integer = 0 To CurrentSample.Times.Count - 1
@@ -476,9 +476,9 @@ Partial Public Module CurveCalculations
     End Function
     Public Function LookupOffset(ByVal time As Double) As Double
         If IsNothing(CurrentSample) Then Return 2281
-        If time = AppSettings.ActiveOptions.X Then
+        If time = AppSettings.ActiveOptions.AnalysisIBPDefinition Then
             Return CurrentSample.Midpoint
-        ElseIf time = AppSettings.ActiveOptions.S And AppSettings.ActiveOptions.SourceName <> "Levels" Then
+        ElseIf time = AppSettings.ActiveOptions.AnalysisFBPDefinition And AppSettings.ActiveOptions.SourceName <> "Levels" Then
             Return CurrentSample.MaxValue
         End If
         For i As Integer = 0 To CurrentSample.Times.Count - 1

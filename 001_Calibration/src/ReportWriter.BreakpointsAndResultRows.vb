@@ -75,7 +75,7 @@ Partial Module ReportWriter
     ''' </summary>
     Private Function FormatDetailLine(ByVal name As String, ByVal nameWidth As Integer, ByVal cp1 As String, ByVal cp2 As String, ByVal time1 As String, ByVal time2 As String, ByVal percent As String) As String
 
-        Dim unit As String = AppSettings.UV()
+        Dim unit As String = AppSettings.GetUnitLabel()
 
         If name.Length < nameWidth Then name &= Space(nameWidth - name.Length)
 
@@ -102,7 +102,7 @@ Partial Module ReportWriter
     ''' puts no unit after cp2 and uses one closing text for every source.
     ''' </summary>
     Private Function FormatSummaryLine(ByVal name As String, ByVal nameWidth As Integer, ByVal cp1 As String, ByVal cp2 As String, ByVal time1 As String, ByVal time2 As String, ByVal percent As String) As String
-        Dim unit As String = AppSettings.UV()
+        Dim unit As String = AppSettings.GetUnitLabel()
 
         If name.Length < nameWidth Then name &= Space(nameWidth - name.Length)
 
@@ -144,12 +144,12 @@ Partial Module ReportWriter
 
                     ' Percents equal to X or S take a single sample value instead of a lookup in
                     ' the X series. For one source name the S value is not written here.
-                    If item.Percent = AppSettings.ActiveOptions.X Then
+                    If item.Percent = AppSettings.ActiveOptions.AnalysisIBPDefinition Then
                         value = FormatRounded(CurveCalculations.CurrentSample.IbpCelsius, decimals, ResourceData.ReadInt32(147932) <> 0)
                         line = FormatLine(item.Percent, value, ResourceData.ReadInt32(147936) <> 0)
                         lines.Add(line)
                     End If
-                    If item.Percent = AppSettings.ActiveOptions.S And AppSettings.ActiveOptions.SourceName <> ResourceStrings.GetString(5550) Then
+                    If item.Percent = AppSettings.ActiveOptions.AnalysisFBPDefinition And AppSettings.ActiveOptions.SourceName <> ResourceStrings.GetString(5550) Then
                         value = FormatRounded(CurveCalculations.CurrentSample.AltFbpCelsius, decimals, ResourceData.ReadInt32(147948) <> 0)
                         line = FormatLine(item.Percent, value, ResourceData.ReadInt32(147952) <> 0)
                         lines.Add(line)
@@ -161,7 +161,7 @@ Partial Module ReportWriter
                         lines.Add(FormatLine(ResourceStrings.GetString(170651), CurveCalculations.CurrentSample.Remainder.ToString(ResourceStrings.GetString(16511)), ResourceData.ReadInt32(147968) <> 0))
                         Exit For
                     End If
-                    If If(item.Percent = AppSettings.ActiveOptions.X, 1, 0) = ResourceData.ReadInt32(147972) And If(item.Percent = AppSettings.ActiveOptions.S, 1, 0) = ResourceData.ReadInt32(147976) Then
+                    If If(item.Percent = AppSettings.ActiveOptions.AnalysisIBPDefinition, 1, 0) = ResourceData.ReadInt32(147972) And If(item.Percent = AppSettings.ActiveOptions.AnalysisFBPDefinition, 1, 0) = ResourceData.ReadInt32(147976) Then
                         ' The search resumes at the last matched position and never goes back.
                         ' Saved breakpoints must therefore follow the order of X: a percent found
                         ' earlier in X than the previous match gets no line. Because startIndex is
@@ -190,13 +190,13 @@ Partial Module ReportWriter
 
                     Dim item As SDProcLib.CustomBPItem = ReportSettingsCache.SavedCustomBps(itemIndex)
 
-                    If item.Percent = AppSettings.ActiveOptions.X Then
+                    If item.Percent = AppSettings.ActiveOptions.AnalysisIBPDefinition Then
                         value = FormatRounded(CurveCalculations.CurrentSample.IbpFahrenheit, decimals, ResourceData.ReadInt32(148008) <> 0)
                         line = FormatLine(item.Percent, value, ResourceData.ReadInt32(148012) <> 0)
                         lines.Add(line)
                     End If
 
-                    If item.Percent = AppSettings.ActiveOptions.S And AppSettings.ActiveOptions.SourceName <> ResourceStrings.GetString(5550) Then
+                    If item.Percent = AppSettings.ActiveOptions.AnalysisFBPDefinition And AppSettings.ActiveOptions.SourceName <> ResourceStrings.GetString(5550) Then
                         value = FormatRounded(CurveCalculations.CurrentSample.AltFbpFahrenheit, decimals, ResourceData.ReadInt32(148024) <> 0)
                         line = FormatLine(item.Percent, value, ResourceData.ReadInt32(148028) <> 0)
                         lines.Add(line)
@@ -206,7 +206,7 @@ Partial Module ReportWriter
                         lines.Add(FormatLine(ResourceStrings.GetString(170651), CurveCalculations.CurrentSample.Remainder.ToString(ResourceStrings.GetString(16511)), ResourceData.ReadInt32(148044) <> 0))
                         Exit For
                     End If
-                    If If(item.Percent = AppSettings.ActiveOptions.X, 1, 0) = ResourceData.ReadInt32(148048) And If(item.Percent = AppSettings.ActiveOptions.S, 1, 0) = ResourceData.ReadInt32(148052) Then
+                    If If(item.Percent = AppSettings.ActiveOptions.AnalysisIBPDefinition, 1, 0) = ResourceData.ReadInt32(148048) And If(item.Percent = AppSettings.ActiveOptions.AnalysisFBPDefinition, 1, 0) = ResourceData.ReadInt32(148052) Then
                         For pointIndex = startIndex To CurveCalculations.CurrentSample.Percents.Count - ResourceData.ReadInt32(148056) Step ResourceData.ReadInt32(148068)
                             If CurveCalculations.CurrentSample.Percents(pointIndex) = item.Percent Then
                                 value = FormatRounded(CurveCalculations.CurrentSample.SecondaryValues(pointIndex), decimals, ResourceData.ReadInt32(148060) <> 0)
@@ -253,12 +253,12 @@ Partial Module ReportWriter
 
                     Dim item As SDProcLib.CustomBPItem = ReportSettingsCache.SavedCustomBps(itemIndex)
 
-                    If item.Percent = AppSettings.ActiveOptions.X Then
+                    If item.Percent = AppSettings.ActiveOptions.AnalysisIBPDefinition Then
                         value = FormatRounded(CurveCalculations.CurrentSample.IbpCelsius, decimals, ResourceData.ReadInt32(148100) <> 0)
                         line = FormatLine(item.Percent, value, ResourceData.ReadInt32(148104) <> 0)
                         lines.Add(line)
                     End If
-                    If item.Percent = AppSettings.ActiveOptions.S And AppSettings.ActiveOptions.SourceName <> ResourceStrings.GetString(5550) Then
+                    If item.Percent = AppSettings.ActiveOptions.AnalysisFBPDefinition And AppSettings.ActiveOptions.SourceName <> ResourceStrings.GetString(5550) Then
                         value = FormatRounded(CurveCalculations.CurrentSample.AltFbpCelsius, decimals, ResourceData.ReadInt32(148116) <> 0)
                         line = FormatLine(item.Percent, value, ResourceData.ReadInt32(148120) <> 0)
                         lines.Add(line)
@@ -266,7 +266,7 @@ Partial Module ReportWriter
                     ' Stops without writing R and M here, because they are appended after the
                     ' loop.
                     If AppSettings.ActiveOptions.SourceName = ResourceStrings.GetString(5550) And item.Percent > CurveCalculations.CurrentSample.CutPercent Then Exit For
-                    If If(item.Percent = AppSettings.ActiveOptions.X, 1, 0) = ResourceData.ReadInt32(148132) And If(item.Percent = AppSettings.ActiveOptions.S, 1, 0) = ResourceData.ReadInt32(148136) Then
+                    If If(item.Percent = AppSettings.ActiveOptions.AnalysisIBPDefinition, 1, 0) = ResourceData.ReadInt32(148132) And If(item.Percent = AppSettings.ActiveOptions.AnalysisFBPDefinition, 1, 0) = ResourceData.ReadInt32(148136) Then
                         For pointIndex = startIndex To CurveCalculations.CurrentSample.Percents.Count - ResourceData.ReadInt32(148140) Step ResourceData.ReadInt32(148152)
                             If CurveCalculations.CurrentSample.Percents(pointIndex) = item.Percent Then
                                 value = FormatRounded(CurveCalculations.CurrentSample.PrimaryValues(pointIndex), decimals, ResourceData.ReadInt32(148144) <> 0)
@@ -284,15 +284,15 @@ Partial Module ReportWriter
 
                 ' The S value is found by searching X for S rather than taken from a sample field.
                 ' It is labelled with a fixed text instead of its percent. It is added only when
-                ' AppSettings.Q.N has one stored value and the found position passes the bound
+                ' AppSettings.FileCodeSettings.IncludeFBP has one stored value and the found position passes the bound
                 ' check. R and M are appended whether or not that line was written.
                 If AppSettings.ActiveOptions.SourceName = ResourceStrings.GetString(5550) Then
 
-                    If AppSettings.Q.N = ResourceData.ReadInt32(148168) Then
+                    If AppSettings.FileCodeSettings.IncludeFBP = ResourceData.ReadInt32(148168) Then
 
                         Dim target, found As Double
 
-                        target = AppSettings.ActiveOptions.S
+                        target = AppSettings.ActiveOptions.AnalysisFBPDefinition
                         ' IndexOfValue returns a Double. CInt below rounds it to a whole number,
                         ' with halves going to the even number.
                         found = IndexOfValue(CurveCalculations.CurrentSample.Percents, target)
@@ -316,18 +316,18 @@ Partial Module ReportWriter
 
                     Dim item As SDProcLib.CustomBPItem = ReportSettingsCache.SavedCustomBps(itemIndex)
 
-                    If item.Percent = AppSettings.ActiveOptions.X Then
+                    If item.Percent = AppSettings.ActiveOptions.AnalysisIBPDefinition Then
                         value = FormatRounded(CurveCalculations.CurrentSample.IbpFahrenheit, decimals, ResourceData.ReadInt32(148204) <> 0)
                         line = FormatLine(item.Percent, value, ResourceData.ReadInt32(148208) <> 0)
                         lines.Add(line)
                     End If
-                    If item.Percent = AppSettings.ActiveOptions.S And AppSettings.ActiveOptions.SourceName <> ResourceStrings.GetString(5550) Then
+                    If item.Percent = AppSettings.ActiveOptions.AnalysisFBPDefinition And AppSettings.ActiveOptions.SourceName <> ResourceStrings.GetString(5550) Then
                         value = FormatRounded(CurveCalculations.CurrentSample.AltFbpFahrenheit, decimals, ResourceData.ReadInt32(148220) <> 0)
                         line = FormatLine(item.Percent, value, ResourceData.ReadInt32(148224) <> 0)
                         lines.Add(line)
                     End If
                     If AppSettings.ActiveOptions.SourceName = ResourceStrings.GetString(5550) And item.Percent > CurveCalculations.CurrentSample.CutPercent Then Exit For
-                    If If(item.Percent = AppSettings.ActiveOptions.X, 1, 0) = ResourceData.ReadInt32(148236) And If(item.Percent = AppSettings.ActiveOptions.S, 1, 0) = ResourceData.ReadInt32(148240) Then
+                    If If(item.Percent = AppSettings.ActiveOptions.AnalysisIBPDefinition, 1, 0) = ResourceData.ReadInt32(148236) And If(item.Percent = AppSettings.ActiveOptions.AnalysisFBPDefinition, 1, 0) = ResourceData.ReadInt32(148240) Then
                         For pointIndex = startIndex To CurveCalculations.CurrentSample.Percents.Count - ResourceData.ReadInt32(148244) Step ResourceData.ReadInt32(148256)
                             If CurveCalculations.CurrentSample.Percents(pointIndex) = item.Percent Then
                                 value = FormatRounded(CurveCalculations.CurrentSample.SecondaryValues(pointIndex), decimals, ResourceData.ReadInt32(148248) <> 0)
@@ -345,11 +345,11 @@ Partial Module ReportWriter
 
                 If AppSettings.ActiveOptions.SourceName = ResourceStrings.GetString(5550) Then
 
-                    If AppSettings.Q.N = ResourceData.ReadInt32(148272) Then
+                    If AppSettings.FileCodeSettings.IncludeFBP = ResourceData.ReadInt32(148272) Then
 
                         Dim target, found As Double
 
-                        target = AppSettings.ActiveOptions.S
+                        target = AppSettings.ActiveOptions.AnalysisFBPDefinition
                         found = IndexOfValue(CurveCalculations.CurrentSample.Percents, target)
 
                         If found > ResourceData.ReadDouble(148276) Then
@@ -409,17 +409,17 @@ Partial Module ReportWriter
 #Region "Window Template"
 
     ''' <summary>
-    ''' Returns the stored value or a fixed fallback text, chosen by whether AppSettings.CV()
+    ''' Returns the stored value or a fixed fallback text, chosen by whether AppSettings.ExpectedIbpText()
     ''' returned Nothing.
     ''' </summary>
     Public Function GetPrimaryValue() As String
-        Dim value As String = AppSettings.CV()
+        Dim value As String = AppSettings.ExpectedIbpText()
         If If(IsNothing(value), 1, 0) = ResourceData.ReadInt32(148336) Then Return value
         Return ResourceStrings.GetString(26761)
     End Function
 
     Public Function GetSecondaryValue() As String
-        Dim value As String = AppSettings.OT()
+        Dim value As String = AppSettings.ExpectedFbpText()
         If If(IsNothing(value), 1, 0) = ResourceData.ReadInt32(148340) Then Return value
         Return ResourceStrings.GetString(26761)
     End Function
@@ -548,7 +548,7 @@ Partial Module ReportWriter
 
             ' Option Y shows the offset and rounds with Math.Round. Otherwise the height is shown
             ' and GeneralHelpers.ScaleRound is used.
-            If AppSettings.ActiveOptions.Y Then
+            If AppSettings.ActiveOptions.AnalysisUseCelcius Then
 
                 shown = offset
                 rounded = Math.Round(evaluated, ReportSettingsCache.SavedSettings.HQ)
@@ -649,8 +649,8 @@ Partial Module ReportWriter
     End Function
 
     ''' <summary>
-    ''' Picks where result rows come from. One source value uses SavedSettings.UQ with LoadResults,
-    ''' the other uses SavedSettings.LQ with LoadResultsFromSource. rows stays Nothing when source
+    ''' Picks where result rows come from. One source value uses SavedSettings.D86Model with LoadResults,
+    ''' the other uses SavedSettings.D1160Model with LoadResultsFromSource. rows stays Nothing when source
     ''' matches neither value or a lookup returns nothing.
     ''' </summary>
     Public Function ResolveResults(ByVal source As DataSource) As Object
@@ -659,7 +659,7 @@ Partial Module ReportWriter
 
         If source = ResourceData.ReadInt32(148812) Then
 
-            Select Case ReportSettingsCache.SavedSettings.UQ
+            Select Case ReportSettingsCache.SavedSettings.D86Model
 
                 ' Both keys load the first computed table, so they give the same rows.
                 Case ResourceStrings.GetString(111662), ResourceStrings.GetString(111689)
@@ -685,10 +685,10 @@ Partial Module ReportWriter
 
                     ' The path is built here only for the Nothing check, and LoadResults builds it
                     ' again from the same key.
-                    Dim dataPath As String = BuildDataPath(ReportSettingsCache.SavedSettings.UQ)
+                    Dim dataPath As String = BuildDataPath(ReportSettingsCache.SavedSettings.D86Model)
 
                     If If(IsNothing(dataPath), 1, 0) = ResourceData.ReadInt32(148840) Then
-                        rows = LoadResults(ReportSettingsCache.SavedSettings.UQ)
+                        rows = LoadResults(ReportSettingsCache.SavedSettings.D86Model)
                     End If
 
             End Select
@@ -697,7 +697,7 @@ Partial Module ReportWriter
 
         If source = ResourceData.ReadInt32(148844) Then
 
-            Select Case ReportSettingsCache.SavedSettings.LQ
+            Select Case ReportSettingsCache.SavedSettings.D1160Model
 
                 Case ResourceStrings.GetString(111639)
                     Dim sampleName As String = GetSampleNameOrNull()
@@ -709,10 +709,10 @@ Partial Module ReportWriter
                     End If
 
                 Case Else
-                    Dim altPath As String = BuildAltPath(ReportSettingsCache.SavedSettings.LQ)
+                    Dim altPath As String = BuildAltPath(ReportSettingsCache.SavedSettings.D1160Model)
 
                     If If(IsNothing(altPath), 1, 0) = ResourceData.ReadInt32(148860) Then
-                        rows = LoadResultsFromSource(ReportSettingsCache.SavedSettings.LQ)
+                        rows = LoadResultsFromSource(ReportSettingsCache.SavedSettings.D1160Model)
 
                     End If
             End Select
@@ -730,7 +730,7 @@ Partial Module ReportWriter
     Private Function BuildSummaryText(ByVal rows() As ResultRow) As String
 
         Dim text As String = Nothing
-        Dim unit As String = AppSettings.UV()
+        Dim unit As String = AppSettings.GetUnitLabel()
 
         text = ResourceStrings.GetString(196794).PadRight(ResourceData.ReadInt32(148872)) & ResourceStrings.GetString(66766) & unit.PadRight(ResourceData.ReadInt32(148884)) & ResourceStrings.GetString(55345) & unit & ResourceStrings.GetString(62650)
 

@@ -373,21 +373,21 @@ Partial Friend Module ReportWriter
                     ' when Y is set, height otherwise. The scaled value is only rounded when Y and
                     ' enabled differ, goes through ScaleRound when both are False and through
                     ' UnscaleRound when both are True.
-                    If AppSettings.ActiveOptions.Y And enabled = False Then
+                    If AppSettings.ActiveOptions.AnalysisUseCelcius And enabled = False Then
                         chosen = offset
                         result = Math.Round(scaled, ReportSettingsCache.ActiveFilter.HQ)
                     End If
-                    If AppSettings.ActiveOptions.Y = False And enabled Then
+                    If AppSettings.ActiveOptions.AnalysisUseCelcius = False And enabled Then
                         chosen = height
                         result = Math.Round(scaled, ReportSettingsCache.ActiveFilter.HQ)
                     End If
 
-                    If AppSettings.ActiveOptions.Y = False And enabled = False Then
+                    If AppSettings.ActiveOptions.AnalysisUseCelcius = False And enabled = False Then
                         chosen = height
                         result = GeneralHelpers.ScaleRound(scaled, ReportSettingsCache.ActiveFilter.HQ)
                     End If
 
-                    If AppSettings.ActiveOptions.Y And enabled Then
+                    If AppSettings.ActiveOptions.AnalysisUseCelcius And enabled Then
                         chosen = offset
                         result = GeneralHelpers.UnscaleRound(scaled, ReportSettingsCache.ActiveFilter.HQ)
                     End If
@@ -420,21 +420,21 @@ Partial Friend Module ReportWriter
                     scaled = CurveCalculations.ScaleNormalized(time, upper, lower)
                 End If
 
-                If AppSettings.ActiveOptions.Y And enabled = False Then
+                If AppSettings.ActiveOptions.AnalysisUseCelcius And enabled = False Then
                     chosen = offset
                     result = Math.Round(scaled, ReportSettingsCache.ActiveFilter.HQ)
                 End If
-                If AppSettings.ActiveOptions.Y = False And enabled Then
+                If AppSettings.ActiveOptions.AnalysisUseCelcius = False And enabled Then
                     chosen = height
                     result = Math.Round(scaled, ReportSettingsCache.ActiveFilter.HQ)
                 End If
 
-                If AppSettings.ActiveOptions.Y = False And enabled = False Then
+                If AppSettings.ActiveOptions.AnalysisUseCelcius = False And enabled = False Then
                     chosen = height
                     result = GeneralHelpers.ScaleRound(scaled, ReportSettingsCache.ActiveFilter.HQ)
                 End If
 
-                If AppSettings.ActiveOptions.Y And enabled Then
+                If AppSettings.ActiveOptions.AnalysisUseCelcius And enabled Then
                     chosen = offset
                     result = GeneralHelpers.UnscaleRound(scaled, ReportSettingsCache.ActiveFilter.HQ)
                 End If
@@ -470,7 +470,7 @@ Partial Friend Module ReportWriter
 
                 number = Math.Round(number, ReportSettingsCache.ActiveFilter.HQ)
                 If Double.IsNaN(result#) = False Then
-                    result# = Math.Round(result#, ReportSettingsCache.ActiveFilter.XQ)
+                    result# = Math.Round(result#, ReportSettingsCache.ActiveFilter.ReportPrecision)
                     ' Keys are rounded to HQ digits before Add, so two input numbers that round to
                     ' the same key make Dictionary.Add throw ArgumentException.
                     lookup.Add(number, result#)
@@ -577,7 +577,7 @@ Partial Friend Module ReportWriter
                 text$ &= PadDecimalString(position#.ToString, ReportSettingsCache.ActiveFilter.HQ) & ResourceStrings.GetString(62650)
                 Continue For
             End If
-            text$ &= PadDecimalString(position#.ToString, ReportSettingsCache.ActiveFilter.HQ).PadRight(10) & PadLabel(level#.ToString, ReportSettingsCache.ActiveFilter.XQ) & ResourceStrings.GetString(62650)
+            text$ &= PadDecimalString(position#.ToString, ReportSettingsCache.ActiveFilter.HQ).PadRight(10) & PadLabel(level#.ToString, ReportSettingsCache.ActiveFilter.ReportPrecision) & ResourceStrings.GetString(62650)
         Next
 
         Return text$
@@ -629,7 +629,7 @@ Partial Friend Module ReportWriter
                 text$ &= ResourceStrings.GetString(62650)
                 Continue For
             End If
-            text$ &= PadLabel(level#.ToString, ReportSettingsCache.ActiveFilter.XQ) & ResourceStrings.GetString(62650)
+            text$ &= PadLabel(level#.ToString, ReportSettingsCache.ActiveFilter.ReportPrecision) & ResourceStrings.GetString(62650)
         Next
 
         Return text$

@@ -17,7 +17,7 @@ Partial Module ReportWriter
         ' Without a current sample nothing is refreshed, including the report.
         If IsNothing(CurveCalculations.CurrentSample) Then Exit Sub
 
-        Dim useTemperature As Boolean = AppSettings.V.Y
+        Dim useTemperature As Boolean = AppSettings.ActiveOptions.AnalysisUseCelcius
 
         My.Forms.AnalysisForm.ApplySeriesColor(useTemperature)
         My.Forms.AnalysisForm.SetSeriesColor(useTemperature)
@@ -38,7 +38,7 @@ Partial Module ReportWriter
 
         ' And does not short-circuit, so HasVisibleCutPoints runs even when Q.R is nonzero. The
         ' warnings tab is chosen only when there is something to warn about and Q.R is 0.
-        If HasVisibleCutPoints() = True And AppSettings.Q.R = 0 Then
+        If HasVisibleCutPoints() = True And AppSettings.FileCodeSettings.ShowWarningsByDefault = 0 Then
 
             My.Forms.AnalysisForm.tabResultsAndWarnings.SelectTab("tabWarnings")
         Else
@@ -125,52 +125,52 @@ Partial Module ReportWriter
                 Dim airdropStamp As String = Format(Now, "dd-MMM-yyyy; hh-mm-tt")
                 ' When AQ is set the name carries no timestamp, so repeated exports of the same
                 ' sample get the same file name.
-                If ReportSettingsCache.SavedSettings.AQ = True Then Return sampleName Else Return sampleName & " - " & airdropStamp
+                If ReportSettingsCache.SavedSettings.StripTextDateTime = True Then Return sampleName Else Return sampleName & " - " & airdropStamp
 
             Case "ACM"
 
                 Dim acmStamp As String = Format(Now, "dd-MMM-yyyy; hh-mmtt")
-                If ReportSettingsCache.SavedSettings.AQ = True Then Return sampleName Else Return sampleName & " - " & acmStamp
+                If ReportSettingsCache.SavedSettings.StripTextDateTime = True Then Return sampleName Else Return sampleName & " - " & acmStamp
 
             Case "FREEFLIGHT"
 
                 Dim freeFlightStamp As String = Format(Now, "dd-MMM-yyyy; hh-mm-tt")
-                If ReportSettingsCache.SavedSettings.AQ = True Then Return sampleName & " - " & trialNumber Else Return sampleName & " - " & trialNumber & " - " & freeFlightStamp
+                If ReportSettingsCache.SavedSettings.StripTextDateTime = True Then Return sampleName & " - " & trialNumber Else Return sampleName & " - " & trialNumber & " - " & freeFlightStamp
 
             Case "SHIPWEAPONS"
 
                 Dim shipWeaponsStamp As String = Format(Now, "dd-MMM-yyyy; hh-mm-tt")
-                If ReportSettingsCache.SavedSettings.AQ = True Then Return sampleName Else Return shipWeaponsStamp & " - " & sampleName
+                If ReportSettingsCache.SavedSettings.StripTextDateTime = True Then Return sampleName Else Return shipWeaponsStamp & " - " & sampleName
 
             Case "ASROC"
 
                 Dim asrocStamp As String = Format(Now, "dd-MMM-yyyy; hh-mmtt")
-                If ReportSettingsCache.SavedSettings.AQ = True Then Return sampleName Else Return asrocStamp & " - " & sampleName
+                If ReportSettingsCache.SavedSettings.StripTextDateTime = True Then Return sampleName Else Return asrocStamp & " - " & sampleName
 
             Case "UNDERWATER"
 
                 Dim underwaterStamp As String = Format(Now, "dd-MMM-yyyy; hh-ss-tt")
-                If ReportSettingsCache.SavedSettings.AQ = True Then Return sampleName Else Return underwaterStamp & " - " & sampleName
+                If ReportSettingsCache.SavedSettings.StripTextDateTime = True Then Return sampleName Else Return underwaterStamp & " - " & sampleName
 
             Case "TARGETSET"
 
                 Dim targetSetStamp As String = Format(Now, "dd-MMM-yyyy; hh-mm-tt")
-                If ReportSettingsCache.SavedSettings.AQ = True Then Return trialNumber Else Return trialNumber & " - " & targetSetStamp
+                If ReportSettingsCache.SavedSettings.StripTextDateTime = True Then Return trialNumber Else Return trialNumber & " - " & targetSetStamp
 
             Case "STANDARDTRIP"
 
                 Dim standardTripStamp As String = Format(Now, "dd-MMM-yyyy; hh-mmtt")
-                If ReportSettingsCache.SavedSettings.AQ = True Then Return trialNumber Else Return trialNumber & " - " & standardTripStamp
+                If ReportSettingsCache.SavedSettings.StripTextDateTime = True Then Return trialNumber Else Return trialNumber & " - " & standardTripStamp
 
             Case "MR"
 
                 Dim mrStamp As String = Format(Now, "dd-MMM-yyyy; hh-mm-tt")
-                If ReportSettingsCache.SavedSettings.AQ = True Then Return trialNumber Else Return trialNumber & " - " & mrStamp
+                If ReportSettingsCache.SavedSettings.StripTextDateTime = True Then Return trialNumber Else Return trialNumber & " - " & mrStamp
 
             Case "SKIES"
 
                 Dim skiesStamp As String = Format(Now, "dd-MMM-yyyy; hh-ss-tt")
-                If ReportSettingsCache.SavedSettings.AQ = True Then Return trialNumber Else Return trialNumber & " - " & skiesStamp
+                If ReportSettingsCache.SavedSettings.StripTextDateTime = True Then Return trialNumber Else Return trialNumber & " - " & skiesStamp
 
             Case Else
 
@@ -202,7 +202,7 @@ Partial Module ReportWriter
                     'Baro Altitude
 
                     valueText = FormatRounded(CurveCalculations.CurrentSample.IbpCelsius, decimals, False)
-                    lineText = FormatLine(AppSettings.V.X.ToString, valueText, False)
+                    lineText = FormatLine(AppSettings.ActiveOptions.AnalysisIBPDefinition.ToString, valueText, False)
                     lines.Add(lineText)
                 End If
 
@@ -227,11 +227,11 @@ Partial Module ReportWriter
 
                 'For Max Velocity
 
-                If includeMax = True And AppSettings.V.SourceName <> "No Data" Then
+                If includeMax = True And AppSettings.ActiveOptions.SourceName <> "No Data" Then
 
                     ' The max lines are left out when the source name is "No Data".
                     valueText = FormatRounded(CurveCalculations.CurrentSample.AltFbpCelsius, decimals, False)
-                    lineText = FormatLine(AppSettings.V.S.ToString, valueText, False)
+                    lineText = FormatLine(AppSettings.ActiveOptions.AnalysisFBPDefinition.ToString, valueText, False)
                     lines.Add(lineText)
 
                 End If
@@ -240,13 +240,13 @@ Partial Module ReportWriter
 
                 'For Max E
 
-                If includeMax = True And AppSettings.V.SourceName <> "No Data" Then
+                If includeMax = True And AppSettings.ActiveOptions.SourceName <> "No Data" Then
 
                     ' Max E is written only when Q.N is 1 and the maximum velocity value occurs
                     ' exactly in X. The time-over and area lines follow in either case.
-                    If AppSettings.Q.N = 1 Then
+                    If AppSettings.FileCodeSettings.IncludeFBP = 1 Then
 
-                        Dim maxVelocity As Double = AppSettings.V.S
+                        Dim maxVelocity As Double = AppSettings.ActiveOptions.AnalysisFBPDefinition
 
                         Dim position As Double = IndexOfValue(CurveCalculations.CurrentSample.Percents, maxVelocity)
 
@@ -273,7 +273,7 @@ Partial Module ReportWriter
                     'Baro Altitude
 
                     valueText = FormatRounded(CurveCalculations.CurrentSample.IbpFahrenheit, decimals, True)
-                    lineText = FormatLine(AppSettings.V.X.ToString, valueText, False)
+                    lineText = FormatLine(AppSettings.ActiveOptions.AnalysisIBPDefinition.ToString, valueText, False)
                     lines.Add(lineText)
                 End If
 
@@ -296,10 +296,10 @@ Partial Module ReportWriter
 
                 'For Max Velocity
 
-                If includeMax = True And AppSettings.V.SourceName <> "No Data" Then
+                If includeMax = True And AppSettings.ActiveOptions.SourceName <> "No Data" Then
 
                     valueText = FormatRounded(CurveCalculations.CurrentSample.AltFbpFahrenheit, decimals, True)
-                    lineText = FormatLine(AppSettings.V.S.ToString, valueText, False)
+                    lineText = FormatLine(AppSettings.ActiveOptions.AnalysisFBPDefinition.ToString, valueText, False)
                     lines.Add(lineText)
 
                 End If
@@ -308,11 +308,11 @@ Partial Module ReportWriter
 
                 'For Max E
 
-                If includeMax = True And AppSettings.V.SourceName <> "No Data" Then
+                If includeMax = True And AppSettings.ActiveOptions.SourceName <> "No Data" Then
 
-                    If AppSettings.Q.N = 1 Then
+                    If AppSettings.FileCodeSettings.IncludeFBP = 1 Then
 
-                        Dim maxVelocity As Double = AppSettings.V.S
+                        Dim maxVelocity As Double = AppSettings.ActiveOptions.AnalysisFBPDefinition
 
                         Dim position As Double = IndexOfValue(CurveCalculations.CurrentSample.Percents, maxVelocity)
 
@@ -361,24 +361,24 @@ Partial Module ReportWriter
             text = PadDecimalString(text, ReportSettingsCache.SavedSettings.HQ)
 
             ' Unlike FormatLine, this maps header names even when the source is "No Data".
-            If header = AppSettings.V.X.ToString = True Then
+            If header = AppSettings.ActiveOptions.AnalysisIBPDefinition.ToString = True Then
 
                 header = "Baro-Altitude"
 
-            ElseIf header = AppSettings.V.S.ToString = True Then
+            ElseIf header = AppSettings.ActiveOptions.AnalysisFBPDefinition.ToString = True Then
 
                 header = "Max Velocity"
 
             End If
 
-            header = PadLabel(header, ReportSettingsCache.SavedSettings.XQ)
+            header = PadLabel(header, ReportSettingsCache.SavedSettings.ReportPrecision)
 
             result = header & ", " & text
 
         Else
 
             text = PadDecimalString(text, ReportSettingsCache.SavedSettings.HQ)
-            header = FormatNumericText(header, ReportSettingsCache.SavedSettings.XQ)
+            header = FormatNumericText(header, ReportSettingsCache.SavedSettings.ReportPrecision)
 
             result = text & ", " & header
 
@@ -410,29 +410,29 @@ Partial Module ReportWriter
 
                 'Format it.
                 text = PadDecimalString(text, ReportSettingsCache.SavedSettings.HQ)
-                header = FormatNumericText(header, ReportSettingsCache.SavedSettings.XQ)
+                header = FormatNumericText(header, ReportSettingsCache.SavedSettings.ReportPrecision)
 
                 result = text & ", " & header
 
             Else
 
-                If AppSettings.V.SourceName <> "No Data" Then
+                If AppSettings.ActiveOptions.SourceName <> "No Data" Then
 
-                    If header = AppSettings.V.X.ToString = True Then
+                    If header = AppSettings.ActiveOptions.AnalysisIBPDefinition.ToString = True Then
                         header = "Baro-Altitude"
-                    ElseIf header = AppSettings.V.S.ToString = True Then
+                    ElseIf header = AppSettings.ActiveOptions.AnalysisFBPDefinition.ToString = True Then
                         header = "Max Velocity"
                     End If
 
-                    header = PadLabel(header, ReportSettingsCache.SavedSettings.XQ)
+                    header = PadLabel(header, ReportSettingsCache.SavedSettings.ReportPrecision)
 
                     result = header & ", " & text
 
-                ElseIf AppSettings.V.SourceName = "No Data" Then
+                ElseIf AppSettings.ActiveOptions.SourceName = "No Data" Then
 
-                    If header = AppSettings.V.X.ToString = True Then header = "Baro-Altitude"
+                    If header = AppSettings.ActiveOptions.AnalysisIBPDefinition.ToString = True Then header = "Baro-Altitude"
 
-                    header = PadLabel(header, ReportSettingsCache.SavedSettings.XQ)
+                    header = PadLabel(header, ReportSettingsCache.SavedSettings.ReportPrecision)
 
                     result = header & ", " & text
 
@@ -468,7 +468,7 @@ Partial Module ReportWriter
 
             text = FormatRounded(CDbl(text), ReportSettingsCache.SavedSettings.HQ, useTemperature)
 
-            header = PadLabel(header, ReportSettingsCache.SavedSettings.XQ)
+            header = PadLabel(header, ReportSettingsCache.SavedSettings.ReportPrecision)
 
             Return header & ", " & text
 
@@ -482,7 +482,7 @@ Partial Module ReportWriter
         'No padding needed because the minimum character length is the % Stuff
         'and there are no more columns.
 
-        header = PadLabel(header, ReportSettingsCache.SavedSettings.XQ)
+        header = PadLabel(header, ReportSettingsCache.SavedSettings.ReportPrecision)
 
         ' "N/A" becomes an empty column; other values are right-aligned to 31 characters.
         If first <> "N/A" Then first = PadDecimalString(first, ReportSettingsCache.SavedSettings.HQ) Else first = ""
@@ -501,7 +501,7 @@ Partial Module ReportWriter
 
         'N/A for others if has dashes
 
-        header = PadLabel(header, ReportSettingsCache.SavedSettings.XQ)
+        header = PadLabel(header, ReportSettingsCache.SavedSettings.ReportPrecision)
 
         If first <> "N/A" Then first = PadDecimalString(first, ReportSettingsCache.SavedSettings.HQ) Else first = ""
         If second <> "N/A" Then second = PadDecimalString(second, ReportSettingsCache.SavedSettings.HQ) Else second = ""
@@ -590,13 +590,13 @@ Partial Module ReportWriter
 
         Else
 
-            If result = AppSettings.V.X.ToString = True Then
+            If result = AppSettings.ActiveOptions.AnalysisIBPDefinition.ToString = True Then
 
                 result = "Baro-Altitude"
 
             End If
 
-            If result = AppSettings.V.S.ToString = True Then
+            If result = AppSettings.ActiveOptions.AnalysisFBPDefinition.ToString = True Then
 
                 result = "Max Velocity"
 
@@ -732,27 +732,27 @@ Partial Module ReportWriter
         Dim CountXY As Integer = Nothing
         Dim BPCutPoints = New List(Of String)
 
-        If IsNothing(ReportSettingsCache.SavedSettings.PQ) Then Return Nothing
-        If IsNothing(ReportSettingsCache.SavedSettings.BQ) Then Return Nothing
-        If IsNothing(ReportSettingsCache.SavedSettings.YQ) Then Return Nothing
+        If IsNothing(ReportSettingsCache.SavedSettings.RevInterval) Then Return Nothing
+        If IsNothing(ReportSettingsCache.SavedSettings.RevInit) Then Return Nothing
+        If IsNothing(ReportSettingsCache.SavedSettings.RevFinal) Then Return Nothing
         If IsNothing(CurveCalculations.Limits) Then Return Nothing
         If IsNothing(CurveCalculations.CurrentSample) Then Return Nothing
-        If IsNothing(AppSettings.V) Then Return Nothing
-        If IsNothing(AppSettings.V.SourceName) Then Return Nothing
+        If IsNothing(AppSettings.ActiveOptions) Then Return Nothing
+        If IsNothing(AppSettings.ActiveOptions.SourceName) Then Return Nothing
 
         If CurveCalculations.Limits.Maximum = Nothing Then Return Nothing
         ' With no source data Limits.Span is also required, because it caps the upper end below.
-        If AppSettings.V.SourceName = "No Data" And CurveCalculations.Limits.Span = Nothing Then Return Nothing
+        If AppSettings.ActiveOptions.SourceName = "No Data" And CurveCalculations.Limits.Span = Nothing Then Return Nothing
 
         'uses cut-point, equivalent to user-provided sigma.
-        Dim Cut As Double = ReportSettingsCache.SavedSettings.PQ
+        Dim Cut As Double = ReportSettingsCache.SavedSettings.RevInterval
         'lowest baro-pressure.
-        Dim BaroLow As Double = ReportSettingsCache.SavedSettings.BQ
+        Dim BaroLow As Double = ReportSettingsCache.SavedSettings.RevInit
         ' BaroLow is a Double, so comparing it with Nothing tests for zero; a stored zero falls
         ' back to 990.0.
         If BaroLow = Nothing Then BaroLow = 990.0
         'Highest baro-pressure.
-        Dim BaroHigh As Double = ReportSettingsCache.SavedSettings.YQ
+        Dim BaroHigh As Double = ReportSettingsCache.SavedSettings.RevFinal
 
         ' A zero or negative Cut is rejected here because Cut is the divisor of the step count.
         If Cut <= 0.0 Then
@@ -770,7 +770,7 @@ Partial Module ReportWriter
 
             ' With no source data the upper end is capped to the whole part of Limits.Span. For
             ' example, a U of 1234.7 lowers a BaroHigh of 2000 to 1234.
-            If AppSettings.V.SourceName = "No Data" And BaroHigh > CurveCalculations.Limits.Span Then BaroHigh = Math.Floor(CurveCalculations.Limits.Span)
+            If AppSettings.ActiveOptions.SourceName = "No Data" And BaroHigh > CurveCalculations.Limits.Span Then BaroHigh = Math.Floor(CurveCalculations.Limits.Span)
 
             'variable to hold air temperature or velocity
             Dim ProjectY As Double = 0.0

@@ -95,14 +95,14 @@ Public Class SampleTypeForm
         If LogWriter.R = 1 Then LogWriter.WriteDebugLog(ResourceStrings.GetString(76819), False)
         HelpLauncher.OpenHelp(Me)
         If AppContext.AppContext.AnalysisForm.HasProcedureFile() Then
-            If AppSettings.ActiveOptions.Y Then
+            If AppSettings.ActiveOptions.AnalysisUseCelcius Then
                 rdoDegC.Checked = True
             Else : rdoDegF.Checked = True
             End If
         End If
         If AppContext.AppContext.AnalysisForm.HasProcedureFile() = False Then
             Dim ini As New IniFile(AppContext.AppContext.AnalysisForm.ActiveTitle)
-            Select Case AppSettings.U(ini)
+            Select Case AppSettings.DefaultTemperatureIsCelsius(ini)
                 Case 1 : rdoDegC.Checked = True
                 Case Else : rdoDegF.Checked = True
             End Select
