@@ -802,16 +802,16 @@ Partial Public Module CurveCalculations
                 If If(valuesMissing, 1, 0) = ResourceData.ReadInt32(64976) Then
 
                     ' The initial result is replaced by ShowDialog. StartPosition must be set
-                    ' before ShowDialog to take effect on the reused GQ form.
+                    ' before ShowDialog to take effect on the reused ScaleBiasDialog form.
                     Dim result As DialogResult = CType(ResourceData.ReadInt32(64980), DialogResult)
-                    AppContext.AppContext.GQ.StartPosition = CType(ResourceData.ReadInt32(64984), FormStartPosition)
-                    result = AppContext.AppContext.GQ.ShowDialog()
+                    AppContext.AppContext.ScaleBiasDialog.StartPosition = CType(ResourceData.ReadInt32(64984), FormStartPosition)
+                    result = AppContext.AppContext.ScaleBiasDialog.ShowDialog()
 
                     ' Scale and Bias are taken from the dialog only for one stored result. Any
                     ' other result leaves valuesMissing set and ends the step below.
                     If CInt(result) = ResourceData.ReadInt32(64988) Then
-                        Coefficients.Scale = AppContext.AppContext.GQ.U
-                        Coefficients.Bias = AppContext.AppContext.GQ.M
+                        Coefficients.Scale = AppContext.AppContext.ScaleBiasDialog.ScaleValue
+                        Coefficients.Bias = AppContext.AppContext.ScaleBiasDialog.BiasValue
                         valuesMissing = ResourceData.ReadInt32(64992) <> 0
                     End If
 
