@@ -266,7 +266,7 @@ End Sub
 
 ''' <summary>
 ''' Returns True without asking when the "Color Monochrome" procedure setting comes back as
-''' Nothing. Otherwise the NQ dialog decides: only Yes allows the change, and any other
+''' Nothing. Otherwise the ProcedureChangeConfirmDialog decides: only Yes allows the change, and any other
 ''' result returns False.
 ''' </summary>
 Private Function ConfirmProcedureSave() As Boolean
@@ -275,7 +275,7 @@ Dim value As String = SettingsStore.GetProcedureValue("Color Monochrome", Settin
 settingsFile = Nothing
         If IsNothing(value) Then Return True
 Dim answer As DialogResult = DialogResult.No
-answer = AppContext.AppContext.NQ.ShowDialog()
+answer = AppContext.AppContext.ProcedureChangeConfirmDialog.ShowDialog()
 If answer = Windows.Forms.DialogResult.Yes Then
 Dim shown As DialogResult = MessageBox.Show("You may proceed with the change now. Please do so promptly.", Me._messageCaption, MessageBoxButtons.OK, MessageBoxIcon.Information)
 Return True

@@ -1,7 +1,7 @@
 ''' <summary>
 ''' Yes/No confirmation shown before a procedure setting is changed (OptionsForm).
 ''' </summary>
-Public NotInheritable Class NQ
+Public NotInheritable Class ProcedureChangeConfirmDialog
     Inherits System.Windows.Forms.Form
 
     Friend WithEvents btnYes As New Button With {.Text = "Yes", .DialogResult = DialogResult.Yes, .Location = New Point(12, 12)}
