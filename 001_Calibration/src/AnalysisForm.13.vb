@@ -192,7 +192,7 @@ Partial Public NotInheritable Class AnalysisForm
         adjustedRows = CType(ReportWriter.ResolveResults(CType(ResourceData.ReadInt32(86004), ReportWriter.DataSource)), ReportWriter.ResultRow())
         adjustedTimes = New List(Of Double)
         adjustedPositions = New List(Of Double)
-        ' If ResolveResults returns Nothing, the list stays empty and SQ is still shown with it.
+        ' If ResolveResults returns Nothing, the list stays empty and CurvePointsForm is still shown with it.
         If If(IsNothing(adjustedRows), 1, 0) = ResourceData.ReadInt32(86008) Then
             For ctr As Integer = ResourceData.ReadInt32(86016) To adjustedRows.Count - ResourceData.ReadInt32(86012) Step ResourceData.ReadInt32(86020)
                 adjustedTimes.Add(adjustedRows(ctr).Level)
@@ -211,15 +211,15 @@ Partial Public NotInheritable Class AnalysisForm
         End If
 
         'pass the point lists to the curve form
-        My.Forms.SQ.V = manualTimes
-        My.Forms.SQ.T = manualPositions
-        My.Forms.SQ.G = adjustedTimes
-        My.Forms.SQ.N = adjustedPositions
-        My.Forms.SQ.R = relativeTimes
-        My.Forms.SQ.O = relativePositions
+        My.Forms.CurvePointsForm.ManualTimes = manualTimes
+        My.Forms.CurvePointsForm.ManualPositions = manualPositions
+        My.Forms.CurvePointsForm.AdjustedTimes = adjustedTimes
+        My.Forms.CurvePointsForm.AdjustedPositions = adjustedPositions
+        My.Forms.CurvePointsForm.RelativeTimes = relativeTimes
+        My.Forms.CurvePointsForm.RelativePositions = relativePositions
 
-        My.Forms.SQ.Visible = ResourceData.ReadInt32(86044) <> 0
-        My.Forms.SQ.Show()
+        My.Forms.CurvePointsForm.Visible = ResourceData.ReadInt32(86044) <> 0
+        My.Forms.CurvePointsForm.Show()
 
     End Sub
 

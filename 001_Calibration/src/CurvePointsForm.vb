@@ -1,13 +1,13 @@
 Imports System.Windows.Forms.DataVisualization.Charting
 
 ''' <summary>
-''' Shows the manual (V, T), adjusted (G, N) and relative (R, O) points that the main window hands
+''' Shows the manual, adjusted and relative points (time and position lists) that the main window hands
 ''' over, one chart series each.
 ''' </summary>
-Public NotInheritable Class SQ
+Public NotInheritable Class CurvePointsForm
     Inherits System.Windows.Forms.Form
 
-    Public V, T, G, N, R, O As List(Of Double)
+    Public ManualTimes, ManualPositions, AdjustedTimes, AdjustedPositions, RelativeTimes, RelativePositions As List(Of Double)
 
     Friend WithEvents chartPoints As New Chart With {.Dock = DockStyle.Fill}
 
@@ -20,7 +20,7 @@ Public NotInheritable Class SQ
         chartPoints.ChartAreas.Clear()
         chartPoints.Series.Clear()
         chartPoints.ChartAreas.Add(New ChartArea())
-        For Each pair In {({V, T}), ({G, N}), ({R, O})}
+        For Each pair In {({ManualTimes, ManualPositions}), ({AdjustedTimes, AdjustedPositions}), ({RelativeTimes, RelativePositions})}
             Dim s As Series = chartPoints.Series.Add(chartPoints.Series.Count.ToString())
             s.ChartType = SeriesChartType.Point
             If pair(0) IsNot Nothing And pair(1) IsNot Nothing Then s.Points.DataBindXY(pair(0), pair(1))
