@@ -450,17 +450,17 @@ Partial Public NotInheritable Class AnalysisForm
                 If Response = CType(ResourceData.ReadInt32(97992), DialogResult) Then Exit Sub
             End If
             Response = CType(ResourceData.ReadInt32(97996), DialogResult)
-            AppContext.AppContext.VQ.H = CType(ResourceData.ReadInt32(98000), DataMode)
-            AppContext.AppContext.VQ.StartPosition = CType(ResourceData.ReadInt32(98004), FormStartPosition)
-            AppContext.AppContext.VQ.Y = Names
-            AppContext.AppContext.VQ.P = OtherNames
-            Response = AppContext.AppContext.VQ.ShowDialog()
+            AppContext.AppContext.ComponentPickerDialog.Mode = CType(ResourceData.ReadInt32(98000), DataMode)
+            AppContext.AppContext.ComponentPickerDialog.StartPosition = CType(ResourceData.ReadInt32(98004), FormStartPosition)
+            AppContext.AppContext.ComponentPickerDialog.Names = Names
+            AppContext.AppContext.ComponentPickerDialog.OtherNames = OtherNames
+            Response = AppContext.AppContext.ComponentPickerDialog.ShowDialog()
             Dim RowsAdded As Boolean = ResourceData.ReadInt32(98008) <> 0
             If (Response = CType(ResourceData.ReadInt32(98012), DialogResult)) = (ResourceData.ReadInt32(98016) <> 0) Then
-                ' AppContext.AppContext.VQ.J must be set whenever the dialog returns the accepting result,
+                ' AppContext.AppContext.ComponentPickerDialog.CheckedNames must be set whenever the dialog returns the accepting result,
                 ' because GetUpperBound is called on it without a null check.
-                For Index As Integer = ResourceData.ReadInt32(98024) To AppContext.AppContext.VQ.J.GetUpperBound(ResourceData.ReadInt32(98020)) Step ResourceData.ReadInt32(98028)
-                    CalibrationCalculator.AddRow(AppContext.AppContext.VQ.J(Index))
+                For Index As Integer = ResourceData.ReadInt32(98024) To AppContext.AppContext.ComponentPickerDialog.CheckedNames.GetUpperBound(ResourceData.ReadInt32(98020)) Step ResourceData.ReadInt32(98028)
+                    CalibrationCalculator.AddRow(AppContext.AppContext.ComponentPickerDialog.CheckedNames(Index))
                 Next
                 CalibrationCalculator.LoadRowsKeepingValues(ResourceData.ReadInt32(98032) <> 0)
                 CalibrationCalculator.LoadGridFromRows(CurrentMode)

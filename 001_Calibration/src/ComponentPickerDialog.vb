@@ -1,14 +1,14 @@
 ''' <summary>
-''' Component picker of the calibration tab: lists the names in Y and P, and on OK hands back the
-''' checked ones in J.
+''' Component picker of the calibration tab: lists Names and OtherNames, and on OK hands back the
+''' checked ones in CheckedNames.
 ''' </summary>
-Public NotInheritable Class VQ
+Public NotInheritable Class ComponentPickerDialog
     Inherits System.Windows.Forms.Form
 
-    Public H As DataMode
-    Public Y() As String
-    Public P() As String
-    Public J() As String
+    Public Mode As DataMode
+    Public Names() As String
+    Public OtherNames() As String
+    Public CheckedNames() As String
 
     Friend WithEvents lstNames As New CheckedListBox With {.Dock = DockStyle.Fill, .CheckOnClick = True}
     Friend WithEvents btnOk As New Button With {.Text = "OK", .DialogResult = DialogResult.OK, .Dock = DockStyle.Bottom}
@@ -23,13 +23,13 @@ Public NotInheritable Class VQ
 
     Private Sub OnShown(sender As Object, e As EventArgs) Handles Me.Shown
         lstNames.Items.Clear()
-        J = Nothing
-        If Y IsNot Nothing Then lstNames.Items.AddRange(Y)
-        If P IsNot Nothing Then lstNames.Items.AddRange(P)
+        CheckedNames = Nothing
+        If Names IsNot Nothing Then lstNames.Items.AddRange(Names)
+        If OtherNames IsNot Nothing Then lstNames.Items.AddRange(OtherNames)
     End Sub
 
     Private Sub OnOk(sender As Object, e As EventArgs) Handles btnOk.Click
-        J = lstNames.CheckedItems.Cast(Of String)().ToArray()
+        CheckedNames = lstNames.CheckedItems.Cast(Of String)().ToArray()
     End Sub
 
 End Class
