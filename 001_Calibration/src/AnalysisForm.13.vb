@@ -307,21 +307,21 @@ Partial Public NotInheritable Class AnalysisForm
             ' Each title is added only when the mode matches, its text is not Nothing, and the
             ' related setting read from the ini named by ActiveTitle matches. The text has one
             ' substring replaced before it is shown.
-            If mode = ResourceData.ReadInt32(86100) And If(IsNothing(ChartStyles.QuaternaryColors.N), 1, 0) = ResourceData.ReadInt32(86104) And ColorSettings.LQ(settingsFile) = ResourceData.ReadInt32(86108) Then
-                Me.Chart1.Titles.Add(ChartStyles.QuaternaryColors.N.Replace(ResourceStrings.GetString(131342), ResourceStrings.GetString(131347)))
+            If mode = ResourceData.ReadInt32(86100) And If(IsNothing(ChartStyles.QuaternaryColors.Label), 1, 0) = ResourceData.ReadInt32(86104) And ColorSettings.LQ(settingsFile) = ResourceData.ReadInt32(86108) Then
+                Me.Chart1.Titles.Add(ChartStyles.QuaternaryColors.Label.Replace(ResourceStrings.GetString(131342), ResourceStrings.GetString(131347)))
             End If
 
-            If mode = ResourceData.ReadInt32(86112) And If(IsNothing(ChartStyles.AccentColors.N), 1, 0) = ResourceData.ReadInt32(86116) And ColorSettings.LQ(settingsFile) = ResourceData.ReadInt32(86120) Then Me.Chart1.Titles.Add(ChartStyles.AccentColors.N.Replace(ResourceStrings.GetString(131342), ResourceStrings.GetString(131347)))
+            If mode = ResourceData.ReadInt32(86112) And If(IsNothing(ChartStyles.AccentColors.Label), 1, 0) = ResourceData.ReadInt32(86116) And ColorSettings.LQ(settingsFile) = ResourceData.ReadInt32(86120) Then Me.Chart1.Titles.Add(ChartStyles.AccentColors.Label.Replace(ResourceStrings.GetString(131342), ResourceStrings.GetString(131347)))
             If mode = ResourceData.ReadInt32(86124) And If(IsNothing(ChartStyles.AxisStyles.L), 1, 0) = ResourceData.ReadInt32(86128) And ColorSettings.DQ(settingsFile) = ResourceData.ReadInt32(86132) Then
                 Me.Chart1.Titles.Add(ChartStyles.AxisStyles.L.Replace(ResourceStrings.GetString(131342), ResourceStrings.GetString(131347)))
             End If
 
-            If mode = ResourceData.ReadInt32(86136) And If(IsNothing(ChartStyles.PrimaryColors.N), 1, 0) = ResourceData.ReadInt32(86140) And ColorSettings.UQ(settingsFile) = ResourceData.ReadInt32(86144) Then _
-             Me.Chart1.Titles.Add(ChartStyles.PrimaryColors.N.Replace(ResourceStrings.GetString(131342), ResourceStrings.GetString(131347)))
-            If mode = ResourceData.ReadInt32(86148) And If(IsNothing(ChartStyles.SecondaryColors.N), 1, 0) = ResourceData.ReadInt32(86152) And ColorSettings.UQ(settingsFile) = ResourceData.ReadInt32(86156) Then _
-             Me.Chart1.Titles.Add(ChartStyles.SecondaryColors.N.Replace(ResourceStrings.GetString(131342), ResourceStrings.GetString(131347)))
-            If mode = ResourceData.ReadInt32(86160) And If(IsNothing(ChartStyles.TertiaryColors.N), 1, 0) = ResourceData.ReadInt32(86164) And ColorSettings.UQ(settingsFile) = ResourceData.ReadInt32(86168) Then _
-             Me.Chart1.Titles.Add(ChartStyles.TertiaryColors.N.Replace(ResourceStrings.GetString(131342), ResourceStrings.GetString(131347)))
+            If mode = ResourceData.ReadInt32(86136) And If(IsNothing(ChartStyles.PrimaryColors.Label), 1, 0) = ResourceData.ReadInt32(86140) And ColorSettings.UQ(settingsFile) = ResourceData.ReadInt32(86144) Then _
+             Me.Chart1.Titles.Add(ChartStyles.PrimaryColors.Label.Replace(ResourceStrings.GetString(131342), ResourceStrings.GetString(131347)))
+            If mode = ResourceData.ReadInt32(86148) And If(IsNothing(ChartStyles.SecondaryColors.Label), 1, 0) = ResourceData.ReadInt32(86152) And ColorSettings.UQ(settingsFile) = ResourceData.ReadInt32(86156) Then _
+             Me.Chart1.Titles.Add(ChartStyles.SecondaryColors.Label.Replace(ResourceStrings.GetString(131342), ResourceStrings.GetString(131347)))
+            If mode = ResourceData.ReadInt32(86160) And If(IsNothing(ChartStyles.TertiaryColors.Label), 1, 0) = ResourceData.ReadInt32(86164) And ColorSettings.UQ(settingsFile) = ResourceData.ReadInt32(86168) Then _
+             Me.Chart1.Titles.Add(ChartStyles.TertiaryColors.Label.Replace(ResourceStrings.GetString(131342), ResourceStrings.GetString(131347)))
 
             ' Only the first title receives the heading font; any later titles keep the default
             ' font.
@@ -369,49 +369,49 @@ Partial Public NotInheritable Class AnalysisForm
         ' secondary RT mix.
         Select Case CInt(CurrentMode) - ResourceData.ReadInt32(86256)
             Case 2
-                maxX = ChartStyles.PrimaryColors.V
-                maxY = ChartStyles.PrimaryColors.Q
-                minY = ChartStyles.PrimaryColors.F
+                maxX = ChartStyles.PrimaryColors.Third
+                maxY = ChartStyles.PrimaryColors.First
+                minY = ChartStyles.PrimaryColors.Second
                 ' An overlay widens the bounds only when its checkbox is checked, its series has
                 ' more points than the stored minimum, and the series is enabled. All three terms
                 ' use And, so each one is always evaluated.
                 If chkCalibrationOverlayNewRTMix.Checked And Chart1.Series(ResourceStrings.GetString(18125)).Points.Count > ResourceData.ReadInt32(86260) And Chart1.Series(ResourceStrings.GetString(18125)).Enabled Then
-                    If ChartStyles.SecondaryColors.V > maxX Then maxX = ChartStyles.SecondaryColors.V
-                    If ChartStyles.SecondaryColors.Q > maxY Then maxY = ChartStyles.SecondaryColors.Q
-                    If ChartStyles.SecondaryColors.F < minY Then minY = ChartStyles.SecondaryColors.F
+                    If ChartStyles.SecondaryColors.Third > maxX Then maxX = ChartStyles.SecondaryColors.Third
+                    If ChartStyles.SecondaryColors.First > maxY Then maxY = ChartStyles.SecondaryColors.First
+                    If ChartStyles.SecondaryColors.Second < minY Then minY = ChartStyles.SecondaryColors.Second
                 End If
                 If chkCalibrationOverlaySecondaryRTMix.Checked And Chart1.Series(ResourceStrings.GetString(129259)).Points.Count > ResourceData.ReadInt32(86264) And Chart1.Series(ResourceStrings.GetString(129259)).Enabled Then
-                    If ChartStyles.TertiaryColors.V > maxX Then maxX = ChartStyles.TertiaryColors.V
-                    If ChartStyles.TertiaryColors.Q > maxY Then maxY = ChartStyles.TertiaryColors.Q
-                    If ChartStyles.TertiaryColors.F < minY Then minY = ChartStyles.TertiaryColors.F
+                    If ChartStyles.TertiaryColors.Third > maxX Then maxX = ChartStyles.TertiaryColors.Third
+                    If ChartStyles.TertiaryColors.First > maxY Then maxY = ChartStyles.TertiaryColors.First
+                    If ChartStyles.TertiaryColors.Second < minY Then minY = ChartStyles.TertiaryColors.Second
                 End If
             Case 1
-                maxX = ChartStyles.SecondaryColors.V
-                maxY = ChartStyles.SecondaryColors.Q
-                minY = ChartStyles.SecondaryColors.F
+                maxX = ChartStyles.SecondaryColors.Third
+                maxY = ChartStyles.SecondaryColors.First
+                minY = ChartStyles.SecondaryColors.Second
                 If chkCalibrationOverlayActiveRTMix.Checked And Chart1.Series(ResourceStrings.GetString(18098)).Points.Count > ResourceData.ReadInt32(86268) And Chart1.Series(ResourceStrings.GetString(18098)).Enabled Then
-                    If ChartStyles.PrimaryColors.V > maxX Then maxX = ChartStyles.PrimaryColors.V
-                    If ChartStyles.PrimaryColors.Q > maxY Then maxY = ChartStyles.PrimaryColors.Q
-                    If ChartStyles.PrimaryColors.F < minY Then minY = ChartStyles.PrimaryColors.F
+                    If ChartStyles.PrimaryColors.Third > maxX Then maxX = ChartStyles.PrimaryColors.Third
+                    If ChartStyles.PrimaryColors.First > maxY Then maxY = ChartStyles.PrimaryColors.First
+                    If ChartStyles.PrimaryColors.Second < minY Then minY = ChartStyles.PrimaryColors.Second
                 End If
                 If chkCalibrationOverlaySecondaryRTMix.Checked And Chart1.Series(ResourceStrings.GetString(129259)).Points.Count > ResourceData.ReadInt32(86272) And Chart1.Series(ResourceStrings.GetString(129259)).Enabled Then
-                    If ChartStyles.TertiaryColors.V > maxX Then maxX = ChartStyles.TertiaryColors.V
-                    If ChartStyles.TertiaryColors.Q > maxY Then maxY = ChartStyles.TertiaryColors.Q
-                    If ChartStyles.TertiaryColors.F < minY Then minY = ChartStyles.TertiaryColors.F
+                    If ChartStyles.TertiaryColors.Third > maxX Then maxX = ChartStyles.TertiaryColors.Third
+                    If ChartStyles.TertiaryColors.First > maxY Then maxY = ChartStyles.TertiaryColors.First
+                    If ChartStyles.TertiaryColors.Second < minY Then minY = ChartStyles.TertiaryColors.Second
                 End If
             Case 4
-                maxX = ChartStyles.TertiaryColors.V
-                maxY = ChartStyles.TertiaryColors.Q
-                minY = ChartStyles.TertiaryColors.F
+                maxX = ChartStyles.TertiaryColors.Third
+                maxY = ChartStyles.TertiaryColors.First
+                minY = ChartStyles.TertiaryColors.Second
                 If chkCalibrationOverlayActiveRTMix.Checked And Chart1.Series(ResourceStrings.GetString(18098)).Points.Count > ResourceData.ReadInt32(86276) And Chart1.Series(ResourceStrings.GetString(18098)).Enabled Then
-                    If ChartStyles.PrimaryColors.V > maxX Then maxX = ChartStyles.PrimaryColors.V
-                    If ChartStyles.PrimaryColors.Q > maxY Then maxY = ChartStyles.PrimaryColors.Q
-                    If ChartStyles.PrimaryColors.F < minY Then minY = ChartStyles.PrimaryColors.F
+                    If ChartStyles.PrimaryColors.Third > maxX Then maxX = ChartStyles.PrimaryColors.Third
+                    If ChartStyles.PrimaryColors.First > maxY Then maxY = ChartStyles.PrimaryColors.First
+                    If ChartStyles.PrimaryColors.Second < minY Then minY = ChartStyles.PrimaryColors.Second
                 End If
                 If chkCalibrationOverlayNewRTMix.Checked And Chart1.Series(ResourceStrings.GetString(18125)).Points.Count > ResourceData.ReadInt32(86280) And Chart1.Series(ResourceStrings.GetString(18125)).Enabled Then
-                    If ChartStyles.SecondaryColors.V > maxX Then maxX = ChartStyles.SecondaryColors.V
-                    If ChartStyles.SecondaryColors.Q > maxY Then maxY = ChartStyles.SecondaryColors.Q
-                    If ChartStyles.SecondaryColors.F < minY Then minY = ChartStyles.SecondaryColors.F
+                    If ChartStyles.SecondaryColors.Third > maxX Then maxX = ChartStyles.SecondaryColors.Third
+                    If ChartStyles.SecondaryColors.First > maxY Then maxY = ChartStyles.SecondaryColors.First
+                    If ChartStyles.SecondaryColors.Second < minY Then minY = ChartStyles.SecondaryColors.Second
                 End If
             Case 0
                 maxX = ChartStyles.AxisStyles.T
@@ -420,9 +420,9 @@ Partial Public NotInheritable Class AnalysisForm
                 ' Unlike the other cases, this overlay ignores its checkbox and depends only on
                 ' the point count and the Enabled flag.
                 If Chart1.Series(ResourceStrings.GetString(18098)).Points.Count > ResourceData.ReadInt32(86284) And Chart1.Series(ResourceStrings.GetString(18098)).Enabled Then
-                    If ChartStyles.PrimaryColors.V > maxX Then maxX = ChartStyles.PrimaryColors.V
-                    If ChartStyles.PrimaryColors.Q > maxY Then maxY = ChartStyles.PrimaryColors.Q
-                    If ChartStyles.PrimaryColors.F < minY Then minY = ChartStyles.PrimaryColors.F
+                    If ChartStyles.PrimaryColors.Third > maxX Then maxX = ChartStyles.PrimaryColors.Third
+                    If ChartStyles.PrimaryColors.First > maxY Then maxY = ChartStyles.PrimaryColors.First
+                    If ChartStyles.PrimaryColors.Second < minY Then minY = ChartStyles.PrimaryColors.Second
                 End If
 
         End Select

@@ -63,8 +63,8 @@ Partial Public NotInheritable Class AnalysisForm
                     ' Draw the Y-Axis Title
                     AppContext.AppContext.PressureCurveForm.ChartTitle = Nothing
 
-                    If CInt(CurrentMode) = ResourceData.ReadInt32(97328) Then AppContext.AppContext.PressureCurveForm.ChartTitle = ChartStyles.PrimaryColors.N
-                    If CInt(CurrentMode) = ResourceData.ReadInt32(97332) Or CInt(CurrentMode) = ResourceData.ReadInt32(97336) Then AppContext.AppContext.PressureCurveForm.ChartTitle = ChartStyles.SecondaryColors.N
+                    If CInt(CurrentMode) = ResourceData.ReadInt32(97328) Then AppContext.AppContext.PressureCurveForm.ChartTitle = ChartStyles.PrimaryColors.Label
+                    If CInt(CurrentMode) = ResourceData.ReadInt32(97332) Or CInt(CurrentMode) = ResourceData.ReadInt32(97336) Then AppContext.AppContext.PressureCurveForm.ChartTitle = ChartStyles.SecondaryColors.Label
 
                     If Host.CurrProc.IsCelsius Then
                         AppContext.AppContext.PressureCurveForm.YAxisTitle = ResourceStrings.GetString(145894) & Chr(ResourceData.ReadInt32(97340)) & ResourceStrings.GetString(4390)
@@ -356,7 +356,7 @@ Partial Public NotInheritable Class AnalysisForm
         Dim Selection As String = cboCalibrationChartSelection.Text.ToUpper()
         Select Case Selection
             Case ResourceStrings.GetString(148177)
-                txtCalibrationAreaReject.Text = ChartStyles.PrimaryColors.G.ToString()
+                txtCalibrationAreaReject.Text = ChartStyles.PrimaryColors.AreaReject.ToString()
                 ' Only the first series is loaded from the process. The other two reload from the
                 ' current rows.
                 CalibrationCalculator.LoadGridFromProcess(CType(ResourceData.ReadInt32(97804), PlotMode))
@@ -365,14 +365,14 @@ Partial Public NotInheritable Class AnalysisForm
                 RescaleChartAxes()
                 ApplyViewState(CType(ResourceData.ReadInt32(97816), AnalysisViewMode))
             Case ResourceStrings.GetString(148204)
-                txtCalibrationAreaReject.Text = ChartStyles.SecondaryColors.G.ToString()
+                txtCalibrationAreaReject.Text = ChartStyles.SecondaryColors.AreaReject.ToString()
                 CalibrationCalculator.LoadGridFromRows(CType(ResourceData.ReadInt32(97820), PlotMode))
                 CalibrationCalculator.ApplyRowColors(CType(ResourceData.ReadInt32(97824), PlotMode))
                 UpdatePointLabels(CType(ResourceData.ReadInt32(97828), PlotMode))
                 RescaleChartAxes()
                 ApplyViewState(CType(ResourceData.ReadInt32(97832), AnalysisViewMode))
             Case ResourceStrings.GetString(148225)
-                txtCalibrationAreaReject.Text = ChartStyles.TertiaryColors.G.ToString()
+                txtCalibrationAreaReject.Text = ChartStyles.TertiaryColors.AreaReject.ToString()
                 CalibrationCalculator.LoadGridFromRows(CType(ResourceData.ReadInt32(97836), PlotMode))
                 CalibrationCalculator.ApplyRowColors(CType(ResourceData.ReadInt32(97840), PlotMode))
                 UpdatePointLabels(CType(ResourceData.ReadInt32(97844), PlotMode))

@@ -287,27 +287,27 @@ Partial Public Module CalibrationCalculator
             Case PlotMode.B
                 If IsNothing(ActivePoints) Then Return Nothing
                 If IsNothing(ChartStyles.PrimaryColors) Then Return Nothing
-                If ChartStyles.PrimaryColors.T <= 0 Then Return Nothing
+                If ChartStyles.PrimaryColors.SampleRate <= 0 Then Return Nothing
                 p = ResourceStrings.GetString(18098)
-                Dim r As Double = ChartStyles.PrimaryColors.T
+                Dim r As Double = ChartStyles.PrimaryColors.SampleRate
                 If r <= 0 Then Return Nothing
                 For a As Integer = 0 To ActivePoints.GetUpperBound(0)
                     If ActivePoints(a).Name.ToUpper = o.ToUpper Then
-                        ' The series point index is T × Scale × 2, rounded to a whole index.
-                        ' Example: T 4 and Scale 1.5 give point 12.
+                        ' The series point index is SampleRate × Scale × 2, rounded to a whole index.
+                        ' Example: SampleRate 4 and Scale 1.5 give point 12.
                         Return AppContext.AppContext.AnalysisForm.Chart1.Series(p).Points(r * ActivePoints(a).Scale * 2).YValues(0)
                     End If
                 Next
 
-                ' 0 is returned for no match, for missing chart colours, or for T not above zero.
+                ' 0 is returned for no match, for missing chart colours, or for SampleRate not above zero.
                 Return Nothing
 
             Case PlotMode.F
                 If IsNothing(BackupPoints) Then Return Nothing
                 If IsNothing(ChartStyles.SecondaryColors) Then Return Nothing
-                If ChartStyles.SecondaryColors.T <= 0 Then Return Nothing
+                If ChartStyles.SecondaryColors.SampleRate <= 0 Then Return Nothing
                 p = ResourceStrings.GetString(18125)
-                Dim r As Double = ChartStyles.SecondaryColors.T
+                Dim r As Double = ChartStyles.SecondaryColors.SampleRate
                 If r <= 0 Then Return Nothing
                 For a As Integer = 0 To BackupPoints.GetUpperBound(0)
                     If BackupPoints(a).Name.ToUpper = o.ToUpper Then
@@ -723,32 +723,32 @@ Partial Public Module CalibrationCalculator
             Case PlotMode.B
                 If IsNothing(ActivePoints) Then Exit Sub
                 If IsNothing(ChartStyles.PrimaryColors) Then Exit Sub
-                If ChartStyles.PrimaryColors.T <= 0 Then Exit Sub
+                If ChartStyles.PrimaryColors.SampleRate <= 0 Then Exit Sub
                 c = ResourceStrings.GetString(18098)
-                a = ChartStyles.PrimaryColors.T
+                a = ChartStyles.PrimaryColors.SampleRate
                 ' b limits the rightward walk to the point count of the file for this mode: B uses
                 ' ActiveRTMixFile, F uses NewRTMixFile and L uses ResultFile.
                 b = AppContext.AppContext.AnalysisForm.ActiveRTMixFile.PointCount
             Case PlotMode.F
                 If IsNothing(BackupPoints) Then Exit Sub
                 If IsNothing(ChartStyles.SecondaryColors) Then Exit Sub
-                If ChartStyles.SecondaryColors.T <= 0 Then Exit Sub
+                If ChartStyles.SecondaryColors.SampleRate <= 0 Then Exit Sub
                 c = ResourceStrings.GetString(18125)
-                a = ChartStyles.SecondaryColors.T
+                a = ChartStyles.SecondaryColors.SampleRate
                 b = AppContext.AppContext.AnalysisForm.NewRTMixFile.PointCount
             Case PlotMode.L
                 If IsNothing(ChannelThreePeaks) Then Exit Sub
                 If IsNothing(ChartStyles.TertiaryColors) Then Exit Sub
-                If ChartStyles.TertiaryColors.T <= 0 Then Exit Sub
+                If ChartStyles.TertiaryColors.SampleRate <= 0 Then Exit Sub
                 c = ResourceStrings.GetString(129259)
-                a = ChartStyles.TertiaryColors.T
+                a = ChartStyles.TertiaryColors.SampleRate
                 b = AppContext.AppContext.AnalysisForm.ResultFile.PointCount
         End Select
 
         ' a stays 0 for any other mode, so the sub ends here with both outputs at 0.
         If a <= 0 Then Exit Sub
 
-        ' The chart index is T × time × 2, rounded into a Long. Example: T 5 and time 3.2 give
+        ' The chart index is SampleRate × time × 2, rounded into a Long. Example: SampleRate 5 and time 3.2 give
         ' point 32.
         d = a * o * 2
         p = AppContext.AppContext.AnalysisForm.Chart1.Series(c).Points(d).YValues(0)

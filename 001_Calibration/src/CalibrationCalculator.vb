@@ -384,8 +384,8 @@ Partial Public Module CalibrationCalculator
         End If
         Dim limit As Double
         ' If BQ.M equals neither stored value, limit keeps its default of 0.
-        If AppContext.AppContext.AnalysisForm.CurrentMode = ResourceData.ReadInt32(130848) Then limit = ChartStyles.LowerLimit.V
-        If AppContext.AppContext.AnalysisForm.CurrentMode = ResourceData.ReadInt32(130852) Then limit = ChartStyles.UpperLimit.V
+        If AppContext.AppContext.AnalysisForm.CurrentMode = ResourceData.ReadInt32(130848) Then limit = ChartStyles.LowerLimit.Third
+        If AppContext.AppContext.AnalysisForm.CurrentMode = ResourceData.ReadInt32(130852) Then limit = ChartStyles.UpperLimit.Third
         Dim upperByValue As Dictionary(Of String, Double) = SelectCalibrationByValueRange(peakTime, limit)
         Dim upperByLevel As Dictionary(Of String, Double) = SelectCalibrationByLevelRange(peakTime, limit)
         Dim upperValue As Double = ResourceData.ReadDouble(130856)
@@ -467,8 +467,8 @@ Partial Public Module CalibrationCalculator
         Dim lowerName As String = lower.Keys.ElementAtOrDefault(ResourceData.ReadInt32(130952))
         Dim lowerIndex As Integer = lower.Values.ElementAtOrDefault(ResourceData.ReadInt32(130956))
         Dim limit As Double
-        If AppContext.AppContext.AnalysisForm.CurrentMode = ResourceData.ReadInt32(130960) Then limit = ChartStyles.LowerLimit.V
-        If AppContext.AppContext.AnalysisForm.CurrentMode = ResourceData.ReadInt32(130964) Then limit = ChartStyles.UpperLimit.V
+        If AppContext.AppContext.AnalysisForm.CurrentMode = ResourceData.ReadInt32(130960) Then limit = ChartStyles.LowerLimit.Third
+        If AppContext.AppContext.AnalysisForm.CurrentMode = ResourceData.ReadInt32(130964) Then limit = ChartStyles.UpperLimit.Third
         ' If BQ.M equals neither stored value, limit keeps its default of 0.
         Dim upper As Dictionary(Of String, Integer) = FindRowInRange(peakTime, limit)
         Dim upperName As String = upper.Keys.ElementAtOrDefault(ResourceData.ReadInt32(130968))

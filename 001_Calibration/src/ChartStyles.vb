@@ -303,12 +303,6 @@ Friend Module ChartStyles
         Dim Fifth As Double
         Dim Label As String
         Dim AreaReject, Threshold As Double
-        ''' <summary>The run's file name, kept under Label.</summary>
-        ReadOnly Property N As String
-            Get
-                Return Label
-            End Get
-        End Property
         ' The calibration grid's columns that the peak naming reads and paints: the name, the area,
         ' the check (IsFixed) and the peak's retention time.
         Public ReadOnly Property AnalysisColumn As Integer
@@ -332,23 +326,8 @@ Friend Module ChartStyles
             End Get
         End Property
 
-        ' The bounds CaptureSeriesBounds stores, under the names the overlay rescale reads:
-        ' V the last raw time (Third), Q the series maximum (First), F the minimum (Second).
-        Public ReadOnly Property V As Double
-            Get
-                Return Third
-            End Get
-        End Property
-        Public ReadOnly Property Q As Double
-            Get
-                Return First
-            End Get
-        End Property
-        Public ReadOnly Property F As Double
-            Get
-                Return Second
-            End Get
-        End Property
+        ' The bounds CaptureSeriesBounds stores, as the overlay rescale reads them:
+        ' Third the last raw time, First the series maximum, Second the minimum.
         ' The end of the range the peak naming searches up to: the last raw time.
         Public ReadOnly Property AverageWidth As Double
             Get
@@ -364,17 +343,6 @@ Friend Module ChartStyles
         Public ReadOnly Property Rate As Double
             Get
                 Return Fourth
-            End Get
-        End Property
-        Public ReadOnly Property T As Double
-            Get
-                Return Fourth
-            End Get
-        End Property
-        ' The area reject value that the calibration page shows.
-        Public ReadOnly Property G As Double
-            Get
-                Return AreaReject
             End Get
         End Property
     End Structure
