@@ -76,9 +76,9 @@ Partial Public NotInheritable Class AnalysisForm
         ' on screen. Whether LogFile is set decides which marker record receives it.
         CurveCalculations.Coefficients.Q = position
         If IsNothing(LogFile) Then
-            ChartStyles.RangeMarker.G = position
+            ChartStyles.RangeMarker.LowerLinePosition = position
         Else
-            ChartStyles.LoadMarker.G = position
+            ChartStyles.LoadMarker.LowerLinePosition = position
         End If
         Chart1.ResumeLayout()
         labelFont = Nothing
@@ -87,7 +87,7 @@ Partial Public NotInheritable Class AnalysisForm
     ''' <summary>
     ''' Mirrors PlotLowerCalibrationLine for the upper calibration line. It uses series 131020 and
     ''' prefix 131190, tests IsWithinLowerLimit, and stores the position in Coefficients.F and the
-    ''' marker's N field. Keep the two methods in step when changing label layout.
+    ''' marker's UpperLinePosition field. Keep the two methods in step when changing label layout.
     ''' </summary>
     Private Sub PlotUpperCalibrationLine(ByVal position As Double)
         Dim yTop As Double = ResourceData.ReadDouble(84936)
@@ -141,9 +141,9 @@ Partial Public NotInheritable Class AnalysisForm
         ' Stored only after the line is drawn, mirroring Coefficients.Q for the lower line.
         CurveCalculations.Coefficients.F = position
         If IsNothing(LogFile) Then
-            ChartStyles.RangeMarker.N = position
+            ChartStyles.RangeMarker.UpperLinePosition = position
         Else
-            ChartStyles.LoadMarker.N = position
+            ChartStyles.LoadMarker.UpperLinePosition = position
         End If
         Chart1.ResumeLayout()
         labelFont = Nothing
@@ -200,14 +200,14 @@ Partial Public NotInheritable Class AnalysisForm
     Public Sub RefreshMarkers()
         If IsNothing(CurveCalculations.Series.M) Then Exit Sub
         If IsNothing(CurveCalculations.CurrentSample) Then Exit Sub
-        If ChartStyles.PrimaryMarker.Q > ResourceData.ReadDouble(85172) And If(IsNothing(CurveCalculations.CurrentSample.Q), 1, 0) = ResourceData.ReadInt32(85180) Then
-            ' R is stored before drawing, so the marker record and the line always agree.
-            ChartStyles.PrimaryMarker.R = CurveCalculations.CurrentSample.Q
-            PlotMarkerLine(ChartStyles.PrimaryMarker.R)
+        If ChartStyles.PrimaryMarker.Minimum > ResourceData.ReadDouble(85172) And If(IsNothing(CurveCalculations.CurrentSample.Q), 1, 0) = ResourceData.ReadInt32(85180) Then
+            ' MarkerLinePosition is stored before drawing, so the marker record and the line always agree.
+            ChartStyles.PrimaryMarker.MarkerLinePosition = CurveCalculations.CurrentSample.Q
+            PlotMarkerLine(ChartStyles.PrimaryMarker.MarkerLinePosition)
         End If
-        If ChartStyles.PrimaryMarker.Q > ResourceData.ReadDouble(85184) And If(IsNothing(CurveCalculations.CurrentSample.T), 1, 0) = ResourceData.ReadInt32(85192) Then
-            ChartStyles.PrimaryMarker.O = CurveCalculations.CurrentSample.T
-            PlotDistanceLabels(ChartStyles.PrimaryMarker.O)
+        If ChartStyles.PrimaryMarker.Minimum > ResourceData.ReadDouble(85184) And If(IsNothing(CurveCalculations.CurrentSample.T), 1, 0) = ResourceData.ReadInt32(85192) Then
+            ChartStyles.PrimaryMarker.DistanceLinePosition = CurveCalculations.CurrentSample.T
+            PlotDistanceLabels(ChartStyles.PrimaryMarker.DistanceLinePosition)
         End If
     End Sub
 

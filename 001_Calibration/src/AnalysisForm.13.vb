@@ -312,8 +312,8 @@ Partial Public NotInheritable Class AnalysisForm
             End If
 
             If mode = ResourceData.ReadInt32(86112) And If(IsNothing(ChartStyles.AccentColors.Label), 1, 0) = ResourceData.ReadInt32(86116) And ColorSettings.LQ(settingsFile) = ResourceData.ReadInt32(86120) Then Me.Chart1.Titles.Add(ChartStyles.AccentColors.Label.Replace(ResourceStrings.GetString(131342), ResourceStrings.GetString(131347)))
-            If mode = ResourceData.ReadInt32(86124) And If(IsNothing(ChartStyles.AxisStyles.L), 1, 0) = ResourceData.ReadInt32(86128) And ColorSettings.DQ(settingsFile) = ResourceData.ReadInt32(86132) Then
-                Me.Chart1.Titles.Add(ChartStyles.AxisStyles.L.Replace(ResourceStrings.GetString(131342), ResourceStrings.GetString(131347)))
+            If mode = ResourceData.ReadInt32(86124) And If(IsNothing(ChartStyles.AxisStyles.Title), 1, 0) = ResourceData.ReadInt32(86128) And ColorSettings.DQ(settingsFile) = ResourceData.ReadInt32(86132) Then
+                Me.Chart1.Titles.Add(ChartStyles.AxisStyles.Title.Replace(ResourceStrings.GetString(131342), ResourceStrings.GetString(131347)))
             End If
 
             If mode = ResourceData.ReadInt32(86136) And If(IsNothing(ChartStyles.PrimaryColors.Label), 1, 0) = ResourceData.ReadInt32(86140) And ColorSettings.UQ(settingsFile) = ResourceData.ReadInt32(86144) Then _
@@ -414,9 +414,9 @@ Partial Public NotInheritable Class AnalysisForm
                     If ChartStyles.SecondaryColors.Second < minY Then minY = ChartStyles.SecondaryColors.Second
                 End If
             Case 0
-                maxX = ChartStyles.AxisStyles.T
-                maxY = ChartStyles.AxisStyles.Q
-                minY = ChartStyles.AxisStyles.F
+                maxX = ChartStyles.AxisStyles.Size
+                maxY = ChartStyles.AxisStyles.Minimum
+                minY = ChartStyles.AxisStyles.Maximum
                 ' Unlike the other cases, this overlay ignores its checkbox and depends only on
                 ' the point count and the Enabled flag.
                 If Chart1.Series(ResourceStrings.GetString(18098)).Points.Count > ResourceData.ReadInt32(86284) And Chart1.Series(ResourceStrings.GetString(18098)).Enabled Then

@@ -123,8 +123,8 @@ Partial Public Class AnalysisForm
                 sender.Backcolor = ErrorForeColor
                 Call MarkSettingChanged(sender)
             Else
-                If CurrentMode = PlotMode.Generic Then CurveCalculations.InterpolateAt(ChartStyles.ScrollStyles.T, tDegF, tDegC)
-                If CurrentMode = PlotMode.Standard Then CurveCalculations.InterpolateAt(ChartStyles.CursorStyles.T, tDegF, tDegC)
+                If CurrentMode = PlotMode.Generic Then CurveCalculations.InterpolateAt(ChartStyles.ScrollStyles.Size, tDegF, tDegC)
+                If CurrentMode = PlotMode.Standard Then CurveCalculations.InterpolateAt(ChartStyles.CursorStyles.Size, tDegF, tDegC)
 
                 ' tDegF is used as the upper limit after InterpolateAt returns.
                 If CDbl(txtESTDCalculateBPDistributionToTemperature.Text) > tDegF Then
@@ -216,12 +216,12 @@ Partial Public Class AnalysisForm
             ' makes the "Generic" match case-insensitive.
             Select Case CurrentMode.ToString
                 Case "Generic"
-                    If CDbl(tSetTempAtRT) > ChartStyles.ScrollStyles.T Then
+                    If CDbl(tSetTempAtRT) > ChartStyles.ScrollStyles.Size Then
                         Call ErrorProvider1.SetError(sender, My.Resources.Please_enter_a_value_less_than_max_temp)
                         Exit Sub
                     End If
                 Case Else
-                    If CDbl(tSetTempAtRT) > ChartStyles.CursorStyles.T Then
+                    If CDbl(tSetTempAtRT) > ChartStyles.CursorStyles.Size Then
                         Call ErrorProvider1.SetError(sender, My.Resources.Please_enter_a_value_less_than_max_temp)
                         Exit Sub
                     End If

@@ -559,7 +559,7 @@ Public Class ChartForm
                     If UseActualRange = True Then Chart1.Series("File1: ").Points.RemoveAt(DataFile1.PointCount)
                     UpdateStoredStatDataFromPointCollectionAction(1)
                     ChartStyles.AxisBounds.V = 0
-                    ChartStyles.AxisBounds.T = 0
+                    ChartStyles.AxisBounds.Size = 0
                     SubResetChartXAxisMaximumToMaxPointsInAnyGraphs()
                     SubResetChartYAxisMinimumAndMaximumToMinAndMaxPointsInAnyGraphs()
                     bb = True
@@ -575,7 +575,7 @@ Public Class ChartForm
                     If UseActualRange = True Then Chart1.Series("File2: ").Points.RemoveAt(DataFile2.PointCount)
                     UpdateStoredStatDataFromPointCollectionAction(2)
                     ChartStyles.AxisBounds.V = 0
-                    ChartStyles.AxisBounds.T = 0
+                    ChartStyles.AxisBounds.Size = 0
                     SubResetChartXAxisMaximumToMaxPointsInAnyGraphs()
                     SubResetChartYAxisMinimumAndMaximumToMinAndMaxPointsInAnyGraphs()
                     bb = True
@@ -591,7 +591,7 @@ Public Class ChartForm
                     If UseActualRange = True Then Chart1.Series("File3: ").Points.RemoveAt(DataFile3.PointCount)
                     UpdateStoredStatDataFromPointCollectionAction(3)
                     ChartStyles.AxisBounds.V = 0
-                    ChartStyles.AxisBounds.T = 0
+                    ChartStyles.AxisBounds.Size = 0
                     SubResetChartXAxisMaximumToMaxPointsInAnyGraphs()
                     SubResetChartYAxisMinimumAndMaximumToMinAndMaxPointsInAnyGraphs()
                     bb = True
@@ -607,7 +607,7 @@ Public Class ChartForm
                     If UseActualRange = True Then Chart1.Series("File4: ").Points.RemoveAt(DataFile4.PointCount)
                     UpdateStoredStatDataFromPointCollectionAction(4)
                     ChartStyles.AxisBounds.V = 0
-                    ChartStyles.AxisBounds.T = 0
+                    ChartStyles.AxisBounds.Size = 0
                     SubResetChartXAxisMaximumToMaxPointsInAnyGraphs()
                     SubResetChartYAxisMinimumAndMaximumToMinAndMaxPointsInAnyGraphs()
                     bb = True
@@ -623,7 +623,7 @@ Public Class ChartForm
                     If UseActualRange = True Then Chart1.Series("File5: ").Points.RemoveAt(DataFile5.PointCount)
                     UpdateStoredStatDataFromPointCollectionAction(5)
                     ChartStyles.AxisBounds.V = 0
-                    ChartStyles.AxisBounds.T = 0
+                    ChartStyles.AxisBounds.Size = 0
                     SubResetChartXAxisMaximumToMaxPointsInAnyGraphs()
                     SubResetChartYAxisMinimumAndMaximumToMinAndMaxPointsInAnyGraphs()
                     bb = True

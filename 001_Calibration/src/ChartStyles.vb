@@ -369,35 +369,12 @@ Friend Module ChartStyles
         Dim Gap As Double
         Dim Extent As Double
         Dim Title As String
-        Dim Start, [End], O, R, G, N, Lower As Double
+        Dim Start, [End], DistanceLinePosition, MarkerLinePosition, LowerLinePosition, UpperLinePosition, Lower As Double
         Dim Upper, V As Double
 
         ' CaptureSeriesBounds stores the series minimum in Maximum and the maximum in Minimum
         ' (read back crosswise), and the last raw time in Size: the overlay rescale reads them as
-        ' F (lowest y), Q (highest y) and T (last time); L is the run's file name kept in Title.
-        Public ReadOnly Property F As Double
-            Get
-                Return Maximum
-            End Get
-        End Property
-        Public ReadOnly Property Q As Double
-            Get
-                Return Minimum
-            End Get
-        End Property
-        Public Property T As Double
-            Get
-                Return Size
-            End Get
-            Set(value As Double)
-                Size = value
-            End Set
-        End Property
-        Public ReadOnly Property L As String
-            Get
-                Return Title
-            End Get
-        End Property
+        ' Maximum (lowest y), Minimum (highest y) and Size (last time); Title is the run's file name.
     End Structure
 
 End Module
