@@ -82,10 +82,10 @@ Public Module RecordStore
         End If
 
         filePath = If(entryPath Is Nothing, "", entryPath)
-        primaryValue = ResolveFieldPath(index, TL, isOption)
-        secondaryValue = ResolveFieldPath(index, LL, isOption)
-        tertiaryValue = ResolveFieldPath(index, HL, isOption)
-        quaternaryValue = ResolveFieldPath(index, WL, isOption)
+        primaryValue = ResolveFieldPath(index, PrimaryField, isOption)
+        secondaryValue = ResolveFieldPath(index, SecondaryField, isOption)
+        tertiaryValue = ResolveFieldPath(index, TertiaryField, isOption)
+        quaternaryValue = ResolveFieldPath(index, QuaternaryField, isOption)
         found = True
     End Sub
 
@@ -115,14 +115,14 @@ Public Module RecordStore
         Dim result As String = Nothing
         Dim fieldText As String = Nothing
         Select Case field
-            Case TL
+            Case PrimaryField
                 ' LTrim and RTrim return an empty string for Nothing, so Length is safe. Blank
                 ' text is then turned into Nothing so every mode below treats it as absent.
                 fieldText = RTrim(LTrim(entry.PrimaryText))
                 If (fieldText.Length = 0) Then
                     fieldText = Nothing
                 End If
-                ' The LL, HL and WL cases repeat this mode chain on their own fields. Any change
+                ' The SecondaryField, TertiaryField and QuaternaryField cases repeat this mode chain on their own fields. Any change
                 ' here has to be made in all four.
                 If entry.PrimaryMode = NONE_ShipName Then
                     Return Nothing
@@ -181,7 +181,7 @@ Public Module RecordStore
                     ' The stored default is returned untrimmed, and the field text is ignored.
                     Return entry.PrimaryDefault
                 End If
-            Case LL
+            Case SecondaryField
                 fieldText = RTrim(LTrim(entry.SecondaryText))
                 If (fieldText.Length = 0) Then
                     fieldText = Nothing
@@ -236,7 +236,7 @@ Public Module RecordStore
                 End If
 
 
-            Case HL
+            Case TertiaryField
                 fieldText = RTrim(LTrim(entry.TertiaryText))
                 If (fieldText.Length = 0) Then
                     fieldText = Nothing
@@ -291,7 +291,7 @@ Public Module RecordStore
                 End If
 
 
-            Case WL
+            Case QuaternaryField
                 fieldText = RTrim(LTrim(entry.QuaternaryText))
                 If (fieldText.Length = 0) Then
                     fieldText = Nothing
@@ -382,10 +382,10 @@ Public Module RecordStore
         Dim entryPath As String = entry.FilePath
 
         summary = CDimages
-        primaryLabel = ResolveFieldLabel(index, TL, isOption)
-        secondaryLabel = ResolveFieldLabel(index, LL, isOption)
-        tertiaryLabel = ResolveFieldLabel(index, HL, isOption)
-        quaternaryLabel = ResolveFieldLabel(index, WL, isOption)
+        primaryLabel = ResolveFieldLabel(index, PrimaryField, isOption)
+        secondaryLabel = ResolveFieldLabel(index, SecondaryField, isOption)
+        tertiaryLabel = ResolveFieldLabel(index, TertiaryField, isOption)
+        quaternaryLabel = ResolveFieldLabel(index, QuaternaryField, isOption)
 
         ' This assignment sets the result, so the summary always starts with the file path, which
         ' can be Nothing for a default entry.
@@ -436,9 +436,9 @@ Public Module RecordStore
         Dim result As String = Nothing
         Dim fieldText As String = Nothing
         Select Case field
-            Case TL
+            Case PrimaryField
                 fieldText = RTrim(LTrim(entry.PrimaryText))
-                ' The LL, HL and WL cases repeat this chain. Keep the four in step.
+                ' The SecondaryField, TertiaryField and QuaternaryField cases repeat this chain. Keep the four in step.
                 If entry.PrimaryMode = NONE_ShipName Then
                     Return Nothing
                 ElseIf entry.PrimaryMode = ABSOLUTE_SHIPNAME Then
@@ -474,7 +474,7 @@ Public Module RecordStore
                     ' A Nothing default makes this field disappear from the summary.
                     Return entry.PrimaryDefault
                 End If
-            Case LL
+            Case SecondaryField
                 fieldText = RTrim(LTrim(entry.SecondaryText))
                 If entry.SecondaryMode = NONE_ShipName Then
                     Return Nothing
@@ -508,7 +508,7 @@ Public Module RecordStore
                 ElseIf entry.SecondaryMode = CONTENT Then
                     Return entry.SecondaryDefault
                 End If
-            Case HL
+            Case TertiaryField
                 fieldText = RTrim(LTrim(entry.TertiaryText))
                 If entry.TertiaryMode = NONE_ShipName Then
                     Return Nothing
@@ -542,7 +542,7 @@ Public Module RecordStore
                 ElseIf entry.TertiaryMode = CONTENT Then
                     Return entry.TertiaryDefault
                 End If
-            Case WL
+            Case QuaternaryField
                 fieldText = RTrim(LTrim(entry.QuaternaryText))
                 If entry.QuaternaryMode = NONE_ShipName Then
                     Return Nothing
@@ -800,10 +800,10 @@ Public Module RecordStore
     Public Const GLOBAL_MAX_SHIPS As Integer = 5
     Public Const GLOBAL_MAX_CUTPOINT As Integer = 5
     ' The four parameter fields of a record.
-    Public Const TL As Integer = 0
-    Public Const LL As Integer = 1
-    Public Const HL As Integer = 2
-    Public Const WL As Integer = 3
+    Public Const PrimaryField As Integer = 0
+    Public Const SecondaryField As Integer = 1
+    Public Const TertiaryField As Integer = 2
+    Public Const QuaternaryField As Integer = 3
     ''' <summary>
     ''' Parameter modes as the options dialog stores them (0 none to 6 other). A flag byte counts as
     ''' set when it equals IDENTIFIER_IN_SHIPTYPE, the value a checked box and the auto-run and
