@@ -232,7 +232,7 @@ Friend NotInheritable Class ConfigStore
         End Get
     End Property
 
-    Public Shared ReadOnly Property V As ReportSettingsCache.ReportNameFormat
+    Public Shared ReadOnly Property ReportFileNameFormat As ReportSettingsCache.ReportNameFormat
         Get
             Return CType(iFoldersFileNameOptions, ReportSettingsCache.ReportNameFormat)
         End Get
@@ -247,7 +247,7 @@ Friend NotInheritable Class ConfigStore
         End Get
     End Property
 
-    Public Shared ReadOnly Property Q As FolderMode
+    Public Shared ReadOnly Property OutputFolderMode As FolderMode
         Get
             Return CType(DateFolderMode, FolderMode)
         End Get

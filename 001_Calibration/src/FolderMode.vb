@@ -1,5 +1,5 @@
 ''' <summary>
-''' Output folder mode (ConfigStore.Q): EventTime adds a subfolder named from the current time.
+''' Output folder mode (ConfigStore.OutputFolderMode): EventTime adds a subfolder named from the current time.
 ''' </summary>
 Public Enum FolderMode As Integer
     EventTime = 1

@@ -57,7 +57,7 @@ Partial Module ReportWriter
     Public Function GetReportFilePath(extension As String, Optional useStandardSuffix As Boolean = True) As String
         Dim folder As String = ConfigStore.GetValueByField(AppContext.AppContext.AnalysisForm.Host.CurrProc.FileName, ConfigStore.EntryField.Path)
         If IsNothing(folder) Then folder = Application.StartupPath & ResourceStrings.GetString(205280)
-        If ConfigStore.Q = FolderMode.EventTime Then
+        If ConfigStore.OutputFolderMode = FolderMode.EventTime Then
             Dim timeText As String
             Dim currentTime As Date = Now
             timeText = currentTime.ToString(ResourceStrings.GetString(140820))
@@ -99,7 +99,7 @@ Partial Module ReportWriter
         Dim resultPath As String
         Dim folder As String = ConfigStore.GetValueByField(AppContext.AppContext.AnalysisForm.Host.CurrProc.FileName, ConfigStore.EntryField.Path)
         If IsNothing(folder) Then folder = Application.StartupPath & ResourceStrings.GetString(205280)
-        If ConfigStore.Q = FolderMode.EventTime Then
+        If ConfigStore.OutputFolderMode = FolderMode.EventTime Then
             Dim timeText As String = Now.ToString(ResourceStrings.GetString(140820))
             folder &= ResourceStrings.GetString(64726) & timeText
         End If

@@ -112,7 +112,7 @@ Partial Module ReportWriter
         If IsNothing(sampleName) = True Then sampleName = "No Vehicle Name"
         If IsNothing(trialNumber) = True Then trialNumber = "No Trial Number"
 
-        Dim currentAppType As ReportSettingsCache.ReportNameFormat = ConfigStore.V
+        Dim currentAppType As ReportSettingsCache.ReportNameFormat = ConfigStore.ReportFileNameFormat
 
         ' The case labels are matched against the enum member name as text, so a renamed member
         ' falls through to the end of the Select, where the function returns Nothing.
