@@ -352,47 +352,6 @@ Partial Friend Module ReportWriter
         Public Value3 As Double
         Public Value4 As Double
         Public Value5 As Double
-        ' The five values in the order the readers fill them: Q, F, V, T and G.
-        Public Property Q As Double
-            Get
-                Return Value1
-            End Get
-            Set(value As Double)
-                Value1 = value
-            End Set
-        End Property
-        Public Property F As Double
-            Get
-                Return Value2
-            End Get
-            Set(value As Double)
-                Value2 = value
-            End Set
-        End Property
-        Public Property V As Double
-            Get
-                Return Value3
-            End Get
-            Set(value As Double)
-                Value3 = value
-            End Set
-        End Property
-        Public Property T As Double
-            Get
-                Return Value4
-            End Get
-            Set(value As Double)
-                Value4 = value
-            End Set
-        End Property
-        Public Property G As Double
-            Get
-                Return Value5
-            End Get
-            Set(value As Double)
-                Value5 = value
-            End Set
-        End Property
     End Structure
 
     Public Structure ReportData

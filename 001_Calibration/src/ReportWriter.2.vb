@@ -526,11 +526,11 @@ Partial Module ReportWriter
             offset = ResourceData.ReadDouble(148500)
             height = ResourceData.ReadDouble(148508)
             evaluated = ResourceData.ReadDouble(148516)
-            level = samples(index).Q
-            inputA = samples(index).F
-            inputB = samples(index).V
-            inputC = samples(index).T
-            inputD = samples(index).G
+            level = samples(index).Value1
+            inputA = samples(index).Value2
+            inputB = samples(index).Value3
+            inputC = samples(index).Value4
+            inputD = samples(index).Value5
 
             ' Each index variable keeps the last record whose level equals its fixed level. A
             ' repeated level overwrites the earlier index, and a level never seen leaves the
@@ -633,11 +633,11 @@ Partial Module ReportWriter
                 count = count + ResourceData.ReadInt32(148796)
                 ReDim Preserve records(count + ResourceData.ReadInt32(148800) - 1)
                 With records(count)
-                    .Q = valueQ
-                    .F = valueF
-                    .V = valueV
-                    .T = valueT
-                    .G = valueG
+                    .Value1 = valueQ
+                    .Value2 = valueF
+                    .Value3 = valueV
+                    .Value4 = valueT
+                    .Value5 = valueG
                 End With
             End If
         Next

@@ -345,12 +345,12 @@ Partial Module ReportWriter
             height = ResourceData.ReadDouble(149836)
             evaluated = ResourceData.ReadDouble(149844)
 
-            level = records(i).Q
+            level = records(i).Value1
 
-            firstParam = records(i).F
-            secondParam = records(i).V
-            thirdParam = records(i).T
-            fourthParam = records(i).G
+            firstParam = records(i).Value2
+            secondParam = records(i).Value3
+            thirdParam = records(i).Value4
+            fourthParam = records(i).Value5
 
             ' Each index keeps the last record whose level equals its stored level. A level
             ' appearing twice points at the later record.
@@ -463,11 +463,11 @@ Partial Module ReportWriter
                 ' The array grows by one slot per kept record. Records are packed in reading
                 ' order, so an array index is not the settings index it came from.
                 ReDim Preserve records(count + ResourceData.ReadInt32(150076) - 1)
-                records(count).Q = firstValue
-                records(count).F = secondValue
-                records(count).V = thirdValue
-                records(count).T = fourthValue
-                records(count).G = fifthValue
+                records(count).Value1 = firstValue
+                records(count).Value2 = secondValue
+                records(count).Value3 = thirdValue
+                records(count).Value4 = fourthValue
+                records(count).Value5 = fifthValue
             End If
 
         Next
