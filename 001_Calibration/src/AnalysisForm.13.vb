@@ -522,7 +522,7 @@ Partial Public NotInheritable Class AnalysisForm
     End Sub
 
     Private Sub LoadProcedure(ByVal procedurePath As String, ByVal loadFile As Boolean, ByRef hasMessage As Boolean, Optional ByVal showBusy As Boolean = True)
-        If LogWriter.R = ResourceData.ReadInt32(86396) Then LogWriter.WriteDebugLog(ResourceStrings.GetString(131413), ResourceData.ReadInt32(86400) <> 0)
+        If LogWriter.DebugLogLevel = ResourceData.ReadInt32(86396) Then LogWriter.WriteDebugLog(ResourceStrings.GetString(131413), ResourceData.ReadInt32(86400) <> 0)
 
         ' hasMessage is set at entry and set again at the end, after any message has been shown.
         hasMessage = ResourceData.ReadInt32(86404) <> 0

@@ -101,8 +101,8 @@ Partial Public NotInheritable Class AnalysisForm
     ''' Method used to save the procedure, either under a new name or in place, and reload it
     ''' </summary>
     Private Sub SaveAndReloadProcedure(ByVal SaveAsNewFile As Boolean, ByRef ProcedureSaved As Boolean)
-        ' The debug log entry is written only when LogWriter.R equals the stored level.
-        If LogWriter.R = ResourceData.ReadInt32(86812) Then
+        ' The debug log entry is written only when LogWriter.DebugLogLevel equals the stored level.
+        If LogWriter.DebugLogLevel = ResourceData.ReadInt32(86812) Then
             LogWriter.WriteDebugLog(ResourceStrings.GetString(132792), ResourceData.ReadInt32(86816) <> 0)
         End If
         ' This is the default result; every Exit Sub below returns with this value unless
@@ -238,7 +238,7 @@ Partial Public NotInheritable Class AnalysisForm
                     SetBusyStateTimed(ResourceData.ReadInt32(87024) <> 0, Nothing)
                 End If
 
-                If LogWriter.R = ResourceData.ReadInt32(87028) Then
+                If LogWriter.DebugLogLevel = ResourceData.ReadInt32(87028) Then
                     LogWriter.WriteDebugLog(ResourceStrings.GetString(133790), ResourceData.ReadInt32(87032) <> 0)
                 End If
             End If
@@ -252,7 +252,7 @@ Partial Public NotInheritable Class AnalysisForm
         ' The result starts at its default and is replaced only after SaveToFile has returned. If
         ' the write throws, ProcedureSaved keeps this value and every change flag stays set.
         ProcedureSaved = ResourceData.ReadInt32(87036) <> 0
-        If LogWriter.R = ResourceData.ReadInt32(87040) Then
+        If LogWriter.DebugLogLevel = ResourceData.ReadInt32(87040) Then
             LogWriter.WriteDebugLog(ResourceStrings.GetString(133827), ResourceData.ReadInt32(87044) <> 0)
         End If
 

@@ -86,7 +86,7 @@ Partial Public NotInheritable Class AnalysisForm
     End Sub
 
     Private Sub OnSaveProcedure(ByVal e As Object, ByVal o As System.EventArgs) Handles btnCalibrationSaveAsActiveRTMix.Click
-        If LogWriter.R = ResourceData.ReadInt32(97368) Then LogWriter.WriteDebugLog(ResourceStrings.GetString(145905), ResourceData.ReadInt32(97372) <> 0)
+        If LogWriter.DebugLogLevel = ResourceData.ReadInt32(97368) Then LogWriter.WriteDebugLog(ResourceStrings.GetString(145905), ResourceData.ReadInt32(97372) <> 0)
         If IsNothing(Host) Then Exit Sub
         Dim ErrMsg As String = Nothing
         Dim RTMixMissing As Boolean = CalibrationCalculator.ValidateCalibration(ErrMsg)
@@ -122,7 +122,7 @@ Partial Public NotInheritable Class AnalysisForm
             Dim MsgToUser2 As String = ResourceStrings.GetString(146236)
             ShowMessage(MsgToUser2, CType(ResourceData.ReadInt32(97436), MessageBoxButtons), CType(ResourceData.ReadInt32(97440), MessageBoxIcon))
         End If
-        If LogWriter.R = ResourceData.ReadInt32(97444) Then LogWriter.WriteDebugLog(ResourceStrings.GetString(146658), ResourceData.ReadInt32(97448) <> 0)
+        If LogWriter.DebugLogLevel = ResourceData.ReadInt32(97444) Then LogWriter.WriteDebugLog(ResourceStrings.GetString(146658), ResourceData.ReadInt32(97448) <> 0)
     End Sub
 
 #Region "RTMIX FILES Calibration Components TABLE"
@@ -523,22 +523,22 @@ Partial Public NotInheritable Class AnalysisForm
         Dim BackupIndex As Integer = CalibrationCalculator.IndexOfPeak(CalibrationCalculator.BackupPoints, CalPoint.Name)
         Dim ErrMsg As String = Nothing
         Dim IsValid As Boolean = ResourceData.ReadInt32(98088) <> 0
-        If LogWriter.R = ResourceData.ReadInt32(98092) Then LogWriter.WriteDebugLog(ResourceStrings.GetString(148939), ResourceData.ReadInt32(98096) <> 0)
+        If LogWriter.DebugLogLevel = ResourceData.ReadInt32(98092) Then LogWriter.WriteDebugLog(ResourceStrings.GetString(148939), ResourceData.ReadInt32(98096) <> 0)
         ' Validation runs only for sources other than the two named ones. For those two, IsValid
         ' keeps its initial value.
         If AppSettings.ActiveOptions.SourceName <> ResourceStrings.GetString(6194) And AppSettings.ActiveOptions.SourceName <> ResourceStrings.GetString(5539) Then IsValid = CalibrationCalculator.TryValidateCalibration(CalPoint, ErrMsg)
         ' A retention time equal to this stored value overrides the validation result above.
         If CalPoint.RetentionTime = ResourceData.ReadDouble(98116) Then IsValid = ResourceData.ReadInt32(98124) <> 0
-        If LogWriter.R = ResourceData.ReadInt32(98128) Then LogWriter.WriteDebugLog(ResourceStrings.GetString(149012) & IsValid.ToString(), ResourceData.ReadInt32(98132) <> 0)
+        If LogWriter.DebugLogLevel = ResourceData.ReadInt32(98128) Then LogWriter.WriteDebugLog(ResourceStrings.GetString(149012) & IsValid.ToString(), ResourceData.ReadInt32(98132) <> 0)
         If CalPoint.IsFixed And IsValid Then
-            If LogWriter.R = ResourceData.ReadInt32(98136) Then LogWriter.WriteDebugLog(ResourceStrings.GetString(149041), ResourceData.ReadInt32(98140) <> 0)
+            If LogWriter.DebugLogLevel = ResourceData.ReadInt32(98136) Then LogWriter.WriteDebugLog(ResourceStrings.GetString(149041), ResourceData.ReadInt32(98140) <> 0)
             ' Only an index above the stored bound is used. Otherwise the backup selection is
             ' skipped and only the base time is set.
             If BackupIndex > ResourceData.ReadInt32(98144) Then CalibrationCalculator.ApplyPeakSelection(CalibrationCalculator.BackupPoints(BackupIndex), ResourceData.ReadInt32(98148) <> 0, ResourceData.ReadInt32(98152) <> 0, CalPoint.Name, CType(ResourceData.ReadInt32(98156), PlotMode))
             CalibrationCalculator.SetBaseByName(CalPoint.RetentionTime, CalPoint.Name)
-            If LogWriter.R = ResourceData.ReadInt32(98160) Then LogWriter.WriteDebugLog(ResourceStrings.GetString(149152), ResourceData.ReadInt32(98164) <> 0)
+            If LogWriter.DebugLogLevel = ResourceData.ReadInt32(98160) Then LogWriter.WriteDebugLog(ResourceStrings.GetString(149152), ResourceData.ReadInt32(98164) <> 0)
             CalibrationCalculator.LoadGridFromRows(CType(ResourceData.ReadInt32(98168), PlotMode))
-            If LogWriter.R = ResourceData.ReadInt32(98172) Then LogWriter.WriteDebugLog(ResourceStrings.GetString(149241), ResourceData.ReadInt32(98176) <> 0)
+            If LogWriter.DebugLogLevel = ResourceData.ReadInt32(98172) Then LogWriter.WriteDebugLog(ResourceStrings.GetString(149241), ResourceData.ReadInt32(98176) <> 0)
             ' This runs after the grid reload, so whatever the reload wrote, the row ends up
             ' showing the edited retention time.
             CalibrationCalculator.SetCell(e.RowIndex, CType(ResourceData.ReadInt32(98180), CalibrationCalculator.ColumnKind), CalPoint.RetentionTime)
@@ -548,21 +548,21 @@ Partial Public NotInheritable Class AnalysisForm
         ' Reverting reads BackupPoints(BackupIndex) directly, so this path needs the edited name
         ' to be present in BackupPoints.
         If CalPoint.IsFixed And (IsValid = (ResourceData.ReadInt32(98192) <> 0)) Then
-            If LogWriter.R = ResourceData.ReadInt32(98196) Then LogWriter.WriteDebugLog(ResourceStrings.GetString(149330), ResourceData.ReadInt32(98200) <> 0)
-            If LogWriter.R = ResourceData.ReadInt32(98204) Then LogWriter.WriteDebugLog(ResourceStrings.GetString(149241), ResourceData.ReadInt32(98208) <> 0)
+            If LogWriter.DebugLogLevel = ResourceData.ReadInt32(98196) Then LogWriter.WriteDebugLog(ResourceStrings.GetString(149330), ResourceData.ReadInt32(98200) <> 0)
+            If LogWriter.DebugLogLevel = ResourceData.ReadInt32(98204) Then LogWriter.WriteDebugLog(ResourceStrings.GetString(149241), ResourceData.ReadInt32(98208) <> 0)
             CalibrationCalculator.SetCell(e.RowIndex, CType(ResourceData.ReadInt32(98212), CalibrationCalculator.ColumnKind), CalibrationCalculator.BackupPoints(BackupIndex).RetentionTime)
             ShowMessage(ErrMsg, CType(ResourceData.ReadInt32(98216), MessageBoxButtons), CType(ResourceData.ReadInt32(98220), MessageBoxIcon))
         End If
         If (CalPoint.IsFixed = (ResourceData.ReadInt32(98224) <> 0)) And IsValid Then
-            If LogWriter.R = ResourceData.ReadInt32(98228) Then LogWriter.WriteDebugLog(ResourceStrings.GetString(149443), ResourceData.ReadInt32(98232) <> 0)
+            If LogWriter.DebugLogLevel = ResourceData.ReadInt32(98228) Then LogWriter.WriteDebugLog(ResourceStrings.GetString(149443), ResourceData.ReadInt32(98232) <> 0)
             CalibrationCalculator.SetBaseByName(CalPoint.RetentionTime, CalPoint.Name)
-            If LogWriter.R = ResourceData.ReadInt32(98236) Then LogWriter.WriteDebugLog(ResourceStrings.GetString(149241), ResourceData.ReadInt32(98240) <> 0)
+            If LogWriter.DebugLogLevel = ResourceData.ReadInt32(98236) Then LogWriter.WriteDebugLog(ResourceStrings.GetString(149241), ResourceData.ReadInt32(98240) <> 0)
             CalibrationCalculator.SetCell(e.RowIndex, CType(ResourceData.ReadInt32(98244), CalibrationCalculator.ColumnKind), CalPoint.RetentionTime)
             CalibrationCalculator.ApplyRowColors(CType(ResourceData.ReadInt32(98248), PlotMode))
         End If
         If (CalPoint.IsFixed = (ResourceData.ReadInt32(98252) <> 0)) And (IsValid = (ResourceData.ReadInt32(98256) <> 0)) Then
-            If LogWriter.R = ResourceData.ReadInt32(98260) Then LogWriter.WriteDebugLog(ResourceStrings.GetString(149556), ResourceData.ReadInt32(98264) <> 0)
-            If LogWriter.R = ResourceData.ReadInt32(98268) Then LogWriter.WriteDebugLog(ResourceStrings.GetString(149241), ResourceData.ReadInt32(98272) <> 0)
+            If LogWriter.DebugLogLevel = ResourceData.ReadInt32(98260) Then LogWriter.WriteDebugLog(ResourceStrings.GetString(149556), ResourceData.ReadInt32(98264) <> 0)
+            If LogWriter.DebugLogLevel = ResourceData.ReadInt32(98268) Then LogWriter.WriteDebugLog(ResourceStrings.GetString(149241), ResourceData.ReadInt32(98272) <> 0)
             CalibrationCalculator.SetCell(e.RowIndex, CType(ResourceData.ReadInt32(98276), CalibrationCalculator.ColumnKind), ResourceData.ReadDouble(98280))
             CalibrationCalculator.ApplyRowColors(CType(ResourceData.ReadInt32(98288), PlotMode))
             ShowMessage(ErrMsg, CType(ResourceData.ReadInt32(98292), MessageBoxButtons), CType(ResourceData.ReadInt32(98296), MessageBoxIcon))

@@ -22,7 +22,7 @@ Partial Public NotInheritable Class AnalysisForm
   ''' <param name="procText">Procedure text passed to the report writer</param>
   ''' <remarks></remarks>
   Private Sub RunAnalysisProcedure(ByVal action As CalibrationAction, Optional ByVal procText As String = Nothing)
-    If LogWriter.R = ResourceData.ReadInt32(80484) Then
+    If LogWriter.DebugLogLevel = ResourceData.ReadInt32(80484) Then
       LogWriter.WriteDebugLog(ResourceStrings.GetString(130303), ResourceData.ReadInt32(80488) <> 0)
       LogWriter.WriteDebugLog(ResourceStrings.GetString(129900) & action.ToString(), ResourceData.ReadInt32(80492) <> 0)
     End If
@@ -96,7 +96,7 @@ Partial Public NotInheritable Class AnalysisForm
         ReportWriter.SaveReportToFile(procText)
     End Select
 
-    If LogWriter.R = ResourceData.ReadInt32(80564) Then LogWriter.WriteDebugLog(ResourceStrings.GetString(130366), ResourceData.ReadInt32(80568) <> 0)
+    If LogWriter.DebugLogLevel = ResourceData.ReadInt32(80564) Then LogWriter.WriteDebugLog(ResourceStrings.GetString(130366), ResourceData.ReadInt32(80568) <> 0)
     ReportSettingsCache.CurrentSlot = CType(ResourceData.ReadInt32(80572), ReportSettingsCache.SettingSlot)
     Me.Cursor = Cursors.Default
   End Sub
@@ -377,7 +377,7 @@ Partial Public NotInheritable Class AnalysisForm
   ''' </summary>
   ''' <remarks></remarks>
   Friend Sub ResetChartStyle()
-    If LogWriter.R = ResourceData.ReadInt32(80972) Then LogWriter.WriteDebugLog(ResourceStrings.GetString(130960), ResourceData.ReadInt32(80976) <> 0)
+    If LogWriter.DebugLogLevel = ResourceData.ReadInt32(80972) Then LogWriter.WriteDebugLog(ResourceStrings.GetString(130960), ResourceData.ReadInt32(80976) <> 0)
     CurrentMode = CType(ResourceData.ReadInt32(80980), PlotMode)
     ColorSettings.XQ()
     ChartStyles.BuildSeries()

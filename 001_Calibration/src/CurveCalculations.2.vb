@@ -11,7 +11,7 @@ Partial Public Module CurveCalculations
 
         ' Both the trace switch and each log call's flag come from stored values. Only
         ' action.ToString() is taken from the call itself.
-        If LogWriter.R = ResourceData.ReadInt32(63832) Then
+        If LogWriter.DebugLogLevel = ResourceData.ReadInt32(63832) Then
             LogWriter.WriteDebugLog(ResourceStrings.GetString(116949), ResourceData.ReadInt32(63836) <> 0)
             LogWriter.WriteDebugLog(ResourceStrings.GetString(117016) & action.ToString(), ResourceData.ReadInt32(63840) <> 0)
         End If

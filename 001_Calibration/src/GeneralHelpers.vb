@@ -42,7 +42,7 @@ Friend Module GeneralHelpers
     '
     Public Sub SaveChartImage(ByVal Chart1 As Chart, ByVal FilePath As String)
         Try
-            If (LogWriter.R = 1) Then
+            If (LogWriter.DebugLogLevel = 1) Then
                 LogWriter.WriteDebugLog(ISD.A.a_m_SAVE_IMAGE_F, False)
             End If
             ' Check if the file exists --- if so, remove it
@@ -60,7 +60,7 @@ Friend Module GeneralHelpers
             ' Always written as PNG, whatever the extension of FilePath.
             Chart1.SaveImage(FilePath, System.Drawing.Imaging.ImageFormat.Png)
         Catch ex As Exception
-            If (LogWriter.R = 1) Then
+            If (LogWriter.DebugLogLevel = 1) Then
                 LogWriter.WriteDebugLog(ISD.A.a_m_SAVE_IMAGE_F, False)
             End If
             ' Failures are only logged. The caller gets no exception or result.

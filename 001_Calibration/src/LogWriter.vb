@@ -2,15 +2,6 @@ Imports SDFileLib
 
 Module LogWriter
     Private gDebugLog_Allowed As Byte
-    ''' <summary>
-    ''' The level that callers test before the extra lines they write with WriteDebugLog (and
-    ''' before the ZZZ.txt status dump): the debug-log switch, as DebugLogLevel caches it.
-    ''' </summary>
-    Public ReadOnly Property R As Integer
-        Get
-            Return DebugLogLevel
-        End Get
-    End Property
     Public ReadOnly Property DebugLevel As Integer
         Get
             Return DebugLogLevel

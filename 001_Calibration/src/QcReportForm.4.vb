@@ -172,7 +172,7 @@ Partial Public Class QcReportForm
 
     Private Sub RunPeakSkewValidation()
 
-        If LogWriter.R = ResourceData.ReadInt32(8528) Then
+        If LogWriter.DebugLogLevel = ResourceData.ReadInt32(8528) Then
             LogWriter.WriteDebugLog(ResourceStrings.GetString(17076), ResourceData.ReadInt32(8532) <> 0)
         End If
 
@@ -516,7 +516,7 @@ Partial Public Class QcReportForm
     ''' </summary>
     Private Sub RunSkewValidationStage()
 
-        If LogWriter.R = ResourceData.ReadInt32(8932) Then
+        If LogWriter.DebugLogLevel = ResourceData.ReadInt32(8932) Then
             LogWriter.WriteDebugLog(ResourceStrings.GetString(17867), ResourceData.ReadInt32(8936) <> 0)
         End If
 
@@ -529,7 +529,7 @@ Partial Public Class QcReportForm
 
     Private Sub RunRelativeRfValidationStage()
 
-        If LogWriter.R = ResourceData.ReadInt32(8940) Then
+        If LogWriter.DebugLogLevel = ResourceData.ReadInt32(8940) Then
             LogWriter.WriteDebugLog(ResourceStrings.GetString(17980), ResourceData.ReadInt32(8944) <> 0)
         End If
 

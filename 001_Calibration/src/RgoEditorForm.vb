@@ -69,7 +69,7 @@ Public NotInheritable Class RgoEditorForm
 
         Call HelpLauncher.OpenHelp(Me)
 
-        If LogWriter.R = 1 Then LogWriter.WriteDebugLog("RGO Editor: form load started", True)
+        If LogWriter.DebugLogLevel = 1 Then LogWriter.WriteDebugLog("RGO Editor: form load started", True)
 
         ' Exactly one of this block and the next runs, depending on BQ.KNQ(). Each checks one unit
         ' button.
@@ -99,7 +99,7 @@ Public NotInheritable Class RgoEditorForm
         ' Taken from the designer size, so the form can grow but never shrink below it.
         Me.MinimumSize = Me.Size
 
-        If LogWriter.R = 1 Then LogWriter.WriteDebugLog("RGO Editor: form load finished", True)
+        If LogWriter.DebugLogLevel = 1 Then LogWriter.WriteDebugLog("RGO Editor: form load finished", True)
 
         ' Cleared last, so nothing above runs a unit conversion.
         Me.bSuppressEvents = False
@@ -932,7 +932,7 @@ Public NotInheritable Class RgoEditorForm
     ' Renames an RGO header line in the RGO file 
     '------------------------------------------------------------------------------
     Private Sub RenameRgoHeader(ByVal strRGOType As String, ByVal strNewType As String, ByRef bb As Boolean)
-        If LogWriter.R = 1 Then
+        If LogWriter.DebugLogLevel = 1 Then
             LogWriter.WriteDebugLog("Rename RGO: started", True)
             LogWriter.WriteDebugLog("Rename RGO: " & strRGOType & " to " & strNewType, True)
         End If
@@ -965,7 +965,7 @@ Public NotInheritable Class RgoEditorForm
                 End If
             Next
             'No Match Found
-            If LogWriter.R = 1 Then LogWriter.WriteDebugLog("Rename RGO: RGO not found", True)
+            If LogWriter.DebugLogLevel = 1 Then LogWriter.WriteDebugLog("Rename RGO: RGO not found", True)
         End If
 
     End Sub
@@ -975,7 +975,7 @@ Public NotInheritable Class RgoEditorForm
     '------------------------------------------------------------------------------
     Private Sub AppendRgoLines(ByVal strRGOType As String, ByRef bb As Boolean)
 
-        If LogWriter.R = 1 Then
+        If LogWriter.DebugLogLevel = 1 Then
             LogWriter.WriteDebugLog("Write RGO: started", True)
             LogWriter.WriteDebugLog("Write RGO: " & strRGOType, True)
         End If
@@ -1033,7 +1033,7 @@ Public NotInheritable Class RgoEditorForm
             System.IO.File.WriteAllLines(AppContext.AppContext.AnalysisForm.ProcedureDescription, AllLines)
 
             bb = False
-            If LogWriter.R = 1 Then LogWriter.WriteDebugLog("Write RGO: finished", True)
+            If LogWriter.DebugLogLevel = 1 Then LogWriter.WriteDebugLog("Write RGO: finished", True)
         End If
     End Sub
 
@@ -1043,7 +1043,7 @@ Public NotInheritable Class RgoEditorForm
     '------------------------------------------------------------------------------
     Private Sub WriteRgo(ByVal strRGOType As String, ByRef bb As Boolean)
 
-        If LogWriter.R = 1 Then
+        If LogWriter.DebugLogLevel = 1 Then
             LogWriter.WriteDebugLog("Write RGO: started", True)
             LogWriter.WriteDebugLog("Write RGO: " & strRGOType, True)
         End If
@@ -1084,7 +1084,7 @@ Public NotInheritable Class RgoEditorForm
             End Using
 
             bb = False
-            If LogWriter.R = 1 Then LogWriter.WriteDebugLog("Write RGO: finished", True)
+            If LogWriter.DebugLogLevel = 1 Then LogWriter.WriteDebugLog("Write RGO: finished", True)
         End If
     End Sub
 

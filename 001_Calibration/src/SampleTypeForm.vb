@@ -92,7 +92,7 @@ Public Class SampleTypeForm
     ''' no conversion runs at load.
     ''' </summary>
     Private Sub SampleTypeForm_Load(sender As Object, e As EventArgs) Handles MyBase.Load
-        If LogWriter.R = 1 Then LogWriter.WriteDebugLog(ResourceStrings.GetString(76819), False)
+        If LogWriter.DebugLogLevel = 1 Then LogWriter.WriteDebugLog(ResourceStrings.GetString(76819), False)
         HelpLauncher.OpenHelp(Me)
         If AppContext.AppContext.AnalysisForm.HasProcedureFile() Then
             If AppSettings.ActiveOptions.Y Then
@@ -113,7 +113,7 @@ Public Class SampleTypeForm
         lblFeedback.Text = ResourceStrings.GetString(76886)
         btnOpenSampleType.Select()
         FormHelper.SetFormIcon(Me)
-        If LogWriter.R = 1 Then LogWriter.WriteDebugLog(ResourceStrings.GetString(77088), False)
+        If LogWriter.DebugLogLevel = 1 Then LogWriter.WriteDebugLog(ResourceStrings.GetString(77088), False)
     End Sub
 
     ''' <summary>
@@ -535,7 +535,7 @@ Public Class SampleTypeForm
     ''' previous type's baseline stays in force.
     ''' </summary>
     Private Sub NewSampleType()
-        If LogWriter.R = 1 Then LogWriter.WriteDebugLog(ResourceStrings.GetString(78164), False)
+        If LogWriter.DebugLogLevel = 1 Then LogWriter.WriteDebugLog(ResourceStrings.GetString(78164), False)
         _sampleTypeFilePath = ResourceStrings.GetString(61885)
         ClearForm()
         SetFormMode(FormMode.Saving)
@@ -546,7 +546,7 @@ Public Class SampleTypeForm
 #Region " Private Methods "
 
     Private Sub LoadSampleType(filePath As String)
-        If LogWriter.R = 1 Then LogWriter.WriteDebugLog(ResourceStrings.GetString(78445), False)
+        If LogWriter.DebugLogLevel = 1 Then LogWriter.WriteDebugLog(ResourceStrings.GetString(78445), False)
         Dim ini As IniFile = New IniFile(filePath)
         Dim units As String = Nothing
         units = SettingsStore.GetExportString(ResourceStrings.GetString(78532), SettingsStore.ExportSetting.Temp_Unit, ini)
@@ -723,7 +723,7 @@ Public Class SampleTypeForm
     ''' saved values become the new baseline.
     ''' </summary>
     Private Sub SaveSampleType()
-        If LogWriter.R = 1 Then LogWriter.WriteDebugLog(ResourceStrings.GetString(78724), False)
+        If LogWriter.DebugLogLevel = 1 Then LogWriter.WriteDebugLog(ResourceStrings.GetString(78724), False)
         If HasEmptyFields() = True Then
             Dim result As DialogResult = MessageBox.Show(ResourceStrings.GetString(78803), AppContext.AppContext.AnalysisForm.ApplicationTitle, _
                         MessageBoxButtons.OK, MessageBoxIcon.Warning)
@@ -749,7 +749,7 @@ Public Class SampleTypeForm
         ResetTextBoxColors()
         CaptureOriginalValues()
         SetFormMode(FormMode.Empty)
-        If LogWriter.R = 1 Then LogWriter.WriteDebugLog(ResourceStrings.GetString(78886), False)
+        If LogWriter.DebugLogLevel = 1 Then LogWriter.WriteDebugLog(ResourceStrings.GetString(78886), False)
     End Sub
 
 #Region " Version 1.2.0.0 "
