@@ -16,11 +16,11 @@ Public Class ChartForm
     Private CLR3 As Color
     Private CLR4 As Color
     Private CLR5 As Color
-    Private D1 As SeriesStats
-    Private D2 As SeriesStats
-    Private D3 As SeriesStats
-    Private D4 As SeriesStats
-    Private D5 As SeriesStats
+    Private FileStats1 As SeriesStats
+    Private FileStats2 As SeriesStats
+    Private FileStats3 As SeriesStats
+    Private FileStats4 As SeriesStats
+    Private FileStats5 As SeriesStats
     Public Bounds As ZoomBounds
     Private Startmidpnt As Double
     Private StartMaxDist As Double
@@ -634,57 +634,57 @@ Public Class ChartForm
     End Sub
     ''' <summary>
     ''' Min and max come from the points already bound to the chart, so this must run after
-    ''' DataBindXY and before the axis resets, which read D1..D5. A file with zero points leaves its
+    ''' DataBindXY and before the axis resets, which read FileStats1..FileStats5. A file with zero points leaves its
     ''' stats all zero.
     ''' </summary>
     Private Sub UpdateStoredStatDataFromPointCollectionAction(ByVal File As Integer)
         Select Case File
             Case 1
-                D1 = New SeriesStats
+                FileStats1 = New SeriesStats
                 If DataFile1.PointCount > 0 Then
-                    D1.MinValue = Chart1.Series("File1: ").Points.FindMinByValue().YValues(0)
-                    D1.MaxValue = Chart1.Series("File1: ").Points.FindMaxByValue().YValues(0)
-                    D1.SampleRate = DataFile1.SampleRate
-                    D1.FileName = DataFile1.FileName
+                    FileStats1.MinValue = Chart1.Series("File1: ").Points.FindMinByValue().YValues(0)
+                    FileStats1.MaxValue = Chart1.Series("File1: ").Points.FindMaxByValue().YValues(0)
+                    FileStats1.SampleRate = DataFile1.SampleRate
+                    FileStats1.FileName = DataFile1.FileName
                     ' LastTime is the time of the final sample, not the largest time. The X axis
                     ' maximum relies on RawTimes ending with its latest value.
-                    D1.LastTime = CDbl(DataFile1.RawTimes(DataFile1.PointCount - 1))
+                    FileStats1.LastTime = CDbl(DataFile1.RawTimes(DataFile1.PointCount - 1))
                 End If
             Case 2
-                D2 = New SeriesStats
+                FileStats2 = New SeriesStats
                 If DataFile2.PointCount > 0 Then
-                    D2.MinValue = Chart1.Series("File2: ").Points.FindMinByValue().YValues(0)
-                    D2.MaxValue = Chart1.Series("File2: ").Points.FindMaxByValue().YValues(0)
-                    D2.SampleRate = DataFile2.SampleRate
-                    D2.FileName = DataFile2.FileName
-                    D2.LastTime = CDbl(DataFile2.RawTimes(DataFile2.PointCount - 1))
+                    FileStats2.MinValue = Chart1.Series("File2: ").Points.FindMinByValue().YValues(0)
+                    FileStats2.MaxValue = Chart1.Series("File2: ").Points.FindMaxByValue().YValues(0)
+                    FileStats2.SampleRate = DataFile2.SampleRate
+                    FileStats2.FileName = DataFile2.FileName
+                    FileStats2.LastTime = CDbl(DataFile2.RawTimes(DataFile2.PointCount - 1))
                 End If
             Case 3
-                D3 = New SeriesStats
+                FileStats3 = New SeriesStats
                 If DataFile3.PointCount > 0 Then
-                    D3.MinValue = Chart1.Series("File3: ").Points.FindMinByValue().YValues(0)
-                    D3.MaxValue = Chart1.Series("File3: ").Points.FindMaxByValue().YValues(0)
-                    D3.SampleRate = DataFile3.SampleRate
-                    D3.FileName = DataFile3.FileName
-                    D3.LastTime = CDbl(DataFile3.RawTimes(DataFile3.PointCount - 1))
+                    FileStats3.MinValue = Chart1.Series("File3: ").Points.FindMinByValue().YValues(0)
+                    FileStats3.MaxValue = Chart1.Series("File3: ").Points.FindMaxByValue().YValues(0)
+                    FileStats3.SampleRate = DataFile3.SampleRate
+                    FileStats3.FileName = DataFile3.FileName
+                    FileStats3.LastTime = CDbl(DataFile3.RawTimes(DataFile3.PointCount - 1))
                 End If
             Case 4
-                D4 = New SeriesStats
+                FileStats4 = New SeriesStats
                 If DataFile4.PointCount > 0 Then
-                    D4.MinValue = Chart1.Series("File4: ").Points.FindMinByValue().YValues(0)
-                    D4.MaxValue = Chart1.Series("File4: ").Points.FindMaxByValue().YValues(0)
-                    D4.SampleRate = DataFile4.SampleRate
-                    D4.FileName = DataFile4.FileName
-                    D4.LastTime = CDbl(DataFile4.RawTimes(DataFile4.PointCount - 1))
+                    FileStats4.MinValue = Chart1.Series("File4: ").Points.FindMinByValue().YValues(0)
+                    FileStats4.MaxValue = Chart1.Series("File4: ").Points.FindMaxByValue().YValues(0)
+                    FileStats4.SampleRate = DataFile4.SampleRate
+                    FileStats4.FileName = DataFile4.FileName
+                    FileStats4.LastTime = CDbl(DataFile4.RawTimes(DataFile4.PointCount - 1))
                 End If
             Case 5
-                D5 = New SeriesStats
+                FileStats5 = New SeriesStats
                 If DataFile5.PointCount > 0 Then
-                    D5.MinValue = Chart1.Series("File5: ").Points.FindMinByValue().YValues(0)
-                    D5.MaxValue = Chart1.Series("File5: ").Points.FindMaxByValue().YValues(0)
-                    D5.SampleRate = DataFile5.SampleRate
-                    D5.FileName = DataFile5.FileName
-                    D5.LastTime = CDbl(DataFile5.RawTimes(DataFile5.PointCount - 1))
+                    FileStats5.MinValue = Chart1.Series("File5: ").Points.FindMinByValue().YValues(0)
+                    FileStats5.MaxValue = Chart1.Series("File5: ").Points.FindMaxByValue().YValues(0)
+                    FileStats5.SampleRate = DataFile5.SampleRate
+                    FileStats5.FileName = DataFile5.FileName
+                    FileStats5.LastTime = CDbl(DataFile5.RawTimes(DataFile5.PointCount - 1))
                 End If
         End Select
     End Sub
@@ -696,19 +696,19 @@ Public Class ChartForm
         ' Normal state with unrestricted view shows ALL POINTS forcing the user to ZOOM FOR SCOPE only when needed
         Dim tMax As Double = 0
         If Chart1.Series("File1: ").Enabled = True Then
-            If D1.LastTime > tMax Then tMax = D1.LastTime
+            If FileStats1.LastTime > tMax Then tMax = FileStats1.LastTime
         End If
         If Chart1.Series("File2: ").Enabled = True Then
-            If D2.LastTime > tMax Then tMax = D2.LastTime
+            If FileStats2.LastTime > tMax Then tMax = FileStats2.LastTime
         End If
         If Chart1.Series("File3: ").Enabled = True Then
-            If D3.LastTime > tMax Then tMax = D3.LastTime
+            If FileStats3.LastTime > tMax Then tMax = FileStats3.LastTime
         End If
         If Chart1.Series("File4: ").Enabled = True Then
-            If D4.LastTime > tMax Then tMax = D4.LastTime
+            If FileStats4.LastTime > tMax Then tMax = FileStats4.LastTime
         End If
         If Chart1.Series("File5: ").Enabled = True Then
-            If D5.LastTime > tMax Then tMax = D5.LastTime
+            If FileStats5.LastTime > tMax Then tMax = FileStats5.LastTime
         End If
         Chart1.ChartAreas(0).AxisX.Maximum = tMax
     End Sub
@@ -727,36 +727,36 @@ Public Class ChartForm
         If Chart1.Series("File1: ").Enabled = True Then
             If IsNothing(DataFile1) = True Then
             ElseIf DataFile1.PointCount > 0 Then
-                If D1.MaxValue > tMax Then tMax = D1.MaxValue
-                If D1.MinValue < tMin Then tMin = D1.MinValue
+                If FileStats1.MaxValue > tMax Then tMax = FileStats1.MaxValue
+                If FileStats1.MinValue < tMin Then tMin = FileStats1.MinValue
             End If
         End If
         If Chart1.Series("File2: ").Enabled = True Then
             If IsNothing(DataFile2) = True Then
             ElseIf DataFile2.PointCount > 0 Then
-                If D2.MaxValue > tMax Then tMax = D2.MaxValue
-                If D2.MinValue < tMin Then tMin = D2.MinValue
+                If FileStats2.MaxValue > tMax Then tMax = FileStats2.MaxValue
+                If FileStats2.MinValue < tMin Then tMin = FileStats2.MinValue
             End If
         End If
         If Chart1.Series("File3: ").Enabled = True Then
             If IsNothing(DataFile3) = True Then
             ElseIf DataFile3.PointCount > 0 Then
-                If D3.MaxValue > tMax Then tMax = D3.MaxValue
-                If D3.MinValue < tMin Then tMin = D3.MinValue
+                If FileStats3.MaxValue > tMax Then tMax = FileStats3.MaxValue
+                If FileStats3.MinValue < tMin Then tMin = FileStats3.MinValue
             End If
         End If
         If Chart1.Series("File4: ").Enabled = True Then
             If IsNothing(DataFile4) = True Then
             ElseIf DataFile4.PointCount > 0 Then
-                If D4.MaxValue > tMax Then tMax = D4.MaxValue
-                If D4.MinValue < tMin Then tMin = D4.MinValue
+                If FileStats4.MaxValue > tMax Then tMax = FileStats4.MaxValue
+                If FileStats4.MinValue < tMin Then tMin = FileStats4.MinValue
             End If
         End If
         If Chart1.Series("File5: ").Enabled = True Then
             If IsNothing(DataFile5) = True Then
             ElseIf DataFile5.PointCount > 0 Then
-                If D5.MaxValue > tMax Then tMax = D5.MaxValue
-                If D5.MinValue < tMin Then tMin = D5.MinValue
+                If FileStats5.MaxValue > tMax Then tMax = FileStats5.MaxValue
+                If FileStats5.MinValue < tMin Then tMin = FileStats5.MinValue
             End If
         End If
         With Chart1.ChartAreas(0)
@@ -797,7 +797,7 @@ Public Class ChartForm
                     chkViewFile1.Checked = False
 
                     ' Acts on the Stat Values as they relate to the entire chart
-                    D1 = New SeriesStats
+                    FileStats1 = New SeriesStats
                 Case 2
                     ' Acts on the Chart Series File#:  if cleared
                     Chart1.Series("File2: ").Points.Clear()
@@ -809,7 +809,7 @@ Public Class ChartForm
                     chkViewFile2.Checked = False
 
                     ' Acts on the Stat Values as they relate to the entire chart
-                    D2 = New SeriesStats
+                    FileStats2 = New SeriesStats
                 Case 3
                     ' Acts on the Chart Series File#:  if cleared
                     Chart1.Series("File3: ").Points.Clear()
@@ -821,7 +821,7 @@ Public Class ChartForm
                     chkViewFile3.Checked = False
 
                     ' Acts on the Stat Values as they relate to the entire chart
-                    D3 = New SeriesStats
+                    FileStats3 = New SeriesStats
                 Case 4
                     ' Acts on the Chart Series File#:  if cleared
                     Chart1.Series("File4: ").Points.Clear()
@@ -833,7 +833,7 @@ Public Class ChartForm
                     chkViewFile4.Checked = False
 
                     ' Acts on the Stat Values as they relate to the entire chart
-                    D4 = New SeriesStats
+                    FileStats4 = New SeriesStats
                 Case 5
                     ' Acts on the Chart Series File#:  if cleared
                     Chart1.Series("File5: ").Points.Clear()
@@ -845,7 +845,7 @@ Public Class ChartForm
                     chkViewFile5.Checked = False
 
                     ' Acts on the Stat Values as they relate to the entire chart
-                    D5 = New SeriesStats
+                    FileStats5 = New SeriesStats
             End Select
             SubResetChartXAxisMaximumToMaxPointsInAnyGraphs()
             SubResetChartYAxisMinimumAndMaximumToMinAndMaxPointsInAnyGraphs()
@@ -950,7 +950,7 @@ Public Class ChartForm
     End Structure
 
     ''' <summary>
-    ''' A value type: an unset D1..D5 and a fresh New SeriesStats both hold zeros and a Nothing
+    ''' A value type: an unset FileStats1..FileStats5 and a fresh New SeriesStats both hold zeros and a Nothing
     ''' FileName, so no Nothing check is needed before reading them.
     ''' </summary>
     Private Structure SeriesStats
