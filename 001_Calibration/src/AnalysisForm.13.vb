@@ -529,11 +529,11 @@ Partial Public NotInheritable Class AnalysisForm
 
         If If(loadFile, 1, 0) = ResourceData.ReadInt32(86408) Then
             ' With no path, loading stops before the file check, depending on BaselineView.Q.
-            If IsNothing(procedurePath) And Me.BaselineView.Q Then
+            If IsNothing(procedurePath) And Me.BaselineView.IsBatchMode Then
                 Exit Sub
             End If
 
-            If IsNothing(procedurePath) And If(Me.BaselineView.Q, 1, 0) = ResourceData.ReadInt32(86412) Then
+            If IsNothing(procedurePath) And If(Me.BaselineView.IsBatchMode, 1, 0) = ResourceData.ReadInt32(86412) Then
                 Exit Sub
             End If
 

@@ -109,7 +109,7 @@ Partial Public NotInheritable Class AnalysisForm
         ' MarkSaved has already changed it.
         ProcedureSaved = ResourceData.ReadInt32(86820) <> 0
 
-        If Me.BaselineView.Q Then
+        If Me.BaselineView.IsBatchMode Then
             Exit Sub
         End If
 
@@ -259,7 +259,7 @@ Partial Public NotInheritable Class AnalysisForm
         If If(GeneralHelpers.HasMatchingProcFileSuffix(), 1, 0) = ResourceData.ReadInt32(87048) Then
             Exit Sub
         End If
-        If Me.BaselineView.Q Then
+        If Me.BaselineView.IsBatchMode Then
             Exit Sub
         End If
         ' NewFilePath must not be Nothing, or reading Length throws. An empty path ends the save

@@ -181,7 +181,7 @@ Partial Public NotInheritable Class AnalysisForm
 
     Private Sub UpdateCellReadOnly(ByVal e As Object, ByVal o As System.Windows.Forms.DataGridViewCellEventArgs) Handles gridCalibrationTable.CellEnter
         ' While BaselineView.Q is set, the ReadOnly flags are left exactly as they were.
-        If BaselineView.Q = True Then Exit Sub
+        If BaselineView.IsBatchMode = True Then Exit Sub
         If CInt(CurrentMode) = ResourceData.ReadInt32(97496) Or CInt(CurrentMode) = ResourceData.ReadInt32(97500) Then
             gridCalibrationTable.Rows(o.RowIndex).Cells(o.ColumnIndex).ReadOnly = ResourceData.ReadInt32(97504) <> 0
         Else
@@ -425,7 +425,7 @@ Partial Public NotInheritable Class AnalysisForm
     End Sub
 
     Private Sub LoadCalibrationFile()
-        If BaselineView.Q Then Exit Sub
+        If BaselineView.IsBatchMode Then Exit Sub
         Dim Lines() As String = Nothing
         Try
             ' The file is read only to prove it is readable. The lines are discarded right after.

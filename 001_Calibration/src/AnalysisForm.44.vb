@@ -203,7 +203,7 @@ Partial Public NotInheritable Class AnalysisForm
         ''' <summary>
         ''' The batch run (a run-settings file and a data file on the command line): set by LoadProject.
         ''' The batch run is also the automatic run, names its files itself, runs with the utility
-        ''' active and asks nothing (IsAutoMode, AutoNameFiles, IsActive, Q).
+        ''' active and asks nothing (IsAutoMode, AutoNameFiles, IsActive).
         ''' </summary>
         Public Property IsBatchMode As Boolean
             Get
@@ -224,11 +224,6 @@ Partial Public NotInheritable Class AnalysisForm
             End Get
         End Property
         Public ReadOnly Property IsActive As Boolean
-            Get
-                Return Enabled
-            End Get
-        End Property
-        Public ReadOnly Property Q As Boolean
             Get
                 Return Enabled
             End Get

@@ -275,7 +275,7 @@ Partial Public NotInheritable Class AnalysisForm
   ''' <remarks></remarks>
   Private Sub ShowDashboard()
     'check whether this dashboard should be automatically shown
-    If Me.BaselineView.Q Then Return
+    If Me.BaselineView.IsBatchMode Then Return
 
     tabDashboard.Visible = ResourceData.ReadInt32(80884) <> 0
   End Sub
@@ -286,7 +286,7 @@ Partial Public NotInheritable Class AnalysisForm
   ''' <remarks></remarks>
   Private Sub HideDashboard()
     'check whether this dashboard should be automatically shown
-    If Me.BaselineView.Q Then Return
+    If Me.BaselineView.IsBatchMode Then Return
 
     tabDashboard.Visible = ResourceData.ReadInt32(80888) <> 0
   End Sub

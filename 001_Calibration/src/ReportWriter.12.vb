@@ -162,7 +162,7 @@ Partial Module ReportWriter
         ' When BQ.U.Q is False, 212937 depends only on whether BQ.T is set. 213075 is added
         ' only in the set case. The two Ifs below are complementary, so exactly one of them
         ' adds 212937.
-        If AppContext.AppContext.AnalysisForm.BaselineView.Q = False Then
+        If AppContext.AppContext.AnalysisForm.BaselineView.IsBatchMode = False Then
             If IsNothing(AppContext.AppContext.AnalysisForm.TargetFile) = False Then
                 parameters.Add(New ReportParameter(ResourceStrings.GetString(212937), ResourceStrings.GetString(61353)))
                 text = ResourceStrings.GetString(213004) & timeStamp
@@ -179,7 +179,7 @@ Partial Module ReportWriter
 
         ' When BQ.U.Q is True, 212937 always gets 61353, and 213075 takes the prefix chosen
         ' from the display options instead of the fixed 213004 label.
-        If AppContext.AppContext.AnalysisForm.BaselineView.Q Then
+        If AppContext.AppContext.AnalysisForm.BaselineView.IsBatchMode Then
             Dim exportedDataName As String = BuildFilterPrefix(timeStamp)
             parameters.Add(New ReportParameter(ResourceStrings.GetString(212937), ResourceStrings.GetString(61353)))
             text = exportedDataName
@@ -295,7 +295,7 @@ Partial Module ReportWriter
 
         ' When BQ.U.Q is False, 214796 is set to 61344 and 214843 follows whether BQ.N is set.
         ' The timestamp text 214979 is only added when BQ.N is set.
-        If AppContext.AppContext.AnalysisForm.BaselineView.Q = False Then
+        If AppContext.AppContext.AnalysisForm.BaselineView.IsBatchMode = False Then
             parameters.Add(New ReportParameter(ResourceStrings.GetString(214796), ResourceStrings.GetString(61344)))
             If IsNothing(AppContext.AppContext.AnalysisForm.NewRTMixFile) = False Then
                 parameters.Add(New ReportParameter(ResourceStrings.GetString(214843), ResourceStrings.GetString(61353)))
@@ -310,7 +310,7 @@ Partial Module ReportWriter
 
         ' When BQ.U.Q is True, both flags get 61353 and the timestamp line is always added,
         ' with a different leading label, 215036.
-        If AppContext.AppContext.AnalysisForm.BaselineView.Q Then
+        If AppContext.AppContext.AnalysisForm.BaselineView.IsBatchMode Then
             parameters.Add(New ReportParameter(ResourceStrings.GetString(214796), ResourceStrings.GetString(61353)))
             parameters.Add(New ReportParameter(ResourceStrings.GetString(214843), ResourceStrings.GetString(61353)))
             text = ResourceStrings.GetString(215036) & Now.ToLongTimeString.ToUpper & ResourceStrings.GetString(212928) & Now.ToLongDateString.ToUpper
@@ -336,7 +336,7 @@ Partial Module ReportWriter
 
         ' Only one of this If and the next can add 215389, because they test opposite values
         ' of BQ.U.Q.
-        If AppContext.AppContext.AnalysisForm.BaselineView.Q = False Then
+        If AppContext.AppContext.AnalysisForm.BaselineView.IsBatchMode = False Then
             text = BuildCalibrationKeys(Nothing)
             parameters.Add(New ReportParameter(ResourceStrings.GetString(215389), text))
             text = Nothing
@@ -345,7 +345,7 @@ Partial Module ReportWriter
         ' When BQ.U.Q is True and values is Nothing, 215389 is never added. The key list is
         ' only filled from values on this path. The BQ.U.Q False path always builds it from
         ' Nothing instead.
-        If AppContext.AppContext.AnalysisForm.BaselineView.Q And IsNothing(values) = False Then
+        If AppContext.AppContext.AnalysisForm.BaselineView.IsBatchMode And IsNothing(values) = False Then
             text = BuildCalibrationKeys(values)
             parameters.Add(New ReportParameter(ResourceStrings.GetString(215389), text))
             text = Nothing

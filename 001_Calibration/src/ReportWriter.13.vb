@@ -282,7 +282,7 @@ Partial Module ReportWriter
 
         ' The parameter is added either way; hiding the timestamp sends an empty string instead of
         ' leaving the parameter out.
-        If AppContext.AppContext.AnalysisForm.BaselineView.Q Then
+        If AppContext.AppContext.AnalysisForm.BaselineView.IsBatchMode Then
             value = String.Empty
         Else
             ' Long time and date strings follow the current culture, and Now is read once for each

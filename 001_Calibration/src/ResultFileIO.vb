@@ -53,10 +53,10 @@ Public Module ResultFileIO
         If GeneralHelpers.IsExistingDirectoryPath(filePath) = CBool(ResourceData.ReadInt32(143692)) Then Return
         Dim folder As String = Path.GetDirectoryName(filePath)
         ' When the folder is missing and Q is set, nothing is written and no prompt is shown.
-        If Directory.Exists(folder) = False And AppContext.AppContext.AnalysisForm.BaselineView.Q Then
+        If Directory.Exists(folder) = False And AppContext.AppContext.AnalysisForm.BaselineView.IsBatchMode Then
         Else
             Dim logPath As String
-            If Directory.Exists(folder) = False And AppContext.AppContext.AnalysisForm.BaselineView.Q = False Then
+            If Directory.Exists(folder) = False And AppContext.AppContext.AnalysisForm.BaselineView.IsBatchMode = False Then
                 Dim answer As DialogResult = MessageBox.Show(ResourceStrings.GetString(194630) & folder & ResourceStrings.GetString(134054), AppContext.AppContext.AnalysisForm.ApplicationTitle, CType(ResourceData.ReadInt32(143708), MessageBoxButtons))
                 ' If the answer matches the resource code, the method returns with no folder
                 ' created and nothing written.
