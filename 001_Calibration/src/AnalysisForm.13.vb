@@ -487,7 +487,7 @@ Partial Public NotInheritable Class AnalysisForm
         'no procedure loaded yet in this session:
         If IsNothing(currentPath) And _currentFilePath = "" Then
 
-            Dim lastPath As String = DK
+            Dim lastPath As String = LastProcedureFile
             ' When the remembered path fails the existence test, the dialog starts in the
             ' application folder instead.
             If If(IO.File.Exists(lastPath), 1, 0) = ResourceData.ReadInt32(86356) Then
@@ -510,9 +510,9 @@ Partial Public NotInheritable Class AnalysisForm
         'confirm the selected file has the expected extension:
         If Strings.Right(selectedFile.ToUpper, ResourceData.ReadInt32(86368)) = ResourceStrings.GetString(51368) Then
             succeeded = ResourceData.ReadInt32(86380) <> 0
-            ' DK is updated only for an accepted file, so the next browse with no procedure loaded
+            ' LastProcedureFile is updated only for an accepted file, so the next browse with no procedure loaded
             ' starts in that file's directory.
-            DK = selectedFile
+            LastProcedureFile = selectedFile
         Else
             ShowMessage(ResourceStrings.GetString(131352), CType(ResourceData.ReadInt32(86384), MessageBoxButtons), CType(ResourceData.ReadInt32(86388), MessageBoxIcon))
             succeeded = ResourceData.ReadInt32(86392) <> 0
@@ -587,7 +587,7 @@ Partial Public NotInheritable Class AnalysisForm
         ' refreshed.
         If If(loadFile, 1, 0) = ResourceData.ReadInt32(86516) Then SaveSampleEntries(procedurePath)
 
-        SQQ()
+        UpdateSaveButtons()
 
         ' This reads Host.CurrProc, so Host must already be set when loadFile skips creating it.
         ' BrowseProcedureFile uses this path as its starting directory.

@@ -64,7 +64,7 @@ Partial Public NotInheritable Class AnalysisForm
         Call FormHelper.RunCleanup()
 
         'Setup buttons for user
-        Call SQQ()
+        Call UpdateSaveButtons()
         Call ApplyViewState(CType(ResourceData.ReadInt32(86684), AnalysisViewMode))
         Call CurveCalculations.RunCommand(CType(ResourceData.ReadInt32(86688), CurveCalculations.Command), Nothing, ResourceData.ReadInt32(86692) <> 0)
         Call ApplyChartTitles(CType(ResourceData.ReadInt32(86696), PlotMode))

@@ -15,7 +15,7 @@ Partial Public NotInheritable Class AnalysisForm
         End Set
     End Property
     ' The procedure file last accepted by BrowseProcedureFile while no procedure was loaded.
-    Private DK As String
+    Private LastProcedureFile As String
     ' The dashboard tab whose selection redraws the quench ranges.
     Private Const strNameTabAnalysisExp As String = "pgeQuenchRanges"
 
@@ -48,7 +48,7 @@ Partial Public NotInheritable Class AnalysisForm
     ''' <summary>
     ''' Brings the save buttons in line with the procedure just loaded or closed.
     ''' </summary>
-    Private Sub SQQ()
+    Private Sub UpdateSaveButtons()
         UpdateButtonStates(btnSaveProcedure)
         UpdateButtonStates(btnCalibrationSaveAsActiveRTMix)
     End Sub
