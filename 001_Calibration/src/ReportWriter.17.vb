@@ -49,7 +49,7 @@ Partial Module ReportWriter
     ''' Results section of the one reference model that is not written by BuildDetailSection: the
     ''' export form is the same, the display form is the full table of raw and scaled values.
     ''' </summary>
-    Private Function EV(ByVal rows() As ResultRow, ByVal sourceName As String, ByVal isExport As Boolean) As String
+    Private Function BuildFullTableSection(ByVal rows() As ResultRow, ByVal sourceName As String, ByVal isExport As Boolean) As String
         If isExport Then Return CStr(BuildDetailSection(rows, sourceName, isExport))
         Return RenderFullTable(rows)
     End Function

@@ -334,11 +334,11 @@ Partial Module ReportWriter
         report = String.Empty
         Dim model As String = modelName
         ' Every model except one goes to BuildDetailSection, and an unrecognised model falls
-        ' back to it as well. Only the second branch uses EV.
+        ' back to it as well. Only the second branch uses BuildFullTableSection.
         If StrComp(model, CType(ResourceData.ReadInt32(153996), Codes.ReferenceModel).ToString, If(CBool(ResourceData.ReadInt32(154000)), CompareMethod.Text, CompareMethod.Binary)) = ResourceData.ReadInt32(154004) Then
             report = CStr(BuildDetailSection(rows, sourceName, isExport))
         ElseIf StrComp(model, CType(ResourceData.ReadInt32(154008), Codes.ReferenceModel).ToString, If(CBool(ResourceData.ReadInt32(154012)), CompareMethod.Text, CompareMethod.Binary)) = ResourceData.ReadInt32(154016) Then
-            report = EV(rows, sourceName, isExport)
+            report = BuildFullTableSection(rows, sourceName, isExport)
         ElseIf StrComp(model, CType(ResourceData.ReadInt32(154020), Codes.ReferenceModel).ToString, If(CBool(ResourceData.ReadInt32(154024)), CompareMethod.Text, CompareMethod.Binary)) = ResourceData.ReadInt32(154028) Then
             report = CStr(BuildDetailSection(rows, sourceName, isExport))
         Else
