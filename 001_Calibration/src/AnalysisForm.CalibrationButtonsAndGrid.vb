@@ -63,8 +63,8 @@ Partial Public NotInheritable Class AnalysisForm
                     ' Draw the Y-Axis Title
                     AppContext.AppContext.PressureCurveForm.ChartTitle = Nothing
 
-                    If CInt(CurrentMode) = ResourceData.ReadInt32(97328) Then AppContext.AppContext.PressureCurveForm.ChartTitle = ChartStyles.PrimaryColors.N
-                    If CInt(CurrentMode) = ResourceData.ReadInt32(97332) Or CInt(CurrentMode) = ResourceData.ReadInt32(97336) Then AppContext.AppContext.PressureCurveForm.ChartTitle = ChartStyles.SecondaryColors.N
+                    If CInt(CurrentMode) = ResourceData.ReadInt32(97328) Then AppContext.AppContext.PressureCurveForm.ChartTitle = ChartStyles.PrimaryColors.Label
+                    If CInt(CurrentMode) = ResourceData.ReadInt32(97332) Or CInt(CurrentMode) = ResourceData.ReadInt32(97336) Then AppContext.AppContext.PressureCurveForm.ChartTitle = ChartStyles.SecondaryColors.Label
 
                     If Host.CurrProc.IsCelsius Then
                         AppContext.AppContext.PressureCurveForm.YAxisTitle = ResourceStrings.GetString(145894) & Chr(ResourceData.ReadInt32(97340)) & ResourceStrings.GetString(4390)
@@ -86,7 +86,7 @@ Partial Public NotInheritable Class AnalysisForm
     End Sub
 
     Private Sub OnSaveProcedure(ByVal e As Object, ByVal o As System.EventArgs) Handles btnCalibrationSaveAsActiveRTMix.Click
-        If LogWriter.R = ResourceData.ReadInt32(97368) Then LogWriter.WriteDebugLog(ResourceStrings.GetString(145905), ResourceData.ReadInt32(97372) <> 0)
+        If LogWriter.DebugLogLevel = ResourceData.ReadInt32(97368) Then LogWriter.WriteDebugLog(ResourceStrings.GetString(145905), ResourceData.ReadInt32(97372) <> 0)
         If IsNothing(Host) Then Exit Sub
         Dim ErrMsg As String = Nothing
         Dim RTMixMissing As Boolean = CalibrationCalculator.ValidateCalibration(ErrMsg)
@@ -122,7 +122,7 @@ Partial Public NotInheritable Class AnalysisForm
             Dim MsgToUser2 As String = ResourceStrings.GetString(146236)
             ShowMessage(MsgToUser2, CType(ResourceData.ReadInt32(97436), MessageBoxButtons), CType(ResourceData.ReadInt32(97440), MessageBoxIcon))
         End If
-        If LogWriter.R = ResourceData.ReadInt32(97444) Then LogWriter.WriteDebugLog(ResourceStrings.GetString(146658), ResourceData.ReadInt32(97448) <> 0)
+        If LogWriter.DebugLogLevel = ResourceData.ReadInt32(97444) Then LogWriter.WriteDebugLog(ResourceStrings.GetString(146658), ResourceData.ReadInt32(97448) <> 0)
     End Sub
 
 #Region "RTMIX FILES Calibration Components TABLE"
@@ -181,7 +181,7 @@ Partial Public NotInheritable Class AnalysisForm
 
     Private Sub UpdateCellReadOnly(ByVal e As Object, ByVal o As System.Windows.Forms.DataGridViewCellEventArgs) Handles gridCalibrationTable.CellEnter
         ' While BaselineView.Q is set, the ReadOnly flags are left exactly as they were.
-        If BaselineView.Q = True Then Exit Sub
+        If BaselineView.IsBatchMode = True Then Exit Sub
         If CInt(CurrentMode) = ResourceData.ReadInt32(97496) Or CInt(CurrentMode) = ResourceData.ReadInt32(97500) Then
             gridCalibrationTable.Rows(o.RowIndex).Cells(o.ColumnIndex).ReadOnly = ResourceData.ReadInt32(97504) <> 0
         Else
@@ -356,7 +356,7 @@ Partial Public NotInheritable Class AnalysisForm
         Dim Selection As String = cboCalibrationChartSelection.Text.ToUpper()
         Select Case Selection
             Case ResourceStrings.GetString(148177)
-                txtCalibrationAreaReject.Text = ChartStyles.PrimaryColors.G.ToString()
+                txtCalibrationAreaReject.Text = ChartStyles.PrimaryColors.AreaReject.ToString()
                 ' Only the first series is loaded from the process. The other two reload from the
                 ' current rows.
                 CalibrationCalculator.LoadGridFromProcess(CType(ResourceData.ReadInt32(97804), PlotMode))
@@ -365,14 +365,14 @@ Partial Public NotInheritable Class AnalysisForm
                 RescaleChartAxes()
                 ApplyViewState(CType(ResourceData.ReadInt32(97816), AnalysisViewMode))
             Case ResourceStrings.GetString(148204)
-                txtCalibrationAreaReject.Text = ChartStyles.SecondaryColors.G.ToString()
+                txtCalibrationAreaReject.Text = ChartStyles.SecondaryColors.AreaReject.ToString()
                 CalibrationCalculator.LoadGridFromRows(CType(ResourceData.ReadInt32(97820), PlotMode))
                 CalibrationCalculator.ApplyRowColors(CType(ResourceData.ReadInt32(97824), PlotMode))
                 UpdatePointLabels(CType(ResourceData.ReadInt32(97828), PlotMode))
                 RescaleChartAxes()
                 ApplyViewState(CType(ResourceData.ReadInt32(97832), AnalysisViewMode))
             Case ResourceStrings.GetString(148225)
-                txtCalibrationAreaReject.Text = ChartStyles.TertiaryColors.G.ToString()
+                txtCalibrationAreaReject.Text = ChartStyles.TertiaryColors.AreaReject.ToString()
                 CalibrationCalculator.LoadGridFromRows(CType(ResourceData.ReadInt32(97836), PlotMode))
                 CalibrationCalculator.ApplyRowColors(CType(ResourceData.ReadInt32(97840), PlotMode))
                 UpdatePointLabels(CType(ResourceData.ReadInt32(97844), PlotMode))
@@ -425,7 +425,7 @@ Partial Public NotInheritable Class AnalysisForm
     End Sub
 
     Private Sub LoadCalibrationFile()
-        If BaselineView.Q Then Exit Sub
+        If BaselineView.IsBatchMode Then Exit Sub
         Dim Lines() As String = Nothing
         Try
             ' The file is read only to prove it is readable. The lines are discarded right after.
@@ -450,17 +450,17 @@ Partial Public NotInheritable Class AnalysisForm
                 If Response = CType(ResourceData.ReadInt32(97992), DialogResult) Then Exit Sub
             End If
             Response = CType(ResourceData.ReadInt32(97996), DialogResult)
-            AppContext.AppContext.VQ.H = CType(ResourceData.ReadInt32(98000), DataMode)
-            AppContext.AppContext.VQ.StartPosition = CType(ResourceData.ReadInt32(98004), FormStartPosition)
-            AppContext.AppContext.VQ.Y = Names
-            AppContext.AppContext.VQ.P = OtherNames
-            Response = AppContext.AppContext.VQ.ShowDialog()
+            AppContext.AppContext.ComponentPickerDialog.Mode = CType(ResourceData.ReadInt32(98000), DataMode)
+            AppContext.AppContext.ComponentPickerDialog.StartPosition = CType(ResourceData.ReadInt32(98004), FormStartPosition)
+            AppContext.AppContext.ComponentPickerDialog.Names = Names
+            AppContext.AppContext.ComponentPickerDialog.OtherNames = OtherNames
+            Response = AppContext.AppContext.ComponentPickerDialog.ShowDialog()
             Dim RowsAdded As Boolean = ResourceData.ReadInt32(98008) <> 0
             If (Response = CType(ResourceData.ReadInt32(98012), DialogResult)) = (ResourceData.ReadInt32(98016) <> 0) Then
-                ' AppContext.AppContext.VQ.J must be set whenever the dialog returns the accepting result,
+                ' AppContext.AppContext.ComponentPickerDialog.CheckedNames must be set whenever the dialog returns the accepting result,
                 ' because GetUpperBound is called on it without a null check.
-                For Index As Integer = ResourceData.ReadInt32(98024) To AppContext.AppContext.VQ.J.GetUpperBound(ResourceData.ReadInt32(98020)) Step ResourceData.ReadInt32(98028)
-                    CalibrationCalculator.AddRow(AppContext.AppContext.VQ.J(Index))
+                For Index As Integer = ResourceData.ReadInt32(98024) To AppContext.AppContext.ComponentPickerDialog.CheckedNames.GetUpperBound(ResourceData.ReadInt32(98020)) Step ResourceData.ReadInt32(98028)
+                    CalibrationCalculator.AddRow(AppContext.AppContext.ComponentPickerDialog.CheckedNames(Index))
                 Next
                 CalibrationCalculator.LoadRowsKeepingValues(ResourceData.ReadInt32(98032) <> 0)
                 CalibrationCalculator.LoadGridFromRows(CurrentMode)
@@ -523,22 +523,22 @@ Partial Public NotInheritable Class AnalysisForm
         Dim BackupIndex As Integer = CalibrationCalculator.IndexOfPeak(CalibrationCalculator.BackupPoints, CalPoint.Name)
         Dim ErrMsg As String = Nothing
         Dim IsValid As Boolean = ResourceData.ReadInt32(98088) <> 0
-        If LogWriter.R = ResourceData.ReadInt32(98092) Then LogWriter.WriteDebugLog(ResourceStrings.GetString(148939), ResourceData.ReadInt32(98096) <> 0)
+        If LogWriter.DebugLogLevel = ResourceData.ReadInt32(98092) Then LogWriter.WriteDebugLog(ResourceStrings.GetString(148939), ResourceData.ReadInt32(98096) <> 0)
         ' Validation runs only for sources other than the two named ones. For those two, IsValid
         ' keeps its initial value.
         If AppSettings.ActiveOptions.SourceName <> ResourceStrings.GetString(6194) And AppSettings.ActiveOptions.SourceName <> ResourceStrings.GetString(5539) Then IsValid = CalibrationCalculator.TryValidateCalibration(CalPoint, ErrMsg)
         ' A retention time equal to this stored value overrides the validation result above.
         If CalPoint.RetentionTime = ResourceData.ReadDouble(98116) Then IsValid = ResourceData.ReadInt32(98124) <> 0
-        If LogWriter.R = ResourceData.ReadInt32(98128) Then LogWriter.WriteDebugLog(ResourceStrings.GetString(149012) & IsValid.ToString(), ResourceData.ReadInt32(98132) <> 0)
+        If LogWriter.DebugLogLevel = ResourceData.ReadInt32(98128) Then LogWriter.WriteDebugLog(ResourceStrings.GetString(149012) & IsValid.ToString(), ResourceData.ReadInt32(98132) <> 0)
         If CalPoint.IsFixed And IsValid Then
-            If LogWriter.R = ResourceData.ReadInt32(98136) Then LogWriter.WriteDebugLog(ResourceStrings.GetString(149041), ResourceData.ReadInt32(98140) <> 0)
+            If LogWriter.DebugLogLevel = ResourceData.ReadInt32(98136) Then LogWriter.WriteDebugLog(ResourceStrings.GetString(149041), ResourceData.ReadInt32(98140) <> 0)
             ' Only an index above the stored bound is used. Otherwise the backup selection is
             ' skipped and only the base time is set.
             If BackupIndex > ResourceData.ReadInt32(98144) Then CalibrationCalculator.ApplyPeakSelection(CalibrationCalculator.BackupPoints(BackupIndex), ResourceData.ReadInt32(98148) <> 0, ResourceData.ReadInt32(98152) <> 0, CalPoint.Name, CType(ResourceData.ReadInt32(98156), PlotMode))
             CalibrationCalculator.SetBaseByName(CalPoint.RetentionTime, CalPoint.Name)
-            If LogWriter.R = ResourceData.ReadInt32(98160) Then LogWriter.WriteDebugLog(ResourceStrings.GetString(149152), ResourceData.ReadInt32(98164) <> 0)
+            If LogWriter.DebugLogLevel = ResourceData.ReadInt32(98160) Then LogWriter.WriteDebugLog(ResourceStrings.GetString(149152), ResourceData.ReadInt32(98164) <> 0)
             CalibrationCalculator.LoadGridFromRows(CType(ResourceData.ReadInt32(98168), PlotMode))
-            If LogWriter.R = ResourceData.ReadInt32(98172) Then LogWriter.WriteDebugLog(ResourceStrings.GetString(149241), ResourceData.ReadInt32(98176) <> 0)
+            If LogWriter.DebugLogLevel = ResourceData.ReadInt32(98172) Then LogWriter.WriteDebugLog(ResourceStrings.GetString(149241), ResourceData.ReadInt32(98176) <> 0)
             ' This runs after the grid reload, so whatever the reload wrote, the row ends up
             ' showing the edited retention time.
             CalibrationCalculator.SetCell(e.RowIndex, CType(ResourceData.ReadInt32(98180), CalibrationCalculator.ColumnKind), CalPoint.RetentionTime)
@@ -548,21 +548,21 @@ Partial Public NotInheritable Class AnalysisForm
         ' Reverting reads BackupPoints(BackupIndex) directly, so this path needs the edited name
         ' to be present in BackupPoints.
         If CalPoint.IsFixed And (IsValid = (ResourceData.ReadInt32(98192) <> 0)) Then
-            If LogWriter.R = ResourceData.ReadInt32(98196) Then LogWriter.WriteDebugLog(ResourceStrings.GetString(149330), ResourceData.ReadInt32(98200) <> 0)
-            If LogWriter.R = ResourceData.ReadInt32(98204) Then LogWriter.WriteDebugLog(ResourceStrings.GetString(149241), ResourceData.ReadInt32(98208) <> 0)
+            If LogWriter.DebugLogLevel = ResourceData.ReadInt32(98196) Then LogWriter.WriteDebugLog(ResourceStrings.GetString(149330), ResourceData.ReadInt32(98200) <> 0)
+            If LogWriter.DebugLogLevel = ResourceData.ReadInt32(98204) Then LogWriter.WriteDebugLog(ResourceStrings.GetString(149241), ResourceData.ReadInt32(98208) <> 0)
             CalibrationCalculator.SetCell(e.RowIndex, CType(ResourceData.ReadInt32(98212), CalibrationCalculator.ColumnKind), CalibrationCalculator.BackupPoints(BackupIndex).RetentionTime)
             ShowMessage(ErrMsg, CType(ResourceData.ReadInt32(98216), MessageBoxButtons), CType(ResourceData.ReadInt32(98220), MessageBoxIcon))
         End If
         If (CalPoint.IsFixed = (ResourceData.ReadInt32(98224) <> 0)) And IsValid Then
-            If LogWriter.R = ResourceData.ReadInt32(98228) Then LogWriter.WriteDebugLog(ResourceStrings.GetString(149443), ResourceData.ReadInt32(98232) <> 0)
+            If LogWriter.DebugLogLevel = ResourceData.ReadInt32(98228) Then LogWriter.WriteDebugLog(ResourceStrings.GetString(149443), ResourceData.ReadInt32(98232) <> 0)
             CalibrationCalculator.SetBaseByName(CalPoint.RetentionTime, CalPoint.Name)
-            If LogWriter.R = ResourceData.ReadInt32(98236) Then LogWriter.WriteDebugLog(ResourceStrings.GetString(149241), ResourceData.ReadInt32(98240) <> 0)
+            If LogWriter.DebugLogLevel = ResourceData.ReadInt32(98236) Then LogWriter.WriteDebugLog(ResourceStrings.GetString(149241), ResourceData.ReadInt32(98240) <> 0)
             CalibrationCalculator.SetCell(e.RowIndex, CType(ResourceData.ReadInt32(98244), CalibrationCalculator.ColumnKind), CalPoint.RetentionTime)
             CalibrationCalculator.ApplyRowColors(CType(ResourceData.ReadInt32(98248), PlotMode))
         End If
         If (CalPoint.IsFixed = (ResourceData.ReadInt32(98252) <> 0)) And (IsValid = (ResourceData.ReadInt32(98256) <> 0)) Then
-            If LogWriter.R = ResourceData.ReadInt32(98260) Then LogWriter.WriteDebugLog(ResourceStrings.GetString(149556), ResourceData.ReadInt32(98264) <> 0)
-            If LogWriter.R = ResourceData.ReadInt32(98268) Then LogWriter.WriteDebugLog(ResourceStrings.GetString(149241), ResourceData.ReadInt32(98272) <> 0)
+            If LogWriter.DebugLogLevel = ResourceData.ReadInt32(98260) Then LogWriter.WriteDebugLog(ResourceStrings.GetString(149556), ResourceData.ReadInt32(98264) <> 0)
+            If LogWriter.DebugLogLevel = ResourceData.ReadInt32(98268) Then LogWriter.WriteDebugLog(ResourceStrings.GetString(149241), ResourceData.ReadInt32(98272) <> 0)
             CalibrationCalculator.SetCell(e.RowIndex, CType(ResourceData.ReadInt32(98276), CalibrationCalculator.ColumnKind), ResourceData.ReadDouble(98280))
             CalibrationCalculator.ApplyRowColors(CType(ResourceData.ReadInt32(98288), PlotMode))
             ShowMessage(ErrMsg, CType(ResourceData.ReadInt32(98292), MessageBoxButtons), CType(ResourceData.ReadInt32(98296), MessageBoxIcon))
