@@ -54,7 +54,7 @@ Partial Public NotInheritable Class AppSettings
     Public Shared Definition As New MatrixDefinition
     Public Shared oglb_TrajObjective As New ObjectiveInfo
     ' The fixed and calculated flags of the SOM, EOM, expected IBP and expected FBP under the
-    ' names of the ReportWriter.ProcessDump process dump, as its twin WriteReport2 reads them.
+    ' names that the process dump (ReportWriter.ProcessDump.vb) and its twin WriteReport2 read.
     Public Shared ReadOnly Property HasDepth As Boolean
         Get
             Return IsLowerFixed()
