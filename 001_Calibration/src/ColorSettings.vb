@@ -94,7 +94,7 @@ Public NotInheritable Class ColorSettings
         Return SettingsStore.GetChartByte(SettingsStore.ChartSetting.StopPeakRectAtChartTop, ini)
     End Function
 
-    Public Shared Property F(ByVal ini As IniFile) As Integer
+    Public Shared Property BlankPlotColor(ByVal ini As IniFile) As Integer
         Get
             Return Read(SettingsStore.ChartSetting.BlankPlotColor, ini)
         End Get
@@ -103,7 +103,7 @@ Public NotInheritable Class ColorSettings
         End Set
     End Property
 
-    Public Shared Property V(ByVal ini As IniFile) As Integer
+    Public Shared Property ActiveRTMixPlotColor(ByVal ini As IniFile) As Integer
         Get
             Return Read(SettingsStore.ChartSetting.ActiveRTMixPlotColor, ini)
         End Get
@@ -112,7 +112,7 @@ Public NotInheritable Class ColorSettings
         End Set
     End Property
 
-    Public Shared Property T(ByVal ini As IniFile) As Integer
+    Public Shared Property NewRTMixPlotColor(ByVal ini As IniFile) As Integer
         Get
             Return Read(SettingsStore.ChartSetting.NewRTMixPlotColor, ini)
         End Get
@@ -121,7 +121,7 @@ Public NotInheritable Class ColorSettings
         End Set
     End Property
 
-    Public Shared Property G(ByVal ini As IniFile) As Integer
+    Public Shared Property SecondaryRTMixPlotColor(ByVal ini As IniFile) As Integer
         Get
             Return Read(SettingsStore.ChartSetting.SecondaryRTMixPlotColor, ini)
         End Get
@@ -130,7 +130,7 @@ Public NotInheritable Class ColorSettings
         End Set
     End Property
 
-    Public Shared Property N(ByVal ini As IniFile) As Integer
+    Public Shared Property RawSamplePlotColor(ByVal ini As IniFile) As Integer
         Get
             Return Read(SettingsStore.ChartSetting.SampleRawPlotColor, ini)
         End Get
@@ -139,7 +139,7 @@ Public NotInheritable Class ColorSettings
         End Set
     End Property
 
-    Public Shared Property R(ByVal ini As IniFile) As Integer
+    Public Shared Property CorrectedSamplePlotColor(ByVal ini As IniFile) As Integer
         Get
             Return Read(SettingsStore.ChartSetting.SampleCorrPlotColor, ini)
         End Get
@@ -148,7 +148,7 @@ Public NotInheritable Class ColorSettings
         End Set
     End Property
 
-    Public Shared Property L(ByVal ini As IniFile) As Integer
+    Public Shared Property ESTDPlotColor(ByVal ini As IniFile) As Integer
         Get
             Return Read(SettingsStore.ChartSetting.ESTDPlotColor, ini)
         End Get
@@ -157,7 +157,7 @@ Public NotInheritable Class ColorSettings
         End Set
     End Property
 
-    Public Shared Property U(ByVal ini As IniFile) As Integer
+    Public Shared Property BPCurvePlotColor(ByVal ini As IniFile) As Integer
         Get
             Return Read(SettingsStore.ChartSetting.BPCurvePlotColor, ini)
         End Get

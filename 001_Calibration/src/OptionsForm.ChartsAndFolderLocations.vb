@@ -68,25 +68,25 @@ Partial Public NotInheritable Class OptionsForm
         Dim blank = New IniFile(AppContext.AppContext.AnalysisForm.ActiveTitle)
 
         'Get/set default chart colors------------------------------------------------------------------------------------------------
-        lblChartsBlankLineColor.BackColor = ColorTranslator.FromWin32(CInt(ColorSettings.F(blank)))
+        lblChartsBlankLineColor.BackColor = ColorTranslator.FromWin32(CInt(ColorSettings.BlankPlotColor(blank)))
         ' The stored integer is cast straight to CheckState (0 Unchecked, 1 Checked, 2
         ' Indeterminate); setting any other value throws InvalidEnumArgumentException.
         chkChartsBlankVisibleByDefault.CheckState = CType(ColorSettings.BlankVisible(blank), CheckState)
 
-        lblChartsActiveRTMixLineColor.BackColor = ColorTranslator.FromWin32(CInt(ColorSettings.V(blank)))
+        lblChartsActiveRTMixLineColor.BackColor = ColorTranslator.FromWin32(CInt(ColorSettings.ActiveRTMixPlotColor(blank)))
 
-        lblChartsNewPrimaryRTMixLineColor.BackColor = ColorTranslator.FromWin32(CInt(ColorSettings.T(blank)))
+        lblChartsNewPrimaryRTMixLineColor.BackColor = ColorTranslator.FromWin32(CInt(ColorSettings.NewRTMixPlotColor(blank)))
 
-        lblChartsNewSecondaryRTMixLineColor.BackColor = ColorTranslator.FromWin32(CInt(ColorSettings.G(blank)))
+        lblChartsNewSecondaryRTMixLineColor.BackColor = ColorTranslator.FromWin32(CInt(ColorSettings.SecondaryRTMixPlotColor(blank)))
 
-        lblChartsUncorrectedSampleLineColor.BackColor = ColorTranslator.FromWin32(CInt(ColorSettings.N(blank)))
+        lblChartsUncorrectedSampleLineColor.BackColor = ColorTranslator.FromWin32(CInt(ColorSettings.RawSamplePlotColor(blank)))
         chkChartsUncorrectedSampleVisibleByDefault.CheckState = CType(ColorSettings.RawSampleVisible(blank), CheckState)
 
-        lblChartsCorrectedSampleLineColor.BackColor = ColorTranslator.FromWin32(CInt(ColorSettings.R(blank)))
+        lblChartsCorrectedSampleLineColor.BackColor = ColorTranslator.FromWin32(CInt(ColorSettings.CorrectedSamplePlotColor(blank)))
         chkChartsCorrectedSampleVisibleByDefault.CheckState = CType(ColorSettings.CorrectedSampleVisible(blank), CheckState)
 
-        lblChartsExternalStandardLineColor.BackColor = ColorTranslator.FromWin32(CInt(ColorSettings.L(blank)))
-        lblChartsBoilingPointCurveLineColor.BackColor = ColorTranslator.FromWin32(CInt(ColorSettings.U(blank)))
+        lblChartsExternalStandardLineColor.BackColor = ColorTranslator.FromWin32(CInt(ColorSettings.ESTDPlotColor(blank)))
+        lblChartsBoilingPointCurveLineColor.BackColor = ColorTranslator.FromWin32(CInt(ColorSettings.BPCurvePlotColor(blank)))
 
         ' NumericUpDown.Value throws ArgumentOutOfRangeException if the stored number is outside
         ' the control's Minimum to Maximum.
@@ -274,14 +274,14 @@ Partial Public NotInheritable Class OptionsForm
         ' value already in the file. A Tag that is Nothing compares as 0 here.
         Dim chartDefaults = New IniFile(AppContext.AppContext.AnalysisForm.ActiveTitle)
 
-        If lblChartsBlankLineColor.Tag = ResourceData.ReadInt32(54144) Then ColorSettings.F(chartDefaults) = ColorTranslator.ToWin32(lblChartsBlankLineColor.BackColor)
-        If lblChartsActiveRTMixLineColor.Tag = ResourceData.ReadInt32(54152) Then ColorSettings.V(chartDefaults) = ColorTranslator.ToWin32(lblChartsActiveRTMixLineColor.BackColor)
-        If lblChartsNewPrimaryRTMixLineColor.Tag = ResourceData.ReadInt32(54160) Then ColorSettings.T(chartDefaults) = ColorTranslator.ToWin32(lblChartsNewPrimaryRTMixLineColor.BackColor)
-        If lblChartsNewSecondaryRTMixLineColor.Tag = ResourceData.ReadInt32(54168) Then ColorSettings.G(chartDefaults) = ColorTranslator.ToWin32(lblChartsNewSecondaryRTMixLineColor.BackColor)
-        If lblChartsUncorrectedSampleLineColor.Tag = ResourceData.ReadInt32(54176) Then ColorSettings.N(chartDefaults) = ColorTranslator.ToWin32(lblChartsUncorrectedSampleLineColor.BackColor)
-        If lblChartsCorrectedSampleLineColor.Tag = ResourceData.ReadInt32(54184) Then ColorSettings.R(chartDefaults) = ColorTranslator.ToWin32(lblChartsCorrectedSampleLineColor.BackColor)
-        If lblChartsExternalStandardLineColor.Tag = ResourceData.ReadInt32(54192) Then ColorSettings.L(chartDefaults) = ColorTranslator.ToWin32(lblChartsExternalStandardLineColor.BackColor)
-        If lblChartsBoilingPointCurveLineColor.Tag = ResourceData.ReadInt32(54200) Then ColorSettings.U(chartDefaults) = ColorTranslator.ToWin32(lblChartsBoilingPointCurveLineColor.BackColor)
+        If lblChartsBlankLineColor.Tag = ResourceData.ReadInt32(54144) Then ColorSettings.BlankPlotColor(chartDefaults) = ColorTranslator.ToWin32(lblChartsBlankLineColor.BackColor)
+        If lblChartsActiveRTMixLineColor.Tag = ResourceData.ReadInt32(54152) Then ColorSettings.ActiveRTMixPlotColor(chartDefaults) = ColorTranslator.ToWin32(lblChartsActiveRTMixLineColor.BackColor)
+        If lblChartsNewPrimaryRTMixLineColor.Tag = ResourceData.ReadInt32(54160) Then ColorSettings.NewRTMixPlotColor(chartDefaults) = ColorTranslator.ToWin32(lblChartsNewPrimaryRTMixLineColor.BackColor)
+        If lblChartsNewSecondaryRTMixLineColor.Tag = ResourceData.ReadInt32(54168) Then ColorSettings.SecondaryRTMixPlotColor(chartDefaults) = ColorTranslator.ToWin32(lblChartsNewSecondaryRTMixLineColor.BackColor)
+        If lblChartsUncorrectedSampleLineColor.Tag = ResourceData.ReadInt32(54176) Then ColorSettings.RawSamplePlotColor(chartDefaults) = ColorTranslator.ToWin32(lblChartsUncorrectedSampleLineColor.BackColor)
+        If lblChartsCorrectedSampleLineColor.Tag = ResourceData.ReadInt32(54184) Then ColorSettings.CorrectedSamplePlotColor(chartDefaults) = ColorTranslator.ToWin32(lblChartsCorrectedSampleLineColor.BackColor)
+        If lblChartsExternalStandardLineColor.Tag = ResourceData.ReadInt32(54192) Then ColorSettings.ESTDPlotColor(chartDefaults) = ColorTranslator.ToWin32(lblChartsExternalStandardLineColor.BackColor)
+        If lblChartsBoilingPointCurveLineColor.Tag = ResourceData.ReadInt32(54200) Then ColorSettings.BPCurvePlotColor(chartDefaults) = ColorTranslator.ToWin32(lblChartsBoilingPointCurveLineColor.BackColor)
         If lblChartsMaterialLinesColor.Tag = ResourceData.ReadInt32(54208) Then ColorSettings.Z(chartDefaults) = ColorTranslator.ToWin32(lblChartsMaterialLinesColor.BackColor)
         If lblChartsIBPLineColor.Tag = ResourceData.ReadInt32(54216) Then ColorSettings.K(chartDefaults) = ColorTranslator.ToWin32(lblChartsIBPLineColor.BackColor)
         If lblChartsFBPLineColor.Tag = ResourceData.ReadInt32(54224) Then ColorSettings.W(chartDefaults) = ColorTranslator.ToWin32(lblChartsFBPLineColor.BackColor)
