@@ -166,7 +166,7 @@ Public NotInheritable Class ColorSettings
         End Set
     End Property
 
-    Public Shared Property C(ByVal ini As IniFile) As Integer
+    Public Shared Property PeakTextSize(ByVal ini As IniFile) As Integer
         Get
             Return Read(SettingsStore.ChartSetting.PeakTextSize, ini)
         End Get
@@ -184,7 +184,7 @@ Public NotInheritable Class ColorSettings
         End Set
     End Property
 
-    Public Shared Property M(ByVal ini As IniFile) As Integer
+    Public Shared Property PeakFillColor(ByVal ini As IniFile) As Integer
         Get
             Return Read(SettingsStore.ChartSetting.PeakFillColor, ini)
         End Get
@@ -193,7 +193,7 @@ Public NotInheritable Class ColorSettings
         End Set
     End Property
 
-    Public Shared Property X(ByVal ini As IniFile) As Integer
+    Public Shared Property ExcludeFillColor(ByVal ini As IniFile) As Integer
         Get
             Return Read(SettingsStore.ChartSetting.ExcludeFillColor, ini)
         End Get
@@ -202,7 +202,7 @@ Public NotInheritable Class ColorSettings
         End Set
     End Property
 
-    Public Shared Property P(ByVal ini As IniFile) As Integer
+    Public Shared Property CutFillColor(ByVal ini As IniFile) As Integer
         Get
             Return Read(SettingsStore.ChartSetting.CutFillColor, ini)
         End Get
@@ -211,7 +211,7 @@ Public NotInheritable Class ColorSettings
         End Set
     End Property
 
-    Public Shared Property I(ByVal ini As IniFile) As Integer
+    Public Shared Property QuenchFillColor(ByVal ini As IniFile) As Integer
         Get
             Return Read(SettingsStore.ChartSetting.QuenchFillColor, ini)
         End Get

@@ -90,13 +90,13 @@ Partial Public NotInheritable Class OptionsForm
 
         ' NumericUpDown.Value throws ArgumentOutOfRangeException if the stored number is outside
         ' the control's Minimum to Maximum.
-        numChartsPeakTextSize.Value = ColorSettings.C(blank)
+        numChartsPeakTextSize.Value = ColorSettings.PeakTextSize(blank)
         numChartsBPCurveMarkerIncrement.Value = CDec(ColorSettings.BPCurveMarkerIncrement(blank))
 
-        lblChartsPeakAreaFillColor.BackColor = ColorTranslator.FromWin32(CInt(ColorSettings.M(blank)))
-        lblChartsExclusionAreaFillColor.BackColor = ColorTranslator.FromWin32(CInt(ColorSettings.X(blank)))
-        lblChartsCutPointAreaFillColor.BackColor = ColorTranslator.FromWin32(CInt(ColorSettings.P(blank)))
-        lblChartsQuenchFactorAreaFillColor.BackColor = ColorTranslator.FromWin32(CInt(ColorSettings.I(blank)))
+        lblChartsPeakAreaFillColor.BackColor = ColorTranslator.FromWin32(CInt(ColorSettings.PeakFillColor(blank)))
+        lblChartsExclusionAreaFillColor.BackColor = ColorTranslator.FromWin32(CInt(ColorSettings.ExcludeFillColor(blank)))
+        lblChartsCutPointAreaFillColor.BackColor = ColorTranslator.FromWin32(CInt(ColorSettings.CutFillColor(blank)))
+        lblChartsQuenchFactorAreaFillColor.BackColor = ColorTranslator.FromWin32(CInt(ColorSettings.QuenchFillColor(blank)))
 
         chkChartsShowCDFPathOnBlank.CheckState = CType(ColorSettings.LQ(blank), CheckState)
         chkChartsShowCDFPathOnSample.CheckState = CType(ColorSettings.DQ(blank), CheckState)
@@ -287,12 +287,12 @@ Partial Public NotInheritable Class OptionsForm
         If lblChartsFBPLineColor.Tag = ResourceData.ReadInt32(54224) Then ColorSettings.W(chartDefaults) = ColorTranslator.ToWin32(lblChartsFBPLineColor.BackColor)
         ' The property is passed ByRef, so Visual Basic writes the result back even when TryParse
         ' fails, and a failed parse stores 0.
-        If numChartsPeakTextSize.Tag = ResourceData.ReadInt32(54232) Then Integer.TryParse(numChartsPeakTextSize.Text, CType(ResourceData.ReadInt32(54240), NumberStyles), CultureInfo.InvariantCulture, ColorSettings.C(chartDefaults))
+        If numChartsPeakTextSize.Tag = ResourceData.ReadInt32(54232) Then Integer.TryParse(numChartsPeakTextSize.Text, CType(ResourceData.ReadInt32(54240), NumberStyles), CultureInfo.InvariantCulture, ColorSettings.PeakTextSize(chartDefaults))
         If numChartsBPCurveMarkerIncrement.Tag = ResourceData.ReadInt32(54244) Then Integer.TryParse(numChartsBPCurveMarkerIncrement.Text, CType(ResourceData.ReadInt32(54252), NumberStyles), CultureInfo.InvariantCulture, ColorSettings.BPCurveMarkerIncrement(chartDefaults))
-        If lblChartsPeakAreaFillColor.Tag = ResourceData.ReadInt32(54256) Then ColorSettings.M(chartDefaults) = ColorTranslator.ToWin32(lblChartsPeakAreaFillColor.BackColor)
-        If lblChartsExclusionAreaFillColor.Tag = ResourceData.ReadInt32(54264) Then ColorSettings.X(chartDefaults) = ColorTranslator.ToWin32(lblChartsExclusionAreaFillColor.BackColor)
-        If lblChartsCutPointAreaFillColor.Tag = ResourceData.ReadInt32(54272) Then ColorSettings.P(chartDefaults) = ColorTranslator.ToWin32(lblChartsCutPointAreaFillColor.BackColor)
-        If lblChartsQuenchFactorAreaFillColor.Tag = ResourceData.ReadInt32(54280) Then ColorSettings.I(chartDefaults) = ColorTranslator.ToWin32(lblChartsQuenchFactorAreaFillColor.BackColor)
+        If lblChartsPeakAreaFillColor.Tag = ResourceData.ReadInt32(54256) Then ColorSettings.PeakFillColor(chartDefaults) = ColorTranslator.ToWin32(lblChartsPeakAreaFillColor.BackColor)
+        If lblChartsExclusionAreaFillColor.Tag = ResourceData.ReadInt32(54264) Then ColorSettings.ExcludeFillColor(chartDefaults) = ColorTranslator.ToWin32(lblChartsExclusionAreaFillColor.BackColor)
+        If lblChartsCutPointAreaFillColor.Tag = ResourceData.ReadInt32(54272) Then ColorSettings.CutFillColor(chartDefaults) = ColorTranslator.ToWin32(lblChartsCutPointAreaFillColor.BackColor)
+        If lblChartsQuenchFactorAreaFillColor.Tag = ResourceData.ReadInt32(54280) Then ColorSettings.QuenchFillColor(chartDefaults) = ColorTranslator.ToWin32(lblChartsQuenchFactorAreaFillColor.BackColor)
         ' CStr on a CheckState gives its number, for example Checked gives "1", which is stored as
         ' byte 1 and cast back to CheckState in LoadChartSettingsToControls.
         If chkChartsShowCDFPathOnBlank.Tag = ResourceData.ReadInt32(54288) Then Byte.TryParse(CStr(chkChartsShowCDFPathOnBlank.CheckState), ColorSettings.LQ(chartDefaults))
