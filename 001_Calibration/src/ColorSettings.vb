@@ -220,7 +220,7 @@ Public NotInheritable Class ColorSettings
         End Set
     End Property
 
-    Public Shared Property Z(ByVal ini As IniFile) As Integer
+    Public Shared Property MaterialLinesColor(ByVal ini As IniFile) As Integer
         Get
             Return Read(SettingsStore.ChartSetting.MaterialLinesColor, ini)
         End Get
@@ -229,7 +229,7 @@ Public NotInheritable Class ColorSettings
         End Set
     End Property
 
-    Public Shared Property K(ByVal ini As IniFile) As Integer
+    Public Shared Property IBPLineColor(ByVal ini As IniFile) As Integer
         Get
             Return Read(SettingsStore.ChartSetting.IBPLineColor, ini)
         End Get
@@ -238,7 +238,7 @@ Public NotInheritable Class ColorSettings
         End Set
     End Property
 
-    Public Shared Property W(ByVal ini As IniFile) As Integer
+    Public Shared Property FBPLineColor(ByVal ini As IniFile) As Integer
         Get
             Return Read(SettingsStore.ChartSetting.FBPLineColor, ini)
         End Get

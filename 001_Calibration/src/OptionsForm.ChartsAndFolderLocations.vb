@@ -102,9 +102,9 @@ Partial Public NotInheritable Class OptionsForm
         chkChartsShowCDFPathOnSample.CheckState = CType(ColorSettings.DQ(blank), CheckState)
         chkChartsShowCDFPathOnRTMix.CheckState = CType(ColorSettings.UQ(blank), CheckState)
 
-        lblChartsMaterialLinesColor.BackColor = ColorTranslator.FromWin32(CInt(ColorSettings.Z(blank)))
-        lblChartsIBPLineColor.BackColor = ColorTranslator.FromWin32(CInt(ColorSettings.K(blank)))
-        lblChartsFBPLineColor.BackColor = ColorTranslator.FromWin32(CInt(ColorSettings.W(blank)))
+        lblChartsMaterialLinesColor.BackColor = ColorTranslator.FromWin32(CInt(ColorSettings.MaterialLinesColor(blank)))
+        lblChartsIBPLineColor.BackColor = ColorTranslator.FromWin32(CInt(ColorSettings.IBPLineColor(blank)))
+        lblChartsFBPLineColor.BackColor = ColorTranslator.FromWin32(CInt(ColorSettings.FBPLineColor(blank)))
 
         chkChartsSetBPDistributionYScaleToSample.CheckState = CType(ColorSettings.MQ(blank), CheckState)
         chkChartsPeakBoxEndsAtChartTop.CheckState = CType(ColorSettings.HQ(blank), CheckState)
@@ -282,9 +282,9 @@ Partial Public NotInheritable Class OptionsForm
         If lblChartsCorrectedSampleLineColor.Tag = ResourceData.ReadInt32(54184) Then ColorSettings.CorrectedSamplePlotColor(chartDefaults) = ColorTranslator.ToWin32(lblChartsCorrectedSampleLineColor.BackColor)
         If lblChartsExternalStandardLineColor.Tag = ResourceData.ReadInt32(54192) Then ColorSettings.ESTDPlotColor(chartDefaults) = ColorTranslator.ToWin32(lblChartsExternalStandardLineColor.BackColor)
         If lblChartsBoilingPointCurveLineColor.Tag = ResourceData.ReadInt32(54200) Then ColorSettings.BPCurvePlotColor(chartDefaults) = ColorTranslator.ToWin32(lblChartsBoilingPointCurveLineColor.BackColor)
-        If lblChartsMaterialLinesColor.Tag = ResourceData.ReadInt32(54208) Then ColorSettings.Z(chartDefaults) = ColorTranslator.ToWin32(lblChartsMaterialLinesColor.BackColor)
-        If lblChartsIBPLineColor.Tag = ResourceData.ReadInt32(54216) Then ColorSettings.K(chartDefaults) = ColorTranslator.ToWin32(lblChartsIBPLineColor.BackColor)
-        If lblChartsFBPLineColor.Tag = ResourceData.ReadInt32(54224) Then ColorSettings.W(chartDefaults) = ColorTranslator.ToWin32(lblChartsFBPLineColor.BackColor)
+        If lblChartsMaterialLinesColor.Tag = ResourceData.ReadInt32(54208) Then ColorSettings.MaterialLinesColor(chartDefaults) = ColorTranslator.ToWin32(lblChartsMaterialLinesColor.BackColor)
+        If lblChartsIBPLineColor.Tag = ResourceData.ReadInt32(54216) Then ColorSettings.IBPLineColor(chartDefaults) = ColorTranslator.ToWin32(lblChartsIBPLineColor.BackColor)
+        If lblChartsFBPLineColor.Tag = ResourceData.ReadInt32(54224) Then ColorSettings.FBPLineColor(chartDefaults) = ColorTranslator.ToWin32(lblChartsFBPLineColor.BackColor)
         ' The property is passed ByRef, so Visual Basic writes the result back even when TryParse
         ' fails, and a failed parse stores 0.
         If numChartsPeakTextSize.Tag = ResourceData.ReadInt32(54232) Then Integer.TryParse(numChartsPeakTextSize.Text, CType(ResourceData.ReadInt32(54240), NumberStyles), CultureInfo.InvariantCulture, ColorSettings.PeakTextSize(chartDefaults))
