@@ -307,20 +307,20 @@ Partial Public NotInheritable Class AnalysisForm
             ' Each title is added only when the mode matches, its text is not Nothing, and the
             ' related setting read from the ini named by ActiveTitle matches. The text has one
             ' substring replaced before it is shown.
-            If mode = ResourceData.ReadInt32(86100) And If(IsNothing(ChartStyles.QuaternaryColors.Label), 1, 0) = ResourceData.ReadInt32(86104) And ColorSettings.LQ(settingsFile) = ResourceData.ReadInt32(86108) Then
+            If mode = ResourceData.ReadInt32(86100) And If(IsNothing(ChartStyles.QuaternaryColors.Label), 1, 0) = ResourceData.ReadInt32(86104) And ColorSettings.ShowBlankCDFPath(settingsFile) = ResourceData.ReadInt32(86108) Then
                 Me.Chart1.Titles.Add(ChartStyles.QuaternaryColors.Label.Replace(ResourceStrings.GetString(131342), ResourceStrings.GetString(131347)))
             End If
 
-            If mode = ResourceData.ReadInt32(86112) And If(IsNothing(ChartStyles.AccentColors.Label), 1, 0) = ResourceData.ReadInt32(86116) And ColorSettings.LQ(settingsFile) = ResourceData.ReadInt32(86120) Then Me.Chart1.Titles.Add(ChartStyles.AccentColors.Label.Replace(ResourceStrings.GetString(131342), ResourceStrings.GetString(131347)))
-            If mode = ResourceData.ReadInt32(86124) And If(IsNothing(ChartStyles.AxisStyles.Title), 1, 0) = ResourceData.ReadInt32(86128) And ColorSettings.DQ(settingsFile) = ResourceData.ReadInt32(86132) Then
+            If mode = ResourceData.ReadInt32(86112) And If(IsNothing(ChartStyles.AccentColors.Label), 1, 0) = ResourceData.ReadInt32(86116) And ColorSettings.ShowBlankCDFPath(settingsFile) = ResourceData.ReadInt32(86120) Then Me.Chart1.Titles.Add(ChartStyles.AccentColors.Label.Replace(ResourceStrings.GetString(131342), ResourceStrings.GetString(131347)))
+            If mode = ResourceData.ReadInt32(86124) And If(IsNothing(ChartStyles.AxisStyles.Title), 1, 0) = ResourceData.ReadInt32(86128) And ColorSettings.ShowSampleCDFPath(settingsFile) = ResourceData.ReadInt32(86132) Then
                 Me.Chart1.Titles.Add(ChartStyles.AxisStyles.Title.Replace(ResourceStrings.GetString(131342), ResourceStrings.GetString(131347)))
             End If
 
-            If mode = ResourceData.ReadInt32(86136) And If(IsNothing(ChartStyles.PrimaryColors.Label), 1, 0) = ResourceData.ReadInt32(86140) And ColorSettings.UQ(settingsFile) = ResourceData.ReadInt32(86144) Then _
+            If mode = ResourceData.ReadInt32(86136) And If(IsNothing(ChartStyles.PrimaryColors.Label), 1, 0) = ResourceData.ReadInt32(86140) And ColorSettings.ShowRTMixCDFPath(settingsFile) = ResourceData.ReadInt32(86144) Then _
              Me.Chart1.Titles.Add(ChartStyles.PrimaryColors.Label.Replace(ResourceStrings.GetString(131342), ResourceStrings.GetString(131347)))
-            If mode = ResourceData.ReadInt32(86148) And If(IsNothing(ChartStyles.SecondaryColors.Label), 1, 0) = ResourceData.ReadInt32(86152) And ColorSettings.UQ(settingsFile) = ResourceData.ReadInt32(86156) Then _
+            If mode = ResourceData.ReadInt32(86148) And If(IsNothing(ChartStyles.SecondaryColors.Label), 1, 0) = ResourceData.ReadInt32(86152) And ColorSettings.ShowRTMixCDFPath(settingsFile) = ResourceData.ReadInt32(86156) Then _
              Me.Chart1.Titles.Add(ChartStyles.SecondaryColors.Label.Replace(ResourceStrings.GetString(131342), ResourceStrings.GetString(131347)))
-            If mode = ResourceData.ReadInt32(86160) And If(IsNothing(ChartStyles.TertiaryColors.Label), 1, 0) = ResourceData.ReadInt32(86164) And ColorSettings.UQ(settingsFile) = ResourceData.ReadInt32(86168) Then _
+            If mode = ResourceData.ReadInt32(86160) And If(IsNothing(ChartStyles.TertiaryColors.Label), 1, 0) = ResourceData.ReadInt32(86164) And ColorSettings.ShowRTMixCDFPath(settingsFile) = ResourceData.ReadInt32(86168) Then _
              Me.Chart1.Titles.Add(ChartStyles.TertiaryColors.Label.Replace(ResourceStrings.GetString(131342), ResourceStrings.GetString(131347)))
 
             ' Only the first title receives the heading font; any later titles keep the default

@@ -274,7 +274,7 @@ Public NotInheritable Class ColorSettings
         End Set
     End Property
 
-    Public Shared Property LQ(ByVal ini As IniFile) As Byte
+    Public Shared Property ShowBlankCDFPath(ByVal ini As IniFile) As Byte
         Get
             Return SettingsStore.GetChartByte(SettingsStore.ChartSetting.ShowBlankCDFPath, ini)
         End Get
@@ -283,7 +283,7 @@ Public NotInheritable Class ColorSettings
         End Set
     End Property
 
-    Public Shared Property DQ(ByVal ini As IniFile) As Byte
+    Public Shared Property ShowSampleCDFPath(ByVal ini As IniFile) As Byte
         Get
             Return SettingsStore.GetChartByte(SettingsStore.ChartSetting.ShowSampleCDFPath, ini)
         End Get
@@ -292,7 +292,7 @@ Public NotInheritable Class ColorSettings
         End Set
     End Property
 
-    Public Shared Property UQ(ByVal ini As IniFile) As Byte
+    Public Shared Property ShowRTMixCDFPath(ByVal ini As IniFile) As Byte
         Get
             Return SettingsStore.GetChartByte(SettingsStore.ChartSetting.ShowRTMixCDFPath, ini)
         End Get
@@ -301,7 +301,7 @@ Public NotInheritable Class ColorSettings
         End Set
     End Property
 
-    Public Shared Property MQ(ByVal ini As IniFile) As Byte
+    Public Shared Property SetBPDistributionYAxisScaleToSample(ByVal ini As IniFile) As Byte
         Get
             Return SettingsStore.GetChartByte(SettingsStore.ChartSetting.SetBPDistributionYAxisScaleToSample, ini)
         End Get
@@ -310,7 +310,7 @@ Public NotInheritable Class ColorSettings
         End Set
     End Property
 
-    Public Shared Property HQ(ByVal ini As IniFile) As Byte
+    Public Shared Property StopPeakRectAtChartTop(ByVal ini As IniFile) As Byte
         Get
             Return SettingsStore.GetChartByte(SettingsStore.ChartSetting.StopPeakRectAtChartTop, ini)
         End Get

@@ -98,16 +98,16 @@ Partial Public NotInheritable Class OptionsForm
         lblChartsCutPointAreaFillColor.BackColor = ColorTranslator.FromWin32(CInt(ColorSettings.CutFillColor(blank)))
         lblChartsQuenchFactorAreaFillColor.BackColor = ColorTranslator.FromWin32(CInt(ColorSettings.QuenchFillColor(blank)))
 
-        chkChartsShowCDFPathOnBlank.CheckState = CType(ColorSettings.LQ(blank), CheckState)
-        chkChartsShowCDFPathOnSample.CheckState = CType(ColorSettings.DQ(blank), CheckState)
-        chkChartsShowCDFPathOnRTMix.CheckState = CType(ColorSettings.UQ(blank), CheckState)
+        chkChartsShowCDFPathOnBlank.CheckState = CType(ColorSettings.ShowBlankCDFPath(blank), CheckState)
+        chkChartsShowCDFPathOnSample.CheckState = CType(ColorSettings.ShowSampleCDFPath(blank), CheckState)
+        chkChartsShowCDFPathOnRTMix.CheckState = CType(ColorSettings.ShowRTMixCDFPath(blank), CheckState)
 
         lblChartsMaterialLinesColor.BackColor = ColorTranslator.FromWin32(CInt(ColorSettings.MaterialLinesColor(blank)))
         lblChartsIBPLineColor.BackColor = ColorTranslator.FromWin32(CInt(ColorSettings.IBPLineColor(blank)))
         lblChartsFBPLineColor.BackColor = ColorTranslator.FromWin32(CInt(ColorSettings.FBPLineColor(blank)))
 
-        chkChartsSetBPDistributionYScaleToSample.CheckState = CType(ColorSettings.MQ(blank), CheckState)
-        chkChartsPeakBoxEndsAtChartTop.CheckState = CType(ColorSettings.HQ(blank), CheckState)
+        chkChartsSetBPDistributionYScaleToSample.CheckState = CType(ColorSettings.SetBPDistributionYAxisScaleToSample(blank), CheckState)
+        chkChartsPeakBoxEndsAtChartTop.CheckState = CType(ColorSettings.StopPeakRectAtChartTop(blank), CheckState)
 
         blank = Nothing
 
@@ -295,14 +295,14 @@ Partial Public NotInheritable Class OptionsForm
         If lblChartsQuenchFactorAreaFillColor.Tag = ResourceData.ReadInt32(54280) Then ColorSettings.QuenchFillColor(chartDefaults) = ColorTranslator.ToWin32(lblChartsQuenchFactorAreaFillColor.BackColor)
         ' CStr on a CheckState gives its number, for example Checked gives "1", which is stored as
         ' byte 1 and cast back to CheckState in LoadChartSettingsToControls.
-        If chkChartsShowCDFPathOnBlank.Tag = ResourceData.ReadInt32(54288) Then Byte.TryParse(CStr(chkChartsShowCDFPathOnBlank.CheckState), ColorSettings.LQ(chartDefaults))
-        If chkChartsShowCDFPathOnRTMix.Tag = ResourceData.ReadInt32(54296) Then Byte.TryParse(CStr(chkChartsShowCDFPathOnRTMix.CheckState), ColorSettings.UQ(chartDefaults))
-        If chkChartsShowCDFPathOnSample.Tag = ResourceData.ReadInt32(54304) Then Byte.TryParse(CStr(chkChartsShowCDFPathOnSample.CheckState), ColorSettings.DQ(chartDefaults))
-        If chkChartsSetBPDistributionYScaleToSample.Tag = ResourceData.ReadInt32(54312) Then Byte.TryParse(CStr(chkChartsSetBPDistributionYScaleToSample.CheckState), ColorSettings.MQ(chartDefaults))
+        If chkChartsShowCDFPathOnBlank.Tag = ResourceData.ReadInt32(54288) Then Byte.TryParse(CStr(chkChartsShowCDFPathOnBlank.CheckState), ColorSettings.ShowBlankCDFPath(chartDefaults))
+        If chkChartsShowCDFPathOnRTMix.Tag = ResourceData.ReadInt32(54296) Then Byte.TryParse(CStr(chkChartsShowCDFPathOnRTMix.CheckState), ColorSettings.ShowRTMixCDFPath(chartDefaults))
+        If chkChartsShowCDFPathOnSample.Tag = ResourceData.ReadInt32(54304) Then Byte.TryParse(CStr(chkChartsShowCDFPathOnSample.CheckState), ColorSettings.ShowSampleCDFPath(chartDefaults))
+        If chkChartsSetBPDistributionYScaleToSample.Tag = ResourceData.ReadInt32(54312) Then Byte.TryParse(CStr(chkChartsSetBPDistributionYScaleToSample.CheckState), ColorSettings.SetBPDistributionYAxisScaleToSample(chartDefaults))
         If chkChartsBlankVisibleByDefault.Tag = ResourceData.ReadInt32(54320) Then Byte.TryParse(CStr(chkChartsBlankVisibleByDefault.CheckState), ColorSettings.BlankVisible(chartDefaults))
         If chkChartsUncorrectedSampleVisibleByDefault.Tag = ResourceData.ReadInt32(54328) Then Byte.TryParse(CStr(chkChartsUncorrectedSampleVisibleByDefault.CheckState), ColorSettings.RawSampleVisible(chartDefaults))
         If chkChartsCorrectedSampleVisibleByDefault.Tag = ResourceData.ReadInt32(54336) Then Byte.TryParse(CStr(chkChartsCorrectedSampleVisibleByDefault.CheckState), ColorSettings.CorrectedSampleVisible(chartDefaults))
-        If chkChartsPeakBoxEndsAtChartTop.Tag = ResourceData.ReadInt32(54344) Then Byte.TryParse(CStr(chkChartsPeakBoxEndsAtChartTop.CheckState), ColorSettings.HQ(chartDefaults))
+        If chkChartsPeakBoxEndsAtChartTop.Tag = ResourceData.ReadInt32(54344) Then Byte.TryParse(CStr(chkChartsPeakBoxEndsAtChartTop.CheckState), ColorSettings.StopPeakRectAtChartTop(chartDefaults))
 
         chartDefaults = Nothing
 
