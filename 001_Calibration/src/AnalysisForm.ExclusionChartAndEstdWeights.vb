@@ -105,7 +105,7 @@ Partial Public NotInheritable Class AnalysisForm
             .LineWidth = 1
             ' Alpha 45 of 255 keeps the band translucent so the plotted series stays visible
             ' beneath it.
-            .BackColor = Color.FromArgb(45, System.Drawing.ColorTranslator.FromWin32(CInt(ColorSettings.DisplayInfo.S)))
+            .BackColor = Color.FromArgb(45, System.Drawing.ColorTranslator.FromWin32(CInt(ColorSettings.DisplayInfo.ExcludeFillColor)))
             .LineColor = System.Drawing.Color.Red
 
             .X = 0

@@ -424,7 +424,7 @@ Partial Public NotInheritable Class AnalysisForm
         With saQ
             .IsSizeAlwaysRelative = False
             .LineWidth = 1
-            .BackColor = Color.FromArgb(125, ColorTranslator.FromWin32(ColorSettings.DisplayInfo.Z))
+            .BackColor = Color.FromArgb(125, ColorTranslator.FromWin32(ColorSettings.DisplayInfo.QuenchFillColor))
             .LineColor = Color.Red
             .X = 1
             .AxisX = Chart1.ChartAreas.Item(0).AxisX

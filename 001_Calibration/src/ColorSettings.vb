@@ -12,7 +12,7 @@ Public NotInheritable Class ColorSettings
         Public OverlayColor, asMS, CalibrantColor, asATD, ReferenceColor, asInjection As Integer
         Public MixtureColor, dp_User_Added_Pts As Integer
         Public RunOrderLabelColor, as_Lower_Rect_Pt, SequenceLabelColor, as_Upper_Rect_Pt As Integer
-        Public HighlightColor, S, Z, CutLineColor, LabelBackColor, K, G, W, C, FontSize As Integer
+        Public HighlightColor, ExcludeFillColor, QuenchFillColor, CutLineColor, LabelBackColor, K, G, W, C, FontSize As Integer
         Public ShowBlank, ShowSample, ShowMaterials, ShowMixture, MixColorMode, OverlayMode As Byte
     End Class
 
@@ -50,8 +50,8 @@ Public NotInheritable Class ColorSettings
         d.SequenceLabelColor = Read(SettingsStore.ChartSetting.FBPLineColor, ini)
         d.as_Upper_Rect_Pt = d.SequenceLabelColor
         d.HighlightColor = Read(SettingsStore.ChartSetting.PeakFillColor, ini)
-        d.S = Read(SettingsStore.ChartSetting.ExcludeFillColor, ini)
-        d.Z = Read(SettingsStore.ChartSetting.QuenchFillColor, ini)
+        d.ExcludeFillColor = Read(SettingsStore.ChartSetting.ExcludeFillColor, ini)
+        d.QuenchFillColor = Read(SettingsStore.ChartSetting.QuenchFillColor, ini)
         d.CutLineColor = Read(SettingsStore.ChartSetting.CutFillColor, ini)
         d.FontSize = Read(SettingsStore.ChartSetting.PeakTextSize, ini)
         d.ShowBlank = SettingsStore.GetChartByte(SettingsStore.ChartSetting.BlankVisible, ini)
