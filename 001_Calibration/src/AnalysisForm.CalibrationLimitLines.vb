@@ -39,7 +39,7 @@ Partial Public NotInheritable Class AnalysisForm
             .Points(ResourceData.ReadInt32(84784)).Label = Math.Round(position, ResourceData.ReadInt32(84788)).ToString() & ResourceStrings.GetString(131108)
             .Points(ResourceData.ReadInt32(84792)).LabelAngle = ResourceData.ReadInt32(84796)
             .Points(ResourceData.ReadInt32(84800)).LabelBorderDashStyle = CType(ResourceData.ReadInt32(84804), ChartDashStyle)
-            .Points(ResourceData.ReadInt32(84808)).LabelBackColor = ColorTranslator.FromWin32(CInt(ColorSettings.DisplayInfo.K))
+            .Points(ResourceData.ReadInt32(84808)).LabelBackColor = ColorTranslator.FromWin32(CInt(ColorSettings.DisplayInfo.RtMixColor))
             .Points(ResourceData.ReadInt32(84812)).LabelForeColor = Color.White
             Dim primaryValue As Double = ResourceData.ReadDouble(84816)
             Dim secondaryValue As Double = ResourceData.ReadDouble(84824)
@@ -70,7 +70,7 @@ Partial Public NotInheritable Class AnalysisForm
             End If
             .Points(ResourceData.ReadInt32(84916)).LabelAngle = ResourceData.ReadInt32(84920)
             .Points(ResourceData.ReadInt32(84924)).LabelBorderDashStyle = CType(ResourceData.ReadInt32(84928), ChartDashStyle)
-            .Points(ResourceData.ReadInt32(84932)).LabelBackColor = ColorTranslator.FromWin32(CInt(ColorSettings.DisplayInfo.K))
+            .Points(ResourceData.ReadInt32(84932)).LabelBackColor = ColorTranslator.FromWin32(CInt(ColorSettings.DisplayInfo.RtMixColor))
         End With
         ' The position is stored after drawing, so later redraws and reports read the line that is
         ' on screen. Whether LogFile is set decides which marker record receives it.
@@ -111,7 +111,7 @@ Partial Public NotInheritable Class AnalysisForm
             .Points(ResourceData.ReadInt32(85004)).Label = Math.Round(position, ResourceData.ReadInt32(85008)).ToString() & ResourceStrings.GetString(131108)
             .Points(ResourceData.ReadInt32(85012)).LabelAngle = ResourceData.ReadInt32(85016)
             .Points(ResourceData.ReadInt32(85020)).LabelBorderDashStyle = CType(ResourceData.ReadInt32(85024), ChartDashStyle)
-            .Points(ResourceData.ReadInt32(85028)).LabelBackColor = ColorTranslator.FromWin32(CInt(ColorSettings.DisplayInfo.K))
+            .Points(ResourceData.ReadInt32(85028)).LabelBackColor = ColorTranslator.FromWin32(CInt(ColorSettings.DisplayInfo.RtMixColor))
             .Points(ResourceData.ReadInt32(85032)).LabelForeColor = Color.White
             Dim primaryValue As Double = ResourceData.ReadDouble(85036)
             Dim secondaryValue As Double = ResourceData.ReadDouble(85044)
@@ -136,7 +136,7 @@ Partial Public NotInheritable Class AnalysisForm
             End If
             .Points(ResourceData.ReadInt32(85136)).LabelAngle = ResourceData.ReadInt32(85140)
             .Points(ResourceData.ReadInt32(85144)).LabelBorderDashStyle = CType(ResourceData.ReadInt32(85148), ChartDashStyle)
-            .Points(ResourceData.ReadInt32(85152)).LabelBackColor = ColorTranslator.FromWin32(CInt(ColorSettings.DisplayInfo.K))
+            .Points(ResourceData.ReadInt32(85152)).LabelBackColor = ColorTranslator.FromWin32(CInt(ColorSettings.DisplayInfo.RtMixColor))
         End With
         ' Stored only after the line is drawn, mirroring Coefficients.Intercept for the lower line.
         CurveCalculations.Coefficients.LinearTerm = position
@@ -185,7 +185,7 @@ Partial Public NotInheritable Class AnalysisForm
     Public Sub ApplySeriesColor(ByVal highlight As Boolean)
         Dim seriesName As String = ResourceStrings.GetString(81877)
         If Chart1.Series(seriesName).Points.Count = ResourceData.ReadInt32(85164) Then Exit Sub
-        Dim highlightColor As Color = ColorTranslator.FromWin32(CInt(ColorSettings.DisplayInfo.G))
+        Dim highlightColor As Color = ColorTranslator.FromWin32(CInt(ColorSettings.DisplayInfo.MixtureColor))
         Dim backColor As Color = Chart1.BackColor
         If highlight Then Chart1.Series(seriesName).Color = highlightColor
         ' Taking the chart's back colour makes the series blend into the background, but its
@@ -242,7 +242,7 @@ Partial Public NotInheritable Class AnalysisForm
             ' The label background matches the chart, so only the text stands out, unlike the
             ' calibration labels, which use a filled colour.
             .Points(ResourceData.ReadInt32(85288)).LabelBackColor = Chart1.BackColor
-            .Points(ResourceData.ReadInt32(85292)).LabelForeColor = ColorTranslator.FromWin32(CInt(ColorSettings.DisplayInfo.W))
+            .Points(ResourceData.ReadInt32(85292)).LabelForeColor = ColorTranslator.FromWin32(CInt(ColorSettings.DisplayInfo.RunOrderLabelColor))
             Dim primaryValue As Double = ResourceData.ReadDouble(85296)
             Dim secondaryValue As Double = ResourceData.ReadDouble(85304)
             CurveCalculations.InterpolateAt(position, primaryValue, secondaryValue)
@@ -254,7 +254,7 @@ Partial Public NotInheritable Class AnalysisForm
             .Points(ResourceData.ReadInt32(85340)).LabelAngle = ResourceData.ReadInt32(85344)
             .Points(ResourceData.ReadInt32(85348)).LabelBorderDashStyle = CType(ResourceData.ReadInt32(85352), ChartDashStyle)
             .Points(ResourceData.ReadInt32(85356)).LabelBackColor = Chart1.BackColor
-            .Points(ResourceData.ReadInt32(85360)).LabelForeColor = ColorTranslator.FromWin32(CInt(ColorSettings.DisplayInfo.W))
+            .Points(ResourceData.ReadInt32(85360)).LabelForeColor = ColorTranslator.FromWin32(CInt(ColorSettings.DisplayInfo.RunOrderLabelColor))
         End With
         Chart1.ResumeLayout()
         labelFont = Nothing
@@ -290,7 +290,7 @@ Partial Public NotInheritable Class AnalysisForm
                 .Points(ResourceData.ReadInt32(85456)).LabelAngle = ResourceData.ReadInt32(85460)
                 .Points(ResourceData.ReadInt32(85464)).LabelBorderDashStyle = CType(ResourceData.ReadInt32(85468), ChartDashStyle)
                 .Points(ResourceData.ReadInt32(85472)).LabelBackColor = Chart1.BackColor
-                .Points(ResourceData.ReadInt32(85476)).LabelForeColor = ColorTranslator.FromWin32(CInt(ColorSettings.DisplayInfo.C))
+                .Points(ResourceData.ReadInt32(85476)).LabelForeColor = ColorTranslator.FromWin32(CInt(ColorSettings.DisplayInfo.SequenceLabelColor))
                 If AppSettings.ActiveOptions.AnalysisUseCelcius Then
                     .Points(ResourceData.ReadInt32(85480)).Label = CurveCalculations.CurrentSample.CutPercent.ToString() & ResourceStrings.GetString(131222) & Math.Round(CurveCalculations.CurrentSample.FbpCelsius, ReportSettingsCache.ActiveFilter.HQ).ToString() & Chr(ResourceData.ReadInt32(85504)) & ResourceStrings.GetString(4390)
                 End If
@@ -300,7 +300,7 @@ Partial Public NotInheritable Class AnalysisForm
                 .Points(ResourceData.ReadInt32(85548)).LabelAngle = ResourceData.ReadInt32(85552)
                 .Points(ResourceData.ReadInt32(85556)).LabelBorderDashStyle = CType(ResourceData.ReadInt32(85560), ChartDashStyle)
                 .Points(ResourceData.ReadInt32(85564)).LabelBackColor = Chart1.BackColor
-                .Points(ResourceData.ReadInt32(85568)).LabelForeColor = ColorTranslator.FromWin32(CInt(ColorSettings.DisplayInfo.C))
+                .Points(ResourceData.ReadInt32(85568)).LabelForeColor = ColorTranslator.FromWin32(CInt(ColorSettings.DisplayInfo.SequenceLabelColor))
             End With
             Chart1.ResumeLayout()
             labelFont = Nothing
@@ -317,7 +317,7 @@ Partial Public NotInheritable Class AnalysisForm
                 .Points(ResourceData.ReadInt32(85588)).LabelAngle = ResourceData.ReadInt32(85592)
                 .Points(ResourceData.ReadInt32(85596)).LabelBorderDashStyle = CType(ResourceData.ReadInt32(85600), ChartDashStyle)
                 .Points(ResourceData.ReadInt32(85604)).LabelBackColor = Chart1.BackColor
-                .Points(ResourceData.ReadInt32(85608)).LabelForeColor = ColorTranslator.FromWin32(CInt(ColorSettings.DisplayInfo.C))
+                .Points(ResourceData.ReadInt32(85608)).LabelForeColor = ColorTranslator.FromWin32(CInt(ColorSettings.DisplayInfo.SequenceLabelColor))
                 Dim primaryValue As Double = ResourceData.ReadDouble(85612)
                 Dim secondaryValue As Double = ResourceData.ReadDouble(85620)
                 CurveCalculations.InterpolateAt(Math.Round(position, ResourceData.ReadInt32(85628)), primaryValue, secondaryValue)
@@ -330,7 +330,7 @@ Partial Public NotInheritable Class AnalysisForm
                 .Points(ResourceData.ReadInt32(85652)).LabelAngle = ResourceData.ReadInt32(85656)
                 .Points(ResourceData.ReadInt32(85660)).LabelBorderDashStyle = CType(ResourceData.ReadInt32(85664), ChartDashStyle)
                 .Points(ResourceData.ReadInt32(85668)).LabelBackColor = Chart1.BackColor
-                .Points(ResourceData.ReadInt32(85672)).LabelForeColor = ColorTranslator.FromWin32(CInt(ColorSettings.DisplayInfo.C))
+                .Points(ResourceData.ReadInt32(85672)).LabelForeColor = ColorTranslator.FromWin32(CInt(ColorSettings.DisplayInfo.SequenceLabelColor))
             End With
             Chart1.ResumeLayout()
             labelFont = Nothing

@@ -12,7 +12,7 @@ Public NotInheritable Class ColorSettings
         Public OverlayColor, asMS, CalibrantColor, asATD, ReferenceColor, asInjection As Integer
         Public MixtureColor, dp_User_Added_Pts As Integer
         Public RunOrderLabelColor, as_Lower_Rect_Pt, SequenceLabelColor, as_Upper_Rect_Pt As Integer
-        Public HighlightColor, ExcludeFillColor, QuenchFillColor, CutLineColor, LabelBackColor, K, G, W, C, FontSize As Integer
+        Public HighlightColor, ExcludeFillColor, QuenchFillColor, CutLineColor, LabelBackColor, FontSize As Integer
         Public ShowBlank, ShowSample, ShowMaterials, ShowMixture, MixColorMode, OverlayMode As Byte
     End Class
 
@@ -59,12 +59,6 @@ Public NotInheritable Class ColorSettings
         d.ShowMaterials = SettingsStore.GetChartByte(SettingsStore.ChartSetting.SampCorrVisible, ini)
         d.ShowMixture = SettingsStore.GetChartByte(SettingsStore.ChartSetting.ISTDVisible, ini)
         d.LabelBackColor = Read(SettingsStore.ChartSetting.LabelBackColor, ini)
-        ' The label colours of series that RefreshSeriesColors draws in these colours: the lower and
-        ' upper calibration lines (K), the IBP (W) and FBP (C) lines, and series 81877 (G).
-        d.K = d.RtMixColor
-        d.G = d.MixtureColor
-        d.W = d.RunOrderLabelColor
-        d.C = d.SequenceLabelColor
         d.MixColor = Read(SettingsStore.ChartSetting.MixColor, ini)
         d.MixColorMode = SettingsStore.GetChartByte(SettingsStore.ChartSetting.MixColorMode, ini)
         d.OverlayMode = SettingsStore.GetChartByte(SettingsStore.ChartSetting.OverlayMode, ini)
