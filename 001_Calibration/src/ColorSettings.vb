@@ -12,7 +12,7 @@ Public NotInheritable Class ColorSettings
         Public OverlayColor, asMS, CalibrantColor, asATD, ReferenceColor, asInjection As Integer
         Public MixtureColor, dp_User_Added_Pts As Integer
         Public RunOrderLabelColor, as_Lower_Rect_Pt, SequenceLabelColor, as_Upper_Rect_Pt As Integer
-        Public HighlightColor, S, Z, CutLineColor, LabelBackColor, K, G, W, C, FontSize As Integer
+        Public HighlightColor, ExcludeFillColor, QuenchFillColor, CutLineColor, LabelBackColor, FontSize As Integer
         Public ShowBlank, ShowSample, ShowMaterials, ShowMixture, MixColorMode, OverlayMode As Byte
     End Class
 
@@ -50,8 +50,8 @@ Public NotInheritable Class ColorSettings
         d.SequenceLabelColor = Read(SettingsStore.ChartSetting.FBPLineColor, ini)
         d.as_Upper_Rect_Pt = d.SequenceLabelColor
         d.HighlightColor = Read(SettingsStore.ChartSetting.PeakFillColor, ini)
-        d.S = Read(SettingsStore.ChartSetting.ExcludeFillColor, ini)
-        d.Z = Read(SettingsStore.ChartSetting.QuenchFillColor, ini)
+        d.ExcludeFillColor = Read(SettingsStore.ChartSetting.ExcludeFillColor, ini)
+        d.QuenchFillColor = Read(SettingsStore.ChartSetting.QuenchFillColor, ini)
         d.CutLineColor = Read(SettingsStore.ChartSetting.CutFillColor, ini)
         d.FontSize = Read(SettingsStore.ChartSetting.PeakTextSize, ini)
         d.ShowBlank = SettingsStore.GetChartByte(SettingsStore.ChartSetting.BlankVisible, ini)
@@ -59,12 +59,6 @@ Public NotInheritable Class ColorSettings
         d.ShowMaterials = SettingsStore.GetChartByte(SettingsStore.ChartSetting.SampCorrVisible, ini)
         d.ShowMixture = SettingsStore.GetChartByte(SettingsStore.ChartSetting.ISTDVisible, ini)
         d.LabelBackColor = Read(SettingsStore.ChartSetting.LabelBackColor, ini)
-        ' The label colours of series that RefreshSeriesColors draws in these colours: the lower and
-        ' upper calibration lines (K), the IBP (W) and FBP (C) lines, and series 81877 (G).
-        d.K = d.RtMixColor
-        d.G = d.MixtureColor
-        d.W = d.RunOrderLabelColor
-        d.C = d.SequenceLabelColor
         d.MixColor = Read(SettingsStore.ChartSetting.MixColor, ini)
         d.MixColorMode = SettingsStore.GetChartByte(SettingsStore.ChartSetting.MixColorMode, ini)
         d.OverlayMode = SettingsStore.GetChartByte(SettingsStore.ChartSetting.OverlayMode, ini)
@@ -94,7 +88,7 @@ Public NotInheritable Class ColorSettings
         Return SettingsStore.GetChartByte(SettingsStore.ChartSetting.StopPeakRectAtChartTop, ini)
     End Function
 
-    Public Shared Property F(ByVal ini As IniFile) As Integer
+    Public Shared Property BlankPlotColor(ByVal ini As IniFile) As Integer
         Get
             Return Read(SettingsStore.ChartSetting.BlankPlotColor, ini)
         End Get
@@ -103,7 +97,7 @@ Public NotInheritable Class ColorSettings
         End Set
     End Property
 
-    Public Shared Property V(ByVal ini As IniFile) As Integer
+    Public Shared Property ActiveRTMixPlotColor(ByVal ini As IniFile) As Integer
         Get
             Return Read(SettingsStore.ChartSetting.ActiveRTMixPlotColor, ini)
         End Get
@@ -112,7 +106,7 @@ Public NotInheritable Class ColorSettings
         End Set
     End Property
 
-    Public Shared Property T(ByVal ini As IniFile) As Integer
+    Public Shared Property NewRTMixPlotColor(ByVal ini As IniFile) As Integer
         Get
             Return Read(SettingsStore.ChartSetting.NewRTMixPlotColor, ini)
         End Get
@@ -121,7 +115,7 @@ Public NotInheritable Class ColorSettings
         End Set
     End Property
 
-    Public Shared Property G(ByVal ini As IniFile) As Integer
+    Public Shared Property SecondaryRTMixPlotColor(ByVal ini As IniFile) As Integer
         Get
             Return Read(SettingsStore.ChartSetting.SecondaryRTMixPlotColor, ini)
         End Get
@@ -130,7 +124,7 @@ Public NotInheritable Class ColorSettings
         End Set
     End Property
 
-    Public Shared Property N(ByVal ini As IniFile) As Integer
+    Public Shared Property RawSamplePlotColor(ByVal ini As IniFile) As Integer
         Get
             Return Read(SettingsStore.ChartSetting.SampleRawPlotColor, ini)
         End Get
@@ -139,7 +133,7 @@ Public NotInheritable Class ColorSettings
         End Set
     End Property
 
-    Public Shared Property R(ByVal ini As IniFile) As Integer
+    Public Shared Property CorrectedSamplePlotColor(ByVal ini As IniFile) As Integer
         Get
             Return Read(SettingsStore.ChartSetting.SampleCorrPlotColor, ini)
         End Get
@@ -148,7 +142,7 @@ Public NotInheritable Class ColorSettings
         End Set
     End Property
 
-    Public Shared Property L(ByVal ini As IniFile) As Integer
+    Public Shared Property ESTDPlotColor(ByVal ini As IniFile) As Integer
         Get
             Return Read(SettingsStore.ChartSetting.ESTDPlotColor, ini)
         End Get
@@ -157,7 +151,7 @@ Public NotInheritable Class ColorSettings
         End Set
     End Property
 
-    Public Shared Property U(ByVal ini As IniFile) As Integer
+    Public Shared Property BPCurvePlotColor(ByVal ini As IniFile) As Integer
         Get
             Return Read(SettingsStore.ChartSetting.BPCurvePlotColor, ini)
         End Get
@@ -166,7 +160,7 @@ Public NotInheritable Class ColorSettings
         End Set
     End Property
 
-    Public Shared Property C(ByVal ini As IniFile) As Integer
+    Public Shared Property PeakTextSize(ByVal ini As IniFile) As Integer
         Get
             Return Read(SettingsStore.ChartSetting.PeakTextSize, ini)
         End Get
@@ -184,7 +178,7 @@ Public NotInheritable Class ColorSettings
         End Set
     End Property
 
-    Public Shared Property M(ByVal ini As IniFile) As Integer
+    Public Shared Property PeakFillColor(ByVal ini As IniFile) As Integer
         Get
             Return Read(SettingsStore.ChartSetting.PeakFillColor, ini)
         End Get
@@ -193,7 +187,7 @@ Public NotInheritable Class ColorSettings
         End Set
     End Property
 
-    Public Shared Property X(ByVal ini As IniFile) As Integer
+    Public Shared Property ExcludeFillColor(ByVal ini As IniFile) As Integer
         Get
             Return Read(SettingsStore.ChartSetting.ExcludeFillColor, ini)
         End Get
@@ -202,7 +196,7 @@ Public NotInheritable Class ColorSettings
         End Set
     End Property
 
-    Public Shared Property P(ByVal ini As IniFile) As Integer
+    Public Shared Property CutFillColor(ByVal ini As IniFile) As Integer
         Get
             Return Read(SettingsStore.ChartSetting.CutFillColor, ini)
         End Get
@@ -211,7 +205,7 @@ Public NotInheritable Class ColorSettings
         End Set
     End Property
 
-    Public Shared Property I(ByVal ini As IniFile) As Integer
+    Public Shared Property QuenchFillColor(ByVal ini As IniFile) As Integer
         Get
             Return Read(SettingsStore.ChartSetting.QuenchFillColor, ini)
         End Get
@@ -220,7 +214,7 @@ Public NotInheritable Class ColorSettings
         End Set
     End Property
 
-    Public Shared Property Z(ByVal ini As IniFile) As Integer
+    Public Shared Property MaterialLinesColor(ByVal ini As IniFile) As Integer
         Get
             Return Read(SettingsStore.ChartSetting.MaterialLinesColor, ini)
         End Get
@@ -229,7 +223,7 @@ Public NotInheritable Class ColorSettings
         End Set
     End Property
 
-    Public Shared Property K(ByVal ini As IniFile) As Integer
+    Public Shared Property IBPLineColor(ByVal ini As IniFile) As Integer
         Get
             Return Read(SettingsStore.ChartSetting.IBPLineColor, ini)
         End Get
@@ -238,7 +232,7 @@ Public NotInheritable Class ColorSettings
         End Set
     End Property
 
-    Public Shared Property W(ByVal ini As IniFile) As Integer
+    Public Shared Property FBPLineColor(ByVal ini As IniFile) As Integer
         Get
             Return Read(SettingsStore.ChartSetting.FBPLineColor, ini)
         End Get
@@ -274,7 +268,7 @@ Public NotInheritable Class ColorSettings
         End Set
     End Property
 
-    Public Shared Property LQ(ByVal ini As IniFile) As Byte
+    Public Shared Property ShowBlankCDFPath(ByVal ini As IniFile) As Byte
         Get
             Return SettingsStore.GetChartByte(SettingsStore.ChartSetting.ShowBlankCDFPath, ini)
         End Get
@@ -283,7 +277,7 @@ Public NotInheritable Class ColorSettings
         End Set
     End Property
 
-    Public Shared Property DQ(ByVal ini As IniFile) As Byte
+    Public Shared Property ShowSampleCDFPath(ByVal ini As IniFile) As Byte
         Get
             Return SettingsStore.GetChartByte(SettingsStore.ChartSetting.ShowSampleCDFPath, ini)
         End Get
@@ -292,7 +286,7 @@ Public NotInheritable Class ColorSettings
         End Set
     End Property
 
-    Public Shared Property UQ(ByVal ini As IniFile) As Byte
+    Public Shared Property ShowRTMixCDFPath(ByVal ini As IniFile) As Byte
         Get
             Return SettingsStore.GetChartByte(SettingsStore.ChartSetting.ShowRTMixCDFPath, ini)
         End Get
@@ -301,7 +295,7 @@ Public NotInheritable Class ColorSettings
         End Set
     End Property
 
-    Public Shared Property MQ(ByVal ini As IniFile) As Byte
+    Public Shared Property SetBPDistributionYAxisScaleToSample(ByVal ini As IniFile) As Byte
         Get
             Return SettingsStore.GetChartByte(SettingsStore.ChartSetting.SetBPDistributionYAxisScaleToSample, ini)
         End Get
@@ -310,7 +304,7 @@ Public NotInheritable Class ColorSettings
         End Set
     End Property
 
-    Public Shared Property HQ(ByVal ini As IniFile) As Byte
+    Public Shared Property StopPeakRectAtChartTop(ByVal ini As IniFile) As Byte
         Get
             Return SettingsStore.GetChartByte(SettingsStore.ChartSetting.StopPeakRectAtChartTop, ini)
         End Get

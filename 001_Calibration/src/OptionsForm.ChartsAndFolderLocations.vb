@@ -68,46 +68,46 @@ Partial Public NotInheritable Class OptionsForm
         Dim blank = New IniFile(AppContext.AppContext.AnalysisForm.ActiveTitle)
 
         'Get/set default chart colors------------------------------------------------------------------------------------------------
-        lblChartsBlankLineColor.BackColor = ColorTranslator.FromWin32(CInt(ColorSettings.F(blank)))
+        lblChartsBlankLineColor.BackColor = ColorTranslator.FromWin32(CInt(ColorSettings.BlankPlotColor(blank)))
         ' The stored integer is cast straight to CheckState (0 Unchecked, 1 Checked, 2
         ' Indeterminate); setting any other value throws InvalidEnumArgumentException.
         chkChartsBlankVisibleByDefault.CheckState = CType(ColorSettings.BlankVisible(blank), CheckState)
 
-        lblChartsActiveRTMixLineColor.BackColor = ColorTranslator.FromWin32(CInt(ColorSettings.V(blank)))
+        lblChartsActiveRTMixLineColor.BackColor = ColorTranslator.FromWin32(CInt(ColorSettings.ActiveRTMixPlotColor(blank)))
 
-        lblChartsNewPrimaryRTMixLineColor.BackColor = ColorTranslator.FromWin32(CInt(ColorSettings.T(blank)))
+        lblChartsNewPrimaryRTMixLineColor.BackColor = ColorTranslator.FromWin32(CInt(ColorSettings.NewRTMixPlotColor(blank)))
 
-        lblChartsNewSecondaryRTMixLineColor.BackColor = ColorTranslator.FromWin32(CInt(ColorSettings.G(blank)))
+        lblChartsNewSecondaryRTMixLineColor.BackColor = ColorTranslator.FromWin32(CInt(ColorSettings.SecondaryRTMixPlotColor(blank)))
 
-        lblChartsUncorrectedSampleLineColor.BackColor = ColorTranslator.FromWin32(CInt(ColorSettings.N(blank)))
+        lblChartsUncorrectedSampleLineColor.BackColor = ColorTranslator.FromWin32(CInt(ColorSettings.RawSamplePlotColor(blank)))
         chkChartsUncorrectedSampleVisibleByDefault.CheckState = CType(ColorSettings.RawSampleVisible(blank), CheckState)
 
-        lblChartsCorrectedSampleLineColor.BackColor = ColorTranslator.FromWin32(CInt(ColorSettings.R(blank)))
+        lblChartsCorrectedSampleLineColor.BackColor = ColorTranslator.FromWin32(CInt(ColorSettings.CorrectedSamplePlotColor(blank)))
         chkChartsCorrectedSampleVisibleByDefault.CheckState = CType(ColorSettings.CorrectedSampleVisible(blank), CheckState)
 
-        lblChartsExternalStandardLineColor.BackColor = ColorTranslator.FromWin32(CInt(ColorSettings.L(blank)))
-        lblChartsBoilingPointCurveLineColor.BackColor = ColorTranslator.FromWin32(CInt(ColorSettings.U(blank)))
+        lblChartsExternalStandardLineColor.BackColor = ColorTranslator.FromWin32(CInt(ColorSettings.ESTDPlotColor(blank)))
+        lblChartsBoilingPointCurveLineColor.BackColor = ColorTranslator.FromWin32(CInt(ColorSettings.BPCurvePlotColor(blank)))
 
         ' NumericUpDown.Value throws ArgumentOutOfRangeException if the stored number is outside
         ' the control's Minimum to Maximum.
-        numChartsPeakTextSize.Value = ColorSettings.C(blank)
+        numChartsPeakTextSize.Value = ColorSettings.PeakTextSize(blank)
         numChartsBPCurveMarkerIncrement.Value = CDec(ColorSettings.BPCurveMarkerIncrement(blank))
 
-        lblChartsPeakAreaFillColor.BackColor = ColorTranslator.FromWin32(CInt(ColorSettings.M(blank)))
-        lblChartsExclusionAreaFillColor.BackColor = ColorTranslator.FromWin32(CInt(ColorSettings.X(blank)))
-        lblChartsCutPointAreaFillColor.BackColor = ColorTranslator.FromWin32(CInt(ColorSettings.P(blank)))
-        lblChartsQuenchFactorAreaFillColor.BackColor = ColorTranslator.FromWin32(CInt(ColorSettings.I(blank)))
+        lblChartsPeakAreaFillColor.BackColor = ColorTranslator.FromWin32(CInt(ColorSettings.PeakFillColor(blank)))
+        lblChartsExclusionAreaFillColor.BackColor = ColorTranslator.FromWin32(CInt(ColorSettings.ExcludeFillColor(blank)))
+        lblChartsCutPointAreaFillColor.BackColor = ColorTranslator.FromWin32(CInt(ColorSettings.CutFillColor(blank)))
+        lblChartsQuenchFactorAreaFillColor.BackColor = ColorTranslator.FromWin32(CInt(ColorSettings.QuenchFillColor(blank)))
 
-        chkChartsShowCDFPathOnBlank.CheckState = CType(ColorSettings.LQ(blank), CheckState)
-        chkChartsShowCDFPathOnSample.CheckState = CType(ColorSettings.DQ(blank), CheckState)
-        chkChartsShowCDFPathOnRTMix.CheckState = CType(ColorSettings.UQ(blank), CheckState)
+        chkChartsShowCDFPathOnBlank.CheckState = CType(ColorSettings.ShowBlankCDFPath(blank), CheckState)
+        chkChartsShowCDFPathOnSample.CheckState = CType(ColorSettings.ShowSampleCDFPath(blank), CheckState)
+        chkChartsShowCDFPathOnRTMix.CheckState = CType(ColorSettings.ShowRTMixCDFPath(blank), CheckState)
 
-        lblChartsMaterialLinesColor.BackColor = ColorTranslator.FromWin32(CInt(ColorSettings.Z(blank)))
-        lblChartsIBPLineColor.BackColor = ColorTranslator.FromWin32(CInt(ColorSettings.K(blank)))
-        lblChartsFBPLineColor.BackColor = ColorTranslator.FromWin32(CInt(ColorSettings.W(blank)))
+        lblChartsMaterialLinesColor.BackColor = ColorTranslator.FromWin32(CInt(ColorSettings.MaterialLinesColor(blank)))
+        lblChartsIBPLineColor.BackColor = ColorTranslator.FromWin32(CInt(ColorSettings.IBPLineColor(blank)))
+        lblChartsFBPLineColor.BackColor = ColorTranslator.FromWin32(CInt(ColorSettings.FBPLineColor(blank)))
 
-        chkChartsSetBPDistributionYScaleToSample.CheckState = CType(ColorSettings.MQ(blank), CheckState)
-        chkChartsPeakBoxEndsAtChartTop.CheckState = CType(ColorSettings.HQ(blank), CheckState)
+        chkChartsSetBPDistributionYScaleToSample.CheckState = CType(ColorSettings.SetBPDistributionYAxisScaleToSample(blank), CheckState)
+        chkChartsPeakBoxEndsAtChartTop.CheckState = CType(ColorSettings.StopPeakRectAtChartTop(blank), CheckState)
 
         blank = Nothing
 
@@ -274,35 +274,35 @@ Partial Public NotInheritable Class OptionsForm
         ' value already in the file. A Tag that is Nothing compares as 0 here.
         Dim chartDefaults = New IniFile(AppContext.AppContext.AnalysisForm.ActiveTitle)
 
-        If lblChartsBlankLineColor.Tag = ResourceData.ReadInt32(54144) Then ColorSettings.F(chartDefaults) = ColorTranslator.ToWin32(lblChartsBlankLineColor.BackColor)
-        If lblChartsActiveRTMixLineColor.Tag = ResourceData.ReadInt32(54152) Then ColorSettings.V(chartDefaults) = ColorTranslator.ToWin32(lblChartsActiveRTMixLineColor.BackColor)
-        If lblChartsNewPrimaryRTMixLineColor.Tag = ResourceData.ReadInt32(54160) Then ColorSettings.T(chartDefaults) = ColorTranslator.ToWin32(lblChartsNewPrimaryRTMixLineColor.BackColor)
-        If lblChartsNewSecondaryRTMixLineColor.Tag = ResourceData.ReadInt32(54168) Then ColorSettings.G(chartDefaults) = ColorTranslator.ToWin32(lblChartsNewSecondaryRTMixLineColor.BackColor)
-        If lblChartsUncorrectedSampleLineColor.Tag = ResourceData.ReadInt32(54176) Then ColorSettings.N(chartDefaults) = ColorTranslator.ToWin32(lblChartsUncorrectedSampleLineColor.BackColor)
-        If lblChartsCorrectedSampleLineColor.Tag = ResourceData.ReadInt32(54184) Then ColorSettings.R(chartDefaults) = ColorTranslator.ToWin32(lblChartsCorrectedSampleLineColor.BackColor)
-        If lblChartsExternalStandardLineColor.Tag = ResourceData.ReadInt32(54192) Then ColorSettings.L(chartDefaults) = ColorTranslator.ToWin32(lblChartsExternalStandardLineColor.BackColor)
-        If lblChartsBoilingPointCurveLineColor.Tag = ResourceData.ReadInt32(54200) Then ColorSettings.U(chartDefaults) = ColorTranslator.ToWin32(lblChartsBoilingPointCurveLineColor.BackColor)
-        If lblChartsMaterialLinesColor.Tag = ResourceData.ReadInt32(54208) Then ColorSettings.Z(chartDefaults) = ColorTranslator.ToWin32(lblChartsMaterialLinesColor.BackColor)
-        If lblChartsIBPLineColor.Tag = ResourceData.ReadInt32(54216) Then ColorSettings.K(chartDefaults) = ColorTranslator.ToWin32(lblChartsIBPLineColor.BackColor)
-        If lblChartsFBPLineColor.Tag = ResourceData.ReadInt32(54224) Then ColorSettings.W(chartDefaults) = ColorTranslator.ToWin32(lblChartsFBPLineColor.BackColor)
+        If lblChartsBlankLineColor.Tag = ResourceData.ReadInt32(54144) Then ColorSettings.BlankPlotColor(chartDefaults) = ColorTranslator.ToWin32(lblChartsBlankLineColor.BackColor)
+        If lblChartsActiveRTMixLineColor.Tag = ResourceData.ReadInt32(54152) Then ColorSettings.ActiveRTMixPlotColor(chartDefaults) = ColorTranslator.ToWin32(lblChartsActiveRTMixLineColor.BackColor)
+        If lblChartsNewPrimaryRTMixLineColor.Tag = ResourceData.ReadInt32(54160) Then ColorSettings.NewRTMixPlotColor(chartDefaults) = ColorTranslator.ToWin32(lblChartsNewPrimaryRTMixLineColor.BackColor)
+        If lblChartsNewSecondaryRTMixLineColor.Tag = ResourceData.ReadInt32(54168) Then ColorSettings.SecondaryRTMixPlotColor(chartDefaults) = ColorTranslator.ToWin32(lblChartsNewSecondaryRTMixLineColor.BackColor)
+        If lblChartsUncorrectedSampleLineColor.Tag = ResourceData.ReadInt32(54176) Then ColorSettings.RawSamplePlotColor(chartDefaults) = ColorTranslator.ToWin32(lblChartsUncorrectedSampleLineColor.BackColor)
+        If lblChartsCorrectedSampleLineColor.Tag = ResourceData.ReadInt32(54184) Then ColorSettings.CorrectedSamplePlotColor(chartDefaults) = ColorTranslator.ToWin32(lblChartsCorrectedSampleLineColor.BackColor)
+        If lblChartsExternalStandardLineColor.Tag = ResourceData.ReadInt32(54192) Then ColorSettings.ESTDPlotColor(chartDefaults) = ColorTranslator.ToWin32(lblChartsExternalStandardLineColor.BackColor)
+        If lblChartsBoilingPointCurveLineColor.Tag = ResourceData.ReadInt32(54200) Then ColorSettings.BPCurvePlotColor(chartDefaults) = ColorTranslator.ToWin32(lblChartsBoilingPointCurveLineColor.BackColor)
+        If lblChartsMaterialLinesColor.Tag = ResourceData.ReadInt32(54208) Then ColorSettings.MaterialLinesColor(chartDefaults) = ColorTranslator.ToWin32(lblChartsMaterialLinesColor.BackColor)
+        If lblChartsIBPLineColor.Tag = ResourceData.ReadInt32(54216) Then ColorSettings.IBPLineColor(chartDefaults) = ColorTranslator.ToWin32(lblChartsIBPLineColor.BackColor)
+        If lblChartsFBPLineColor.Tag = ResourceData.ReadInt32(54224) Then ColorSettings.FBPLineColor(chartDefaults) = ColorTranslator.ToWin32(lblChartsFBPLineColor.BackColor)
         ' The property is passed ByRef, so Visual Basic writes the result back even when TryParse
         ' fails, and a failed parse stores 0.
-        If numChartsPeakTextSize.Tag = ResourceData.ReadInt32(54232) Then Integer.TryParse(numChartsPeakTextSize.Text, CType(ResourceData.ReadInt32(54240), NumberStyles), CultureInfo.InvariantCulture, ColorSettings.C(chartDefaults))
+        If numChartsPeakTextSize.Tag = ResourceData.ReadInt32(54232) Then Integer.TryParse(numChartsPeakTextSize.Text, CType(ResourceData.ReadInt32(54240), NumberStyles), CultureInfo.InvariantCulture, ColorSettings.PeakTextSize(chartDefaults))
         If numChartsBPCurveMarkerIncrement.Tag = ResourceData.ReadInt32(54244) Then Integer.TryParse(numChartsBPCurveMarkerIncrement.Text, CType(ResourceData.ReadInt32(54252), NumberStyles), CultureInfo.InvariantCulture, ColorSettings.BPCurveMarkerIncrement(chartDefaults))
-        If lblChartsPeakAreaFillColor.Tag = ResourceData.ReadInt32(54256) Then ColorSettings.M(chartDefaults) = ColorTranslator.ToWin32(lblChartsPeakAreaFillColor.BackColor)
-        If lblChartsExclusionAreaFillColor.Tag = ResourceData.ReadInt32(54264) Then ColorSettings.X(chartDefaults) = ColorTranslator.ToWin32(lblChartsExclusionAreaFillColor.BackColor)
-        If lblChartsCutPointAreaFillColor.Tag = ResourceData.ReadInt32(54272) Then ColorSettings.P(chartDefaults) = ColorTranslator.ToWin32(lblChartsCutPointAreaFillColor.BackColor)
-        If lblChartsQuenchFactorAreaFillColor.Tag = ResourceData.ReadInt32(54280) Then ColorSettings.I(chartDefaults) = ColorTranslator.ToWin32(lblChartsQuenchFactorAreaFillColor.BackColor)
+        If lblChartsPeakAreaFillColor.Tag = ResourceData.ReadInt32(54256) Then ColorSettings.PeakFillColor(chartDefaults) = ColorTranslator.ToWin32(lblChartsPeakAreaFillColor.BackColor)
+        If lblChartsExclusionAreaFillColor.Tag = ResourceData.ReadInt32(54264) Then ColorSettings.ExcludeFillColor(chartDefaults) = ColorTranslator.ToWin32(lblChartsExclusionAreaFillColor.BackColor)
+        If lblChartsCutPointAreaFillColor.Tag = ResourceData.ReadInt32(54272) Then ColorSettings.CutFillColor(chartDefaults) = ColorTranslator.ToWin32(lblChartsCutPointAreaFillColor.BackColor)
+        If lblChartsQuenchFactorAreaFillColor.Tag = ResourceData.ReadInt32(54280) Then ColorSettings.QuenchFillColor(chartDefaults) = ColorTranslator.ToWin32(lblChartsQuenchFactorAreaFillColor.BackColor)
         ' CStr on a CheckState gives its number, for example Checked gives "1", which is stored as
         ' byte 1 and cast back to CheckState in LoadChartSettingsToControls.
-        If chkChartsShowCDFPathOnBlank.Tag = ResourceData.ReadInt32(54288) Then Byte.TryParse(CStr(chkChartsShowCDFPathOnBlank.CheckState), ColorSettings.LQ(chartDefaults))
-        If chkChartsShowCDFPathOnRTMix.Tag = ResourceData.ReadInt32(54296) Then Byte.TryParse(CStr(chkChartsShowCDFPathOnRTMix.CheckState), ColorSettings.UQ(chartDefaults))
-        If chkChartsShowCDFPathOnSample.Tag = ResourceData.ReadInt32(54304) Then Byte.TryParse(CStr(chkChartsShowCDFPathOnSample.CheckState), ColorSettings.DQ(chartDefaults))
-        If chkChartsSetBPDistributionYScaleToSample.Tag = ResourceData.ReadInt32(54312) Then Byte.TryParse(CStr(chkChartsSetBPDistributionYScaleToSample.CheckState), ColorSettings.MQ(chartDefaults))
+        If chkChartsShowCDFPathOnBlank.Tag = ResourceData.ReadInt32(54288) Then Byte.TryParse(CStr(chkChartsShowCDFPathOnBlank.CheckState), ColorSettings.ShowBlankCDFPath(chartDefaults))
+        If chkChartsShowCDFPathOnRTMix.Tag = ResourceData.ReadInt32(54296) Then Byte.TryParse(CStr(chkChartsShowCDFPathOnRTMix.CheckState), ColorSettings.ShowRTMixCDFPath(chartDefaults))
+        If chkChartsShowCDFPathOnSample.Tag = ResourceData.ReadInt32(54304) Then Byte.TryParse(CStr(chkChartsShowCDFPathOnSample.CheckState), ColorSettings.ShowSampleCDFPath(chartDefaults))
+        If chkChartsSetBPDistributionYScaleToSample.Tag = ResourceData.ReadInt32(54312) Then Byte.TryParse(CStr(chkChartsSetBPDistributionYScaleToSample.CheckState), ColorSettings.SetBPDistributionYAxisScaleToSample(chartDefaults))
         If chkChartsBlankVisibleByDefault.Tag = ResourceData.ReadInt32(54320) Then Byte.TryParse(CStr(chkChartsBlankVisibleByDefault.CheckState), ColorSettings.BlankVisible(chartDefaults))
         If chkChartsUncorrectedSampleVisibleByDefault.Tag = ResourceData.ReadInt32(54328) Then Byte.TryParse(CStr(chkChartsUncorrectedSampleVisibleByDefault.CheckState), ColorSettings.RawSampleVisible(chartDefaults))
         If chkChartsCorrectedSampleVisibleByDefault.Tag = ResourceData.ReadInt32(54336) Then Byte.TryParse(CStr(chkChartsCorrectedSampleVisibleByDefault.CheckState), ColorSettings.CorrectedSampleVisible(chartDefaults))
-        If chkChartsPeakBoxEndsAtChartTop.Tag = ResourceData.ReadInt32(54344) Then Byte.TryParse(CStr(chkChartsPeakBoxEndsAtChartTop.CheckState), ColorSettings.HQ(chartDefaults))
+        If chkChartsPeakBoxEndsAtChartTop.Tag = ResourceData.ReadInt32(54344) Then Byte.TryParse(CStr(chkChartsPeakBoxEndsAtChartTop.CheckState), ColorSettings.StopPeakRectAtChartTop(chartDefaults))
 
         chartDefaults = Nothing
 
