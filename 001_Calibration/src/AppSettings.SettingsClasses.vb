@@ -387,33 +387,6 @@ Partial Public NotInheritable Class AppSettings
         Public CalculateCumCondDistWith_MaterialBalance, UseExternalStandard As Boolean
         Public DValue, FValue, LValue, NValue, OValue As Double
 
-        ' The ESTD steps read L and F as the (locked) start and end of material, R and O as the
-        ' sample and solvent weights and D as the response factor.
-        Public ReadOnly Property L As Double
-            Get
-                Return StartOfMaterial
-            End Get
-        End Property
-        Public ReadOnly Property F As Double
-            Get
-                Return EndOfMaterial
-            End Get
-        End Property
-        Public ReadOnly Property R As Double
-            Get
-                Return SampleWeight
-            End Get
-        End Property
-        Public ReadOnly Property O As Double
-            Get
-                Return SolventWeight
-            End Get
-        End Property
-        Public ReadOnly Property D As Double
-            Get
-                Return ResponseFactor
-            End Get
-        End Property
         ' The boiling point up to which the distribution is calculated ends the ESTD curve.
         Public ReadOnly Property MinimumBpf As Double
             Get
@@ -423,16 +396,6 @@ Partial Public NotInheritable Class AppSettings
         Public ReadOnly Property RValue As Double
             Get
                 Return ResponseFactor
-            End Get
-        End Property
-        Public ReadOnly Property V As Double
-            Get
-                Return StartSearchTime
-            End Get
-        End Property
-        Public ReadOnly Property X As Double
-            Get
-                Return BPDistributionLimit
             End Get
         End Property
         Public ReadOnly Property TargetValue As Double

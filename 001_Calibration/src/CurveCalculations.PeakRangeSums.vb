@@ -393,7 +393,7 @@ Partial Public Module CurveCalculations
     End Function
 
     Private Function GetCalibratedOffset() As Double
-        Dim target As Double = AppSettings.ReportTarget.X
+        Dim target As Double = AppSettings.ReportTarget.BPDistributionLimit
         Return InterpolateTime(target, 1)
     End Function
 

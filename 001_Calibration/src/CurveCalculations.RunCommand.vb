@@ -703,8 +703,8 @@ Partial Public Module CurveCalculations
 
                 ' Scale and Bias come from ReportTarget. QuadraticTerm and Residual are reset to
                 ' stored values before the series is rebuilt.
-                Coefficients.Scale = AppSettings.ReportTarget.R
-                Coefficients.Bias = AppSettings.ReportTarget.O
+                Coefficients.Scale = AppSettings.ReportTarget.SampleWeight
+                Coefficients.Bias = AppSettings.ReportTarget.SolventWeight
                 Coefficients.QuadraticTerm = ResourceData.ReadDouble(64764)
                 Coefficients.Residual = ResourceData.ReadDouble(64772)
 
@@ -766,13 +766,13 @@ Partial Public Module CurveCalculations
                 ' A checked lock box takes the edge from ReportTarget. An unchecked one searches
                 ' the curve.
                 If AppContext.AppContext.AnalysisForm.chkESTDLockSOM.Checked Then
-                    Coefficients.Intercept = AppSettings.ReportTarget.L
+                    Coefficients.Intercept = AppSettings.ReportTarget.StartOfMaterial
                 Else
                     FindLeftEdge(ResourceData.ReadInt32(64928) <> 0)
                 End If
 
                 If AppContext.AppContext.AnalysisForm.chkESTDLockEOM.Checked Then
-                    Coefficients.LinearTerm = AppSettings.ReportTarget.F
+                    Coefficients.LinearTerm = AppSettings.ReportTarget.EndOfMaterial
                 Else
                     FindRightEdge(ResourceData.ReadInt32(64932) <> 0)
                 End If
@@ -850,11 +850,11 @@ Partial Public Module CurveCalculations
 
                 ' All five coefficients come from ReportTarget, so this action reports stored
                 ' values rather than fitted ones.
-                Coefficients.Intercept = AppSettings.ReportTarget.L
-                Coefficients.LinearTerm = AppSettings.ReportTarget.F
-                Coefficients.QuadraticTerm = AppSettings.ReportTarget.D
-                Coefficients.Scale = AppSettings.ReportTarget.R
-                Coefficients.Bias = AppSettings.ReportTarget.O
+                Coefficients.Intercept = AppSettings.ReportTarget.StartOfMaterial
+                Coefficients.LinearTerm = AppSettings.ReportTarget.EndOfMaterial
+                Coefficients.QuadraticTerm = AppSettings.ReportTarget.ResponseFactor
+                Coefficients.Scale = AppSettings.ReportTarget.SampleWeight
+                Coefficients.Bias = AppSettings.ReportTarget.SolventWeight
 
                 Update(ResourceData.ReadInt32(65068) <> 0)
 

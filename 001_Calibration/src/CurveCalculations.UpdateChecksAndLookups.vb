@@ -78,7 +78,7 @@ Partial Public Module CurveCalculations
         If IsNothing(AppSettings.ActiveOptions) Then Exit Sub
         If IsNothing(AppContext.AppContext.AnalysisForm.OutputFile) And useFirst Then Exit Sub
         If IsNothing(AppContext.AppContext.AnalysisForm.LogFile) And useFirst = Nothing Then Exit Sub
-        Coefficients.Intercept = AppSettings.ReportTarget.V
+        Coefficients.Intercept = AppSettings.ReportTarget.StartSearchTime
         Dim duration As Double
         If useFirst = True Then
             ' The O source divides by twice the sample rate and the L source by half of it.
@@ -94,8 +94,8 @@ Partial Public Module CurveCalculations
             Dim slope As Double = Series.Ranges(i)
             If slope > threshold Then
                 ' An edge counts only if WV is False for its time and it lies after
-                ' ReportTarget.V. If none qualifies, Intercept keeps that value.
-                If AppSettings.IsExcluded(Series.Intervals(i)) = Nothing And Series.Intervals(i) > AppSettings.ReportTarget.V Then
+                ' ReportTarget.StartSearchTime. If none qualifies, Intercept keeps that value.
+                If AppSettings.IsExcluded(Series.Intervals(i)) = Nothing And Series.Intervals(i) > AppSettings.ReportTarget.StartSearchTime Then
                     Coefficients.Intercept = Series.Intervals(i)
                     Exit For
                 End If

@@ -125,7 +125,7 @@ Partial Module ReportWriter
         ' the Select Case tests on UQ and LQ ignore letter case. These three parameters are
         ' added only for this source and are absent for any other.
         If AppSettings.ActiveOptions.SourceName = ResourceStrings.GetString(5550) Then
-            lvs_thisValue = CStr(AppSettings.ReportTarget.D)
+            lvs_thisValue = CStr(AppSettings.ReportTarget.ResponseFactor)
             lrpc_listofRPC.Add(New ReportParameter(ResourceStrings.GetString(208448), ResourceStrings.GetString(208487) & lvs_thisValue))
             lvs_thisValue = vbNullString
 
