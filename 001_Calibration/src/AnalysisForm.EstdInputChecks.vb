@@ -10,7 +10,7 @@ Partial Public Class AnalysisForm
 
     ''' <summary>
     ''' Empty text only records the change and leaves any earlier error hint and colours in place.
-    ''' With ReportTarget.T unset, an existing file clears the error, but a missing one leaves the
+    ''' With ReportTarget.LoadedFileName unset, an existing file clears the error, but a missing one leaves the
     ''' previous marking unchanged.
     ''' </summary>
     Private Sub ValidateCalibrantFile(sender As Object, e As System.EventArgs) Handles txtESTDFile.TextChanged
@@ -18,7 +18,7 @@ Partial Public Class AnalysisForm
             If sender.Text = "" Then
                 Call MarkSettingChanged(sender)
             Else
-                If IsNothing(AppSettings.ReportTarget.T) Then
+                If IsNothing(AppSettings.ReportTarget.LoadedFileName) Then
                     If System.IO.File.Exists(sender.Text) Then '--->File looks like its there
                         Call ErrorProvider1.SetError(sender, "")
                         sender.Forecolor = ValidBackColor
@@ -26,16 +26,16 @@ Partial Public Class AnalysisForm
                     End If
                 End If
 
-                If IsNothing(AppSettings.ReportTarget.T) = False Then
+                If IsNothing(AppSettings.ReportTarget.LoadedFileName) = False Then
                     ' Option Compare Text makes this comparison case-insensitive, so a path
-                    ' matching T in any letter case is accepted without checking the disk.
-                    If sender.Text <> "" And sender.Text = AppSettings.ReportTarget.T Then
+                    ' matching LoadedFileName in any letter case is accepted without checking the disk.
+                    If sender.Text <> "" And sender.Text = AppSettings.ReportTarget.LoadedFileName Then
                         Call ErrorProvider1.SetError(sender, "")
                         sender.Forecolor = ValidBackColor
                         sender.Backcolor = ValidForeColor
                     End If
-                    If sender.Text <> "" And sender.Text <> AppSettings.ReportTarget.T Then
-                        ' Any path other than T must exist on disk to be accepted.
+                    If sender.Text <> "" And sender.Text <> AppSettings.ReportTarget.LoadedFileName Then
+                        ' Any path other than LoadedFileName must exist on disk to be accepted.
                         If System.IO.File.Exists(sender.Text) = False Then
                             Call ErrorProvider1.SetError(sender, My.Resources.File_not_found_trying_to_lock_SD)
                             sender.Forecolor = ErrorBackColor

@@ -211,7 +211,7 @@ Partial Public NotInheritable Class AppSettings
         ReportTarget = New EstdSettings
         With ReportTarget
             .FileName = p.ExtStdFileName
-            .T = p.ExtStdFileName
+            .LoadedFileName = p.ExtStdFileName
             .UseExternalStandard = Not String.IsNullOrEmpty(p.ExtStdFileName)
             .SampleWeight = p.ESTDSampleWeight
             .SolventWeight = p.ESTDSolventWeight

@@ -380,7 +380,7 @@ Partial Public NotInheritable Class AppSettings
 
     ''' <summary>The external standard settings; the lettered values are results of the ESTD run.</summary>
     Public NotInheritable Class EstdSettings
-        Public FileName, T As String
+        Public FileName, LoadedFileName As String
         Public SampleWeight, SolventWeight, ResponseFactor, StartOfMaterial, EndOfMaterial, TotalArea As Double
         Public StartSearchTime, ForceMatBalTo100IfMatBalGreaterThan, BPDistributionLimit As Double
         Public AutoCalculateandReplaceAutoRF, LockStartOfMaterial, LockEndOfMaterial As Boolean
@@ -410,7 +410,7 @@ Partial Public NotInheritable Class AppSettings
         End Property
         Public ReadOnly Property SourcePath As String
             Get
-                Return T
+                Return LoadedFileName
             End Get
         End Property
     End Class
