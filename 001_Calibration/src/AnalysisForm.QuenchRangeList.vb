@@ -396,11 +396,11 @@ Partial Public NotInheritable Class AnalysisForm
     End Function
 
     ''' <summary>
-    ''' Draws every listed range, then one more range from AppSettings.OptionState.T to
-    ''' AppSettings.OptionState.F, both only when AppSettings.OptionState.Q is set.
+    ''' Draws every listed range, then one more range from AppSettings.OptionState.StartTime to
+    ''' AppSettings.OptionState.EndTime, both only when AppSettings.OptionState.Enabled is set.
     ''' </summary>
     Private Sub DrawQuenchAnnotations()
-        If AppSettings.OptionState.Q = True Then
+        If AppSettings.OptionState.Enabled = True Then
             Dim dblQSt As Double = 0.0
             Dim dblQET As Double = 0.0
             For Each lvItem As ListViewItem In lstQuenchList.Items
@@ -409,8 +409,8 @@ Partial Public NotInheritable Class AnalysisForm
                 AddRangeAnnotation(dblQSt, dblQET)
             Next
         End If
-        If AppSettings.OptionState.Q = True Then
-            AddRangeAnnotation(AppSettings.OptionState.T, AppSettings.OptionState.F)
+        If AppSettings.OptionState.Enabled = True Then
+            AddRangeAnnotation(AppSettings.OptionState.StartTime, AppSettings.OptionState.EndTime)
         End If
     End Sub
 

@@ -430,27 +430,12 @@ Partial Public NotInheritable Class AppSettings
                 Return AutoQuench <> 0
             End Get
         End Property
-        Public ReadOnly Property Q As Boolean
-            Get
-                Return AutoQuench <> 0
-            End Get
-        End Property
         Public ReadOnly Property StartTime As Double
             Get
                 Return AutoStartTime
             End Get
         End Property
-        Public ReadOnly Property T As Double
-            Get
-                Return AutoStartTime
-            End Get
-        End Property
         Public ReadOnly Property EndTime As Double
-            Get
-                Return AutoEndTime
-            End Get
-        End Property
-        Public ReadOnly Property F As Double
             Get
                 Return AutoEndTime
             End Get
