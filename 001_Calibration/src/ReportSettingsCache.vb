@@ -268,13 +268,6 @@ Module ReportSettingsCache
     End Function
 
     ''' <summary>
-    ''' The ReportKind whose reports are copied to the LIMS folder: the download type as well.
-    ''' </summary>
-    Public Function D(ByVal settingsFile As IniFile) As Byte
-        Return LegacyDownloadType(settingsFile)
-    End Function
-
-    ''' <summary>
     ''' Members after the first take consecutive values 1 through 10, so inserting or reordering a
     ''' member renumbers everything after it.
     ''' </summary>

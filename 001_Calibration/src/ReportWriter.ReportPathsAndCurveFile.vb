@@ -313,7 +313,7 @@ Partial Module ReportWriter
             Dim settingsFile = New IniFile(AppContext.AppContext.AnalysisForm.ActiveTitle)
             ' The report kind is read from the settings file again on every write, so a change
             ' there applies to the next report.
-            Dim reportKindValue As Byte = ReportSettingsCache.D(settingsFile)
+            Dim reportKindValue As Byte = ReportSettingsCache.LegacyDownloadType(settingsFile)
             ' The export copy is made only when the export folder already exists and the mode
             ' matches the stored report kind: primary mode with Ddp, secondary mode with TwoDp.
             If IO.Directory.Exists(ReportSettingsCache.SavedSettings.LimsExportFolder) = True And isPrimaryMode = True And reportKindValue = CByte(ReportKind.Ddp) Then
