@@ -337,7 +337,7 @@ Module ReportSettingsCache
         ' Read by GetLogPrefix and GetBackupPrefix, which nothing calls, and by FormatRounded to
         ' choose its lower bound: no report setting holds these.
         Public BackupNumber, LogNumber As Integer
-        Public QQ As Boolean
+        Public UseLastCellBound As Boolean
         ' The names under which the reports, the main window and the output files read the
         ' settings above.
         ' HQ, DecimalPlaces, SeriesIndex, Decimals, AmountDecimals: the temperature precision: the rounding

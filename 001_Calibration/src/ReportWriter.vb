@@ -623,9 +623,9 @@ Partial Module ReportWriter
         Dim AirP As Double = CalibrationCalculator.GetFirstCellValue(useTemperature)
         Dim BaroP As Double = CalibrationCalculator.GetLastCellValue(useTemperature)
 
-        ' QQ chooses the bound: the first cell value when False, the last when True. Both bounds
+        ' UseLastCellBound chooses the bound: the first cell value when False, the last when True. Both bounds
         ' are read on every call.
-        Select Case ReportSettingsCache.SavedSettings.QQ
+        Select Case ReportSettingsCache.SavedSettings.UseLastCellBound
 
             Case CBool(0)
 
