@@ -46,8 +46,8 @@ Partial Public NotInheritable Class AnalysisForm
             ' The primary and secondary values read above are what the labels show if
             ' InterpolateAt leaves them unchanged.
             CurveCalculations.InterpolateAt(Math.Round(position, ResourceData.ReadInt32(84832)), primaryValue, secondaryValue)
-            Dim primaryText As String = Math.Round(primaryValue, ReportSettingsCache.ActiveFilter.HQ).ToString()
-            Dim secondaryText As String = Math.Round(secondaryValue, ReportSettingsCache.ActiveFilter.HQ).ToString()
+            Dim primaryText As String = Math.Round(primaryValue, ReportSettingsCache.ActiveFilter.TempPrecision).ToString()
+            Dim secondaryText As String = Math.Round(secondaryValue, ReportSettingsCache.ActiveFilter.TempPrecision).ToString()
             ' Y chooses which value and unit text go in the label: the secondary value with unit
             ' 4390, or the primary value with unit 4387. The limit check chooses the colour:
             ' white, or yellow in the blocks that compare it with a number. These blocks are not
@@ -116,8 +116,8 @@ Partial Public NotInheritable Class AnalysisForm
             Dim primaryValue As Double = ResourceData.ReadDouble(85036)
             Dim secondaryValue As Double = ResourceData.ReadDouble(85044)
             CurveCalculations.InterpolateAt(Math.Round(position, ResourceData.ReadInt32(85052)), primaryValue, secondaryValue)
-            Dim primaryText As String = Math.Round(primaryValue, ReportSettingsCache.ActiveFilter.HQ).ToString()
-            Dim secondaryText As String = Math.Round(secondaryValue, ReportSettingsCache.ActiveFilter.HQ).ToString()
+            Dim primaryText As String = Math.Round(primaryValue, ReportSettingsCache.ActiveFilter.TempPrecision).ToString()
+            Dim secondaryText As String = Math.Round(secondaryValue, ReportSettingsCache.ActiveFilter.TempPrecision).ToString()
             If AppSettings.ActiveOptions.AnalysisUseCelcius And CurveCalculations.IsWithinLowerLimit(position, ResourceData.ReadInt32(85056) <> 0) Then
                 .Points(ResourceData.ReadInt32(85060)).Label = ResourceStrings.GetString(131190) & secondaryText & Chr(ResourceData.ReadInt32(85064)) & ResourceStrings.GetString(4390)
                 .Points(ResourceData.ReadInt32(85068)).LabelForeColor = Color.White
@@ -247,9 +247,9 @@ Partial Public NotInheritable Class AnalysisForm
             Dim secondaryValue As Double = ResourceData.ReadDouble(85304)
             CurveCalculations.InterpolateAt(position, primaryValue, secondaryValue)
             If AppSettings.ActiveOptions.AnalysisUseCelcius Then
-                .Points(ResourceData.ReadInt32(85316)).Label = ResourceStrings.GetString(131211) & ReportWriter.FormatRounded(secondaryValue, ReportSettingsCache.ActiveFilter.HQ, ResourceData.ReadInt32(85320) <> 0) & Chr(ResourceData.ReadInt32(85324)) & ResourceStrings.GetString(4390)
+                .Points(ResourceData.ReadInt32(85316)).Label = ResourceStrings.GetString(131211) & ReportWriter.FormatRounded(secondaryValue, ReportSettingsCache.ActiveFilter.TempPrecision, ResourceData.ReadInt32(85320) <> 0) & Chr(ResourceData.ReadInt32(85324)) & ResourceStrings.GetString(4390)
             Else
-                .Points(ResourceData.ReadInt32(85328)).Label = ResourceStrings.GetString(131211) & ReportWriter.FormatRounded(primaryValue, ReportSettingsCache.ActiveFilter.HQ, ResourceData.ReadInt32(85332) <> 0) & Chr(ResourceData.ReadInt32(85336)) & ResourceStrings.GetString(4387)
+                .Points(ResourceData.ReadInt32(85328)).Label = ResourceStrings.GetString(131211) & ReportWriter.FormatRounded(primaryValue, ReportSettingsCache.ActiveFilter.TempPrecision, ResourceData.ReadInt32(85332) <> 0) & Chr(ResourceData.ReadInt32(85336)) & ResourceStrings.GetString(4387)
             End If
             .Points(ResourceData.ReadInt32(85340)).LabelAngle = ResourceData.ReadInt32(85344)
             .Points(ResourceData.ReadInt32(85348)).LabelBorderDashStyle = CType(ResourceData.ReadInt32(85352), ChartDashStyle)
@@ -292,10 +292,10 @@ Partial Public NotInheritable Class AnalysisForm
                 .Points(ResourceData.ReadInt32(85472)).LabelBackColor = Chart1.BackColor
                 .Points(ResourceData.ReadInt32(85476)).LabelForeColor = ColorTranslator.FromWin32(CInt(ColorSettings.DisplayInfo.C))
                 If AppSettings.ActiveOptions.AnalysisUseCelcius Then
-                    .Points(ResourceData.ReadInt32(85480)).Label = CurveCalculations.CurrentSample.CutPercent.ToString() & ResourceStrings.GetString(131222) & Math.Round(CurveCalculations.CurrentSample.FbpCelsius, ReportSettingsCache.ActiveFilter.HQ).ToString() & Chr(ResourceData.ReadInt32(85504)) & ResourceStrings.GetString(4390)
+                    .Points(ResourceData.ReadInt32(85480)).Label = CurveCalculations.CurrentSample.CutPercent.ToString() & ResourceStrings.GetString(131222) & Math.Round(CurveCalculations.CurrentSample.FbpCelsius, ReportSettingsCache.ActiveFilter.TempPrecision).ToString() & Chr(ResourceData.ReadInt32(85504)) & ResourceStrings.GetString(4390)
                 End If
                 If If(AppSettings.ActiveOptions.AnalysisUseCelcius, 1, 0) = ResourceData.ReadInt32(85512) Then
-                    .Points(ResourceData.ReadInt32(85516)).Label = CurveCalculations.CurrentSample.CutPercent.ToString() & ResourceStrings.GetString(131222) & Math.Round(CurveCalculations.CurrentSample.FbpFahrenheit, ReportSettingsCache.ActiveFilter.HQ).ToString() & Chr(ResourceData.ReadInt32(85540)) & ResourceStrings.GetString(4387)
+                    .Points(ResourceData.ReadInt32(85516)).Label = CurveCalculations.CurrentSample.CutPercent.ToString() & ResourceStrings.GetString(131222) & Math.Round(CurveCalculations.CurrentSample.FbpFahrenheit, ReportSettingsCache.ActiveFilter.TempPrecision).ToString() & Chr(ResourceData.ReadInt32(85540)) & ResourceStrings.GetString(4387)
                 End If
                 .Points(ResourceData.ReadInt32(85548)).LabelAngle = ResourceData.ReadInt32(85552)
                 .Points(ResourceData.ReadInt32(85556)).LabelBorderDashStyle = CType(ResourceData.ReadInt32(85560), ChartDashStyle)
@@ -321,10 +321,10 @@ Partial Public NotInheritable Class AnalysisForm
                 Dim primaryValue As Double = ResourceData.ReadDouble(85612)
                 Dim secondaryValue As Double = ResourceData.ReadDouble(85620)
                 CurveCalculations.InterpolateAt(Math.Round(position, ResourceData.ReadInt32(85628)), primaryValue, secondaryValue)
-                ' Values are rounded before ToString, so the label shows the report's HQ number of
+                ' Values are rounded before ToString, so the label shows the report's TempPrecision number of
                 ' decimals.
-                primaryValue = Math.Round(primaryValue, ReportSettingsCache.ActiveFilter.HQ)
-                secondaryValue = Math.Round(secondaryValue, ReportSettingsCache.ActiveFilter.HQ)
+                primaryValue = Math.Round(primaryValue, ReportSettingsCache.ActiveFilter.TempPrecision)
+                secondaryValue = Math.Round(secondaryValue, ReportSettingsCache.ActiveFilter.TempPrecision)
                 If AppSettings.ActiveOptions.AnalysisUseCelcius Then .Points(ResourceData.ReadInt32(85632)).Label = ResourceStrings.GetString(131247) & secondaryValue.ToString() & Chr(ResourceData.ReadInt32(85636)) & ResourceStrings.GetString(4390)
                 If If(AppSettings.ActiveOptions.AnalysisUseCelcius, 1, 0) = ResourceData.ReadInt32(85640) Then .Points(ResourceData.ReadInt32(85644)).Label = ResourceStrings.GetString(131247) & primaryValue.ToString() & Chr(ResourceData.ReadInt32(85648)) & ResourceStrings.GetString(4387)
                 .Points(ResourceData.ReadInt32(85652)).LabelAngle = ResourceData.ReadInt32(85656)

@@ -340,13 +340,8 @@ Module ReportSettingsCache
         Public UseLastCellBound As Boolean
         ' The names under which the reports, the main window and the output files read the
         ' settings above.
-        ' HQ, DecimalPlaces, SeriesIndex, Decimals, AmountDecimals: the temperature precision: the rounding
+        ' DecimalPlaces, SeriesIndex, Decimals, AmountDecimals: the temperature precision: the rounding
         ' digits of the temperatures (degree C and F labels, ScaleRound/UnscaleRound, the BP and cut-point lines).
-        Public ReadOnly Property HQ As Integer
-            Get
-                Return TempPrecision
-            End Get
-        End Property
         Public ReadOnly Property DecimalPlaces As Integer
             Get
                 Return TempPrecision

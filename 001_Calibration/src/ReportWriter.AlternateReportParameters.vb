@@ -164,11 +164,11 @@ Partial Module ReportWriter
         ' stored flags; otherwise they come from the saved breakpoints. Either way
         ' primaryLines must not be Nothing, because its Count is read below with no guard.
         If IsNothing(ReportSettingsCache.SavedCustomBps) Then
-            primaryLines = BuildReportLines(ResourceData.ReadInt32(157652) <> 0, ResourceData.ReadInt32(157656) <> 0, ResourceData.ReadInt32(157660) <> 0, ReportSettingsCache.ActiveFilter.ReportPercOff, ReportSettingsCache.ActiveFilter.HQ)
-            secondaryLines = BuildReportLines(ResourceData.ReadInt32(157664) <> 0, ResourceData.ReadInt32(157668) <> 0, ResourceData.ReadInt32(157672) <> 0, ReportSettingsCache.ActiveFilter.ReportPercOff, ReportSettingsCache.ActiveFilter.HQ)
+            primaryLines = BuildReportLines(ResourceData.ReadInt32(157652) <> 0, ResourceData.ReadInt32(157656) <> 0, ResourceData.ReadInt32(157660) <> 0, ReportSettingsCache.ActiveFilter.ReportPercOff, ReportSettingsCache.ActiveFilter.TempPrecision)
+            secondaryLines = BuildReportLines(ResourceData.ReadInt32(157664) <> 0, ResourceData.ReadInt32(157668) <> 0, ResourceData.ReadInt32(157672) <> 0, ReportSettingsCache.ActiveFilter.ReportPercOff, ReportSettingsCache.ActiveFilter.TempPrecision)
         Else
-            primaryLines = CollectBreakpointLinesDetailed(ResourceData.ReadInt32(157676) <> 0, ReportSettingsCache.ActiveFilter.HQ)
-            secondaryLines = CollectBreakpointLinesDetailed(ResourceData.ReadInt32(157680) <> 0, ReportSettingsCache.ActiveFilter.HQ)
+            primaryLines = CollectBreakpointLinesDetailed(ResourceData.ReadInt32(157676) <> 0, ReportSettingsCache.ActiveFilter.TempPrecision)
+            secondaryLines = CollectBreakpointLinesDetailed(ResourceData.ReadInt32(157680) <> 0, ReportSettingsCache.ActiveFilter.TempPrecision)
         End If
 
         ' Rows per slice. The division is floating point, and CInt rounds half to even, so a
@@ -239,7 +239,7 @@ Partial Module ReportWriter
 
             ' Count is read only inside the null test. Keep that nesting, because Count on
             ' Nothing throws.
-            Dim ptsToPlot_A As List(Of String) = BuildCutPointLines(AppSettings.ActiveOptions.AnalysisUseCelcius, ReportSettingsCache.ActiveFilter.HQ, ResourceData.ReadInt32(157804) <> 0)
+            Dim ptsToPlot_A As List(Of String) = BuildCutPointLines(AppSettings.ActiveOptions.AnalysisUseCelcius, ReportSettingsCache.ActiveFilter.TempPrecision, ResourceData.ReadInt32(157804) <> 0)
             If If(IsNothing(ptsToPlot_A), 1, 0) = ResourceData.ReadInt32(157808) Then
                 If ptsToPlot_A.Count > ResourceData.ReadInt32(157812) Then
                     ' Same split as the breakpoint slices, into four parts instead of five.

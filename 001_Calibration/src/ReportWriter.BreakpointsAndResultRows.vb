@@ -493,7 +493,7 @@ Partial Module ReportWriter
 
     ''' <summary>
     ''' Builds one row per calibration record: Level from Q, Value from the offset or height lookup,
-    ''' and Position from EvaluateWithGrade. All roundings use SavedSettings.HQ places.
+    ''' and Position from EvaluateWithGrade. All roundings use SavedSettings.TempPrecision places.
     ''' </summary>
     Private Function ComputeResultRows() As ResultRow()
 
@@ -542,8 +542,8 @@ Partial Module ReportWriter
             If level = ResourceData.ReadDouble(148556) Then fifthIndex = index
 
             ' Math.Round rounds halves to the even digit: 0.125 at two places gives 0.12.
-            offset = Math.Round(CurveCalculations.LookupOffset(level), ReportSettingsCache.SavedSettings.HQ)
-            height = Math.Round(CurveCalculations.LookupHeight(level), ReportSettingsCache.SavedSettings.HQ)
+            offset = Math.Round(CurveCalculations.LookupOffset(level), ReportSettingsCache.SavedSettings.TempPrecision)
+            height = Math.Round(CurveCalculations.LookupHeight(level), ReportSettingsCache.SavedSettings.TempPrecision)
             evaluated = CurveCalculations.EvaluateWithGrade(level, inputA, inputB, inputC, inputD)
 
             ' Option Y shows the offset and rounds with Math.Round. Otherwise the height is shown
@@ -551,12 +551,12 @@ Partial Module ReportWriter
             If AppSettings.ActiveOptions.AnalysisUseCelcius Then
 
                 shown = offset
-                rounded = Math.Round(evaluated, ReportSettingsCache.SavedSettings.HQ)
+                rounded = Math.Round(evaluated, ReportSettingsCache.SavedSettings.TempPrecision)
 
             Else
 
                 shown = height
-                rounded = GeneralHelpers.ScaleRound(evaluated, ReportSettingsCache.SavedSettings.HQ)
+                rounded = GeneralHelpers.ScaleRound(evaluated, ReportSettingsCache.SavedSettings.TempPrecision)
 
             End If
 
@@ -573,11 +573,11 @@ Partial Module ReportWriter
         Next
 
         ' Replaces the second fixed level's position with the sum of the first and third
-        ' positions, divided by a stored value and rounded to HQ places. This runs only when all
+        ' positions, divided by a stored value and rounded to TempPrecision places. This runs only when all
         ' three indexes pass the bound check and both neighbouring positions pass the NaN check.
         If firstIndex > ResourceData.ReadInt32(148604) And secondIndex > ResourceData.ReadInt32(148608) And thirdIndex > ResourceData.ReadInt32(148612) Then
             If If(Double.IsNaN(rows(firstIndex).Position), 1, 0) = ResourceData.ReadInt32(148616) And If(Double.IsNaN(rows(thirdIndex).Position), 1, 0) = ResourceData.ReadInt32(148620) Then
-                rows(secondIndex).Position = Math.Round((rows(firstIndex).Position + rows(thirdIndex).Position) / ResourceData.ReadDouble(148624), ReportSettingsCache.SavedSettings.HQ)
+                rows(secondIndex).Position = Math.Round((rows(firstIndex).Position + rows(thirdIndex).Position) / ResourceData.ReadDouble(148624), ReportSettingsCache.SavedSettings.TempPrecision)
             End If
         End If
 
@@ -585,7 +585,7 @@ Partial Module ReportWriter
         If thirdIndex > ResourceData.ReadInt32(148632) And fourthIndex > ResourceData.ReadInt32(148636) And fifthIndex > ResourceData.ReadInt32(148640) Then
             If If(Double.IsNaN(rows(thirdIndex).Position), 1, 0) = ResourceData.ReadInt32(148644) And If(Double.IsNaN(rows(fifthIndex).Position), 1, 0) = ResourceData.ReadInt32(148648) Then
                 With rows(fourthIndex)
-                    .Position = Math.Round((rows(thirdIndex).Position + rows(fifthIndex).Position) / ResourceData.ReadDouble(148652), ReportSettingsCache.SavedSettings.HQ)
+                    .Position = Math.Round((rows(thirdIndex).Position + rows(fifthIndex).Position) / ResourceData.ReadDouble(148652), ReportSettingsCache.SavedSettings.TempPrecision)
                 End With
             End If
         End If

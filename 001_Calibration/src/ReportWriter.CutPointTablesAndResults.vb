@@ -16,23 +16,23 @@ Partial Module ReportWriter
             If If(selected, 1, 0) = ResourceData.ReadInt32(153400) Then
                 ' The order of these assignments matters: a later matching condition
                 ' overwrites the list built here.
-                If ReportSettingsCache.SavedSettings.ReportBpEveryOnePercent = True Then lines = BuildSeriesLabels(AppSettings.ActiveOptions.AnalysisUseCelcius, CBool(ResourceData.ReadInt32(153404)), CBool(ResourceData.ReadInt32(153408)), ResourceData.ReadDouble(153412), ReportSettingsCache.SavedSettings.HQ)
-                If ReportSettingsCache.SavedSettings.ReportBpForMerge = True Then lines = BuildAxisLabels(AppSettings.ActiveOptions.AnalysisUseCelcius, ReportSettingsCache.SavedSettings.HQ)
+                If ReportSettingsCache.SavedSettings.ReportBpEveryOnePercent = True Then lines = BuildSeriesLabels(AppSettings.ActiveOptions.AnalysisUseCelcius, CBool(ResourceData.ReadInt32(153404)), CBool(ResourceData.ReadInt32(153408)), ResourceData.ReadDouble(153412), ReportSettingsCache.SavedSettings.TempPrecision)
+                If ReportSettingsCache.SavedSettings.ReportBpForMerge = True Then lines = BuildAxisLabels(AppSettings.ActiveOptions.AnalysisUseCelcius, ReportSettingsCache.SavedSettings.TempPrecision)
                 If If(ReportSettingsCache.SavedSettings.ReportBpEveryOnePercent, 1, 0) = ResourceData.ReadInt32(153420) And If(ReportSettingsCache.SavedSettings.ReportBpForMerge, 1, 0) = ResourceData.ReadInt32(153424) Then
                     ' With no saved custom boiling points the series labels are used;
                     ' otherwise percent rows take their place.
                     If IsNothing(ReportSettingsCache.SavedCustomBps) = True Then
-                        lines = BuildSeriesLabels(AppSettings.ActiveOptions.AnalysisUseCelcius, CBool(ResourceData.ReadInt32(153428)), CBool(ResourceData.ReadInt32(153432)), ReportSettingsCache.SavedSettings.ReportPercOff, ReportSettingsCache.SavedSettings.HQ)
+                        lines = BuildSeriesLabels(AppSettings.ActiveOptions.AnalysisUseCelcius, CBool(ResourceData.ReadInt32(153428)), CBool(ResourceData.ReadInt32(153432)), ReportSettingsCache.SavedSettings.ReportPercOff, ReportSettingsCache.SavedSettings.TempPrecision)
                     Else
-                        lines = BuildPercentRows(AppSettings.ActiveOptions.AnalysisUseCelcius, ReportSettingsCache.SavedSettings.HQ)
+                        lines = BuildPercentRows(AppSettings.ActiveOptions.AnalysisUseCelcius, ReportSettingsCache.SavedSettings.TempPrecision)
                     End If
                 End If
             End If
         Else
             If IsNothing(ReportSettingsCache.SavedCustomBps) = True Then
-                lines = BuildSeriesLabels(AppSettings.ActiveOptions.AnalysisUseCelcius, CBool(ResourceData.ReadInt32(153436)), CBool(ResourceData.ReadInt32(153440)), ReportSettingsCache.SavedSettings.ReportPercOff, ReportSettingsCache.SavedSettings.HQ)
+                lines = BuildSeriesLabels(AppSettings.ActiveOptions.AnalysisUseCelcius, CBool(ResourceData.ReadInt32(153436)), CBool(ResourceData.ReadInt32(153440)), ReportSettingsCache.SavedSettings.ReportPercOff, ReportSettingsCache.SavedSettings.TempPrecision)
             Else
-                lines = BuildPercentRows(AppSettings.ActiveOptions.AnalysisUseCelcius, ReportSettingsCache.SavedSettings.HQ)
+                lines = BuildPercentRows(AppSettings.ActiveOptions.AnalysisUseCelcius, ReportSettingsCache.SavedSettings.TempPrecision)
             End If
         End If
         ' The extra value lines are appended only when the active source name matches. The
@@ -48,9 +48,9 @@ Partial Module ReportWriter
                     Dim valueText As String = ""
                     ' The Y option picks which series is read at that same position, Y or S.
                     If AppSettings.ActiveOptions.AnalysisUseCelcius = True Then
-                        valueText = FormatRounded(CurveCalculations.CurrentSample.PrimaryValues(CInt(position)), ReportSettingsCache.SavedSettings.HQ, CBool(ResourceData.ReadInt32(153464)))
+                        valueText = FormatRounded(CurveCalculations.CurrentSample.PrimaryValues(CInt(position)), ReportSettingsCache.SavedSettings.TempPrecision, CBool(ResourceData.ReadInt32(153464)))
                     Else
-                        valueText = FormatRounded(CurveCalculations.CurrentSample.SecondaryValues(CInt(position)), ReportSettingsCache.SavedSettings.HQ, CBool(ResourceData.ReadInt32(153468)))
+                        valueText = FormatRounded(CurveCalculations.CurrentSample.SecondaryValues(CInt(position)), ReportSettingsCache.SavedSettings.TempPrecision, CBool(ResourceData.ReadInt32(153468)))
                     End If
                     lines.Add(FormatLine(ResourceStrings.GetString(71452), valueText, CBool(ResourceData.ReadInt32(153472))))
                 End If
@@ -410,11 +410,11 @@ Partial Module ReportWriter
                     If Double.IsNaN(key) Then
                     ElseIf Double.IsNaN(amount) Then
                         ' A NaN amount writes the key alone without a second field.
-                        text &= quote & PadDecimalString(key.ToString, ReportSettingsCache.SavedSettings.HQ) & ResourceStrings.GetString(62650)
+                        text &= quote & PadDecimalString(key.ToString, ReportSettingsCache.SavedSettings.TempPrecision) & ResourceStrings.GetString(62650)
                     Else
-                        ' Keys are padded using the HQ setting and amounts using the XQ
+                        ' Keys are padded using the TempPrecision setting and amounts using the ReportPrecision
                         ' setting, so the two columns are formatted independently.
-                        text &= quote & PadDecimalString(key.ToString, ReportSettingsCache.SavedSettings.HQ) & quote & ResourceStrings.GetString(66361) & quote & PadLabel(amount.ToString, ReportSettingsCache.SavedSettings.ReportPrecision) & quote & ResourceStrings.GetString(62650)
+                        text &= quote & PadDecimalString(key.ToString, ReportSettingsCache.SavedSettings.TempPrecision) & quote & ResourceStrings.GetString(66361) & quote & PadLabel(amount.ToString, ReportSettingsCache.SavedSettings.ReportPrecision) & quote & ResourceStrings.GetString(62650)
                     End If
                 Next
             End If

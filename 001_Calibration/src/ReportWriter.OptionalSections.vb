@@ -6,7 +6,7 @@ Partial Module ReportWriter
     ''' One row per custom boiling point found in the sample.
     ''' </summary>
     Private Function BuildDistributionSection(ByVal forExport As Boolean) As String
-        Dim rows As List(Of String) = BuildPercentRows(AppSettings.ActiveOptions.AnalysisUseCelcius, ReportSettingsCache.SavedSettings.HQ)
+        Dim rows As List(Of String) = BuildPercentRows(AppSettings.ActiveOptions.AnalysisUseCelcius, ReportSettingsCache.SavedSettings.TempPrecision)
         If IsNothing(rows) OrElse rows.Count = 0 Then Return Nothing
         Return FormatPaddedLines(rows, forExport)
     End Function
@@ -15,7 +15,7 @@ Partial Module ReportWriter
     ''' The percent at each temperature step of the sample.
     ''' </summary>
     Private Function BuildTemperatureSection(ByVal forExport As Boolean) As String
-        Dim rows As List(Of String) = BuildAxisLabels(AppSettings.ActiveOptions.AnalysisUseCelcius, ReportSettingsCache.SavedSettings.HQ)
+        Dim rows As List(Of String) = BuildAxisLabels(AppSettings.ActiveOptions.AnalysisUseCelcius, ReportSettingsCache.SavedSettings.TempPrecision)
         If IsNothing(rows) OrElse rows.Count = 0 Then Return Nothing
         Return FormatPaddedLines(rows, forExport)
     End Function

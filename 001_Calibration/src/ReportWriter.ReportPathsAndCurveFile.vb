@@ -153,9 +153,9 @@ Partial Module ReportWriter
                 For index = 0 To CurveCalculations.Series.Index
                     xValue = CurveCalculations.Series.Baselines(index)
                     CurveCalculations.InterpolateAt(xValue, firstValue, secondValue)
-                    ' Math.Round uses banker's rounding, so 0.125 with 2 digits gives 0.12. HQ
+                    ' Math.Round uses banker's rounding, so 0.125 with 2 digits gives 0.12. TempPrecision
                     ' must be between 0 and 15 or Math.Round throws.
-                    rounded = Math.Round(secondValue, ReportSettingsCache.SavedSettings.HQ).ToString
+                    rounded = Math.Round(secondValue, ReportSettingsCache.SavedSettings.TempPrecision).ToString
                     primaryBuilder.AppendLine(xValue.ToString(ResourceStrings.GetString(17194)) & ResourceStrings.GetString(66361) & rounded & ResourceStrings.GetString(205327) & CurveCalculations.Series.Samples(index).ToString(ResourceStrings.GetString(16516)))
                     secondaryBuilder.AppendLine(xValue.ToString(ResourceStrings.GetString(17194)) & ResourceStrings.GetString(66361) & rounded & ResourceStrings.GetString(66361) & CurveCalculations.Series.Readings(index).ToString(ResourceStrings.GetString(16516)))
                 Next
@@ -164,7 +164,7 @@ Partial Module ReportWriter
                 For index = 0 To CurveCalculations.Series.Index
                     xValue = CurveCalculations.Series.Baselines(index)
                     CurveCalculations.InterpolateAt(xValue, firstValue, secondValue)
-                    rounded = Math.Round(firstValue, ReportSettingsCache.SavedSettings.HQ).ToString
+                    rounded = Math.Round(firstValue, ReportSettingsCache.SavedSettings.TempPrecision).ToString
                     primaryBuilder.AppendLine(xValue.ToString(ResourceStrings.GetString(17194)) & ResourceStrings.GetString(66361) & rounded & ResourceStrings.GetString(205327) & CurveCalculations.Series.Samples(index).ToString(ResourceStrings.GetString(16516)))
                     secondaryBuilder.AppendLine(xValue.ToString(ResourceStrings.GetString(17194)) & ResourceStrings.GetString(66361) & rounded & ResourceStrings.GetString(66361) & CurveCalculations.Series.Readings(index).ToString(ResourceStrings.GetString(16516)))
                 Next
@@ -174,7 +174,7 @@ Partial Module ReportWriter
                 For index = 0 To CurveCalculations.Series.Index
                     xValue = CurveCalculations.Series.Baselines(index)
                     CurveCalculations.InterpolateAt(xValue, firstValue, secondValue)
-                    rounded = Math.Round(secondValue, ReportSettingsCache.SavedSettings.HQ).ToString
+                    rounded = Math.Round(secondValue, ReportSettingsCache.SavedSettings.TempPrecision).ToString
                     primaryBuilder.AppendLine(xValue.ToString(ResourceStrings.GetString(17194)) & ResourceStrings.GetString(66361) & rounded & ResourceStrings.GetString(66361) & CurveCalculations.Series.Weights(index).ToString(ResourceStrings.GetString(16516)) & ResourceStrings.GetString(66361) & CurveCalculations.Series.Samples(index).ToString(ResourceStrings.GetString(16516)))
                     secondaryBuilder.AppendLine(xValue.ToString(ResourceStrings.GetString(17194)) & ResourceStrings.GetString(66361) & rounded & ResourceStrings.GetString(66361) & CurveCalculations.Series.Readings(index).ToString(ResourceStrings.GetString(16516)))
                 Next
@@ -183,7 +183,7 @@ Partial Module ReportWriter
                 For index = 0 To CurveCalculations.Series.Index
                     xValue = CurveCalculations.Series.Baselines(index)
                     CurveCalculations.InterpolateAt(xValue, firstValue, secondValue)
-                    rounded = Math.Round(firstValue, ReportSettingsCache.SavedSettings.HQ).ToString
+                    rounded = Math.Round(firstValue, ReportSettingsCache.SavedSettings.TempPrecision).ToString
                     primaryBuilder.AppendLine(xValue.ToString(ResourceStrings.GetString(17194)) & ResourceStrings.GetString(66361) & rounded & ResourceStrings.GetString(66361) & CurveCalculations.Series.Weights(index).ToString(ResourceStrings.GetString(16516)) & ResourceStrings.GetString(66361) & CurveCalculations.Series.Samples(index).ToString(ResourceStrings.GetString(16516)))
                     secondaryBuilder.AppendLine(xValue.ToString(ResourceStrings.GetString(17194)) & ResourceStrings.GetString(66361) & rounded & ResourceStrings.GetString(66361) & CurveCalculations.Series.Readings(index).ToString(ResourceStrings.GetString(16516)))
                 Next

@@ -52,10 +52,10 @@ Partial Module ReportWriter
                 value = rows(i).Value
                 position = rows(i).Position
 
-                ' Value and position use the same HQ setting, so the two scaled columns share one
+                ' Value and position use the same TempPrecision setting, so the two scaled columns share one
                 ' precision.
-                scaledValue = GeneralHelpers.ScaleRound(value, ReportSettingsCache.SavedSettings.HQ)
-                scaledPosition = GeneralHelpers.ScaleRound(position, ReportSettingsCache.SavedSettings.HQ)
+                scaledValue = GeneralHelpers.ScaleRound(value, ReportSettingsCache.SavedSettings.TempPrecision)
+                scaledPosition = GeneralHelpers.ScaleRound(position, ReportSettingsCache.SavedSettings.TempPrecision)
 
                 ' The NaN state of value and position picks the row form. A missing value gives a
                 ' row of placeholders, a missing position leaves only the position columns blank,
@@ -98,8 +98,8 @@ Partial Module ReportWriter
                 value = rows(i).Value
                 position = rows(i).Position
 
-                scaledValue = GeneralHelpers.UnscaleRound(value, ReportSettingsCache.SavedSettings.HQ)
-                scaledPosition = GeneralHelpers.UnscaleRound(position, ReportSettingsCache.SavedSettings.HQ)
+                scaledValue = GeneralHelpers.UnscaleRound(value, ReportSettingsCache.SavedSettings.TempPrecision)
+                scaledPosition = GeneralHelpers.UnscaleRound(position, ReportSettingsCache.SavedSettings.TempPrecision)
 
                 If If(Double.IsNaN(level), 1, 0) = ResourceData.ReadInt32(149264) Then
                     If Double.IsNaN(value) = True Then
@@ -220,8 +220,8 @@ Partial Module ReportWriter
                 value = rows(i).Value
                 position = rows(i).Position
 
-                scaledValue = GeneralHelpers.ScaleRound(value, ReportSettingsCache.SavedSettings.HQ)
-                scaledPosition = GeneralHelpers.ScaleRound(position, ReportSettingsCache.SavedSettings.HQ)
+                scaledValue = GeneralHelpers.ScaleRound(value, ReportSettingsCache.SavedSettings.TempPrecision)
+                scaledPosition = GeneralHelpers.ScaleRound(position, ReportSettingsCache.SavedSettings.TempPrecision)
 
                 If If(Double.IsNaN(level), 1, 0) = ResourceData.ReadInt32(149552) Then
                     If Double.IsNaN(value) = True Then
@@ -263,8 +263,8 @@ Partial Module ReportWriter
                 value = rows(i).Value
                 position = rows(i).Position
 
-                scaledValue = GeneralHelpers.UnscaleRound(value, ReportSettingsCache.SavedSettings.HQ)
-                scaledPosition = GeneralHelpers.UnscaleRound(position, ReportSettingsCache.SavedSettings.HQ)
+                scaledValue = GeneralHelpers.UnscaleRound(value, ReportSettingsCache.SavedSettings.TempPrecision)
+                scaledPosition = GeneralHelpers.UnscaleRound(position, ReportSettingsCache.SavedSettings.TempPrecision)
 
                 If If(Double.IsNaN(level), 1, 0) = ResourceData.ReadInt32(149684) Then
                     If Double.IsNaN(value) = True Then
@@ -364,10 +364,10 @@ Partial Module ReportWriter
 
             If level = ResourceData.ReadDouble(149884) Then fifthIndex = i
 
-            ' Offset and height are rounded to HQ places before one of them is chosen, so the
+            ' Offset and height are rounded to TempPrecision places before one of them is chosen, so the
             ' Value column is already rounded.
-            offset = Math.Round(CurveCalculations.LookupOffset(level), ReportSettingsCache.SavedSettings.HQ)
-            height = Math.Round(CurveCalculations.LookupHeight(level), ReportSettingsCache.SavedSettings.HQ)
+            offset = Math.Round(CurveCalculations.LookupOffset(level), ReportSettingsCache.SavedSettings.TempPrecision)
+            height = Math.Round(CurveCalculations.LookupHeight(level), ReportSettingsCache.SavedSettings.TempPrecision)
             evaluated = CurveCalculations.EvaluateWithLevel(level, firstParam, secondParam, thirdParam, fourthParam)
 
             ' Under the Y option the shown value is the offset and positions go through
@@ -375,10 +375,10 @@ Partial Module ReportWriter
             ' the same option.
             If AppSettings.ActiveOptions.AnalysisUseCelcius = True Then
                 shown = offset
-                rounded = GeneralHelpers.UnscaleRound(evaluated, ReportSettingsCache.SavedSettings.HQ)
+                rounded = GeneralHelpers.UnscaleRound(evaluated, ReportSettingsCache.SavedSettings.TempPrecision)
             Else
                 shown = height
-                rounded = Math.Round(evaluated, ReportSettingsCache.SavedSettings.HQ)
+                rounded = Math.Round(evaluated, ReportSettingsCache.SavedSettings.TempPrecision)
             End If
 
             entries(i).Level = level
@@ -401,8 +401,8 @@ Partial Module ReportWriter
             If If(Double.IsNaN(entries(firstIndex).Position), 1, 0) = ResourceData.ReadInt32(149944) And If(Double.IsNaN(entries(thirdIndex).Position), 1, 0) = ResourceData.ReadInt32(149948) Then
 
                 ' The two neighbour positions are summed, divided by a stored divisor and rounded
-                ' to HQ places. For example, 1.20 and 1.40 give 2.60 over that divisor.
-                entries(secondIndex).Position = Math.Round((entries(firstIndex).Position + entries(thirdIndex).Position) / ResourceData.ReadDouble(149952), ReportSettingsCache.SavedSettings.HQ)
+                ' to TempPrecision places. For example, 1.20 and 1.40 give 2.60 over that divisor.
+                entries(secondIndex).Position = Math.Round((entries(firstIndex).Position + entries(thirdIndex).Position) / ResourceData.ReadDouble(149952), ReportSettingsCache.SavedSettings.TempPrecision)
             End If
         End If
 
@@ -412,7 +412,7 @@ Partial Module ReportWriter
 
             If If(Double.IsNaN(entries(thirdIndex).Position), 1, 0) = ResourceData.ReadInt32(149972) And If(Double.IsNaN(entries(fifthIndex).Position), 1, 0) = ResourceData.ReadInt32(149976) Then
 
-                entries(fourthIndex).Position = Math.Round((entries(thirdIndex).Position + entries(fifthIndex).Position) / ResourceData.ReadDouble(149980), ReportSettingsCache.SavedSettings.HQ)
+                entries(fourthIndex).Position = Math.Round((entries(thirdIndex).Position + entries(fifthIndex).Position) / ResourceData.ReadDouble(149980), ReportSettingsCache.SavedSettings.TempPrecision)
             End If
         End If
 

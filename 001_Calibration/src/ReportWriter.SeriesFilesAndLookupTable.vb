@@ -361,8 +361,8 @@ Partial Friend Module ReportWriter
                 End If
 
                 If time <= CurveCalculations.Limits.Span = True Then
-                    offset = Math.Round(CurveCalculations.LookupOffset(time), ReportSettingsCache.ActiveFilter.HQ)
-                    height = Math.Round(CurveCalculations.LookupHeight(time), ReportSettingsCache.ActiveFilter.HQ)
+                    offset = Math.Round(CurveCalculations.LookupOffset(time), ReportSettingsCache.ActiveFilter.TempPrecision)
+                    height = Math.Round(CurveCalculations.LookupHeight(time), ReportSettingsCache.ActiveFilter.TempPrecision)
                     If enabled = True Then
                         scaled = CurveCalculations.ScaleCurrent(time, upper, lower)
                     Else
@@ -375,21 +375,21 @@ Partial Friend Module ReportWriter
                     ' UnscaleRound when both are True.
                     If AppSettings.ActiveOptions.AnalysisUseCelcius And enabled = False Then
                         chosen = offset
-                        result = Math.Round(scaled, ReportSettingsCache.ActiveFilter.HQ)
+                        result = Math.Round(scaled, ReportSettingsCache.ActiveFilter.TempPrecision)
                     End If
                     If AppSettings.ActiveOptions.AnalysisUseCelcius = False And enabled Then
                         chosen = height
-                        result = Math.Round(scaled, ReportSettingsCache.ActiveFilter.HQ)
+                        result = Math.Round(scaled, ReportSettingsCache.ActiveFilter.TempPrecision)
                     End If
 
                     If AppSettings.ActiveOptions.AnalysisUseCelcius = False And enabled = False Then
                         chosen = height
-                        result = GeneralHelpers.ScaleRound(scaled, ReportSettingsCache.ActiveFilter.HQ)
+                        result = GeneralHelpers.ScaleRound(scaled, ReportSettingsCache.ActiveFilter.TempPrecision)
                     End If
 
                     If AppSettings.ActiveOptions.AnalysisUseCelcius And enabled Then
                         chosen = offset
-                        result = GeneralHelpers.UnscaleRound(scaled, ReportSettingsCache.ActiveFilter.HQ)
+                        result = GeneralHelpers.UnscaleRound(scaled, ReportSettingsCache.ActiveFilter.TempPrecision)
                     End If
                     results(index%).Level = time
                     results(index%).Value = chosen
@@ -412,8 +412,8 @@ Partial Friend Module ReportWriter
                 upper = samples(index%).Upper
                 lower = samples(index%).Lower
 
-                offset = Math.Round(CurveCalculations.LookupOffset(time), ReportSettingsCache.ActiveFilter.HQ)
-                height = Math.Round(CurveCalculations.LookupHeight(time), ReportSettingsCache.ActiveFilter.HQ)
+                offset = Math.Round(CurveCalculations.LookupOffset(time), ReportSettingsCache.ActiveFilter.TempPrecision)
+                height = Math.Round(CurveCalculations.LookupHeight(time), ReportSettingsCache.ActiveFilter.TempPrecision)
                 If enabled = True Then
                     scaled = CurveCalculations.ScaleCurrent(time, upper, lower)
                 Else
@@ -422,21 +422,21 @@ Partial Friend Module ReportWriter
 
                 If AppSettings.ActiveOptions.AnalysisUseCelcius And enabled = False Then
                     chosen = offset
-                    result = Math.Round(scaled, ReportSettingsCache.ActiveFilter.HQ)
+                    result = Math.Round(scaled, ReportSettingsCache.ActiveFilter.TempPrecision)
                 End If
                 If AppSettings.ActiveOptions.AnalysisUseCelcius = False And enabled Then
                     chosen = height
-                    result = Math.Round(scaled, ReportSettingsCache.ActiveFilter.HQ)
+                    result = Math.Round(scaled, ReportSettingsCache.ActiveFilter.TempPrecision)
                 End If
 
                 If AppSettings.ActiveOptions.AnalysisUseCelcius = False And enabled = False Then
                     chosen = height
-                    result = GeneralHelpers.ScaleRound(scaled, ReportSettingsCache.ActiveFilter.HQ)
+                    result = GeneralHelpers.ScaleRound(scaled, ReportSettingsCache.ActiveFilter.TempPrecision)
                 End If
 
                 If AppSettings.ActiveOptions.AnalysisUseCelcius And enabled Then
                     chosen = offset
-                    result = GeneralHelpers.UnscaleRound(scaled, ReportSettingsCache.ActiveFilter.HQ)
+                    result = GeneralHelpers.UnscaleRound(scaled, ReportSettingsCache.ActiveFilter.TempPrecision)
                 End If
 
                 results(index%).Level = time
@@ -468,10 +468,10 @@ Partial Friend Module ReportWriter
                 ' Interpolation uses the unrounded number; only the key is rounded afterwards.
                 result# = InterpolateValue(number, rows)
 
-                number = Math.Round(number, ReportSettingsCache.ActiveFilter.HQ)
+                number = Math.Round(number, ReportSettingsCache.ActiveFilter.TempPrecision)
                 If Double.IsNaN(result#) = False Then
                     result# = Math.Round(result#, ReportSettingsCache.ActiveFilter.ReportPrecision)
-                    ' Keys are rounded to HQ digits before Add, so two input numbers that round to
+                    ' Keys are rounded to TempPrecision digits before Add, so two input numbers that round to
                     ' the same key make Dictionary.Add throw ArgumentException.
                     lookup.Add(number, result#)
 
@@ -574,10 +574,10 @@ Partial Friend Module ReportWriter
             End If
             ' A NaN level writes the position alone, without the level column.
             If Double.IsNaN(level#) Then
-                text$ &= PadDecimalString(position#.ToString, ReportSettingsCache.ActiveFilter.HQ) & ResourceStrings.GetString(62650)
+                text$ &= PadDecimalString(position#.ToString, ReportSettingsCache.ActiveFilter.TempPrecision) & ResourceStrings.GetString(62650)
                 Continue For
             End If
-            text$ &= PadDecimalString(position#.ToString, ReportSettingsCache.ActiveFilter.HQ).PadRight(10) & PadLabel(level#.ToString, ReportSettingsCache.ActiveFilter.ReportPrecision) & ResourceStrings.GetString(62650)
+            text$ &= PadDecimalString(position#.ToString, ReportSettingsCache.ActiveFilter.TempPrecision).PadRight(10) & PadLabel(level#.ToString, ReportSettingsCache.ActiveFilter.ReportPrecision) & ResourceStrings.GetString(62650)
         Next
 
         Return text$
@@ -616,12 +616,12 @@ Partial Friend Module ReportWriter
             Dim convertedText$ = String.Empty
             If scaled = True Then
                 plainText$ = position.ToString
-                convertedText$ = GeneralHelpers.ScaleRound(position, ReportSettingsCache.ActiveFilter.HQ).ToString
-                text$ &= PadDecimalString(plainText$, ReportSettingsCache.ActiveFilter.HQ).PadRight(12) & PadDecimalString(convertedText$, ReportSettingsCache.ActiveFilter.HQ).PadRight(12)
+                convertedText$ = GeneralHelpers.ScaleRound(position, ReportSettingsCache.ActiveFilter.TempPrecision).ToString
+                text$ &= PadDecimalString(plainText$, ReportSettingsCache.ActiveFilter.TempPrecision).PadRight(12) & PadDecimalString(convertedText$, ReportSettingsCache.ActiveFilter.TempPrecision).PadRight(12)
             Else
                 convertedText$ = position.ToString
-                plainText$ = GeneralHelpers.UnscaleRound(position, ReportSettingsCache.ActiveFilter.HQ).ToString
-                text$ &= PadDecimalString(convertedText$, ReportSettingsCache.ActiveFilter.HQ).PadRight(12) & PadDecimalString(plainText$, ReportSettingsCache.ActiveFilter.HQ).PadRight(12)
+                plainText$ = GeneralHelpers.UnscaleRound(position, ReportSettingsCache.ActiveFilter.TempPrecision).ToString
+                text$ &= PadDecimalString(convertedText$, ReportSettingsCache.ActiveFilter.TempPrecision).PadRight(12) & PadDecimalString(plainText$, ReportSettingsCache.ActiveFilter.TempPrecision).PadRight(12)
             End If
 
             ' A NaN level ends the row after the two position columns.

@@ -358,7 +358,7 @@ Partial Module ReportWriter
         ElseIf reversed = False Then
 
             'Format it.
-            text = PadDecimalString(text, ReportSettingsCache.SavedSettings.HQ)
+            text = PadDecimalString(text, ReportSettingsCache.SavedSettings.TempPrecision)
 
             ' Unlike FormatLine, this maps header names even when the source is "No Data".
             If header = AppSettings.ActiveOptions.AnalysisIBPDefinition.ToString = True Then
@@ -377,7 +377,7 @@ Partial Module ReportWriter
 
         Else
 
-            text = PadDecimalString(text, ReportSettingsCache.SavedSettings.HQ)
+            text = PadDecimalString(text, ReportSettingsCache.SavedSettings.TempPrecision)
             header = FormatNumericText(header, ReportSettingsCache.SavedSettings.ReportPrecision)
 
             result = text & ", " & header
@@ -404,12 +404,12 @@ Partial Module ReportWriter
             result = Nothing
 
         Else
-            text = PadDecimalString(text, ReportSettingsCache.SavedSettings.HQ)
+            text = PadDecimalString(text, ReportSettingsCache.SavedSettings.TempPrecision)
 
             If reversed = True Then
 
                 'Format it.
-                text = PadDecimalString(text, ReportSettingsCache.SavedSettings.HQ)
+                text = PadDecimalString(text, ReportSettingsCache.SavedSettings.TempPrecision)
                 header = FormatNumericText(header, ReportSettingsCache.SavedSettings.ReportPrecision)
 
                 result = text & ", " & header
@@ -466,7 +466,7 @@ Partial Module ReportWriter
 
             'Value
 
-            text = FormatRounded(CDbl(text), ReportSettingsCache.SavedSettings.HQ, useTemperature)
+            text = FormatRounded(CDbl(text), ReportSettingsCache.SavedSettings.TempPrecision, useTemperature)
 
             header = PadLabel(header, ReportSettingsCache.SavedSettings.ReportPrecision)
 
@@ -485,8 +485,8 @@ Partial Module ReportWriter
         header = PadLabel(header, ReportSettingsCache.SavedSettings.ReportPrecision)
 
         ' "N/A" becomes an empty column; other values are right-aligned to 31 characters.
-        If first <> "N/A" Then first = PadDecimalString(first, ReportSettingsCache.SavedSettings.HQ) Else first = ""
-        If second <> "N/A" Then second = PadDecimalString(second, ReportSettingsCache.SavedSettings.HQ) Else second = ""
+        If first <> "N/A" Then first = PadDecimalString(first, ReportSettingsCache.SavedSettings.TempPrecision) Else first = ""
+        If second <> "N/A" Then second = PadDecimalString(second, ReportSettingsCache.SavedSettings.TempPrecision) Else second = ""
 
         Return header.PadRight(31) & first.PadRight(31) & second
 
@@ -503,10 +503,10 @@ Partial Module ReportWriter
 
         header = PadLabel(header, ReportSettingsCache.SavedSettings.ReportPrecision)
 
-        If first <> "N/A" Then first = PadDecimalString(first, ReportSettingsCache.SavedSettings.HQ) Else first = ""
-        If second <> "N/A" Then second = PadDecimalString(second, ReportSettingsCache.SavedSettings.HQ) Else second = ""
-        If third <> "N/A" Then third = PadDecimalString(third, ReportSettingsCache.SavedSettings.HQ) Else third = ""
-        If fourth <> "N/A" Then fourth = PadDecimalString(fourth, ReportSettingsCache.SavedSettings.HQ) Else fourth = ""
+        If first <> "N/A" Then first = PadDecimalString(first, ReportSettingsCache.SavedSettings.TempPrecision) Else first = ""
+        If second <> "N/A" Then second = PadDecimalString(second, ReportSettingsCache.SavedSettings.TempPrecision) Else second = ""
+        If third <> "N/A" Then third = PadDecimalString(third, ReportSettingsCache.SavedSettings.TempPrecision) Else third = ""
+        If fourth <> "N/A" Then fourth = PadDecimalString(fourth, ReportSettingsCache.SavedSettings.TempPrecision) Else fourth = ""
 
         ' Each column is 31 characters wide, so every value starts at a fixed offset that is a
         ' multiple of 31.
@@ -526,15 +526,15 @@ Partial Module ReportWriter
 
         ' Only a string with no point gets ".0", and PadRight then fills zeros up to decimals
         ' digits. For example, "12" with decimals 2 becomes "12.0" and then "12.00". When decimals
-        ' differs from HQ, a string with no point keeps no decimals. When the string already has
+        ' differs from TempPrecision, a string with no point keeps no decimals. When the string already has
         ' more digits than decimals, PadRight leaves it as it is.
-        If result.IndexOf(".") = -1 And decimals = ReportSettingsCache.SavedSettings.HQ Then result = result & ".0"
+        If result.IndexOf(".") = -1 And decimals = ReportSettingsCache.SavedSettings.TempPrecision Then result = result & ".0"
 
         'And do the same thing for bug fix #87.
 
-        If result.IndexOf(".") = -1 And decimals = ReportSettingsCache.SavedSettings.HQ Then result = result & "0"
+        If result.IndexOf(".") = -1 And decimals = ReportSettingsCache.SavedSettings.TempPrecision Then result = result & "0"
 
-        If result.IndexOf(".") = -1 And decimals = ReportSettingsCache.SavedSettings.HQ Then result = result & "00"
+        If result.IndexOf(".") = -1 And decimals = ReportSettingsCache.SavedSettings.TempPrecision Then result = result & "00"
 
         If result.IndexOf(".") > -1 Then
 
@@ -570,13 +570,13 @@ Partial Module ReportWriter
         If NeedsDecimalPlace = True Then
 
             'Then format it.
-            If result.IndexOf(".") = -1 And decimals = ReportSettingsCache.SavedSettings.HQ Then result = result & ".0"
+            If result.IndexOf(".") = -1 And decimals = ReportSettingsCache.SavedSettings.TempPrecision Then result = result & ".0"
 
             'And do the same thing for bug fix #87.
 
-            If result.IndexOf(".") = -1 And decimals = ReportSettingsCache.SavedSettings.HQ Then result = result & "0"
+            If result.IndexOf(".") = -1 And decimals = ReportSettingsCache.SavedSettings.TempPrecision Then result = result & "0"
 
-            If result.IndexOf(".") = -1 And decimals = ReportSettingsCache.SavedSettings.HQ Then result = result & "00"
+            If result.IndexOf(".") = -1 And decimals = ReportSettingsCache.SavedSettings.TempPrecision Then result = result & "00"
 
             If result.IndexOf(".") > -1 Then
 
@@ -905,13 +905,13 @@ Partial Module ReportWriter
         result = Math.Round(parsed, decimals).ToString
 
         'Then format it.
-        If result.IndexOf(".") = -1 And decimals = ReportSettingsCache.SavedSettings.HQ Then result = result & ".0"
+        If result.IndexOf(".") = -1 And decimals = ReportSettingsCache.SavedSettings.TempPrecision Then result = result & ".0"
 
         'And do the same thing for bug fix #87.
 
-        If result.IndexOf(".") = -1 And decimals = ReportSettingsCache.SavedSettings.HQ Then result = result & "0"
+        If result.IndexOf(".") = -1 And decimals = ReportSettingsCache.SavedSettings.TempPrecision Then result = result & "0"
 
-        If result.IndexOf(".") = -1 And decimals = ReportSettingsCache.SavedSettings.HQ Then result = result & "00"
+        If result.IndexOf(".") = -1 And decimals = ReportSettingsCache.SavedSettings.TempPrecision Then result = result & "00"
 
         If result.IndexOf(".") > -1 Then
 
