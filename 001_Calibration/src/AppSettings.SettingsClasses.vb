@@ -380,40 +380,13 @@ Partial Public NotInheritable Class AppSettings
 
     ''' <summary>The external standard settings; the lettered values are results of the ESTD run.</summary>
     Public NotInheritable Class EstdSettings
-        Public FileName, T As String
+        Public FileName, LoadedFileName As String
         Public SampleWeight, SolventWeight, ResponseFactor, StartOfMaterial, EndOfMaterial, TotalArea As Double
         Public StartSearchTime, ForceMatBalTo100IfMatBalGreaterThan, BPDistributionLimit As Double
         Public AutoCalculateandReplaceAutoRF, LockStartOfMaterial, LockEndOfMaterial As Boolean
         Public CalculateCumCondDistWith_MaterialBalance, UseExternalStandard As Boolean
         Public DValue, FValue, LValue, NValue, OValue As Double
 
-        ' The ESTD steps read L and F as the (locked) start and end of material, R and O as the
-        ' sample and solvent weights and D as the response factor.
-        Public ReadOnly Property L As Double
-            Get
-                Return StartOfMaterial
-            End Get
-        End Property
-        Public ReadOnly Property F As Double
-            Get
-                Return EndOfMaterial
-            End Get
-        End Property
-        Public ReadOnly Property R As Double
-            Get
-                Return SampleWeight
-            End Get
-        End Property
-        Public ReadOnly Property O As Double
-            Get
-                Return SolventWeight
-            End Get
-        End Property
-        Public ReadOnly Property D As Double
-            Get
-                Return ResponseFactor
-            End Get
-        End Property
         ' The boiling point up to which the distribution is calculated ends the ESTD curve.
         Public ReadOnly Property MinimumBpf As Double
             Get
@@ -423,16 +396,6 @@ Partial Public NotInheritable Class AppSettings
         Public ReadOnly Property RValue As Double
             Get
                 Return ResponseFactor
-            End Get
-        End Property
-        Public ReadOnly Property V As Double
-            Get
-                Return StartSearchTime
-            End Get
-        End Property
-        Public ReadOnly Property X As Double
-            Get
-                Return BPDistributionLimit
             End Get
         End Property
         Public ReadOnly Property TargetValue As Double
@@ -447,7 +410,7 @@ Partial Public NotInheritable Class AppSettings
         End Property
         Public ReadOnly Property SourcePath As String
             Get
-                Return T
+                Return LoadedFileName
             End Get
         End Property
     End Class
@@ -467,27 +430,12 @@ Partial Public NotInheritable Class AppSettings
                 Return AutoQuench <> 0
             End Get
         End Property
-        Public ReadOnly Property Q As Boolean
-            Get
-                Return AutoQuench <> 0
-            End Get
-        End Property
         Public ReadOnly Property StartTime As Double
             Get
                 Return AutoStartTime
             End Get
         End Property
-        Public ReadOnly Property T As Double
-            Get
-                Return AutoStartTime
-            End Get
-        End Property
         Public ReadOnly Property EndTime As Double
-            Get
-                Return AutoEndTime
-            End Get
-        End Property
-        Public ReadOnly Property F As Double
             Get
                 Return AutoEndTime
             End Get

@@ -268,13 +268,6 @@ Module ReportSettingsCache
     End Function
 
     ''' <summary>
-    ''' The ReportKind whose reports are copied to the LIMS folder: the download type as well.
-    ''' </summary>
-    Public Function D(ByVal settingsFile As IniFile) As Byte
-        Return LegacyDownloadType(settingsFile)
-    End Function
-
-    ''' <summary>
     ''' Members after the first take consecutive values 1 through 10, so inserting or reordering a
     ''' member renumbers everything after it.
     ''' </summary>
@@ -344,16 +337,11 @@ Module ReportSettingsCache
         ' Read by GetLogPrefix and GetBackupPrefix, which nothing calls, and by FormatRounded to
         ' choose its lower bound: no report setting holds these.
         Public BackupNumber, LogNumber As Integer
-        Public QQ As Boolean
+        Public UseLastCellBound As Boolean
         ' The names under which the reports, the main window and the output files read the
         ' settings above.
-        ' HQ, DecimalPlaces, SeriesIndex, Decimals, AmountDecimals: the temperature precision: the rounding
+        ' DecimalPlaces, SeriesIndex, Decimals, AmountDecimals: the temperature precision: the rounding
         ' digits of the temperatures (degree C and F labels, ScaleRound/UnscaleRound, the BP and cut-point lines).
-        Public ReadOnly Property HQ As Integer
-            Get
-                Return TempPrecision
-            End Get
-        End Property
         Public ReadOnly Property DecimalPlaces As Integer
             Get
                 Return TempPrecision
