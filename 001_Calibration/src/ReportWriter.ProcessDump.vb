@@ -54,8 +54,8 @@ Partial Module ReportWriter
 
     Public Sub WriteReport()
 
-        ' Mode 0 turns the report off entirely.
-        If LogWriter.Mode = 0 Then Exit Sub
+        ' With the debug log off (DebugLogLevel 0) the report is not written at all.
+        If LogWriter.DebugLogLevel = 0 Then Exit Sub
 
         LogWriter.WriteDebugLog("YG.CurrProcStatus", True)
 
