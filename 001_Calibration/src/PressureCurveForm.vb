@@ -30,8 +30,8 @@ Public NotInheritable Class PressureCurveForm
     ' # ---------------------------------------------------------------------------------------------
     Private Sub BP_Curve_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
-        ' Debug logging runs only when gDebug is 1.
-        If LogWriter.gDebug = 1 Then LogWriter.WriteDebugLog("BP_Curve.Load: Enter ", False)
+        ' Debug logging runs only when DebugLogLevel is 1.
+        If LogWriter.DebugLogLevel = 1 Then LogWriter.WriteDebugLog("BP_Curve.Load: Enter ", False)
 
         ' Set up series and options
         Call InitBPCurveSeries()
@@ -40,7 +40,7 @@ Public NotInheritable Class PressureCurveForm
         ' Link the data
         Call FillViewBPCurve()
 
-        If LogWriter.gDebug = 1 Then LogWriter.WriteDebugLog("BP_Curve.Load: Exit ", False)
+        If LogWriter.DebugLogLevel = 1 Then LogWriter.WriteDebugLog("BP_Curve.Load: Exit ", False)
 
         Call FormHelper.SetFormIcon(Me)
     End Sub
