@@ -77,7 +77,7 @@ Public Module EntryFileEditor
         '
         ' Debug block
         '
-        If LogWriter.DebugWriteSimFlag = 1 Then
+        If LogWriter.DebugLogLevel = 1 Then
             LogWriter.WriteDebugLog("### Entering ClearEntry", True)
             LogWriter.WriteDebugLog("Clear entry: " & sectName, True)
         End If
@@ -133,7 +133,7 @@ Public Module EntryFileEditor
         '
         ' Debug block
         '
-        If LogWriter.DebugWriteSimFlag = 1 Then
+        If LogWriter.DebugLogLevel = 1 Then
             LogWriter.WriteDebugLog("### Exiting ClearEntry", True)
         End If
     End Sub

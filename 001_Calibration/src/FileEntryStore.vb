@@ -206,7 +206,7 @@ Public Module FileEntryStore
         '
         ' Debug block
         '
-        If LogWriter.DebugWriteSimFlag = 1 Then
+        If LogWriter.DebugLogLevel = 1 Then
             LogWriter.WriteDebugLog("### Entering RemoveEntry", True)
             LogWriter.WriteDebugLog("Enter: " & sectCriteria, True)
         End If
@@ -264,7 +264,7 @@ Public Module FileEntryStore
         '
         ' Debug block
         '
-        If LogWriter.DebugWriteSimFlag = 1 Then
+        If LogWriter.DebugLogLevel = 1 Then
             LogWriter.WriteDebugLog("### Exiting RemoveEntry", True)
         End If
 
