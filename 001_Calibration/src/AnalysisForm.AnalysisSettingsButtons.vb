@@ -129,7 +129,7 @@ Partial Public NotInheritable Class AnalysisForm
 
     'Loads the requested settings and brings the controls up to date
     Private Sub ApplyViewState(ByVal mode As AnalysisViewMode, Optional ByVal methodName As String = Nothing)
-        If LogWriter.DebugMode = 1 Then
+        If LogWriter.DebugLogLevel = 1 Then
             LogWriter.WriteDebugLog("AnalysisForm.ApplyViewState", False)
             LogWriter.WriteDebugLog("Mode: " & mode.ToString(), False)
         End If

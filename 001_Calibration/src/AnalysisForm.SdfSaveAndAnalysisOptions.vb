@@ -12,7 +12,7 @@ Partial Public NotInheritable Class AnalysisForm
         If GeneralHelpers.HasMatchingProcFileSuffix() Then Exit Function
 
         'Write to Event Log
-        If LogWriter.DebugMode = 1 Then LogWriter.WriteDebugLog("Writting SDF File.", True)
+        If LogWriter.DebugLogLevel = 1 Then LogWriter.WriteDebugLog("Writting SDF File.", True)
 
         'Save What Baseline and Restriciton Options are Active Now
         Dim SOMTimeBL As Boolean = AppSettings.ActiveOptions.SOMForceTime
@@ -38,7 +38,7 @@ Partial Public NotInheritable Class AnalysisForm
 
 
         'write to the debug log
-        If LogWriter.DebugMode = 1 Then
+        If LogWriter.DebugLogLevel = 1 Then
             LogWriter.WriteDebugLog("FileName: " & LastActivePath, True)
             LogWriter.WriteDebugLog("FileNameNoExt: " & CurrFileNoExt, True)
         End If
@@ -53,7 +53,7 @@ Partial Public NotInheritable Class AnalysisForm
 
         'Create the Directory Placeholder
         Dim Dir As String = GetOutputFolder(LastActivePath)
-        If LogWriter.DebugMode = 1 Then
+        If LogWriter.DebugLogLevel = 1 Then
             If IsNothing(Dir) = True Then LogWriter.WriteDebugLog("Dir: " & Dir, True)
         End If
         Dim SdfFileName As String
@@ -66,7 +66,7 @@ Partial Public NotInheritable Class AnalysisForm
         End If
 
         'write to the debug log
-        If LogWriter.DebugMode = 1 Then LogWriter.WriteDebugLog("Dir: " & Dir, True)
+        If LogWriter.DebugLogLevel = 1 Then LogWriter.WriteDebugLog("Dir: " & Dir, True)
 
         'Check to see if Dir exists, if not create the directory for the \sdf file
         Dim ex As Exception
@@ -140,7 +140,7 @@ Partial Public NotInheritable Class AnalysisForm
 
 
         'Log this event
-        If LogWriter.DebugMode = 1 Then LogWriter.WriteDebugLog("Writting SDF File Complete.", True)
+        If LogWriter.DebugLogLevel = 1 Then LogWriter.WriteDebugLog("Writting SDF File Complete.", True)
 
         'Return the File Name Directory
         Return Dir & "\" & SdfFileName & ".sdf"
