@@ -12,11 +12,6 @@ Module LogWriter
             Return DebugLogLevel
         End Get
     End Property
-    Public ReadOnly Property TraceLevel As Integer
-        Get
-            Return DebugLogLevel
-        End Get
-    End Property
     ''' <summary>
     ''' The Options dialog's message, trace and error logging boxes: the b names take the saved
     ''' check states, the g_Connection names the ones it shows (above 0 is on). Message logging is

@@ -6,7 +6,7 @@ Partial Public NotInheritable Class QcReportForm
         HelpLauncher.OpenHelp(Me)
         AppContext.AppContext.AnalysisForm.SetBusyStateTimed(ResourceData.ReadInt32(6548) <> 0, ChartTextResources.GetLabel7())
 
-        If LogWriter.TraceLevel = ResourceData.ReadInt32(6552) Then LogWriter.WriteDebugLog(ResourceStrings.GetString(14120), ResourceData.ReadInt32(6556) <> 0)
+        If LogWriter.DebugLogLevel = ResourceData.ReadInt32(6552) Then LogWriter.WriteDebugLog(ResourceStrings.GetString(14120), ResourceData.ReadInt32(6556) <> 0)
 
         ' _isInitialized is written here, before the combo boxes get their selections, and
         ' again after the Select. The combo and threshold handlers return early while it is
@@ -103,7 +103,7 @@ Partial Public NotInheritable Class QcReportForm
         gridRVRF.EnableHeadersVisualStyles = ResourceData.ReadInt32(6760) <> 0
         grid2887RelativeRFValidation.EnableHeadersVisualStyles = ResourceData.ReadInt32(6764) <> 0
 
-        If LogWriter.TraceLevel = ResourceData.ReadInt32(6768) Then LogWriter.WriteDebugLog(ResourceStrings.GetString(16021), ResourceData.ReadInt32(6772) <> 0)
+        If LogWriter.DebugLogLevel = ResourceData.ReadInt32(6768) Then LogWriter.WriteDebugLog(ResourceStrings.GetString(16021), ResourceData.ReadInt32(6772) <> 0)
 
         FormHelper.SetFormIcon(Me)
         ' This pairs with the SetWaitState call at the start of the load. An exception thrown
@@ -146,7 +146,7 @@ Partial Public NotInheritable Class QcReportForm
     End Sub
 
     Private Sub OnShowChartsClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnShowQCReport.Click
-        If LogWriter.TraceLevel = ResourceData.ReadInt32(6788) Then LogWriter.WriteDebugLog(ResourceStrings.GetString(16085), ResourceData.ReadInt32(6792) <> 0)
+        If LogWriter.DebugLogLevel = ResourceData.ReadInt32(6788) Then LogWriter.WriteDebugLog(ResourceStrings.GetString(16085), ResourceData.ReadInt32(6792) <> 0)
 
         ' With no saved report settings the click does nothing and no message is shown.
         If IsNothing(ReportSettingsCache.SavedSettings) Then Exit Sub
@@ -206,7 +206,7 @@ Partial Public NotInheritable Class QcReportForm
     ''' </summary>
     Private Sub UpdateResolutionPeaks(ByVal peak1Name As String, ByVal peak2Name As String, ByVal lowLimit As Double, ByVal highLimit As Double)
 
-        If LogWriter.TraceLevel = ResourceData.ReadInt32(6840) Then LogWriter.WriteDebugLog(ResourceStrings.GetString(16427), ResourceData.ReadInt32(6844) <> 0)
+        If LogWriter.DebugLogLevel = ResourceData.ReadInt32(6840) Then LogWriter.WriteDebugLog(ResourceStrings.GetString(16427), ResourceData.ReadInt32(6844) <> 0)
 
         Dim bolHavePk1 As Boolean = ResourceData.ReadInt32(6848) <> 0
         Dim bolHavePk2 As Boolean = ResourceData.ReadInt32(6852) <> 0
