@@ -361,7 +361,7 @@ Partial Public NotInheritable Class AnalysisForm
 
     Private Sub ApplyViewState2(ByVal viewState As AnalysisViewMode, Optional ByVal sourceName As String = Nothing)
         ' Debug lines are written only at one stored debug level.
-        If LogWriter.DebugLevel = ResourceData.ReadInt32(88076) Then
+        If LogWriter.DebugLogLevel = ResourceData.ReadInt32(88076) Then
             LogWriter.WriteDebugLog(ResourceStrings.GetString(136104), ResourceData.ReadInt32(88080) <> 0)
             LogWriter.WriteDebugLog(ResourceStrings.GetString(117016) & viewState.ToString(), ResourceData.ReadInt32(88084) <> 0)
         End If

@@ -252,7 +252,7 @@ Partial Public NotInheritable Class AnalysisForm
         'Purpose: Update all necessary components of the interface when the RTMix table is changed, including the RTMixview and possibly the CalibrationCurveView
 
         'If we are testing, capture the state IDs
-        If LogWriter.DebugLevel = ResourceData.ReadInt32(98608) Then
+        If LogWriter.DebugLogLevel = ResourceData.ReadInt32(98608) Then
             LogWriter.WriteDebugLog(ResourceStrings.GetString(150383), ResourceData.ReadInt32(98612) <> 0)
             LogWriter.WriteDebugLog(ResourceStrings.GetString(117016) & mode.ToString, ResourceData.ReadInt32(98616) <> 0)
         End If

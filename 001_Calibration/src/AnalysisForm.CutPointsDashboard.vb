@@ -443,7 +443,7 @@ Partial Public NotInheritable Class AnalysisForm
 
     Private Sub HandleModeChange(ByVal mode As AnalysisViewMode)
 
-        If LogWriter.DebugLevel = 1 Then
+        If LogWriter.DebugLogLevel = 1 Then
             LogWriter.WriteDebugLog(ResourceStrings.GetString(161483), False)
             LogWriter.WriteDebugLog(ResourceStrings.GetString(117016) & mode.ToString(), False)
         End If
@@ -465,7 +465,7 @@ Partial Public NotInheritable Class AnalysisForm
 
     Private Sub HandleDashboardAction(ByVal mode As AnalysisViewMode)
 
-        If LogWriter.DebugLevel = 1 Then
+        If LogWriter.DebugLogLevel = 1 Then
             LogWriter.WriteDebugLog(ResourceStrings.GetString(161540), False)
             LogWriter.WriteDebugLog(ResourceStrings.GetString(117016) & mode.ToString(), False)
         End If

@@ -181,7 +181,7 @@ Partial Public NotInheritable Class AnalysisForm
     ''' either way.
     ''' </summary>
     Private Sub SaveProcedureClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCutPointsApplyChanges.Click
-        If LogWriter.DebugLevel = 1 Then LogWriter.WriteDebugLog(ResourceStrings.GetString(159898), False)
+        If LogWriter.DebugLogLevel = 1 Then LogWriter.WriteDebugLog(ResourceStrings.GetString(159898), False)
         CurveCalculations.SectionFlags.CutPointsValid = CBool(EvaluateCutPointRows(True))
         If CurveCalculations.SectionFlags.CutPointsValid = False Then Exit Sub
         ClearAnnotations()
@@ -202,7 +202,7 @@ Partial Public NotInheritable Class AnalysisForm
             RefreshPlots()
         End If
         SelectTabPage(ViewMode.Procedure)
-        If LogWriter.DebugLevel = 1 Then LogWriter.WriteDebugLog(ResourceStrings.GetString(159979), False)
+        If LogWriter.DebugLogLevel = 1 Then LogWriter.WriteDebugLog(ResourceStrings.GetString(159979), False)
     End Sub
 
     ''' <summary>
@@ -338,7 +338,7 @@ Partial Public NotInheritable Class AnalysisForm
     ''' cut points. Only file mode also calls ResetCutPoints.
     ''' </summary>
     Private Sub HandleFormAction(ByVal type As AnalysisViewMode)
-        If LogWriter.DebugLevel = 1 Then
+        If LogWriter.DebugLogLevel = 1 Then
             LogWriter.WriteDebugLog(ResourceStrings.GetString(160579), False)
             LogWriter.WriteDebugLog(ResourceStrings.GetString(117016) & type.ToString(), False)
         End If

@@ -8,7 +8,7 @@ Partial Public NotInheritable Class AnalysisForm
 
     Private Sub HandleExclusionAction(ByVal action As AnalysisViewMode)
 
-        If LogWriter.DebugLevel = 1 Then
+        If LogWriter.DebugLogLevel = 1 Then
             LogWriter.WriteDebugLog("> Event=Analysis", False)
             LogWriter.WriteDebugLog("> Evt::Action=" & action.ToString, False)
         End If

@@ -58,8 +58,8 @@ Partial Public NotInheritable Class AnalysisForm
         If HasSampleFile() = False Then Return
 
         Dim isAdjustedProc As Boolean = GeneralHelpers.HasMatchingProcFileSuffix()
-        ' Debug lines in this file are written only when DebugLevel is 0.
-        If LogWriter.DebugLevel = 0 Then LogWriter.WriteDebugLog(ResourceStrings.GetString(139759), False)
+        ' Debug lines in this file are written only when DebugLogLevel is 0.
+        If LogWriter.DebugLogLevel = 0 Then LogWriter.WriteDebugLog(ResourceStrings.GetString(139759), False)
 
         ' Snapshot of the active start (SOM) and end (EOM) point options. They are used to restore
         ' CurrProc after the save.
@@ -88,7 +88,7 @@ Partial Public NotInheritable Class AnalysisForm
             newProcName = GeneralHelpers.BuildUniqueFileName(oldProcName)
         End If
 
-        If LogWriter.DebugLevel = 0 Then
+        If LogWriter.DebugLogLevel = 0 Then
             LogWriter.WriteDebugLog(ResourceStrings.GetString(139838) & oldProcName, False)
             LogWriter.WriteDebugLog(ResourceStrings.GetString(139907) & newProcName, False)
         End If
@@ -113,9 +113,9 @@ Partial Public NotInheritable Class AnalysisForm
                 If System.IO.File.Exists(newProcName) Then
                     Try
                         System.IO.File.Delete(newProcName)
-                        If LogWriter.DebugLevel = 0 Then LogWriter.WriteDebugLog(ResourceStrings.GetString(140512) & newProcName, False)
+                        If LogWriter.DebugLogLevel = 0 Then LogWriter.WriteDebugLog(ResourceStrings.GetString(140512) & newProcName, False)
                     Catch ex As Exception
-                        If LogWriter.DebugLevel = 0 Then LogWriter.WriteDebugLog(ResourceStrings.GetString(140603) & newProcName, False)
+                        If LogWriter.DebugLogLevel = 0 Then LogWriter.WriteDebugLog(ResourceStrings.GetString(140603) & newProcName, False)
                     End Try
                 End If
             End If
@@ -131,7 +131,7 @@ Partial Public NotInheritable Class AnalysisForm
         ' of the application's startup path.
         Dim filePath As String = ConfigStore.GetValueByField(oldProcName, CType(ResourceData.ReadInt32(91140), ConfigStore.EntryField))
         If IsNothing(filePath) Then filePath = Application.StartupPath & ResourceStrings.GetString(140692)
-        If LogWriter.DebugLevel = 0 Then
+        If LogWriter.DebugLogLevel = 0 Then
             If IsNothing(filePath) = True Then
                 LogWriter.WriteDebugLog(ResourceStrings.GetString(140709) & filePath, False)
             End If
@@ -145,7 +145,7 @@ Partial Public NotInheritable Class AnalysisForm
             filePath = filePath & ResourceStrings.GetString(64726) & dateText
         End If
 
-        If LogWriter.DebugLevel = 0 Then LogWriter.WriteDebugLog(ResourceStrings.GetString(140841) & filePath, False)
+        If LogWriter.DebugLogLevel = 0 Then LogWriter.WriteDebugLog(ResourceStrings.GetString(140841) & filePath, False)
 
         ' Only an IOException switches the target to the startup folder. Any other failure keeps
         ' the original path for the save below.
@@ -179,7 +179,7 @@ Partial Public NotInheritable Class AnalysisForm
             Dim exportName As String = ReportWriter.BuildExportFileName()
             newFileName = filePath & ResourceStrings.GetString(64726) & exportName & ResourceStrings.GetString(139697)
         End If
-        If LogWriter.DebugLevel = 0 Then LogWriter.WriteDebugLog(ResourceStrings.GetString(140902) & newFileName, False)
+        If LogWriter.DebugLogLevel = 0 Then LogWriter.WriteDebugLog(ResourceStrings.GetString(140902) & newFileName, False)
 
         ' These fields are overwritten just before SaveToSDF so the file carries these start and
         ' end point settings and the current curve limits. Whether they are put back afterwards
@@ -231,7 +231,7 @@ Partial Public NotInheritable Class AnalysisForm
 
         BuildAnalysisInfoText(CType(ResourceData.ReadInt32(91244), AnalysisViewMode))
         UpdateFileInfoFields()
-        If LogWriter.DebugLevel = 0 Then LogWriter.WriteDebugLog(ResourceStrings.GetString(140953), False)
+        If LogWriter.DebugLogLevel = 0 Then LogWriter.WriteDebugLog(ResourceStrings.GetString(140953), False)
 
 
     End Sub
@@ -245,7 +245,7 @@ Partial Public NotInheritable Class AnalysisForm
         ' matches.
         If GeneralHelpers.HasMatchingProcFileSuffix() Then Return
 
-        If LogWriter.DebugLevel = 0 Then LogWriter.WriteDebugLog(ResourceStrings.GetString(139759), False)
+        If LogWriter.DebugLogLevel = 0 Then LogWriter.WriteDebugLog(ResourceStrings.GetString(139759), False)
 
         ' Only a No answer ends the save here.
         If (HasUnappliedChanges() Or HasUnsavedChanges()) And BaselineView.AutoNameFiles = True Then
@@ -273,7 +273,7 @@ Partial Public NotInheritable Class AnalysisForm
         ' timestamped and the unique name.
         Dim newProcName As String = GeneralHelpers.BuildTimestampedPath(oldProcName)
 
-        If LogWriter.DebugLevel = 0 Then
+        If LogWriter.DebugLogLevel = 0 Then
             LogWriter.WriteDebugLog(ResourceStrings.GetString(139838) & oldProcName, False)
             LogWriter.WriteDebugLog(ResourceStrings.GetString(139907) & newProcName, False)
         End If
@@ -283,7 +283,7 @@ Partial Public NotInheritable Class AnalysisForm
         Host.Report.SolventWeight = ProcedureFile.SolventWeight
 
         Dim filePath As String = GetOutputFolder(oldProcName)
-        If LogWriter.DebugLevel = 0 Then
+        If LogWriter.DebugLogLevel = 0 Then
             If IsNothing(filePath) = True Then
                 LogWriter.WriteDebugLog(ResourceStrings.GetString(140709) & filePath, False)
             End If
@@ -294,7 +294,7 @@ Partial Public NotInheritable Class AnalysisForm
             filePath = filePath & ResourceStrings.GetString(64726) & dateText
         End If
 
-        If LogWriter.DebugLevel = 0 Then LogWriter.WriteDebugLog(ResourceStrings.GetString(140841) & filePath, False)
+        If LogWriter.DebugLogLevel = 0 Then LogWriter.WriteDebugLog(ResourceStrings.GetString(140841) & filePath, False)
 
         If System.IO.Directory.Exists(filePath) = False Then
             Try
@@ -323,7 +323,7 @@ Partial Public NotInheritable Class AnalysisForm
             Dim exportName As String = ReportWriter.BuildExportFileName()
             newFileName = filePath & ResourceStrings.GetString(64726) & exportName & ResourceStrings.GetString(139697)
         End If
-        If LogWriter.DebugLevel = 0 Then LogWriter.WriteDebugLog(ResourceStrings.GetString(140902) & newFileName, False)
+        If LogWriter.DebugLogLevel = 0 Then LogWriter.WriteDebugLog(ResourceStrings.GetString(140902) & newFileName, False)
 
         SetBusyStateTimed(True, ChartTextResources.GetLabel4())
         With Host.CurrProc
@@ -368,7 +368,7 @@ Partial Public NotInheritable Class AnalysisForm
         BuildAnalysisInfoText(CType(ResourceData.ReadInt32(91408), AnalysisViewMode))
         UpdateFileInfoFields()
         SetBusyStateTimed(False, Nothing)
-        If LogWriter.DebugLevel = 0 Then LogWriter.WriteDebugLog(ResourceStrings.GetString(140953), False)
+        If LogWriter.DebugLogLevel = 0 Then LogWriter.WriteDebugLog(ResourceStrings.GetString(140953), False)
 
     End Sub
 
@@ -380,11 +380,11 @@ Partial Public NotInheritable Class AnalysisForm
         ' StartOrStopRun sends only a procedure whose file suffix matches here; SaveProcedureWithExport
         ' takes the others.
         If GeneralHelpers.HasMatchingProcFileSuffix() = False Then Return
-        If LogWriter.DebugLevel = 0 Then LogWriter.WriteDebugLog(ResourceStrings.GetString(139759), False)
+        If LogWriter.DebugLogLevel = 0 Then LogWriter.WriteDebugLog(ResourceStrings.GetString(139759), False)
 
         Dim oldProcName As String = Host.CurrProc.FileName
         Dim newProcName As String = GeneralHelpers.BuildUniqueFileName(oldProcName)
-        If LogWriter.DebugLevel = 0 Then
+        If LogWriter.DebugLogLevel = 0 Then
             LogWriter.WriteDebugLog(ResourceStrings.GetString(139838) & oldProcName, False)
             LogWriter.WriteDebugLog(ResourceStrings.GetString(139907) & newProcName, False)
         End If
@@ -394,7 +394,7 @@ Partial Public NotInheritable Class AnalysisForm
         ' is False, nothing else in this method runs.
         SaveProcedureToPath(newProcName, procFound)
         If procFound = False Then
-            If LogWriter.DebugLevel = 0 Then LogWriter.WriteDebugLog(ResourceStrings.GetString(141028), False)
+            If LogWriter.DebugLogLevel = 0 Then LogWriter.WriteDebugLog(ResourceStrings.GetString(141028), False)
             Return
         End If
 
@@ -406,9 +406,9 @@ Partial Public NotInheritable Class AnalysisForm
             If System.IO.File.Exists(newProcName) Then
                 Try
                     System.IO.File.Delete(newProcName)
-                    If LogWriter.DebugLevel = 0 Then LogWriter.WriteDebugLog(ResourceStrings.GetString(140512) & newProcName, False)
+                    If LogWriter.DebugLogLevel = 0 Then LogWriter.WriteDebugLog(ResourceStrings.GetString(140512) & newProcName, False)
                 Catch ex As Exception
-                    If LogWriter.DebugLevel = 0 Then LogWriter.WriteDebugLog(ResourceStrings.GetString(140603) & newProcName, False)
+                    If LogWriter.DebugLogLevel = 0 Then LogWriter.WriteDebugLog(ResourceStrings.GetString(140603) & newProcName, False)
                 End Try
             End If
         End If
@@ -418,7 +418,7 @@ Partial Public NotInheritable Class AnalysisForm
         Host.Report.SolventWeight = ProcedureFile.SolventWeight
 
         Dim filePath As String = GetOutputFolder(oldProcName)
-        If LogWriter.DebugLevel = 0 Then
+        If LogWriter.DebugLogLevel = 0 Then
             If IsNothing(filePath) = True Then
                 LogWriter.WriteDebugLog(ResourceStrings.GetString(140709) & filePath, False)
             End If
@@ -429,7 +429,7 @@ Partial Public NotInheritable Class AnalysisForm
             filePath = filePath & ResourceStrings.GetString(64726) & dateText
         End If
 
-        If LogWriter.DebugLevel = 0 Then LogWriter.WriteDebugLog(ResourceStrings.GetString(140841) & filePath, False)
+        If LogWriter.DebugLogLevel = 0 Then LogWriter.WriteDebugLog(ResourceStrings.GetString(140841) & filePath, False)
 
         If System.IO.Directory.Exists(filePath) = False Then
             Try
@@ -456,7 +456,7 @@ Partial Public NotInheritable Class AnalysisForm
             newFileName = filePath & ResourceStrings.GetString(64726) & exportName & ResourceStrings.GetString(139697)
         End If
 
-        If LogWriter.DebugLevel = 0 Then LogWriter.WriteDebugLog(ResourceStrings.GetString(140902) & newFileName, False)
+        If LogWriter.DebugLogLevel = 0 Then LogWriter.WriteDebugLog(ResourceStrings.GetString(140902) & newFileName, False)
 
         SetBusyStateTimed(True, ChartTextResources.GetLabel4())
         ' This path writes no start or end point settings, so the file gets CurrProc as just
@@ -467,13 +467,13 @@ Partial Public NotInheritable Class AnalysisForm
         BuildAnalysisInfoText(CType(ResourceData.ReadInt32(91556), AnalysisViewMode))
         UpdateFileInfoFields()
         SetBusyStateTimed(False, Nothing)
-        If LogWriter.DebugLevel = 0 Then LogWriter.WriteDebugLog(ResourceStrings.GetString(141131), False)
+        If LogWriter.DebugLogLevel = 0 Then LogWriter.WriteDebugLog(ResourceStrings.GetString(141131), False)
 
     End Sub
 
     Private Sub OpenSdfDialog(Optional ByVal startPath As String = Nothing)
 
-        If LogWriter.DebugLevel = 0 Then LogWriter.WriteDebugLog(ResourceStrings.GetString(141230), False)
+        If LogWriter.DebugLogLevel = 0 Then LogWriter.WriteDebugLog(ResourceStrings.GetString(141230), False)
 
         ' The host is created on first use, so opening a file works even before any other part has
         ' set Host.
@@ -538,7 +538,7 @@ Partial Public NotInheritable Class AnalysisForm
 
         SetBusyStateTimed(False, Nothing)
 
-        If LogWriter.DebugLevel = 0 Then LogWriter.WriteDebugLog(ResourceStrings.GetString(141633), False)
+        If LogWriter.DebugLogLevel = 0 Then LogWriter.WriteDebugLog(ResourceStrings.GetString(141633), False)
 
 
     End Sub
@@ -549,7 +549,7 @@ Partial Public NotInheritable Class AnalysisForm
     ''' </summary>
     Private Sub OpenSdfFile(ByVal fileName As String)
 
-        If LogWriter.DebugLevel = 0 Then LogWriter.WriteDebugLog(ResourceStrings.GetString(141230), False)
+        If LogWriter.DebugLogLevel = 0 Then LogWriter.WriteDebugLog(ResourceStrings.GetString(141230), False)
 
         If IsNothing(Host) Then Host = New DragonSD_AX.SDMain()
 
@@ -588,7 +588,7 @@ Partial Public NotInheritable Class AnalysisForm
 
         SaveCalibrantEntries(fileName)
         SetBusyStateTimed(False, Nothing)
-        If LogWriter.DebugLevel = 0 Then LogWriter.WriteDebugLog(ResourceStrings.GetString(141633), False)
+        If LogWriter.DebugLogLevel = 0 Then LogWriter.WriteDebugLog(ResourceStrings.GetString(141633), False)
 
     End Sub
 

@@ -11,7 +11,7 @@ Partial Public NotInheritable Class AnalysisForm
 
         ' This is an equality test, not a minimum level: every other debug level skips these
         ' lines.
-        If LogWriter.DebugLevel = ResourceData.ReadInt32(104760) Then
+        If LogWriter.DebugLogLevel = ResourceData.ReadInt32(104760) Then
             LogWriter.WriteDebugLog(ResourceStrings.GetString(157110), (ResourceData.ReadInt32(104764) <> 0))
             LogWriter.WriteDebugLog(ResourceStrings.GetString(117016) & mode.ToString, (ResourceData.ReadInt32(104768) <> 0))
         End If
@@ -457,7 +457,7 @@ Partial Public NotInheritable Class AnalysisForm
     End Sub
 
     Private Sub ApplyQuenchMode(ByVal mode As AnalysisViewMode)
-        If LogWriter.DebugLevel = ResourceData.ReadInt32(105436) Then
+        If LogWriter.DebugLogLevel = ResourceData.ReadInt32(105436) Then
             LogWriter.WriteDebugLog(ResourceStrings.GetString(157702), (ResourceData.ReadInt32(105440) <> 0))
             LogWriter.WriteDebugLog(ResourceStrings.GetString(117016) & mode.ToString, (ResourceData.ReadInt32(105444) <> 0))
         End If

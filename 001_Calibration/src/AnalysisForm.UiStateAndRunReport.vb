@@ -605,7 +605,7 @@ Partial Public NotInheritable Class AnalysisForm
 
         Dim lineSeries0, lineSeries1, lineSeries2 As Boolean
 
-        If LogWriter.DebugLevel = 1 Then
+        If LogWriter.DebugLogLevel = 1 Then
             LogWriter.WriteDebugLog("SimdisReportToolBarIconChangeFromSpecific", False)
             LogWriter.WriteDebugLog("" & e.ToString(), False)
         End If
@@ -709,7 +709,7 @@ Partial Public NotInheritable Class AnalysisForm
 
         End Select
 
-        If LogWriter.DebugLevel = 1 Then LogWriter.WriteDebugLog("-", False)
+        If LogWriter.DebugLogLevel = 1 Then LogWriter.WriteDebugLog("-", False)
 
         ReportSettingsCache.CurrentSlot = ReportSettingsCache.SettingSlot.Second
         Me.Cursor = Cursors.Default                 ' return cursor

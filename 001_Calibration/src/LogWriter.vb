@@ -2,11 +2,6 @@ Imports SDFileLib
 
 Module LogWriter
     Private gDebugLog_Allowed As Byte
-    Public ReadOnly Property DebugLevel As Integer
-        Get
-            Return DebugLogLevel
-        End Get
-    End Property
     Public ReadOnly Property LogLevel As Integer
         Get
             Return DebugLogLevel

@@ -273,7 +273,7 @@ Partial Public NotInheritable Class QcReportForm
     ''' Fill the skew table from the calibration table
     ''' </summary>
     Private Sub PopulateSkewGrid()
-        If LogWriter.DebugLevel = ResourceData.ReadInt32(7584) Then LogWriter.WriteDebugLog(ResourceStrings.GetString(16562), CBool(ResourceData.ReadInt32(7588)))
+        If LogWriter.DebugLogLevel = ResourceData.ReadInt32(7584) Then LogWriter.WriteDebugLog(ResourceStrings.GetString(16562), CBool(ResourceData.ReadInt32(7588)))
 
         ' Rows are cleared before the mode check, so the table is left empty when the check fails.
         gridSkew.Rows.Clear()
