@@ -163,7 +163,7 @@ Partial Public NotInheritable Class AnalysisForm
 
     End Sub
     Private Sub HandleEstdAction(ByVal OpenOptions As AnalysisViewMode)
-        If LogWriter.LogLevel = ResourceData.ReadInt32(104116) Then
+        If LogWriter.DebugLogLevel = ResourceData.ReadInt32(104116) Then
             LogWriter.WriteDebugLog(ResourceStrings.GetString(156313), ResourceData.ReadInt32(104120) <> 0)
             LogWriter.WriteDebugLog(ResourceStrings.GetString(117016) & OpenOptions.ToString, ResourceData.ReadInt32(104124) <> 0)
         End If

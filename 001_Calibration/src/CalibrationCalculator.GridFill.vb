@@ -542,12 +542,12 @@ Partial Public Module CalibrationCalculator
         'SORT
 
 
-        If LogWriter.LogLevel = 3 Then LogWriter.WriteDebugLog("AV.PF.SB", False)
+        If LogWriter.DebugLogLevel = 3 Then LogWriter.WriteDebugLog("AV.PF.SB", False)
 
         ' While a cell is in edit mode the sort is skipped and only a debug log entry is written,
         ' so the row order stays as it was.
         If My.Forms.AnalysisForm.gridCalibrationTable.IsCurrentCellInEditMode = True Then
-            If LogWriter.LogLevel = 0 Then LogWriter.WriteDebugLog("AV.PF.JK", False)
+            If LogWriter.DebugLogLevel = 0 Then LogWriter.WriteDebugLog("AV.PF.JK", False)
             Exit Sub
         End If
 
@@ -560,10 +560,10 @@ Partial Public Module CalibrationCalculator
         'SORT
 
 
-        If LogWriter.LogLevel = 2 Then LogWriter.WriteDebugLog("AV.PF.VC", False)
+        If LogWriter.DebugLogLevel = 2 Then LogWriter.WriteDebugLog("AV.PF.VC", False)
 
         If My.Forms.AnalysisForm.gridCalibrationTable.IsCurrentCellInEditMode = True Then
-            If LogWriter.LogLevel = 1 Then LogWriter.WriteDebugLog("AV.PF.JK", False)
+            If LogWriter.DebugLogLevel = 1 Then LogWriter.WriteDebugLog("AV.PF.JK", False)
             Exit Sub
         End If
 

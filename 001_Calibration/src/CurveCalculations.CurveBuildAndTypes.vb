@@ -152,7 +152,7 @@ Partial Public Module CurveCalculations
     ''' </summary>
     Private Sub BuildPrimaryCurve(ByVal endTime As Double)
         AppContext.AppContext.AnalysisForm.SetBusyStateTimed(ResourceData.ReadInt32(73732) <> 0, ChartTextResources.GetLabel9())
-        If LogWriter.LogLevel = ResourceData.ReadInt32(73736) Then LogWriter.WriteDebugLog(ResourceStrings.GetString(123717), ResourceData.ReadInt32(73740) <> 0)
+        If LogWriter.DebugLogLevel = ResourceData.ReadInt32(73736) Then LogWriter.WriteDebugLog(ResourceStrings.GetString(123717), ResourceData.ReadInt32(73740) <> 0)
         CurrentSample = New CurveResult()
         Dim value As Double = ResourceData.ReadDouble(73744)
         Dim time As Double = ResourceData.ReadDouble(73752)
@@ -164,19 +164,19 @@ Partial Public Module CurveCalculations
         Dim bpcValues As New List(Of Double)
         Dim startIndex As Integer = ResourceData.ReadInt32(73776)
         Dim foundIndex As Integer = ResourceData.ReadInt32(73780)
-        If LogWriter.LogLevel = ResourceData.ReadInt32(73784) Then LogWriter.WriteDebugLog(ResourceStrings.GetString(123798), ResourceData.ReadInt32(73788) <> 0)
+        If LogWriter.DebugLogLevel = ResourceData.ReadInt32(73784) Then LogWriter.WriteDebugLog(ResourceStrings.GetString(123798), ResourceData.ReadInt32(73788) <> 0)
         ' Locates the amount at EndTime and the calibration values there before the start point is
         ' searched.
         FindIndexAtValue(AppSettings.ActiveOptions.EndTime, startIndex, foundIndex, CurrentSample.Range)
-        If LogWriter.LogLevel = ResourceData.ReadInt32(73792) Then LogWriter.WriteDebugLog(ResourceStrings.GetString(123827), ResourceData.ReadInt32(73796) <> 0)
+        If LogWriter.DebugLogLevel = ResourceData.ReadInt32(73792) Then LogWriter.WriteDebugLog(ResourceStrings.GetString(123827), ResourceData.ReadInt32(73796) <> 0)
         InterpolateAt(CurrentSample.Range, CurrentSample.MinValue, CurrentSample.MaxValue)
         ' The EndTime search moved the indices forward, so they are reset before StartTime is
         ' searched from the front of the series.
         startIndex = ResourceData.ReadInt32(73800)
         foundIndex = ResourceData.ReadInt32(73804)
-        If LogWriter.LogLevel = ResourceData.ReadInt32(73808) Then LogWriter.WriteDebugLog(ResourceStrings.GetString(123874), ResourceData.ReadInt32(73812) <> 0)
+        If LogWriter.DebugLogLevel = ResourceData.ReadInt32(73808) Then LogWriter.WriteDebugLog(ResourceStrings.GetString(123874), ResourceData.ReadInt32(73812) <> 0)
         FindIndexAtValue(AppSettings.ActiveOptions.StartTime, startIndex, foundIndex, CurrentSample.StartValue)
-        If LogWriter.LogLevel = ResourceData.ReadInt32(73816) Then LogWriter.WriteDebugLog(ResourceStrings.GetString(123903), ResourceData.ReadInt32(73820) <> 0)
+        If LogWriter.DebugLogLevel = ResourceData.ReadInt32(73816) Then LogWriter.WriteDebugLog(ResourceStrings.GetString(123903), ResourceData.ReadInt32(73820) <> 0)
         ' After this call foundIndex points at StartTime, which is where the stepping loop below
         ' begins.
         InterpolateAt(CurrentSample.StartValue, CurrentSample.EndValue, CurrentSample.Midpoint)
@@ -186,7 +186,7 @@ Partial Public Module CurveCalculations
         ' can round either way.
         firstStep = CInt(AppSettings.ActiveOptions.StartTime * ResourceData.ReadDouble(73828) + ResourceData.ReadDouble(73836))
         lastStep = CInt(AppSettings.ActiveOptions.EndTime * ResourceData.ReadDouble(73844) - ResourceData.ReadDouble(73852))
-        If LogWriter.LogLevel = ResourceData.ReadInt32(73860) Then LogWriter.WriteDebugLog(ResourceStrings.GetString(123950), ResourceData.ReadInt32(73864) <> 0)
+        If LogWriter.DebugLogLevel = ResourceData.ReadInt32(73860) Then LogWriter.WriteDebugLog(ResourceStrings.GetString(123950), ResourceData.ReadInt32(73864) <> 0)
         ' Each step resumes from the previous foundIndex, so the series is walked once in total,
         ' which needs Timestamps in ascending order. If a time is not found, value and foundIndex
         ' keep the previous step's values, so a point is repeated rather than dropped.
@@ -200,7 +200,7 @@ Partial Public Module CurveCalculations
             bpfValues.Add(bpf)
             bpcValues.Add(bpc)
         Next
-        If LogWriter.LogLevel = ResourceData.ReadInt32(73880) Then LogWriter.WriteDebugLog(ResourceStrings.GetString(124057), ResourceData.ReadInt32(73884) <> 0)
+        If LogWriter.DebugLogLevel = ResourceData.ReadInt32(73880) Then LogWriter.WriteDebugLog(ResourceStrings.GetString(124057), ResourceData.ReadInt32(73884) <> 0)
         ' CurrentSample keeps these lists, and clearing the locals below does not empty them.
         CurrentSample.Levels = values
         CurrentSample.Times = times
@@ -211,7 +211,7 @@ Partial Public Module CurveCalculations
         bpfValues = Nothing
         bpcValues = Nothing
         AppContext.AppContext.AnalysisForm.SetBusyStateTimed(ResourceData.ReadInt32(73888) <> 0, Nothing)
-        If LogWriter.LogLevel = ResourceData.ReadInt32(73892) Then LogWriter.WriteDebugLog(ResourceStrings.GetString(124160), ResourceData.ReadInt32(73896) <> 0)
+        If LogWriter.DebugLogLevel = ResourceData.ReadInt32(73892) Then LogWriter.WriteDebugLog(ResourceStrings.GetString(124160), ResourceData.ReadInt32(73896) <> 0)
     End Sub
 
     ''' <summary>
@@ -220,7 +220,7 @@ Partial Public Module CurveCalculations
     ''' </summary>
     Private Sub BuildSecondaryCurve(ByVal endTime As Double)
         AppContext.AppContext.AnalysisForm.SetBusyStateTimed(ResourceData.ReadInt32(73900) <> 0, ChartTextResources.GetLabel9())
-        If LogWriter.LogLevel = ResourceData.ReadInt32(73904) Then LogWriter.WriteDebugLog(ResourceStrings.GetString(124249), ResourceData.ReadInt32(73908) <> 0)
+        If LogWriter.DebugLogLevel = ResourceData.ReadInt32(73904) Then LogWriter.WriteDebugLog(ResourceStrings.GetString(124249), ResourceData.ReadInt32(73908) <> 0)
         CurrentSample = New CurveResult()
         Dim value As Double = ResourceData.ReadDouble(73912)
         Dim time As Double = ResourceData.ReadDouble(73920)
@@ -232,14 +232,14 @@ Partial Public Module CurveCalculations
         Dim bpcValues As New List(Of Double)
         Dim startIndex As Integer = ResourceData.ReadInt32(73944)
         Dim foundIndex As Integer = ResourceData.ReadInt32(73948)
-        If LogWriter.LogLevel = ResourceData.ReadInt32(73952) Then LogWriter.WriteDebugLog(ResourceStrings.GetString(123874), ResourceData.ReadInt32(73956) <> 0)
+        If LogWriter.DebugLogLevel = ResourceData.ReadInt32(73952) Then LogWriter.WriteDebugLog(ResourceStrings.GetString(123874), ResourceData.ReadInt32(73956) <> 0)
         FindIndexAtValue(AppSettings.ActiveOptions.StartTime, startIndex, foundIndex, CurrentSample.StartValue)
-        If LogWriter.LogLevel = ResourceData.ReadInt32(73960) Then LogWriter.WriteDebugLog(ResourceStrings.GetString(123903), ResourceData.ReadInt32(73964) <> 0)
+        If LogWriter.DebugLogLevel = ResourceData.ReadInt32(73960) Then LogWriter.WriteDebugLog(ResourceStrings.GetString(123903), ResourceData.ReadInt32(73964) <> 0)
         InterpolateAt(CurrentSample.StartValue, CurrentSample.EndValue, CurrentSample.Midpoint)
         Dim firstStep As Integer
         Dim limitTime As Double = endTime
         firstStep = CInt(AppSettings.ActiveOptions.StartTime * ResourceData.ReadDouble(73972) + ResourceData.ReadDouble(73980))
-        If LogWriter.LogLevel = ResourceData.ReadInt32(73988) Then LogWriter.WriteDebugLog(ResourceStrings.GetString(123950), ResourceData.ReadInt32(73992) <> 0)
+        If LogWriter.DebugLogLevel = ResourceData.ReadInt32(73988) Then LogWriter.WriteDebugLog(ResourceStrings.GetString(123950), ResourceData.ReadInt32(73992) <> 0)
         For stepIndex As Integer = firstStep To CInt(limitTime * ResourceData.ReadDouble(73996)) Step ResourceData.ReadInt32(74028)
             startIndex = foundIndex
             time = stepIndex / ResourceData.ReadDouble(74004)
@@ -266,7 +266,7 @@ Partial Public Module CurveCalculations
                 Exit For
             End If
         Next
-        If LogWriter.LogLevel = ResourceData.ReadInt32(74032) Then LogWriter.WriteDebugLog(ResourceStrings.GetString(124057), ResourceData.ReadInt32(74036) <> 0)
+        If LogWriter.DebugLogLevel = ResourceData.ReadInt32(74032) Then LogWriter.WriteDebugLog(ResourceStrings.GetString(124057), ResourceData.ReadInt32(74036) <> 0)
         CurrentSample.Duration = endTime
         ' Above the stored threshold Remainder is a stored constant. Otherwise it is a stored base
         ' minus endTime, so it shrinks as the curve runs longer.
@@ -287,7 +287,7 @@ Partial Public Module CurveCalculations
         bpfValues = Nothing
         bpcValues = Nothing
         AppContext.AppContext.AnalysisForm.SetBusyStateTimed(ResourceData.ReadInt32(74080) <> 0, Nothing)
-        If LogWriter.LogLevel = ResourceData.ReadInt32(74084) Then LogWriter.WriteDebugLog(ResourceStrings.GetString(124350), ResourceData.ReadInt32(74088) <> 0)
+        If LogWriter.DebugLogLevel = ResourceData.ReadInt32(74084) Then LogWriter.WriteDebugLog(ResourceStrings.GetString(124350), ResourceData.ReadInt32(74088) <> 0)
     End Sub
 
     ''' <summary>

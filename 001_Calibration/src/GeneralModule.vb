@@ -8,7 +8,7 @@ Partial Friend Module ReportWriter
     ''' loaded.
     ''' </summary>
     Public Sub WriteReport2()
-        If LogWriter.LogLevel = ResourceData.ReadInt32(160872) Then Exit Sub
+        If LogWriter.DebugLogLevel = ResourceData.ReadInt32(160872) Then Exit Sub
         LogWriter.WriteDebugLog(ResourceStrings.GetString(222370), ResourceData.ReadInt32(160876) <> 0)
         ' Series and ActiveProject are dereferenced without further checks below.
         If IsNothing(CurveCalculations.Series) Then Exit Sub

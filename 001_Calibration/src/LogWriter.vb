@@ -2,11 +2,6 @@ Imports SDFileLib
 
 Module LogWriter
     Private gDebugLog_Allowed As Byte
-    Public ReadOnly Property LogLevel As Integer
-        Get
-            Return DebugLogLevel
-        End Get
-    End Property
     ''' <summary>
     ''' The Options dialog's message, trace and error logging boxes: the b names take the saved
     ''' check states, the g_Connection names the ones it shows (above 0 is on). Message logging is

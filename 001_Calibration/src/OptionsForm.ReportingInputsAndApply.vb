@@ -218,7 +218,7 @@ Partial Public NotInheritable Class OptionsForm
             ' Both conditions must hold before the calculate button on the main window is
             ' highlighted.
             If AppContext.AppContext.AnalysisForm.HasSampleFile() And AppContext.AppContext.AnalysisForm.HasProcedureFile() Then AppContext.AppContext.AnalysisForm.btnCalculateSampleResults.BackColor = AppContext.AppContext.AnalysisForm.SeriesColorBlank
-            If LogWriter.LogLevel = ResourceData.ReadInt32(56380) Then LogWriter.WriteDebugLog(ResourceStrings.GetString(111389), ResourceData.ReadInt32(56384) <> 0)
+            If LogWriter.DebugLogLevel = ResourceData.ReadInt32(56380) Then LogWriter.WriteDebugLog(ResourceStrings.GetString(111389), ResourceData.ReadInt32(56384) <> 0)
         End If
     End Sub
 End Class

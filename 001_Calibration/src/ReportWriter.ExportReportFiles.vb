@@ -10,7 +10,7 @@ Partial Module ReportWriter
 	''' </summary>
 	Public Sub ExportReport(ByVal showMessages As Boolean)
 
-		If LogWriter.LogLevel = ResourceData.ReadInt32(151368) Then LogWriter.WriteDebugLog(ResourceStrings.GetString(197150), ResourceData.ReadInt32(151372) <> 0)
+		If LogWriter.DebugLogLevel = ResourceData.ReadInt32(151368) Then LogWriter.WriteDebugLog(ResourceStrings.GetString(197150), ResourceData.ReadInt32(151372) <> 0)
 
 		' One flag is reused for all three exports and reset before each, so every message
 		' reflects only the file just written.
@@ -40,7 +40,7 @@ Partial Module ReportWriter
 
 		If ReportSettingsCache.SavedSettings.ExportDetailed Then
 
-			If LogWriter.LogLevel = ResourceData.ReadInt32(151428) Then LogWriter.WriteDebugLog(ResourceStrings.GetString(197729), ResourceData.ReadInt32(151432) <> 0)
+			If LogWriter.DebugLogLevel = ResourceData.ReadInt32(151428) Then LogWriter.WriteDebugLog(ResourceStrings.GetString(197729), ResourceData.ReadInt32(151432) <> 0)
 
 			mExpDpCreated = ResourceData.ReadInt32(151436) <> 0
 
@@ -61,7 +61,7 @@ Partial Module ReportWriter
 
 		If ReportSettingsCache.SavedSettings.ExportSummary Then
 
-			If LogWriter.LogLevel = ResourceData.ReadInt32(151484) Then LogWriter.WriteDebugLog(ResourceStrings.GetString(197945), ResourceData.ReadInt32(151488) <> 0)
+			If LogWriter.DebugLogLevel = ResourceData.ReadInt32(151484) Then LogWriter.WriteDebugLog(ResourceStrings.GetString(197945), ResourceData.ReadInt32(151488) <> 0)
 
 			mExpDpCreated = ResourceData.ReadInt32(151492) <> 0
 
@@ -80,7 +80,7 @@ Partial Module ReportWriter
 
 		If ReportSettingsCache.SavedSettings.ExportCalibration Then
 
-			If LogWriter.LogLevel = ResourceData.ReadInt32(151540) Then LogWriter.WriteDebugLog(ResourceStrings.GetString(198169), ResourceData.ReadInt32(151544) <> 0)
+			If LogWriter.DebugLogLevel = ResourceData.ReadInt32(151540) Then LogWriter.WriteDebugLog(ResourceStrings.GetString(198169), ResourceData.ReadInt32(151544) <> 0)
 
 			mExpDpCreated = ResourceData.ReadInt32(151548) <> 0
 
@@ -88,7 +88,7 @@ Partial Module ReportWriter
 			If If(mExpDpCreated, 1, 0) = ResourceData.ReadInt32(151552) And showMessages Then AppContext.AppContext.AnalysisForm.ShowMessage(ResourceStrings.GetString(198266), CType(ResourceData.ReadInt32(151556), MessageBoxButtons), CType(ResourceData.ReadInt32(151560), MessageBoxIcon))
 		End If
 
-		If LogWriter.LogLevel = ResourceData.ReadInt32(151564) Then LogWriter.WriteDebugLog(ResourceStrings.GetString(198385), ResourceData.ReadInt32(151568) <> 0)
+		If LogWriter.DebugLogLevel = ResourceData.ReadInt32(151564) Then LogWriter.WriteDebugLog(ResourceStrings.GetString(198385), ResourceData.ReadInt32(151568) <> 0)
 	End Sub
 
 	''' <summary>
