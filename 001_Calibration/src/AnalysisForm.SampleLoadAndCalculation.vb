@@ -319,7 +319,7 @@ Partial Public NotInheritable Class AnalysisForm
         '''' </summary>
 
         'Check tab 1 first then other things
-        If LogWriter.DebugLogLevel = ENUM_LOGLEVEL_T.S Then LogWriter.WriteDebugLog(ResourceStrings.GetString(136803), False)
+        If LogWriter.DebugLogLevel = ENUM_LOGLEVEL_T.DebugLogOn Then LogWriter.WriteDebugLog(ResourceStrings.GetString(136803), False)
 
         ' VB And evaluates every operand, so the filter functions and HasProcedureFile are called
         ' even outside auto mode. A secondary-filter match is loaded as a blank and a
@@ -349,7 +349,7 @@ Partial Public NotInheritable Class AnalysisForm
             If File.Exists(fileName) = False And BaselineView.IsAutoMode = True Then ShowMessage(ResourceStrings.GetString(136872) & fileName, MessageBoxButtons.OK, MessageBoxIcon.Information) : Me.Close() : Exit Sub
             If File.Exists(fileName) = False And BaselineView.IsAutoMode = False Then ShowMessage(ResourceStrings.GetString(136872) & fileName, MessageBoxButtons.OK, MessageBoxIcon.Information) : Exit Sub
 
-            If LogWriter.DebugLogLevel = ENUM_LOGLEVEL_T.S Then LogWriter.WriteDebugLog(ResourceStrings.GetString(137373), False)
+            If LogWriter.DebugLogLevel = ENUM_LOGLEVEL_T.DebugLogOn Then LogWriter.WriteDebugLog(ResourceStrings.GetString(137373), False)
 
             ProcedureFile = Nothing
             ProcedureFile = New SDFileLib.FileObj
@@ -386,9 +386,9 @@ Partial Public NotInheritable Class AnalysisForm
         End If
 
         If IsNothing(ProcedureFile.SampleName) = False Then
-            If LogWriter.DebugLogLevel = ENUM_LOGLEVEL_T.S Then LogWriter.WriteDebugLog(ResourceStrings.GetString(137426) & ProcedureFile.SampleName, False)
+            If LogWriter.DebugLogLevel = ENUM_LOGLEVEL_T.DebugLogOn Then LogWriter.WriteDebugLog(ResourceStrings.GetString(137426) & ProcedureFile.SampleName, False)
         Else
-            If LogWriter.DebugLogLevel = ENUM_LOGLEVEL_T.S Then LogWriter.WriteDebugLog(ResourceStrings.GetString(137447), False)
+            If LogWriter.DebugLogLevel = ENUM_LOGLEVEL_T.DebugLogOn Then LogWriter.WriteDebugLog(ResourceStrings.GetString(137447), False)
         End If
 
         ' e_TopTabReview is e_TopTabEoe: it loads the sample-type baseline and the info text and
@@ -397,7 +397,7 @@ Partial Public NotInheritable Class AnalysisForm
 
         RefreshSampleFileInfo(fileName)
 
-        If LogWriter.DebugLogLevel = ENUM_LOGLEVEL_T.S Then LogWriter.WriteDebugLog(ResourceStrings.GetString(137476), False)
+        If LogWriter.DebugLogLevel = ENUM_LOGLEVEL_T.DebugLogOn Then LogWriter.WriteDebugLog(ResourceStrings.GetString(137476), False)
         BindProfileData()
 
         If BaselineView.IsAutoMode = True Then
@@ -438,12 +438,12 @@ Partial Public NotInheritable Class AnalysisForm
 
 
                     If IsNothing(ReferenceFile) = False Or IsNothing(TargetFile) = False Then
-                        If LogWriter.DebugLogLevel = ENUM_LOGLEVEL_T.S Then LogWriter.WriteDebugLog(ResourceStrings.GetString(137969), False)
+                        If LogWriter.DebugLogLevel = ENUM_LOGLEVEL_T.DebugLogOn Then LogWriter.WriteDebugLog(ResourceStrings.GetString(137969), False)
                         CurveCalculations.RunCommand(CurveCalculations.Command.SampleOpenedNonFullElutionWithBlank, ms, bc)
                     End If
 
                     If IsNothing(ReferenceFile) = True And IsNothing(TargetFile) = True Then
-                        If LogWriter.DebugLogLevel = ENUM_LOGLEVEL_T.S Then LogWriter.WriteDebugLog(ResourceStrings.GetString(138090), False)
+                        If LogWriter.DebugLogLevel = ENUM_LOGLEVEL_T.DebugLogOn Then LogWriter.WriteDebugLog(ResourceStrings.GetString(138090), False)
                         CurveCalculations.RunCommand(CurveCalculations.Command.SampleOpenedNonFullElutionNoBlank, ms, bc)
                     End If
 
@@ -452,12 +452,12 @@ Partial Public NotInheritable Class AnalysisForm
 
 
                     If IsNothing(ReferenceFile) = False Or IsNothing(TargetFile) = False Then
-                        If LogWriter.DebugLogLevel = ENUM_LOGLEVEL_T.S Then LogWriter.WriteDebugLog(ResourceStrings.GetString(138217), False)
+                        If LogWriter.DebugLogLevel = ENUM_LOGLEVEL_T.DebugLogOn Then LogWriter.WriteDebugLog(ResourceStrings.GetString(138217), False)
                         CurveCalculations.RunCommand(CurveCalculations.Command.SampleOpenedFullElutionWithBlank, ms, bc)
                     End If
 
                     If IsNothing(ReferenceFile) = True And IsNothing(TargetFile) = True Then
-                        If LogWriter.DebugLogLevel = ENUM_LOGLEVEL_T.S Then LogWriter.WriteDebugLog(ResourceStrings.GetString(138359), False)
+                        If LogWriter.DebugLogLevel = ENUM_LOGLEVEL_T.DebugLogOn Then LogWriter.WriteDebugLog(ResourceStrings.GetString(138359), False)
                         CurveCalculations.RunCommand(CurveCalculations.Command.SampleOpenedFullElutionNoBlank, ms, bc)
                     End If
 
@@ -467,7 +467,7 @@ Partial Public NotInheritable Class AnalysisForm
             ' then.
             If bc = True Then
 
-                If LogWriter.DebugLogLevel = ENUM_LOGLEVEL_T.S Then LogWriter.WriteDebugLog(ResourceStrings.GetString(138509), False)
+                If LogWriter.DebugLogLevel = ENUM_LOGLEVEL_T.DebugLogOn Then LogWriter.WriteDebugLog(ResourceStrings.GetString(138509), False)
 
                 UpdateCursorMarkers()
                 RefreshMarkers()
@@ -487,7 +487,7 @@ Partial Public NotInheritable Class AnalysisForm
             If bc = False And BaselineView.IsAutoMode = True Then Me.Close() : Exit Sub
 
         End If
-        If LogWriter.DebugLogLevel = ENUM_LOGLEVEL_T.S Then LogWriter.WriteDebugLog(ResourceStrings.GetString(138596), False)
+        If LogWriter.DebugLogLevel = ENUM_LOGLEVEL_T.DebugLogOn Then LogWriter.WriteDebugLog(ResourceStrings.GetString(138596), False)
 
         ApplyViewState(AnalysisViewMode.OpeningSample)
 
@@ -499,16 +499,16 @@ Partial Public NotInheritable Class AnalysisForm
 
         tabDashboard.Visible = True
 
-        If LogWriter.DebugLogLevel = ENUM_LOGLEVEL_T.S Then LogWriter.WriteDebugLog(ResourceStrings.GetString(138675), False)
+        If LogWriter.DebugLogLevel = ENUM_LOGLEVEL_T.DebugLogOn Then LogWriter.WriteDebugLog(ResourceStrings.GetString(138675), False)
 
         SelectTabPage(ViewMode.Results)
 
         'reset the WL changed
-        If LogWriter.DebugLogLevel = ENUM_LOGLEVEL_T.S Then LogWriter.WriteDebugLog(ResourceStrings.GetString(138724), False)
+        If LogWriter.DebugLogLevel = ENUM_LOGLEVEL_T.DebugLogOn Then LogWriter.WriteDebugLog(ResourceStrings.GetString(138724), False)
 
         SelectTabPage(ViewMode.Quality)
 
-        If LogWriter.DebugLogLevel = ENUM_LOGLEVEL_T.S Then LogWriter.WriteDebugLog(ResourceStrings.GetString(138759), False)
+        If LogWriter.DebugLogLevel = ENUM_LOGLEVEL_T.DebugLogOn Then LogWriter.WriteDebugLog(ResourceStrings.GetString(138759), False)
         SelectTabPage(ViewMode.Calibrant)
 
         'check if the file type is sample, and call once the BPs are loaded
@@ -524,11 +524,11 @@ Partial Public NotInheritable Class AnalysisForm
         ' The second panel is collapsed only when a procedure is loaded.
         If HasProcedureFile() = True Then SetSecondPanelCollapsed(True) Else SetSecondPanelCollapsed(False)
 
-        If LogWriter.DebugLogLevel = ENUM_LOGLEVEL_T.S Then LogWriter.WriteDebugLog(ResourceStrings.GetString(138862), False)
+        If LogWriter.DebugLogLevel = ENUM_LOGLEVEL_T.DebugLogOn Then LogWriter.WriteDebugLog(ResourceStrings.GetString(138862), False)
 
         ApplyChartColors(PlotMode.e_loadSample)
         If BaselineView.IsAutoMode = False Then
-            If LogWriter.DebugLogLevel = ENUM_LOGLEVEL_T.S Then LogWriter.WriteDebugLog(ResourceStrings.GetString(138903), False)
+            If LogWriter.DebugLogLevel = ENUM_LOGLEVEL_T.DebugLogOn Then LogWriter.WriteDebugLog(ResourceStrings.GetString(138903), False)
         Else
 
             If BaselineView.IsAutoMode Then
@@ -552,7 +552,7 @@ Partial Public NotInheritable Class AnalysisForm
 
             End If
 
-            If LogWriter.DebugLogLevel = ENUM_LOGLEVEL_T.S Then LogWriter.WriteDebugLog(ResourceStrings.GetString(138903), False)
+            If LogWriter.DebugLogLevel = ENUM_LOGLEVEL_T.DebugLogOn Then LogWriter.WriteDebugLog(ResourceStrings.GetString(138903), False)
         End If
 
 
@@ -618,7 +618,7 @@ Partial Public NotInheritable Class AnalysisForm
         '''' </summary>
         '''' 
 
-        If LogWriter.DebugLogLevel = ENUM_LOGLEVEL_T.S Then
+        If LogWriter.DebugLogLevel = ENUM_LOGLEVEL_T.DebugLogOn Then
             LogWriter.WriteDebugLog(ResourceStrings.GetString(138978), False)
             LogWriter.WriteDebugLog(ResourceStrings.GetString(117016) & mode.ToString, False)
         End If

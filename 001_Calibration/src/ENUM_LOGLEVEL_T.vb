@@ -1,3 +1,3 @@
 Public Enum ENUM_LOGLEVEL_T As Integer
-    S = 1
+    DebugLogOn = 1
 End Enum
