@@ -17,8 +17,8 @@ Partial Module ReportWriter
         Dim lrpc_listofRPC As New ReportParameterCollection
 
         ' These three flags start from stored values and may be overwritten further down: the
-        ' first by the breakpoint slices, the second by a UQ result, the third by an LQ
-        ' result. The GQ section near the end reads all three, and the first is also read just
+        ' first by the breakpoint slices, the second by a D86Model result, the third by a D1160Model
+        ' result. The PlotGraph section near the end reads all three, and the first is also read just
         ' after the slices, so any code that changes them must stay above those reads.
         Dim lb_lldInYards As Boolean = ResourceData.ReadInt32(157604) <> 0
         Dim lb_centerInYards As Boolean = ResourceData.ReadInt32(157608) <> 0
@@ -122,7 +122,7 @@ Partial Module ReportWriter
         lvs_thisValue = vbNullString
 
         ' The file sets Option Compare Text, so this test, the source test further down and
-        ' the Select Case tests on UQ and LQ ignore letter case. These three parameters are
+        ' the Select Case tests on D86Model and D1160Model ignore letter case. These three parameters are
         ' added only for this source and are absent for any other.
         If AppSettings.ActiveOptions.SourceName = ResourceStrings.GetString(5550) Then
             lvs_thisValue = CStr(AppSettings.ReportTarget.ResponseFactor)
@@ -151,7 +151,7 @@ Partial Module ReportWriter
             lrpc_listofRPC.Add(New ReportParameter(ResourceStrings.GetString(208717), ResourceStrings.GetString(61344)))
         End If
 
-        ' The H section further down can add this switch again with the 61344 value.
+        ' The PrintSimDis section further down can add this switch again with the 61344 value.
         If ReportSettingsCache.ActiveFilter.PrintSimDis Then lrpc_listofRPC.Add(New ReportParameter(ResourceStrings.GetString(208806), ResourceStrings.GetString(61353)))
 
         ' The whole sentence is the value, with no separate label.
@@ -218,7 +218,7 @@ Partial Module ReportWriter
         If InStr(ResourceData.ReadInt32(157780), lvs_thisValue, ResourceStrings.GetString(16521), CType(ResourceData.ReadInt32(157784), CompareMethod)) > ResourceData.ReadInt32(157788) Then lb_lldInYards = ResourceData.ReadInt32(157792) <> 0
         lvs_thisValue = vbNullString
 
-        ' This switch is always added once here. The H and X tests below can add it a second
+        ' This switch is always added once here. The PrintSimDis and PrintSimDis2 tests below can add it a second
         ' and a third time.
         If lb_lldInYards Then
             lrpc_listofRPC.Add(New ReportParameter(ResourceStrings.GetString(209168), ResourceStrings.GetString(61353)))
@@ -226,7 +226,7 @@ Partial Module ReportWriter
             lrpc_listofRPC.Add(New ReportParameter(ResourceStrings.GetString(209168), ResourceStrings.GetString(61344)))
         End If
 
-        ' When H matches the stored value, the H switch and the switch above both get another
+        ' When PrintSimDis matches the stored value, the PrintSimDis switch and the switch above both get another
         ' entry with the 61344 value, after the entries already added.
         If If(ReportSettingsCache.ActiveFilter.PrintSimDis, 1, 0) = ResourceData.ReadInt32(157796) Then
             lrpc_listofRPC.Add(New ReportParameter(ResourceStrings.GetString(208806), ResourceStrings.GetString(61344)))
@@ -272,11 +272,11 @@ Partial Module ReportWriter
             End If
         End If
 
-        ' This second test on X can add the 209223 switch with the 61344 value even after the
-        ' X section has added it.
+        ' This second test on PrintSimDis2 can add the 209223 switch with the 61344 value even after the
+        ' PrintSimDis2 section has added it.
         If If(ReportSettingsCache.ActiveFilter.PrintSimDis2, 1, 0) = ResourceData.ReadInt32(157844) Then lrpc_listofRPC.Add(New ReportParameter(ResourceStrings.GetString(209223), ResourceStrings.GetString(61344)))
 
-        ' firstReport is built only when F is set. The three tests below choose combinedReport
+        ' firstReport is built only when CutPointsReport is set. The three tests below choose combinedReport
         ' by which of the two parts are empty. If none of them matches, combinedReport stays
         ' empty and the switch gets the 61344 value.
         If ReportSettingsCache.ActiveFilter.CutPointsReport Or ReportSettingsCache.ActiveFilter.CarbonNumberDistributionWeight Then
@@ -322,13 +322,13 @@ Partial Module ReportWriter
             lrpc_listofRPC.Add(New ReportParameter(ResourceStrings.GetString(209906), ResourceStrings.GetString(209927) & tmp_z & ResourceStrings.GetString(66841)))
             lrpc_listofRPC.Add(New ReportParameter(ResourceStrings.GetString(209934), ResourceStrings.GetString(209957) & tmp_m & ResourceStrings.GetString(66841)))
             lrpc_listofRPC.Add(New ReportParameter(ResourceStrings.GetString(209966), ResourceStrings.GetString(209987) & tmp_b & ResourceStrings.GetString(66841)))
-            ' M is read from the limits, not from the strings filled by BuildReportStrings.
+            ' Margin is read from the limits, not from the strings filled by BuildReportStrings.
             lrpc_listofRPC.Add(New ReportParameter(ResourceStrings.GetString(209994), ResourceStrings.GetString(210019) & CStr(CurveCalculations.Limits.Margin) & ResourceStrings.GetString(210032)))
         Else
             lrpc_listofRPC.Add(New ReportParameter(ResourceStrings.GetString(209819), ResourceStrings.GetString(61344)))
         End If
 
-        ' 210041 is added here first on every path. Each UQ case below can add it again
+        ' 210041 is added here first on every path. Each D86Model case below can add it again
         ' according to whether results were found, so the last entry reflects that case.
         If If(ReportSettingsCache.ActiveFilter.D86Report, 1, 0) = ResourceData.ReadInt32(157904) Then
             lrpc_listofRPC.Add(New ReportParameter(ResourceStrings.GetString(210041), ResourceStrings.GetString(61344)))
@@ -336,9 +336,9 @@ Partial Module ReportWriter
             lrpc_listofRPC.Add(New ReportParameter(ResourceStrings.GetString(210041), ResourceStrings.GetString(61353)))
         End If
 
-        ' UQ is compared with each case string under Option Compare Text. Each named case sets
+        ' D86Model is compared with each case string under Option Compare Text. Each named case sets
         ' the heading 210090 and looks up results from a fixed source. When results are found
-        ' it adds the table 210200 and sets the flag read by the second GQ switch.
+        ' it adds the table 210200 and sets the flag read by the second PlotGraph switch.
         Select Case ReportSettingsCache.ActiveFilter.D86Model
 
             Case ResourceStrings.GetString(111662)
@@ -409,7 +409,7 @@ Partial Module ReportWriter
                     End If
                 End If
 
-            ' Any other UQ is handled as a path source. The heading shows UQ itself rather
+            ' Any other D86Model is handled as a path source. The heading shows D86Model itself rather
             ' than a looked-up name.
             Case Else
                 Dim lvs_validEventName As String = BuildDataPath(ReportSettingsCache.ActiveFilter.D86Model)
@@ -430,7 +430,7 @@ Partial Module ReportWriter
 
         End Select
 
-        ' Same pattern as the UQ section: a default switch first, which the LQ cases may add
+        ' Same pattern as the D86Model section: a default switch first, which the D1160Model cases may add
         ' again.
         If If(ReportSettingsCache.ActiveFilter.D1160Report, 1, 0) = ResourceData.ReadInt32(157996) Then
             lrpc_listofRPC.Add(New ReportParameter(ResourceStrings.GetString(210414), ResourceStrings.GetString(61344)))
@@ -439,7 +439,7 @@ Partial Module ReportWriter
         End If
 
         ' Only two cases here. Results go through RenderFullTable rather than the summary, and
-        ' a hit sets the flag read by the third GQ switch.
+        ' a hit sets the flag read by the third PlotGraph switch.
         Select Case ReportSettingsCache.ActiveFilter.D1160Model
 
             Case ResourceStrings.GetString(111639)
@@ -468,7 +468,7 @@ Partial Module ReportWriter
                 If If(IsNothing(lvs_validEventName), 1, 0) = ResourceData.ReadInt32(158024) Then
                     lrpc_listofRPC.Add(New ReportParameter(ResourceStrings.GetString(210467), ResourceStrings.GetString(210385) & ReportSettingsCache.ActiveFilter.D1160Model))
 
-                    ' This is the only branch that loads results by the LQ value itself rather
+                    ' This is the only branch that loads results by the D1160Model value itself rather
                     ' than by a fixed DataSource.
                     Dim lva_List As ResultRow() = LoadResultsFromSource(ReportSettingsCache.ActiveFilter.D1160Model)
                     If If(IsNothing(lva_List), 1, 0) = ResourceData.ReadInt32(158028) Then
@@ -516,7 +516,7 @@ Partial Module ReportWriter
         End If
         If If(ReportSettingsCache.ActiveFilter.NoAck, 1, 0) = ResourceData.ReadInt32(158060) Then lrpc_listofRPC.Add(New ReportParameter(ResourceStrings.GetString(210583), ResourceStrings.GetString(61344)))
 
-        ' Mirrors the N section without the equality branch. A value at or below the threshold
+        ' Mirrors the NoAck section without the equality branch. A value at or below the threshold
         ' adds nothing here apart from the stored-flag test.
         If ReportSettingsCache.ActiveFilter.MovD6417 Then
             Dim lvbn_checkStatus As Boolean = CurveCalculations.IsWithinLimits()
@@ -537,7 +537,7 @@ Partial Module ReportWriter
 
         If If(ReportSettingsCache.ActiveFilter.MovD6417, 1, 0) = ResourceData.ReadInt32(158080) Then lrpc_listofRPC.Add(New ReportParameter(ResourceStrings.GetString(210835), ResourceStrings.GetString(61344)))
 
-        ' The 210984 and 211023 pair follows O, L and U together. One combination of the three
+        ' The 210984 and 211023 pair follows FlashD56, FlashD93 and FlashD3828 together. One combination of the three
         ' sends 61344 for both, and any other sends 61353.
         If If(ReportSettingsCache.ActiveFilter.FlashD56, 1, 0) = ResourceData.ReadInt32(158084) And If(ReportSettingsCache.ActiveFilter.FlashD93, 1, 0) = ResourceData.ReadInt32(158088) And If(ReportSettingsCache.ActiveFilter.FlashD3828, 1, 0) = ResourceData.ReadInt32(158092) Then
             lrpc_listofRPC.Add(New ReportParameter(ResourceStrings.GetString(210984), ResourceStrings.GetString(61344)))
@@ -551,7 +551,7 @@ Partial Module ReportWriter
         Dim lvb_S As Boolean = ResourceData.ReadInt32(158100) <> 0
         Dim mdrvScale As Double = ResourceData.ReadDouble(158104)
         Dim ln_dUnits As String = AppSettings.GetUnitLabel()
-        ' The stored default scale is replaced when Y is set, and again when the second Y test
+        ' The stored default scale is replaced when AnalysisUseCelcius is set, and again when the second AnalysisUseCelcius test
         ' matches. When both hold, the second assignment wins.
         If AppSettings.ActiveOptions.AnalysisUseCelcius Then mdrvScale = ResourceData.ReadDouble(158112)
         If If(AppSettings.ActiveOptions.AnalysisUseCelcius, 1, 0) = ResourceData.ReadInt32(158120) Then mdrvScale = ResourceData.ReadDouble(158124)
@@ -562,7 +562,7 @@ Partial Module ReportWriter
 
         If ReportSettingsCache.ActiveFilter.FlashD56 Then
             Dim ln_lineValue As Double = CurveCalculations.ComputeModelHigh(AppSettings.ActiveOptions.AnalysisUseCelcius, lvb_S)
-            ' Three outcomes, repeated for the O, L and U lines. With R and S set and the rss
+            ' Three outcomes, repeated for the FlashD56, FlashD93 and FlashD3828 lines. With R and S set and the rss
             ' test passing, the computed line value and the first note are shown. With R set
             ' and rss above the scale, fixed text 204054 and the second note are shown.
             ' Otherwise the line is switched off. And does not short-circuit, so every operand
@@ -573,7 +573,7 @@ Partial Module ReportWriter
                 lrpc_listofRPC.Add(New ReportParameter(ResourceStrings.GetString(211087), ln_lineValue.ToString(ResourceStrings.GetString(16511)) & ln_dUnits))
                 ' rss is formatted with format 18093, but the scale goes through CStr with no
                 ' fixed format, so the two numbers can show different precision. Note 211114
-                ' is shared by O, L and U, so it can be added up to three times with the same
+                ' is shared by FlashD56, FlashD93 and FlashD3828, so it can be added up to three times with the same
                 ' text.
                 lrpc_listofRPC.Add(New ReportParameter(ResourceStrings.GetString(211114), ResourceStrings.GetString(203831) & rss.ToString(ResourceStrings.GetString(18093)) & ln_dUnits & ResourceStrings.GetString(203860) & CStr(mdrvScale) & ln_dUnits & ResourceStrings.GetString(203937)))
             ElseIf lvb_R And rss > mdrvScale Then
@@ -585,11 +585,11 @@ Partial Module ReportWriter
             End If
         End If
 
-        ' Can add the off entry after the O section has already added one.
+        ' Can add the off entry after the FlashD56 section has already added one.
         If If(ReportSettingsCache.ActiveFilter.FlashD56, 1, 0) = ResourceData.ReadInt32(158204) Then lrpc_listofRPC.Add(New ReportParameter(ResourceStrings.GetString(211052), ResourceStrings.GetString(61344)))
 
         If ReportSettingsCache.ActiveFilter.FlashD93 Then
-            ' Same three outcomes as the O line, using the model maximum.
+            ' Same three outcomes as the FlashD56 line, using the model maximum.
             Dim ln_lineValue As Double = CurveCalculations.ComputeModelMax(AppSettings.ActiveOptions.AnalysisUseCelcius, lvb_S)
             If lvb_R And If(Not (rss <= mdrvScale), 1, 0) = ResourceData.ReadInt32(158208) And lvb_S Then
                 lrpc_listofRPC.Add(New ReportParameter(ResourceStrings.GetString(211145), ResourceStrings.GetString(61353)))
@@ -604,11 +604,11 @@ Partial Module ReportWriter
             End If
         End If
 
-        ' Can add the off entry after the L section has already added one.
+        ' Can add the off entry after the FlashD93 section has already added one.
         If If(ReportSettingsCache.ActiveFilter.FlashD93, 1, 0) = ResourceData.ReadInt32(158276) Then lrpc_listofRPC.Add(New ReportParameter(ResourceStrings.GetString(211145), ResourceStrings.GetString(61344)))
 
         If ReportSettingsCache.ActiveFilter.FlashD3828 Then
-            ' Same three outcomes as the O line, using the model slope.
+            ' Same three outcomes as the FlashD56 line, using the model slope.
             Dim ln_lineValue As Double = CurveCalculations.ComputeModelSlope(AppSettings.ActiveOptions.AnalysisUseCelcius, lvb_S)
             If lvb_R And If(Not (rss <= mdrvScale), 1, 0) = ResourceData.ReadInt32(158280) And lvb_S Then
                 lrpc_listofRPC.Add(New ReportParameter(ResourceStrings.GetString(211207), ResourceStrings.GetString(61353)))
@@ -623,10 +623,10 @@ Partial Module ReportWriter
             End If
         End If
 
-        ' Can add the off entry after the U section has already added one.
+        ' Can add the off entry after the FlashD3828 section has already added one.
         If If(ReportSettingsCache.ActiveFilter.FlashD3828, 1, 0) = ResourceData.ReadInt32(158348) Then lrpc_listofRPC.Add(New ReportParameter(ResourceStrings.GetString(211207), ResourceStrings.GetString(61344)))
 
-        ' When GQ matches the stored value, all four GQ switches get 61344. When GQ is set,
+        ' When PlotGraph matches the stored value, all four PlotGraph switches get 61344. When PlotGraph is set,
         ' the block below adds them again.
         If If(ReportSettingsCache.ActiveFilter.PlotGraph, 1, 0) = ResourceData.ReadInt32(158352) Then
             lrpc_listofRPC.Add(New ReportParameter(ResourceStrings.GetString(211277), ResourceStrings.GetString(61344)))
