@@ -25,7 +25,7 @@ Partial Public Module CurveCalculations
                     Return 0
                 End If
             ElseIf AppSettings.ActiveOptions.SOMRestrictTime Then
-                ' Returns the start of the first peak in order whose start exceeds GQ. Peaks with
+                ' Returns the start of the first peak in order whose start exceeds SOMRestrictValue. Peaks with
                 ' a NaN start are skipped.
                 For index = 0 To lastIndex
                     Dim peak As New SDFileLib.PeakItem
@@ -47,8 +47,8 @@ Partial Public Module CurveCalculations
                         Continue For
                     End If
                     Dim lowValue As Double = -1, highValue As Double = -1
-                    ' For VQ the threshold is compared against the value interpolated at the peak
-                    ' start, not against the time. Y selects the high output instead of the low
+                    ' For SOMRestrictTemp the threshold is compared against the value interpolated at the peak
+                    ' start, not against the time. AnalysisUseCelcius selects the high output instead of the low
                     ' one.
                     InterpolateAt(peak.PeakStart, lowValue, highValue)
                     If AppSettings.ActiveOptions.AnalysisUseCelcius = 0 And lowValue > AppSettings.ActiveOptions.SOMRestrictValue Then
@@ -93,8 +93,8 @@ Partial Public Module CurveCalculations
                     Return 0
                 End If
             Else
-                ' When O is set it scans backward from the last peak. If that scan finds nothing
-                ' and R is also set, the R scan runs next.
+                ' When EOMRestrictTime is set it scans backward from the last peak. If that scan finds nothing
+                ' and EOMRestrictTemp is also set, the EOMRestrictTemp scan runs next.
                 If AppSettings.ActiveOptions.EOMRestrictTime Then
                     For index = lastIndex To 0 Step -1
                         Dim peak As New SDFileLib.PeakItem
@@ -102,7 +102,7 @@ Partial Public Module CurveCalculations
                         If Double.IsNaN(peak.PeakEnd) Then
                             Continue For
                         End If
-                        ' Returns the end of the last peak whose end lies below L.
+                        ' Returns the end of the last peak whose end lies below EOMRestrictValue.
                         If peak.PeakEnd < AppSettings.ActiveOptions.EOMRestrictValue Then
                             found = 1
                             Return peak.PeakEnd
@@ -381,8 +381,8 @@ Partial Public Module CurveCalculations
 
     Private Function BuildRangeMessage(ByRef message As String) As Boolean
         message = "The weight of the collect is " & Math.Round(Series.Margins.Sum, 8) & " g, which is above the collect criteria of " & AppSettings.ActiveOptions.AnalysisMinValidSampleArea & " g. Aborting TGA integration."
-        ' Returns False and keeps the message when the sum is below Z. Returns True and clears the
-        ' message when the sum is at or above Z, so equality counts as True.
+        ' Returns False and keeps the message when the sum is below AnalysisMinValidSampleArea. Returns True and clears the
+        ' message when the sum is at or above AnalysisMinValidSampleArea, so equality counts as True.
         If Series.Margins.Sum < AppSettings.ActiveOptions.AnalysisMinValidSampleArea Then : Return 0 : Else : message = Nothing : Return 1 : End If
     End Function
 

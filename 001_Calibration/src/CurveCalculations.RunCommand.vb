@@ -22,7 +22,7 @@ Partial Public Module CurveCalculations
         message = Nothing
         Dim changed As Boolean = ResourceData.ReadInt32(63848) <> 0
 
-        ' With BQ.Q not set, only two actions do anything: one clears and then re-initialises
+        ' With AnalysisForm.Host not set, only two actions do anything: one clears and then re-initialises
         ' state, the other only clears it. Every other action returns with message still Nothing.
         If IsNothing(AppContext.AppContext.AnalysisForm.Host) Then
             ' These Case values are matched against the raw action number. The main Select below
@@ -172,7 +172,7 @@ Partial Public Module CurveCalculations
                 LoadSeries(ResourceData.ReadInt32(64020) <> 0)
 
                 ' VB And and Or evaluate every operand, so both IsNothing tests always run. The
-                ' parentheses make the O/L test a single condition joined to the source check.
+                ' parentheses make the OutputFile/LogFile test a single condition joined to the source check.
                 If Operators.CompareString(AppSettings.ActiveOptions.SourceName, ResourceStrings.GetString(5550), ResourceData.ReadInt32(64024) <> 0) = ResourceData.ReadInt32(64028) And
                     (If(IsNothing(AppContext.AppContext.AnalysisForm.OutputFile), 1, 0) = ResourceData.ReadInt32(64032) Or If(IsNothing(AppContext.AppContext.AnalysisForm.LogFile), 1, 0) = ResourceData.ReadInt32(64036)) Then
 
@@ -710,7 +710,7 @@ Partial Public Module CurveCalculations
 
                 ResetSeries()
 
-                ' The Update flag depends only on whether BQ.L is set.
+                ' The Update flag depends only on whether AnalysisForm.LogFile is set.
                 If IsNothing(AppContext.AppContext.AnalysisForm.LogFile) Then
                     Update(ResourceData.ReadInt32(64780) <> 0)
                 Else
@@ -720,8 +720,8 @@ Partial Public Module CurveCalculations
                 If If(CheckRange(message), 1, 0) = ResourceData.ReadInt32(64788) Then Exit Sub
                 If If(CheckBounds(message), 1, 0) = ResourceData.ReadInt32(64792) Then Exit Sub
 
-                ' Each edge search runs only under one combination of BQ.L and the lock box. The
-                ' two lines cover the BQ.L-set and BQ.L-unset cases with separate stored
+                ' Each edge search runs only under one combination of AnalysisForm.LogFile and the lock box. The
+                ' two lines cover the AnalysisForm.LogFile-set and AnalysisForm.LogFile-unset cases with separate stored
                 ' comparands.
                 If IsNothing(AppContext.AppContext.AnalysisForm.LogFile) And If(AppContext.AppContext.AnalysisForm.chkESTDLockSOM.Checked, 1, 0) = ResourceData.ReadInt32(64796) Then FindLeftEdge(ResourceData.ReadInt32(64800) <> 0)
                 If If(IsNothing(AppContext.AppContext.AnalysisForm.LogFile), 1, 0) = ResourceData.ReadInt32(64804) And If(AppContext.AppContext.AnalysisForm.chkESTDLockSOM.Checked, 1, 0) = ResourceData.ReadInt32(64808) Then FindLeftEdge(ResourceData.ReadInt32(64812) <> 0)
@@ -786,7 +786,7 @@ Partial Public Module CurveCalculations
                 Dim firstMissing As Boolean = ResourceData.ReadInt32(64956) <> 0
                 Dim secondMissing As Boolean = ResourceData.ReadInt32(64960) <> 0
 
-                ' BQ.L.FileName is read without a Nothing test, so BQ.L must be set for this
+                ' AnalysisForm.LogFile.FileName is read without a Nothing test, so AnalysisForm.LogFile must be set for this
                 ' action. readFailed is reused for both reads, and each flag is taken right after
                 ' its own read.
                 Coefficients.Scale = ResultFileIO.ReadFirstValueFromFile(AppContext.AppContext.AnalysisForm.LogFile.FileName, readFailed)
@@ -876,7 +876,7 @@ Partial Public Module CurveCalculations
                     Exit Sub
                 End If
 
-                ' Neither call stops the step. hasError is set below whatever ZV returns.
+                ' Neither call stops the step. hasError is set below whatever IsExcluded returns.
                 If AppSettings.IsExcluded(Coefficients.Intercept) Then AppContext.AppContext.AnalysisForm.ShowMessage(ResourceStrings.GetString(118048), CType(ResourceData.ReadInt32(65100), MessageBoxButtons), CType(ResourceData.ReadInt32(65104), MessageBoxIcon))
                 If AppSettings.IsExcluded(Coefficients.LinearTerm) Then AppContext.AppContext.AnalysisForm.ShowMessage(ResourceStrings.GetString(118131), CType(ResourceData.ReadInt32(65108), MessageBoxButtons), CType(ResourceData.ReadInt32(65112), MessageBoxIcon))
 
@@ -888,7 +888,7 @@ Partial Public Module CurveCalculations
 
                     ProcessSecondary()
 
-                    ' Thresholds and Baseline are re-solved only when Q.T matches a stored value.
+                    ' Thresholds and Baseline are re-solved only when FileCodeSettings.SetEOMatFET matches a stored value.
                     ' Otherwise RunSecondaryAnalysis uses the limits already held.
                     If AppSettings.FileCodeSettings.SetEOMatFET = ResourceData.ReadInt32(65128) Then
                         SolveIbpThreshold(ResourceData.ReadInt32(65132) <> 0)

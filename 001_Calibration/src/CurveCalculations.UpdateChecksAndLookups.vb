@@ -5,8 +5,8 @@ Partial Public Module CurveCalculations
         ResetSeries()
         If IsNothing(AppContext.AppContext.AnalysisForm.OutputFile) And IsNothing(AppContext.AppContext.AnalysisForm.LogFile) Then Exit Sub
         ' Comparing a Boolean with Nothing tests for False. This branch runs only when
-        ' useFirst is set and O is not Nothing. The branch below runs only when useFirst is
-        ' False and L is set.
+        ' useFirst is set and OutputFile is not Nothing. The branch below runs only when useFirst is
+        ' False and LogFile is set.
         If useFirst And IsNothing(AppContext.AppContext.AnalysisForm.OutputFile) = Nothing Then
             Series.Cutoff = Math.Round(AppContext.AppContext.AnalysisForm.OutputFile.SampleRate, 0)
             ' Rank is the last index, not a count. TakeFirst reads 0 To Rank inclusive, so it
@@ -81,19 +81,19 @@ Partial Public Module CurveCalculations
         Coefficients.Intercept = AppSettings.ReportTarget.StartSearchTime
         Dim duration As Double
         If useFirst = True Then
-            ' The O source divides by twice the sample rate and the L source by half of it.
-            ' For 6000 points at rate 10 this gives 300 for O and 1200 for L.
+            ' The OutputFile source divides by twice the sample rate and the LogFile source by half of it.
+            ' For 6000 points at rate 10 this gives 300 for OutputFile and 1200 for LogFile.
             duration = AppContext.AppContext.AnalysisForm.OutputFile.PointCount / (AppContext.AppContext.AnalysisForm.OutputFile.SampleRate * 2)
         Else
             duration = AppContext.AppContext.AnalysisForm.LogFile.PointCount / (AppContext.AppContext.AnalysisForm.LogFile.SampleRate * 0.5)
         End If
         ' The slope threshold is a percentage of the total filtered signal. A sum of 1000 with
-        ' C = 5 gives 50.
+        ' AnalysisSlopeStartPercent = 5 gives 50.
         Dim threshold As Double = Series.Valleys.Sum * AppSettings.ActiveOptions.AnalysisSlopeStartPercent / 100
         For i As Integer = 0 To Series.Intervals.Count
             Dim slope As Double = Series.Ranges(i)
             If slope > threshold Then
-                ' An edge counts only if WV is False for its time and it lies after
+                ' An edge counts only if IsExcluded is False for its time and it lies after
                 ' ReportTarget.StartSearchTime. If none qualifies, Intercept keeps that value.
                 If AppSettings.IsExcluded(Series.Intervals(i)) = Nothing And Series.Intervals(i) > AppSettings.ReportTarget.StartSearchTime Then
                     Coefficients.Intercept = Series.Intervals(i)
@@ -460,7 +460,7 @@ Partial Public Module CurveCalculations
     End Function
     Public Function LookupHeight(ByVal time As Double) As Double
         If IsNothing(CurrentSample) Then Return 2279
-        ' The X and S times have stored values. S is used only when the source is not
+        ' The AnalysisIBPDefinition and AnalysisFBPDefinition times have stored values. AnalysisFBPDefinition is used only when the source is not
         ' "Levels". Other times must match a stored time exactly.
         If time = AppSettings.ActiveOptions.AnalysisIBPDefinition Then
             Return CurrentSample.EndValue

@@ -18,7 +18,7 @@ Public Class ReportForm
 
             Case ReportSettingsCache.SettingSlot.First
 
-                ' The first slot has two layouts: NQ picks the alternate one, which uses a
+                ' The first slot has two layouts: ReportTempFandC picks the alternate one, which uses a
                 ' different parameter builder.
                 If ReportSettingsCache.ActiveFilter.ReportTempFandC = True Then Call RefreshAlternateReport() Else Call RefreshStandardReport()
 
