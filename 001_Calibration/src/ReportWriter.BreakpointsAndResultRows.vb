@@ -117,7 +117,7 @@ Partial Module ReportWriter
     End Function
     ''' <summary>
     ''' Returns one formatted line per saved custom breakpoint that has a value. isDetailed picks
-    ''' the sample fields: V, N and Y when True, F, G and S when False. The two branches are
+    ''' the sample fields: IbpCelsius, AltFbpCelsius and PrimaryValues when True, IbpFahrenheit, AltFbpFahrenheit and SecondaryValues when False. The two branches are
     ''' otherwise identical and must be kept in step.
     ''' </summary>
     Public Function CollectBreakpointLines(isDetailed As Boolean, decimals As Integer) As List(Of String)
@@ -142,8 +142,8 @@ Partial Module ReportWriter
 
                     Dim item As SDProcLib.CustomBPItem = ReportSettingsCache.SavedCustomBps(itemIndex)
 
-                    ' Percents equal to X or S take a single sample value instead of a lookup in
-                    ' the X series. For one source name the S value is not written here.
+                    ' Percents equal to AnalysisIBPDefinition or AnalysisFBPDefinition take a single sample value instead of a lookup in
+                    ' the Percents series. For one source name the AnalysisFBPDefinition value is not written here.
                     If item.Percent = AppSettings.ActiveOptions.AnalysisIBPDefinition Then
                         value = FormatRounded(CurveCalculations.CurrentSample.IbpCelsius, decimals, ResourceData.ReadInt32(147932) <> 0)
                         line = FormatLine(item.Percent, value, ResourceData.ReadInt32(147936) <> 0)
@@ -154,7 +154,7 @@ Partial Module ReportWriter
                         line = FormatLine(item.Percent, value, ResourceData.ReadInt32(147952) <> 0)
                         lines.Add(line)
                     End If
-                    ' For that one source name, the first breakpoint above R adds the R and M
+                    ' For that one source name, the first breakpoint above CutPercent adds the CutPercent and Remainder
                     ' lines and ends the loop, so no later breakpoint is reported.
                     If AppSettings.ActiveOptions.SourceName = ResourceStrings.GetString(5550) And item.Percent > CurveCalculations.CurrentSample.CutPercent Then
                         lines.Add(FormatLine(ResourceStrings.GetString(196616), CurveCalculations.CurrentSample.CutPercent.ToString(ResourceStrings.GetString(16511)), ResourceData.ReadInt32(147964) <> 0))
@@ -163,8 +163,8 @@ Partial Module ReportWriter
                     End If
                     If If(item.Percent = AppSettings.ActiveOptions.AnalysisIBPDefinition, 1, 0) = ResourceData.ReadInt32(147972) And If(item.Percent = AppSettings.ActiveOptions.AnalysisFBPDefinition, 1, 0) = ResourceData.ReadInt32(147976) Then
                         ' The search resumes at the last matched position and never goes back.
-                        ' Saved breakpoints must therefore follow the order of X: a percent found
-                        ' earlier in X than the previous match gets no line. Because startIndex is
+                        ' Saved breakpoints must therefore follow the order of Percents: a percent found
+                        ' earlier in Percents than the previous match gets no line. Because startIndex is
                         ' the match itself, a repeated percent maps to the same point again.
                         ' Matching is exact Double equality, so a percent that differs only in its
                         ' last digits is not found.
@@ -183,7 +183,7 @@ Partial Module ReportWriter
 
                 Next
 
-            ' Same steps as the True branch, reading F, G and S instead of V, N and Y.
+            ' Same steps as the True branch, reading IbpFahrenheit, AltFbpFahrenheit and SecondaryValues instead of IbpCelsius, AltFbpCelsius and PrimaryValues.
             Case False
 
                 For itemIndex = ResourceData.ReadInt32(148004) To ReportSettingsCache.SavedCustomBps.GetUpperBound(ResourceData.ReadInt32(148000)) Step ResourceData.ReadInt32(148072)
@@ -230,7 +230,7 @@ Partial Module ReportWriter
 
     ''' <summary>
     ''' Works like CollectBreakpointLines except for one source name. For that source the loop stops
-    ''' silently at the first breakpoint above R. The S, R and M lines are then added after the
+    ''' silently at the first breakpoint above CutPercent. The AnalysisFBPDefinition, CutPercent and Remainder lines are then added after the
     ''' loop, so they always come last.
     ''' </summary>
     Public Function CollectBreakpointLinesDetailed(isDetailed As Boolean, decimals As Integer) As List(Of String)
@@ -263,7 +263,7 @@ Partial Module ReportWriter
                         line = FormatLine(item.Percent, value, ResourceData.ReadInt32(148120) <> 0)
                         lines.Add(line)
                     End If
-                    ' Stops without writing R and M here, because they are appended after the
+                    ' Stops without writing CutPercent and Remainder here, because they are appended after the
                     ' loop.
                     If AppSettings.ActiveOptions.SourceName = ResourceStrings.GetString(5550) And item.Percent > CurveCalculations.CurrentSample.CutPercent Then Exit For
                     If If(item.Percent = AppSettings.ActiveOptions.AnalysisIBPDefinition, 1, 0) = ResourceData.ReadInt32(148132) And If(item.Percent = AppSettings.ActiveOptions.AnalysisFBPDefinition, 1, 0) = ResourceData.ReadInt32(148136) Then
@@ -282,10 +282,10 @@ Partial Module ReportWriter
 
                 Next
 
-                ' The S value is found by searching X for S rather than taken from a sample field.
+                ' The AnalysisFBPDefinition value is found by searching Percents for AnalysisFBPDefinition rather than taken from a sample field.
                 ' It is labelled with a fixed text instead of its percent. It is added only when
                 ' AppSettings.FileCodeSettings.IncludeFBP has one stored value and the found position passes the bound
-                ' check. R and M are appended whether or not that line was written.
+                ' check. CutPercent and Remainder are appended whether or not that line was written.
                 If AppSettings.ActiveOptions.SourceName = ResourceStrings.GetString(5550) Then
 
                     If AppSettings.FileCodeSettings.IncludeFBP = ResourceData.ReadInt32(148168) Then
@@ -309,7 +309,7 @@ Partial Module ReportWriter
 
                 End If
 
-            ' Same as the True branch, with F, G and S in place of V, N and Y.
+            ' Same as the True branch, with IbpFahrenheit, AltFbpFahrenheit and SecondaryValues in place of IbpCelsius, AltFbpCelsius and PrimaryValues.
             Case False
 
                 For itemIndex = ResourceData.ReadInt32(148200) To ReportSettingsCache.SavedCustomBps.GetUpperBound(ResourceData.ReadInt32(148196)) Step ResourceData.ReadInt32(148260)
@@ -492,7 +492,7 @@ Partial Module ReportWriter
 #Region "Templates"
 
     ''' <summary>
-    ''' Builds one row per calibration record: Level from Q, Value from the offset or height lookup,
+    ''' Builds one row per calibration record: Level from Value1, Value from the offset or height lookup,
     ''' and Position from EvaluateWithGrade. All roundings use SavedSettings.TempPrecision places.
     ''' </summary>
     Private Function ComputeResultRows() As ResultRow()
@@ -546,7 +546,7 @@ Partial Module ReportWriter
             height = Math.Round(CurveCalculations.LookupHeight(level), ReportSettingsCache.SavedSettings.TempPrecision)
             evaluated = CurveCalculations.EvaluateWithGrade(level, inputA, inputB, inputC, inputD)
 
-            ' Option Y shows the offset and rounds with Math.Round. Otherwise the height is shown
+            ' Option AnalysisUseCelcius shows the offset and rounds with Math.Round. Otherwise the height is shown
             ' and GeneralHelpers.ScaleRound is used.
             If AppSettings.ActiveOptions.AnalysisUseCelcius Then
 
@@ -595,7 +595,7 @@ Partial Module ReportWriter
     End Function
 
     ''' <summary>
-    ''' Reads calibration records from the ini file at BQ().bs. Whether it stops early with Nothing
+    ''' Reads calibration records from the ini file at AnalysisForm.OperatorName. Whether it stops early with Nothing
     ''' depends on File.Exists for that path.
     ''' </summary>
     Private Function ReadSampleRows() As RawRecord()

@@ -46,7 +46,7 @@ Partial Module ReportWriter
                 Dim position As Double = IndexOfValue(CurveCalculations.CurrentSample.Percents, target)
                 If position > ResourceData.ReadDouble(153456) Then
                     Dim valueText As String = ""
-                    ' The Y option picks which series is read at that same position, Y or S.
+                    ' The AnalysisUseCelcius option picks which series is read at that same position, PrimaryValues or SecondaryValues.
                     If AppSettings.ActiveOptions.AnalysisUseCelcius = True Then
                         valueText = FormatRounded(CurveCalculations.CurrentSample.PrimaryValues(CInt(position)), ReportSettingsCache.SavedSettings.TempPrecision, CBool(ResourceData.ReadInt32(153464)))
                     Else

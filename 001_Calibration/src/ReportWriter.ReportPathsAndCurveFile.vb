@@ -144,10 +144,10 @@ Partial Module ReportWriter
         Dim index As Integer = 0
         Dim primaryBuilder As New StringBuilder
         Dim secondaryBuilder As New StringBuilder
-        ' Without an R series the primary rows leave out the R column and use a different
-        ' separator before H.
+        ' Without a Weights series the primary rows leave out the Weights column and use a different
+        ' separator before Samples.
         If IsNothing(CurveCalculations.Series.Weights) Then
-            ' The Y option picks the second interpolated value, and the first otherwise.
+            ' The AnalysisUseCelcius option picks the second interpolated value, and the first otherwise.
             If AppSettings.ActiveOptions.AnalysisUseCelcius = True Then
                 ' The loop includes Series.Index, so Index is the last index, not the count.
                 For index = 0 To CurveCalculations.Series.Index
@@ -245,7 +245,7 @@ Partial Module ReportWriter
             builder.Append(curveText)
         End If
 
-        ' Secondary mode uses its own header lines and writes no Y option line.
+        ' Secondary mode uses its own header lines and writes no AnalysisUseCelcius option line.
         If IsNothing(curveText) = False And isPrimaryMode = False Then
             builder.AppendLine(ResourceStrings.GetString(62650))
             builder.AppendLine(ResourceStrings.GetString(205529))

@@ -5,7 +5,7 @@ Partial Module ReportWriter
 
     ''' <summary>
     ''' Builds a header and one line per row, with raw and scaled value and position. Column order
-    ''' and scaling direction depend on the Y option.
+    ''' and scaling direction depend on the AnalysisUseCelcius option.
     ''' </summary>
     Private Function RenderSummaryTable(ByVal rows() As ResultRow) As String
         Dim firstHeader As String
@@ -288,7 +288,7 @@ Partial Module ReportWriter
     End Function
 
     ''' <summary>
-    ''' Turns raw calibration records into display rows in the units chosen by the Y option. It then
+    ''' Turns raw calibration records into display rows in the units chosen by the AnalysisUseCelcius option. It then
     ''' fills two positions from their neighbours.
     ''' </summary>
     Private Function LoadEntries() As ResultRow()
@@ -370,7 +370,7 @@ Partial Module ReportWriter
             height = Math.Round(CurveCalculations.LookupHeight(level), ReportSettingsCache.SavedSettings.TempPrecision)
             evaluated = CurveCalculations.EvaluateWithLevel(level, firstParam, secondParam, thirdParam, fourthParam)
 
-            ' Under the Y option the shown value is the offset and positions go through
+            ' Under the AnalysisUseCelcius option the shown value is the offset and positions go through
             ' UnscaleRound. The render functions then apply ScaleRound to those positions under
             ' the same option.
             If AppSettings.ActiveOptions.AnalysisUseCelcius = True Then

@@ -274,7 +274,7 @@ Partial Friend Module ReportWriter
             lower = SettingsStore.GetRegressionDouble(index.ToString, SettingsStore.RegressionSetting.Simdis_F, ini)
             upper = SettingsStore.GetRegressionDouble(index.ToString, SettingsStore.RegressionSetting.D86_F, ini)
 
-            ' marked chooses the A/B coefficient pair; otherwise D/E is used.
+            ' marked chooses the MarkedPredicted/MarkedResidual coefficient pair; otherwise Predicted/Residual is used.
             Select Case marked
                 Case True
                     coefficientA = SettingsStore.GetRegressionDouble(index.ToString, SettingsStore.RegressionSetting.MarkedPredicted, ini)
@@ -370,7 +370,7 @@ Partial Friend Module ReportWriter
                     End If
                     ' The four flag combinations cover every case, so chosen and result are set on
                     ' every pass and nothing carries over from the previous sample. offset is used
-                    ' when Y is set, height otherwise. The scaled value is only rounded when Y and
+                    ' when AnalysisUseCelcius is set, height otherwise. The scaled value is only rounded when AnalysisUseCelcius and
                     ' enabled differ, goes through ScaleRound when both are False and through
                     ' UnscaleRound when both are True.
                     If AppSettings.ActiveOptions.AnalysisUseCelcius And enabled = False Then

@@ -408,7 +408,7 @@ Partial Module ReportWriter
             param.Add(New Microsoft.Reporting.WinForms.ReportParameter(ResourceStrings.GetString(209906), ResourceStrings.GetString(209927) & strConv & ResourceStrings.GetString(66841)))
             param.Add(New Microsoft.Reporting.WinForms.ReportParameter(ResourceStrings.GetString(209934), ResourceStrings.GetString(209957) & strLower & ResourceStrings.GetString(66841)))
             param.Add(New Microsoft.Reporting.WinForms.ReportParameter(ResourceStrings.GetString(209966), ResourceStrings.GetString(209987) & strUpper & ResourceStrings.GetString(66841)))
-            ' The canister sources' weighted result (Margin, M in the twin report) is concatenated
+            ' The canister sources' weighted result (Margin, as in the twin report) is concatenated
             ' with & and no explicit format, unlike the limits above.
             param.Add(New Microsoft.Reporting.WinForms.ReportParameter(ResourceStrings.GetString(209994), ResourceStrings.GetString(210019) & CurveCalculations.Limits.Margin & ResourceStrings.GetString(210032)))
 

@@ -159,7 +159,7 @@ Partial Module ReportWriter
         ' Built once so that every use below in this call shares the same time. It reads
         ' upper-cased long time, then separator 212928, then upper-cased long date.
         Dim timeStamp As String = Now.ToLongTimeString.ToUpper & ResourceStrings.GetString(212928) & Now.ToLongDateString.ToUpper
-        ' When BQ.U.Q is False, 212937 depends only on whether BQ.T is set. 213075 is added
+        ' When AnalysisForm.BaselineView.IsBatchMode is False, 212937 depends only on whether AnalysisForm.TargetFile is set. 213075 is added
         ' only in the set case. The two Ifs below are complementary, so exactly one of them
         ' adds 212937.
         If AppContext.AppContext.AnalysisForm.BaselineView.IsBatchMode = False Then
@@ -177,7 +177,7 @@ Partial Module ReportWriter
             text = Nothing
         End If
 
-        ' When BQ.U.Q is True, 212937 always gets 61353, and 213075 takes the prefix chosen
+        ' When AnalysisForm.BaselineView.IsBatchMode is True, 212937 always gets 61353, and 213075 takes the prefix chosen
         ' from the display options instead of the fixed 213004 label.
         If AppContext.AppContext.AnalysisForm.BaselineView.IsBatchMode Then
             Dim exportedDataName As String = BuildFilterPrefix(timeStamp)
@@ -211,7 +211,7 @@ Partial Module ReportWriter
         parameters.Add(New ReportParameter(ResourceStrings.GetString(213524), text))
         text = Nothing
 
-        ' Prefix 208795 is also put in front of BQ.HV and BQ.BV, so these three value lines
+        ' Prefix 208795 is also put in front of AnalysisForm.ExtraValueText and AnalysisForm.CalibrationName, so these three value lines
         ' share one label.
         parameters.Add(New ReportParameter(ResourceStrings.GetString(213587), ResourceStrings.GetString(208795) & AppContext.AppContext.AnalysisForm.SecondRtMixStatus))
         ' Page size and margins are sent as strings formatted by ToString with the current
@@ -273,7 +273,7 @@ Partial Module ReportWriter
     End Function
 
     ''' <summary>
-    ''' values is only read when BQ.U.Q is True. On the other path the calibration keys are
+    ''' values is only read when AnalysisForm.BaselineView.IsBatchMode is True. On the other path the calibration keys are
     ''' built without it.
     ''' </summary>
     Public Function BuildExtendedParameters(Optional ByVal values As List(Of String) = Nothing) As ReportParameterCollection
@@ -293,8 +293,8 @@ Partial Module ReportWriter
         parameters.Add(New ReportParameter(ResourceStrings.GetString(214696), ResourceStrings.GetString(214741) & AppContext.AppContext.AnalysisForm.Host.CurrProc.LastCalUpdate.ToString))
         text = Nothing
 
-        ' When BQ.U.Q is False, 214796 is set to 61344 and 214843 follows whether BQ.N is set.
-        ' The timestamp text 214979 is only added when BQ.N is set.
+        ' When AnalysisForm.BaselineView.IsBatchMode is False, 214796 is set to 61344 and 214843 follows whether AnalysisForm.NewRTMixFile is set.
+        ' The timestamp text 214979 is only added when AnalysisForm.NewRTMixFile is set.
         If AppContext.AppContext.AnalysisForm.BaselineView.IsBatchMode = False Then
             parameters.Add(New ReportParameter(ResourceStrings.GetString(214796), ResourceStrings.GetString(61344)))
             If IsNothing(AppContext.AppContext.AnalysisForm.NewRTMixFile) = False Then
@@ -308,7 +308,7 @@ Partial Module ReportWriter
             End If
         End If
 
-        ' When BQ.U.Q is True, both flags get 61353 and the timestamp line is always added,
+        ' When AnalysisForm.BaselineView.IsBatchMode is True, both flags get 61353 and the timestamp line is always added,
         ' with a different leading label, 215036.
         If AppContext.AppContext.AnalysisForm.BaselineView.IsBatchMode Then
             parameters.Add(New ReportParameter(ResourceStrings.GetString(214796), ResourceStrings.GetString(61353)))
@@ -326,7 +326,7 @@ Partial Module ReportWriter
         parameters.Add(New ReportParameter(ResourceStrings.GetString(215269), text))
         text = Nothing
 
-        ' This starts as True, so if YXQ leaves the flag unchanged, the 215320 parameter is
+        ' This starts as True, so if PlotBackPressureCurve leaves the flag unchanged, the 215320 parameter is
         ' still added.
         Dim hasBackground As Boolean = True
         AppContext.AppContext.AnalysisForm.PlotBackPressureCurve(hasBackground)
@@ -335,15 +335,15 @@ Partial Module ReportWriter
         End If
 
         ' Only one of this If and the next can add 215389, because they test opposite values
-        ' of BQ.U.Q.
+        ' of AnalysisForm.BaselineView.IsBatchMode.
         If AppContext.AppContext.AnalysisForm.BaselineView.IsBatchMode = False Then
             text = BuildCalibrationKeys(Nothing)
             parameters.Add(New ReportParameter(ResourceStrings.GetString(215389), text))
             text = Nothing
         End If
 
-        ' When BQ.U.Q is True and values is Nothing, 215389 is never added. The key list is
-        ' only filled from values on this path. The BQ.U.Q False path always builds it from
+        ' When AnalysisForm.BaselineView.IsBatchMode is True and values is Nothing, 215389 is never added. The key list is
+        ' only filled from values on this path. The AnalysisForm.BaselineView.IsBatchMode False path always builds it from
         ' Nothing instead.
         If AppContext.AppContext.AnalysisForm.BaselineView.IsBatchMode And IsNothing(values) = False Then
             text = BuildCalibrationKeys(values)

@@ -36,8 +36,8 @@ Partial Module ReportWriter
         My.Forms.AnalysisForm.RefreshChart2()
 
 
-        ' And does not short-circuit, so HasVisibleCutPoints runs even when Q.R is nonzero. The
-        ' warnings tab is chosen only when there is something to warn about and Q.R is 0.
+        ' And does not short-circuit, so HasVisibleCutPoints runs even when FileCodeSettings.ShowWarningsByDefault is nonzero. The
+        ' warnings tab is chosen only when there is something to warn about and FileCodeSettings.ShowWarningsByDefault is 0.
         If HasVisibleCutPoints() = True And AppSettings.FileCodeSettings.ShowWarningsByDefault = 0 Then
 
             My.Forms.AnalysisForm.tabResultsAndWarnings.SelectTab("tabWarnings")
@@ -123,7 +123,7 @@ Partial Module ReportWriter
                 ' The stamp uses a 12-hour clock with an AM/PM designator and dashes in place of
                 ' colons, which file names cannot contain.
                 Dim airdropStamp As String = Format(Now, "dd-MMM-yyyy; hh-mm-tt")
-                ' When AQ is set the name carries no timestamp, so repeated exports of the same
+                ' When StripTextDateTime is set the name carries no timestamp, so repeated exports of the same
                 ' sample get the same file name.
                 If ReportSettingsCache.SavedSettings.StripTextDateTime = True Then Return sampleName Else Return sampleName & " - " & airdropStamp
 
@@ -206,13 +206,13 @@ Partial Module ReportWriter
                     lines.Add(lineText)
                 End If
 
-                ' An empty X makes lastIndex -1, and the loop is skipped.
+                ' An empty Percents makes lastIndex -1, and the loop is skipped.
                 Dim lastIndex As Integer = CurveCalculations.CurrentSample.Percents.Count - 1
 
                 For index = 0 To lastIndex
                     altitude = CurveCalculations.CurrentSample.Percents(index)
 
-                    ' Only X values that are exact multiples of interval are listed. For example,
+                    ' Only Percents values that are exact multiples of interval are listed. For example,
                     ' interval 500 lists 0, 500 and 1000 and skips 250. An interval of zero makes
                     ' Mod return NaN, so no rows are written.
                     If altitude Mod interval = 0 Then
@@ -242,8 +242,8 @@ Partial Module ReportWriter
 
                 If includeMax = True And AppSettings.ActiveOptions.SourceName <> "No Data" Then
 
-                    ' Max E is written only when Q.N is 1 and the maximum velocity value occurs
-                    ' exactly in X. The time-over and area lines follow in either case.
+                    ' Max E is written only when FileCodeSettings.IncludeFBP is 1 and the maximum velocity value occurs
+                    ' exactly in Percents. The time-over and area lines follow in either case.
                     If AppSettings.FileCodeSettings.IncludeFBP = 1 Then
 
                         Dim maxVelocity As Double = AppSettings.ActiveOptions.AnalysisFBPDefinition
@@ -282,7 +282,7 @@ Partial Module ReportWriter
                 For index = 0 To lastIndex
                     altitude = CurveCalculations.CurrentSample.Percents(index)
 
-                    ' This is the same filter as the pressure branch, but values come from S and
+                    ' This is the same filter as the pressure branch, but values come from SecondaryValues and
                     ' are rounded against the temperature bounds.
                     If altitude Mod interval = 0 Then
 
@@ -566,7 +566,7 @@ Partial Module ReportWriter
 
         ' A numeric label, such as a step or a projected value, is written like a value with
         ' decimals and ends in a colon; for example, "500" with 1 decimal becomes "500.0:". Other
-        ' labels only have the X and S names replaced.
+        ' labels only have the AnalysisIBPDefinition and AnalysisFBPDefinition names replaced.
         If NeedsDecimalPlace = True Then
 
             'Then format it.
@@ -769,7 +769,7 @@ Partial Module ReportWriter
             If Cut < 0.5 And enforceMinimumCut = True Then Cut = 0.5
 
             ' With no source data the upper end is capped to the whole part of Limits.Span. For
-            ' example, a U of 1234.7 lowers a BaroHigh of 2000 to 1234.
+            ' example, a Span of 1234.7 lowers a BaroHigh of 2000 to 1234.
             If AppSettings.ActiveOptions.SourceName = "No Data" And BaroHigh > CurveCalculations.Limits.Span Then BaroHigh = Math.Floor(CurveCalculations.Limits.Span)
 
             'variable to hold air temperature or velocity
