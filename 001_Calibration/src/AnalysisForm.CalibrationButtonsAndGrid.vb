@@ -180,7 +180,7 @@ Partial Public NotInheritable Class AnalysisForm
     End Sub
 
     Private Sub UpdateCellReadOnly(ByVal e As Object, ByVal o As System.Windows.Forms.DataGridViewCellEventArgs) Handles gridCalibrationTable.CellEnter
-        ' While BaselineView.Q is set, the ReadOnly flags are left exactly as they were.
+        ' While BaselineView.IsBatchMode is set, the ReadOnly flags are left exactly as they were.
         If BaselineView.IsBatchMode = True Then Exit Sub
         If CInt(CurrentMode) = ResourceData.ReadInt32(97496) Or CInt(CurrentMode) = ResourceData.ReadInt32(97500) Then
             gridCalibrationTable.Rows(o.RowIndex).Cells(o.ColumnIndex).ReadOnly = ResourceData.ReadInt32(97504) <> 0

@@ -48,7 +48,7 @@ Partial Public NotInheritable Class AnalysisForm
             CurveCalculations.InterpolateAt(Math.Round(position, ResourceData.ReadInt32(84832)), primaryValue, secondaryValue)
             Dim primaryText As String = Math.Round(primaryValue, ReportSettingsCache.ActiveFilter.TempPrecision).ToString()
             Dim secondaryText As String = Math.Round(secondaryValue, ReportSettingsCache.ActiveFilter.TempPrecision).ToString()
-            ' Y chooses which value and unit text go in the label: the secondary value with unit
+            ' AnalysisUseCelcius chooses which value and unit text go in the label: the secondary value with unit
             ' 4390, or the primary value with unit 4387. The limit check chooses the colour:
             ' white, or yellow in the blocks that compare it with a number. These blocks are not
             ' chained with Else, so a later match overwrites an earlier label.

@@ -528,7 +528,7 @@ Partial Public NotInheritable Class AnalysisForm
         hasMessage = ResourceData.ReadInt32(86404) <> 0
 
         If If(loadFile, 1, 0) = ResourceData.ReadInt32(86408) Then
-            ' With no path, loading stops before the file check, depending on BaselineView.Q.
+            ' With no path, loading stops before the file check, depending on BaselineView.IsBatchMode.
             If IsNothing(procedurePath) And Me.BaselineView.IsBatchMode Then
                 Exit Sub
             End If

@@ -212,7 +212,7 @@ Partial Public Class AnalysisForm
         Dim tSetTempAtRT As String = txtESTDSetTempAtRT.Text
 
         If CDbl(tSetTempAtRT) > 0 Then
-            ' Every mode other than Generic is checked against CursorStyles.T. Option Compare Text
+            ' Every mode other than Generic is checked against CursorStyles.Size. Option Compare Text
             ' makes the "Generic" match case-insensitive.
             Select Case CurrentMode.ToString
                 Case "Generic"

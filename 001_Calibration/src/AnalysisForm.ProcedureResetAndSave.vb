@@ -150,7 +150,7 @@ Partial Public NotInheritable Class AnalysisForm
             If _isInitialized Then AppSettings.SaveBlankSettings()
             If _hasPendingChanges Then AppSettings.SaveMethodSettings()
             If IsDirty Then AppSettings.SaveExclusionItems()
-            ' XV and VT apply only when the active options source matches resource string 5550.
+            ' LoadProcedureOptions and SaveQuenchSettings apply only when the active options source matches resource string 5550.
             If (AppSettings.ActiveOptions.SourceName = ResourceStrings.GetString(5550)) And _backupPending Then AppSettings.LoadProcedureOptions()
             If (AppSettings.ActiveOptions.SourceName = ResourceStrings.GetString(5550)) And CalibrationSeriesColorOn Then AppSettings.SaveQuenchSettings()
             If _forceTempFlag Then AppSettings.SaveRgoSettings()

@@ -383,7 +383,7 @@ Partial Public Module CalibrationCalculator
             If lowerByLevel.ContainsKey(lowerName) Then lowerLevel = lowerByLevel.Item(lowerName)
         End If
         Dim limit As Double
-        ' If BQ.M equals neither stored value, limit keeps its default of 0.
+        ' If AnalysisForm.CurrentMode equals neither stored value, limit keeps its default of 0.
         If AppContext.AppContext.AnalysisForm.CurrentMode = ResourceData.ReadInt32(130848) Then limit = ChartStyles.LowerLimit.Third
         If AppContext.AppContext.AnalysisForm.CurrentMode = ResourceData.ReadInt32(130852) Then limit = ChartStyles.UpperLimit.Third
         Dim upperByValue As Dictionary(Of String, Double) = SelectCalibrationByValueRange(peakTime, limit)
@@ -469,7 +469,7 @@ Partial Public Module CalibrationCalculator
         Dim limit As Double
         If AppContext.AppContext.AnalysisForm.CurrentMode = ResourceData.ReadInt32(130960) Then limit = ChartStyles.LowerLimit.Third
         If AppContext.AppContext.AnalysisForm.CurrentMode = ResourceData.ReadInt32(130964) Then limit = ChartStyles.UpperLimit.Third
-        ' If BQ.M equals neither stored value, limit keeps its default of 0.
+        ' If AnalysisForm.CurrentMode equals neither stored value, limit keeps its default of 0.
         Dim upper As Dictionary(Of String, Integer) = FindRowInRange(peakTime, limit)
         Dim upperName As String = upper.Keys.ElementAtOrDefault(ResourceData.ReadInt32(130968))
         Dim upperIndex As Integer = upper.Values.ElementAtOrDefault(ResourceData.ReadInt32(130972))

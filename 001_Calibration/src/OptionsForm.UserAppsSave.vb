@@ -601,7 +601,7 @@ Partial Public NotInheritable Class OptionsForm
           End If
         End If
 
-        ' No file is opened unless MV() passes the check above and VarExists is True after
+        ' No file is opened unless CurrentProcedureFile() passes the check above and VarExists is True after
         ' NormalizePath; in that case nothing is deleted.
         If IsNothing(REG) Then Return
 

@@ -179,7 +179,7 @@ Partial Public Class QcReportForm
         Dim signalSeries As Series = Chart1.Series.Add(ResourceStrings.GetString(9181))
         With Chart1.Series(ResourceStrings.GetString(9181))
             .ChartType = CType(ResourceData.ReadInt32(9544), SeriesChartType)
-            ' The colour is copied from the matching series on AppContext.AppContext.AnalysisForm.Chart1 only when BQ.M
+            ' The colour is copied from the matching series on AppContext.AppContext.AnalysisForm.Chart1 only when AnalysisForm.CurrentMode
             ' equals one of the two table values. Otherwise the series keeps the chart's default
             ' colour.
             If AppContext.AppContext.AnalysisForm.CurrentMode = ResourceData.ReadInt32(9548) Then .Color = AppContext.AppContext.AnalysisForm.Chart1.Series(ResourceStrings.GetString(18098)).Color
@@ -392,7 +392,7 @@ Partial Public Class QcReportForm
         If If(AppContext.AppContext.AnalysisForm.CurrentMode = ResourceData.ReadInt32(10160), 1, 0) = ResourceData.ReadInt32(10164) And If(AppContext.AppContext.AnalysisForm.CurrentMode = ResourceData.ReadInt32(10168), 1, 0) = ResourceData.ReadInt32(10172) Then
             Return ResourceData.ReadDouble(10176)
         Else
-            ' The ceiling level is computed only when BQ.M passes the test above. A NaN level and
+            ' The ceiling level is computed only when AnalysisForm.CurrentMode passes the test above. A NaN level and
             ' a level that fails the bound test each return their own table value.
             Dim ceilingLevel As Double = CalibrationCalculator.ComputeCeilingLevel(AppContext.AppContext.AnalysisForm.CurrentMode)
             If Double.IsNaN(ceilingLevel) Then

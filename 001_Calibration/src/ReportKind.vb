@@ -1,5 +1,5 @@
 ''' <summary>
-''' The LIMS download type stored in the settings file (ReportSettingsCache.D): the options page
+''' The LIMS download type stored in the settings file (ReportSettingsCache.LegacyDownloadType): the options page
 ''' stores SetBit.On for CSV, whose file is the export form, and SetBit.Off for TAB, the plain form.
 ''' </summary>
 Public Enum ReportKind As Byte

@@ -52,7 +52,7 @@ Public Module ResultFileIO
         If filePath.Length = 0 Then Return
         If GeneralHelpers.IsExistingDirectoryPath(filePath) = CBool(ResourceData.ReadInt32(143692)) Then Return
         Dim folder As String = Path.GetDirectoryName(filePath)
-        ' When the folder is missing and Q is set, nothing is written and no prompt is shown.
+        ' When the folder is missing and IsBatchMode is set, nothing is written and no prompt is shown.
         If Directory.Exists(folder) = False And AppContext.AppContext.AnalysisForm.BaselineView.IsBatchMode Then
         Else
             Dim logPath As String

@@ -71,7 +71,7 @@ Public NotInheritable Class RgoEditorForm
 
         If LogWriter.DebugLogLevel = 1 Then LogWriter.WriteDebugLog("RGO Editor: form load started", True)
 
-        ' Exactly one of this block and the next runs, depending on BQ.KNQ(). Each checks one unit
+        ' Exactly one of this block and the next runs, depending on AnalysisForm.HasProcedureFile(). Each checks one unit
         ' button.
         If AppContext.AppContext.AnalysisForm.HasProcedureFile() Then
             If AppSettings.ActiveOptions.AnalysisUseCelcius Then
@@ -301,7 +301,7 @@ Public NotInheritable Class RgoEditorForm
             If AppSettings.ActiveOptions.AnalysisIBPDefinition > 0 Then gridRGO.Rows(e.RowIndex).Cells(e.ColumnIndex).Value = AppSettings.ActiveOptions.AnalysisIBPDefinition
         End If
 
-        ' Same rule with option S: 0 gives 100.0, a positive S gives S, a negative S leaves the
+        ' Same rule with option AnalysisFBPDefinition: 0 gives 100.0, a positive AnalysisFBPDefinition gives AnalysisFBPDefinition, a negative AnalysisFBPDefinition leaves the
         ' text.
         If gridRGO.Rows(e.RowIndex).Cells(e.ColumnIndex).Value.ToString = "Disabled" Then
             If AppSettings.ActiveOptions.AnalysisFBPDefinition = 0 Then gridRGO.Rows(e.RowIndex).Cells(e.ColumnIndex).Value = 100.0
