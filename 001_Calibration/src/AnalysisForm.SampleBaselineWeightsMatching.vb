@@ -568,7 +568,7 @@ Partial Public NotInheritable Class AnalysisForm
     End Function
 
     ''' <summary>
-    ''' Same rule as the other filters, applied to the list in Q.X.
+    ''' Same rule as the other filters, applied to the list in FileCodeSettings.ESTDCodes.
     ''' </summary>
     Private Function MatchesExcludeFilter(ByVal fileName As String) As Boolean
         '' limits exist
@@ -591,7 +591,7 @@ Partial Public NotInheritable Class AnalysisForm
     End Function
 
     ''' <summary>
-    ''' True only when the file matches an entry in the Q.X list and also an entry in the Q.H list.
+    ''' True only when the file matches an entry in the ESTDCodes list and also an entry in the ReferenceCodes list.
     ''' If either list is missing, the result is False.
     ''' </summary>
     Private Function MatchesBothFilters(ByVal fileName As String) As Boolean

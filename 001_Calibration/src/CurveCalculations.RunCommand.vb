@@ -93,7 +93,7 @@ Partial Public Module CurveCalculations
                     ClearState()
                     LoadSeries(ResourceData.ReadInt32(63908) <> 0)
 
-                    ' The sample weight stored on BQ.F is used first. It is only looked up from
+                    ' The sample weight stored on ProcedureFile is used first. It is only looked up from
                     ' the file when it fails the stored threshold. Not (x <= t) is also true when
                     ' x is NaN, so an unset NaN weight is looked up too.
                     Limits.Window = AppContext.AppContext.AnalysisForm.ProcedureFile.SampleWeight
@@ -551,7 +551,7 @@ Partial Public Module CurveCalculations
                     PromptForRange(accepted, Limits.Window, Limits.Shift)
 
                     ' Declining the prompt stops the step with a stored message. Nothing is
-                    ' written back to BQ.F or to the result log.
+                    ' written back to ProcedureFile or to the result log.
                     If If(accepted, 1, 0) = ResourceData.ReadInt32(64596) Then
                         message = ResourceStrings.GetString(117047)
                         Exit Sub
@@ -559,8 +559,8 @@ Partial Public Module CurveCalculations
 
                     If accepted Then
 
-                        ' Accepted weights are stored on BQ.F and written to the result log. A
-                        ' later step on the same file can then take them from BQ.F without asking
+                        ' Accepted weights are stored on ProcedureFile and written to the result log. A
+                        ' later step on the same file can then take them from ProcedureFile without asking
                         ' again.
                         AppContext.AppContext.AnalysisForm.ProcedureFile.SampleWeight = Limits.Window
                         AppContext.AppContext.AnalysisForm.ProcedureFile.SolventWeight = Limits.Shift

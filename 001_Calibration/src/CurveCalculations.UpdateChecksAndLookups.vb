@@ -246,7 +246,7 @@ Partial Public Module CurveCalculations
             message = Nothing
             Return False
         End If
-        ' The check passes only when the spread is within Q.U. On failure the message is kept
+        ' The check passes only when the spread is within FileCodeSettings.BlankSamplePointDifference. On failure the message is kept
         ' for display; on success it is cleared.
         If Math.Abs(Series.Length - Series.Index) > AppSettings.FileCodeSettings.BlankSamplePointDifference Then Return False
         message = Nothing

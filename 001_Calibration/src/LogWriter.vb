@@ -314,7 +314,7 @@ Module LogWriter
             Else
                 log.AppendLine(ResourceStrings.GetString(196046) + f)
             End If
-            ' The sample name is appended only when both the F object and its name pass the
+            ' The sample name is appended only when both ProcedureFile and its name pass the
             ' checks. Otherwise the label is written alone, as for the files above.
             If If(IsNothing(AppContext.AppContext.AnalysisForm.ProcedureFile), 1, 0) = ResourceData.ReadInt32(146372) Then
                 If If(IsNothing(AppContext.AppContext.AnalysisForm.ProcedureFile.SampleName), 1, 0) = ResourceData.ReadInt32(146376) Then
