@@ -21,9 +21,10 @@ Partial Public NotInheritable Class AnalysisForm
             yBottom = Chart1.ChartAreas(ResourceData.ReadInt32(84744)).AxisY.ScaleView.ViewMinimum
             yTop = Chart1.ChartAreas(ResourceData.ReadInt32(84748)).AxisY.ScaleView.Size + yBottom - Chart1.ChartAreas(ResourceData.ReadInt32(84752)).AxisY.ScaleView.Size * ResourceData.ReadDouble(84756)
         Else
-            ' Unzoomed, the axis maximum takes the place of the view span in the same formula.
+            ' Unzoomed, the axis range (Maximum - Minimum) takes the place of the view span in the
+            ' same formula.
             yBottom = Chart1.ChartAreas(ResourceData.ReadInt32(84764)).AxisY.Minimum
-            yTop = Chart1.ChartAreas(ResourceData.ReadInt32(84768)).AxisY.Maximum + yBottom - Chart1.ChartAreas(ResourceData.ReadInt32(84772)).AxisY.Maximum * ResourceData.ReadDouble(84776)
+            yTop = Chart1.ChartAreas(ResourceData.ReadInt32(84768)).AxisY.Maximum - (Chart1.ChartAreas(ResourceData.ReadInt32(84772)).AxisY.Maximum - yBottom) * ResourceData.ReadDouble(84776)
         End If
         ' Every exit path of this method reaches ResumeLayout, so the suspend stays balanced.
         Chart1.SuspendLayout()
@@ -31,9 +32,13 @@ Partial Public NotInheritable Class AnalysisForm
             ' Clearing first means the series always holds exactly these two points. Every point
             ' index read below must therefore be 0 or 1, or the indexer throws.
             .Points.Clear()
-            ' The font is now used by the series. It is not disposed at the end of the method, and
-            ' clearing the local only drops this reference.
-            .Font = labelFont
+            ' A new font is given to the series only when it differs from the one it holds; an equal
+            ' one is released here. The font in use is not disposed at the end of the method.
+            If .Font.Equals(labelFont) Then
+                labelFont.Dispose()
+            Else
+                .Font = labelFont
+            End If
             .Points.AddXY(position, yBottom)
             .Points.AddXY(position, yTop)
             .Points(ResourceData.ReadInt32(84784)).Label = Math.Round(position, ResourceData.ReadInt32(84788)).ToString() & ResourceStrings.GetString(131108)
@@ -98,14 +103,18 @@ Partial Public NotInheritable Class AnalysisForm
             yTop = Chart1.ChartAreas(ResourceData.ReadInt32(84968)).AxisY.ScaleView.Size + yBottom - Chart1.ChartAreas(ResourceData.ReadInt32(84972)).AxisY.ScaleView.Size * ResourceData.ReadDouble(84976)
         Else
             yBottom = Chart1.ChartAreas(ResourceData.ReadInt32(84984)).AxisY.Minimum
-            yTop = Chart1.ChartAreas(ResourceData.ReadInt32(84988)).AxisY.Maximum + yBottom - Chart1.ChartAreas(ResourceData.ReadInt32(84992)).AxisY.Maximum * ResourceData.ReadDouble(84996)
+            yTop = Chart1.ChartAreas(ResourceData.ReadInt32(84988)).AxisY.Maximum - (Chart1.ChartAreas(ResourceData.ReadInt32(84992)).AxisY.Maximum - yBottom) * ResourceData.ReadDouble(84996)
         End If
         Chart1.SuspendLayout()
         With Chart1.Series(ResourceStrings.GetString(131020))
             ' Clearing first keeps the series at exactly two points, so the point indexes below
             ' must be 0 or 1.
             .Points.Clear()
-            .Font = labelFont
+            If .Font.Equals(labelFont) Then
+                labelFont.Dispose()
+            Else
+                .Font = labelFont
+            End If
             .Points.AddXY(position, yBottom)
             .Points.AddXY(position, yTop)
             .Points(ResourceData.ReadInt32(85004)).Label = Math.Round(position, ResourceData.ReadInt32(85008)).ToString() & ResourceStrings.GetString(131108)
@@ -226,14 +235,18 @@ Partial Public NotInheritable Class AnalysisForm
             yTop = Chart1.ChartAreas(ResourceData.ReadInt32(85228)).AxisY.ScaleView.Size + yBottom - Chart1.ChartAreas(ResourceData.ReadInt32(85232)).AxisY.ScaleView.Size * ResourceData.ReadDouble(85236)
         Else
             yBottom = Chart1.ChartAreas(ResourceData.ReadInt32(85244)).AxisY.Minimum
-            yTop = Chart1.ChartAreas(ResourceData.ReadInt32(85248)).AxisY.Maximum + yBottom - Chart1.ChartAreas(ResourceData.ReadInt32(85252)).AxisY.Maximum * ResourceData.ReadDouble(85256)
+            yTop = Chart1.ChartAreas(ResourceData.ReadInt32(85248)).AxisY.Maximum - (Chart1.ChartAreas(ResourceData.ReadInt32(85252)).AxisY.Maximum - yBottom) * ResourceData.ReadDouble(85256)
         End If
         Chart1.SuspendLayout()
         With Chart1.Series(ResourceStrings.GetString(71445))
             ' Clearing first keeps the series at exactly two points, so the point indexes below
             ' must be 0 or 1.
             .Points.Clear()
-            .Font = labelFont
+            If .Font.Equals(labelFont) Then
+                labelFont.Dispose()
+            Else
+                .Font = labelFont
+            End If
             .Points.AddXY(position, yBottom)
             .Points.AddXY(position, yTop)
             .Points(ResourceData.ReadInt32(85264)).Label = Math.Round(position, ResourceData.ReadInt32(85268)).ToString() & ResourceStrings.GetString(131108)
@@ -273,7 +286,7 @@ Partial Public NotInheritable Class AnalysisForm
             yTop = Chart1.ChartAreas(ResourceData.ReadInt32(85396)).AxisY.ScaleView.Size + yBottom - Chart1.ChartAreas(ResourceData.ReadInt32(85400)).AxisY.ScaleView.Size * ResourceData.ReadDouble(85404)
         Else
             yBottom = Chart1.ChartAreas(ResourceData.ReadInt32(85412)).AxisY.Minimum
-            yTop = Chart1.ChartAreas(ResourceData.ReadInt32(85416)).AxisY.Maximum + yBottom - Chart1.ChartAreas(ResourceData.ReadInt32(85420)).AxisY.Maximum * ResourceData.ReadDouble(85424)
+            yTop = Chart1.ChartAreas(ResourceData.ReadInt32(85416)).AxisY.Maximum - (Chart1.ChartAreas(ResourceData.ReadInt32(85420)).AxisY.Maximum - yBottom) * ResourceData.ReadDouble(85424)
         End If
         Chart1.SuspendLayout()
         If AppSettings.ActiveOptions.SourceName = ResourceStrings.GetString(5550) Then
@@ -282,7 +295,11 @@ Partial Public NotInheritable Class AnalysisForm
             Dim samplePosition As Double = CurveCalculations.CurrentSample.FbpTime
             With Chart1.Series(ResourceStrings.GetString(71452))
                 .Points.Clear()
-                .Font = labelFont
+                If .Font.Equals(labelFont) Then
+                    labelFont.Dispose()
+                Else
+                    .Font = labelFont
+                End If
                 ' X is rounded as in the label, so the line sits exactly where its label says.
                 .Points.AddXY(Math.Round(samplePosition, ResourceData.ReadInt32(85440)), yBottom)
                 .Points.AddXY(Math.Round(samplePosition, ResourceData.ReadInt32(85444)), yTop)
@@ -308,7 +325,11 @@ Partial Public NotInheritable Class AnalysisForm
         If AppSettings.ActiveOptions.SourceName <> ResourceStrings.GetString(5550) Then
             With Chart1.Series(ResourceStrings.GetString(71452))
                 .Points.Clear()
-                .Font = labelFont
+                If .Font.Equals(labelFont) Then
+                    labelFont.Dispose()
+                Else
+                    .Font = labelFont
+                End If
                 ' For other sources the label values come from interpolating the curve at the
                 ' rounded position.
                 .Points.AddXY(position, yBottom)

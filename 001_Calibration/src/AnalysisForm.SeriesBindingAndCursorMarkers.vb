@@ -301,14 +301,14 @@ Partial Public NotInheritable Class AnalysisForm
         Dim lowerY As Double = ResourceData.ReadDouble(84168)
         Dim labelFont As System.Drawing.Font = New System.Drawing.Font(System.Drawing.FontFamily.GenericSansSerif, ResourceData.ReadSingle(84176), CType(ResourceData.ReadInt32(84180), System.Drawing.FontStyle))
         ' When zoomed, the marker spans the visible view and its top sits at lowerY + Size * (1 -
-        ' factor). Otherwise the top is Minimum + Maximum * (1 - factor), which scales by the axis
-        ' maximum rather than the axis range.
+        ' factor). Otherwise the top is Minimum + (Maximum - Minimum) * (1 - factor), which scales
+        ' by the axis range.
         If Chart1.ChartAreas(ResourceData.ReadInt32(84184)).AxisY.ScaleView.IsZoomed Then
             lowerY = Chart1.ChartAreas(ResourceData.ReadInt32(84188)).AxisY.ScaleView.ViewMinimum
             upperY = Chart1.ChartAreas(ResourceData.ReadInt32(84192)).AxisY.ScaleView.Size + lowerY - Chart1.ChartAreas(ResourceData.ReadInt32(84196)).AxisY.ScaleView.Size * ResourceData.ReadDouble(84200)
         Else
             lowerY = Chart1.ChartAreas(ResourceData.ReadInt32(84208)).AxisY.Minimum
-            upperY = Chart1.ChartAreas(ResourceData.ReadInt32(84212)).AxisY.Maximum + lowerY - Chart1.ChartAreas(ResourceData.ReadInt32(84216)).AxisY.Maximum * ResourceData.ReadDouble(84220)
+            upperY = Chart1.ChartAreas(ResourceData.ReadInt32(84212)).AxisY.Maximum - (Chart1.ChartAreas(ResourceData.ReadInt32(84216)).AxisY.Maximum - lowerY) * ResourceData.ReadDouble(84220)
         End If
         ' Layout is resumed further down only after the marker points and labels are complete. No
         ' early exit lies between the two calls.
@@ -317,7 +317,11 @@ Partial Public NotInheritable Class AnalysisForm
             ' After Clear the series holds exactly the two points added next. Every Points(...)
             ' lookup below must address one of those two.
             .Points.Clear()
-            .Font = labelFont
+            If .Font.Equals(labelFont) Then
+                labelFont.Dispose()
+            Else
+                .Font = labelFont
+            End If
             ' Both points share the same X, so the marker is drawn as a line from lowerY to upperY
             ' at that position.
             .Points.AddXY(position, lowerY)
@@ -381,12 +385,16 @@ Partial Public NotInheritable Class AnalysisForm
             upperY = Chart1.ChartAreas(ResourceData.ReadInt32(84412)).AxisY.ScaleView.Size + lowerY - Chart1.ChartAreas(ResourceData.ReadInt32(84416)).AxisY.ScaleView.Size * ResourceData.ReadDouble(84420)
         Else
             lowerY = Chart1.ChartAreas(ResourceData.ReadInt32(84428)).AxisY.Minimum
-            upperY = Chart1.ChartAreas(ResourceData.ReadInt32(84432)).AxisY.Maximum + lowerY - Chart1.ChartAreas(ResourceData.ReadInt32(84436)).AxisY.Maximum * ResourceData.ReadDouble(84440)
+            upperY = Chart1.ChartAreas(ResourceData.ReadInt32(84432)).AxisY.Maximum - (Chart1.ChartAreas(ResourceData.ReadInt32(84436)).AxisY.Maximum - lowerY) * ResourceData.ReadDouble(84440)
         End If
         Chart1.SuspendLayout()
         With Chart1.Series(ResourceStrings.GetString(126302))
             .Points.Clear()
-            .Font = labelFont
+            If .Font.Equals(labelFont) Then
+                labelFont.Dispose()
+            Else
+                .Font = labelFont
+            End If
             .Points.AddXY(position, lowerY)
             .Points.AddXY(position, upperY)
             .Points(ResourceData.ReadInt32(84448)).Label = Math.Round(position, ResourceData.ReadInt32(84452)).ToString() & ResourceStrings.GetString(131108)
