@@ -328,7 +328,7 @@ Partial Public NotInheritable Class AnalysisForm
             If Chart1.Titles.Count > ResourceData.ReadInt32(86172) Then CType(Chart1.Titles(ResourceData.ReadInt32(86176)), Title).Font = superHeadingFont
         Catch ex As Exception
         Finally
-            Me.Font = Nothing
+            superHeadingFont = Nothing
             settingsFile = Nothing
         End Try
 
