@@ -337,6 +337,7 @@ Partial Public NotInheritable Class AnalysisForm
         _backupPending = ResourceData.ReadInt32(87164) <> 0
         CalibrationSeriesColorOn = ResourceData.ReadInt32(87168) <> 0
         IsLegendVisible = ResourceData.ReadInt32(87172) <> 0
+        _forceTempFlag = False
         ProcedureSaved = ResourceData.ReadInt32(87176) <> 0
     End Sub
 
@@ -360,6 +361,7 @@ Partial Public NotInheritable Class AnalysisForm
             _backupPending = ResourceData.ReadInt32(87208) <> 0
             CalibrationSeriesColorOn = ResourceData.ReadInt32(87212) <> 0
             IsLegendVisible = ResourceData.ReadInt32(87216) <> 0
+            _forceTempFlag = False
         End If
 
         'Save procedure under the new file name
@@ -381,6 +383,7 @@ Partial Public NotInheritable Class AnalysisForm
             _backupPending = ResourceData.ReadInt32(87248) <> 0
             CalibrationSeriesColorOn = ResourceData.ReadInt32(87252) <> 0
             IsLegendVisible = ResourceData.ReadInt32(87256) <> 0
+            _forceTempFlag = False
         End If
     End Sub
 
