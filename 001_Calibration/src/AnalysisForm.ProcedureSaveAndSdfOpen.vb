@@ -94,10 +94,10 @@ Partial Public NotInheritable Class AnalysisForm
         End If
 
         ' The prompt appears only for a non-adjusted procedure with changes while auto-naming is
-        ' on. Only a No answer ends the save here.
+        ' on. A No or Cancel answer ends the save here.
         If (HasUnappliedChanges() Or HasUnsavedChanges()) And isAdjustedProc = False And BaselineView.AutoNameFiles = True Then
             Dim answer As DialogResult = MessageBox.Show(ResourceStrings.GetString(139966), ApplicationTitle, MessageBoxButtons.YesNoCancel, MessageBoxIcon.Warning)
-            If answer = DialogResult.No Then Return
+            If answer = DialogResult.No OrElse answer = DialogResult.Cancel Then Return
         End If
 
         ' Adjusted procedure with pending changes: write it to the new name, reload it from there,
@@ -147,14 +147,14 @@ Partial Public NotInheritable Class AnalysisForm
 
         If LogWriter.DebugLogLevel = 0 Then LogWriter.WriteDebugLog(ResourceStrings.GetString(140841) & filePath, False)
 
-        ' Only an IOException switches the target to the startup folder. Any other failure keeps
-        ' the original path for the save below.
+        ' An IOException or an access-denied error switches the target to the startup folder. Any
+        ' other failure keeps the original path for the save below.
         If System.IO.Directory.Exists(filePath) = False Then
             Try
                 Dim createdDir As System.IO.DirectoryInfo
                 createdDir = System.IO.Directory.CreateDirectory(filePath)
             Catch ex As Exception
-                If TypeOf ex Is System.IO.IOException Then
+                If TypeOf ex Is System.IO.IOException OrElse TypeOf ex Is UnauthorizedAccessException Then
                     filePath = Application.StartupPath
                 End If
             End Try
@@ -247,10 +247,10 @@ Partial Public NotInheritable Class AnalysisForm
 
         If LogWriter.DebugLogLevel = 0 Then LogWriter.WriteDebugLog(ResourceStrings.GetString(139759), False)
 
-        ' Only a No answer ends the save here.
+        ' A No or Cancel answer ends the save here.
         If (HasUnappliedChanges() Or HasUnsavedChanges()) And BaselineView.AutoNameFiles = True Then
             Dim answer As DialogResult = MessageBox.Show(ResourceStrings.GetString(139966), ApplicationTitle, MessageBoxButtons.YesNoCancel, MessageBoxIcon.Warning)
-            If answer = DialogResult.No Then Return
+            If answer = DialogResult.No OrElse answer = DialogResult.Cancel Then Return
         End If
 
         SetBusyStateTimed(True, ChartTextResources.GetLabel8())
@@ -301,7 +301,7 @@ Partial Public NotInheritable Class AnalysisForm
                 Dim createdDir As System.IO.DirectoryInfo
                 createdDir = System.IO.Directory.CreateDirectory(filePath)
             Catch ex As Exception
-                If TypeOf ex Is System.IO.IOException Then
+                If TypeOf ex Is System.IO.IOException OrElse TypeOf ex Is UnauthorizedAccessException Then
                     filePath = Application.StartupPath
                 End If
             End Try
@@ -436,7 +436,7 @@ Partial Public NotInheritable Class AnalysisForm
                 Dim createdDir As System.IO.DirectoryInfo
                 createdDir = System.IO.Directory.CreateDirectory(filePath)
             Catch ex As Exception
-                If TypeOf ex Is System.IO.IOException Then
+                If TypeOf ex Is System.IO.IOException OrElse TypeOf ex Is UnauthorizedAccessException Then
                     filePath = Application.StartupPath
                 End If
             End Try
