@@ -344,24 +344,27 @@ Partial Public NotInheritable Class AnalysisForm
 
         Host.CurrProc.FileName = newProcName
 
-        Host.SaveToSDF(newFileName)
+        Try
+            Host.SaveToSDF(newFileName)
+        Finally
+            ' Always puts the name and every start and end point field back from the AppSettings
+            ' snapshot, so the timestamped name and the written settings live only in the saved file.
+            ' This runs in Finally, so it also runs if SaveToSDF throws.
+            Host.CurrProc.FileName = oldProcName
+            Host.CurrProc.SOMRestrictTime = SOMRestrictTime
+            Host.CurrProc.SOMRestrictTemp = SOMRestrictTemp
+            Host.CurrProc.SOMRestrictValue = SOMRestrictValue
+            Host.CurrProc.SOMForceTime = SOMForceTime
+            Host.CurrProc.SOMForceTemp = SOMForceTemp
+            Host.CurrProc.SOMForceValue = SOMForceValue
 
-        ' Always puts the name and every start and end point field back from the AppSettings
-        ' snapshot, so the timestamped name and the written settings live only in the saved file.
-        Host.CurrProc.FileName = oldProcName
-        Host.CurrProc.SOMRestrictTime = SOMRestrictTime
-        Host.CurrProc.SOMRestrictTemp = SOMRestrictTemp
-        Host.CurrProc.SOMRestrictValue = SOMRestrictValue
-        Host.CurrProc.SOMForceTime = SOMForceTime
-        Host.CurrProc.SOMForceTemp = SOMForceTemp
-        Host.CurrProc.SOMForceValue = SOMForceValue
-
-        Host.CurrProc.EOMRestrictTime = EOMRestrictTime
-        Host.CurrProc.EOMRestrictTemp = EOMRestrictTemp
-        Host.CurrProc.EOMRestrictValue = EOMRestrictValue
-        Host.CurrProc.EOMForceTime = EOMForceTime
-        Host.CurrProc.EOMForceTemp = EOMForceTemp
-        Host.CurrProc.EOMForceValue = EOMForceValue
+            Host.CurrProc.EOMRestrictTime = EOMRestrictTime
+            Host.CurrProc.EOMRestrictTemp = EOMRestrictTemp
+            Host.CurrProc.EOMRestrictValue = EOMRestrictValue
+            Host.CurrProc.EOMForceTime = EOMForceTime
+            Host.CurrProc.EOMForceTemp = EOMForceTemp
+            Host.CurrProc.EOMForceValue = EOMForceValue
+        End Try
 
         SaveCalibrantEntries(newFileName)
 

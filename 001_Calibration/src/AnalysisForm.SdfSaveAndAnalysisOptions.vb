@@ -54,7 +54,7 @@ Partial Public NotInheritable Class AnalysisForm
         'Create the Directory Placeholder
         Dim Dir As String = GetOutputFolder(LastActivePath)
         If LogWriter.DebugLogLevel = 1 Then
-            If IsNothing(Dir) = True Then LogWriter.WriteDebugLog("Dir: " & Dir, True)
+            If IsNothing(Dir) = False Then LogWriter.WriteDebugLog("Dir: " & Dir, True)
         End If
         Dim SdfFileName As String
         Dim dts As String
@@ -74,12 +74,12 @@ Partial Public NotInheritable Class AnalysisForm
             Try
                 System.IO.Directory.CreateDirectory(Dir)
             Catch ep As Exception
-                ' Only an IOException moves the output to the startup folder, which drops any
-                ' timestamp subfolder. Any other exception is caught and Dir stays as it was, so
-                ' SaveToSDF still targets the folder that could not be created.
+                ' An IOException or an access-denied error moves the output to the startup folder,
+                ' which drops any timestamp subfolder. Any other exception is caught and Dir stays
+                ' as it was, so SaveToSDF still targets the folder that could not be created.
                 ex = ep
 
-                If TypeOf ex Is System.IO.IOException Then
+                If TypeOf ex Is System.IO.IOException OrElse TypeOf ex Is UnauthorizedAccessException Then
                     'was unable to create a dir there, write to the application folder
                     Dir = System.Windows.Forms.Application.StartupPath
                 End If
@@ -116,27 +116,29 @@ Partial Public NotInheritable Class AnalysisForm
 
         'Save Data
         Me.Host.CurrProc.FileName = CurrFileNoExt
-        ' If SaveToSDF throws, the restore lines below never run. CurrProc then keeps the
-        ' temporary FileName and the forced search options set above.
-        Me.Host.SaveToSDF(Dir & "\" & SdfFileName & ".sdf")
+        ' The restore lines below run in Finally, so they also run if SaveToSDF throws.
+        Try
+            Me.Host.SaveToSDF(Dir & "\" & SdfFileName & ".sdf")
+        Finally
 
-        'Make Sure the Original Sdf File Remains the Selected Inside the Processing Object
-        Me.Host.CurrProc.FileName = LastActivePath
-        ' The snapshot was read from AppSettings.ActiveOptions but is written into CurrProc. After
-        ' a save, CurrProc holds the active option values, whatever it held before this method
-        ' ran.
-        Me.Host.CurrProc.SOMRestrictTime = BLASTMSOM
-        Me.Host.CurrProc.SOMRestrictTemp = BLTempSOM
-        Me.Host.CurrProc.SOMRestrictValue = BLValueSOM
-        Me.Host.CurrProc.SOMForceTime = SOMTimeBL
-        Me.Host.CurrProc.SOMForceTemp = SOMTempBL
-        Me.Host.CurrProc.SOMForceValue = BLSOMValue
-        Me.Host.CurrProc.EOMRestrictTime = BLASTMEOM
-        Me.Host.CurrProc.EOMRestrictTemp = BLTempEOM
-        Me.Host.CurrProc.EOMRestrictValue = BLValueEOM
-        Me.Host.CurrProc.EOMForceTime = EOMTimeBL
-        Me.Host.CurrProc.EOMForceTemp = EOMTempBL
-        Me.Host.CurrProc.EOMForceValue = BLEOMValue
+            'Make Sure the Original Sdf File Remains the Selected Inside the Processing Object
+            Me.Host.CurrProc.FileName = LastActivePath
+            ' The snapshot was read from AppSettings.ActiveOptions but is written into CurrProc. After
+            ' a save, CurrProc holds the active option values, whatever it held before this method
+            ' ran.
+            Me.Host.CurrProc.SOMRestrictTime = BLASTMSOM
+            Me.Host.CurrProc.SOMRestrictTemp = BLTempSOM
+            Me.Host.CurrProc.SOMRestrictValue = BLValueSOM
+            Me.Host.CurrProc.SOMForceTime = SOMTimeBL
+            Me.Host.CurrProc.SOMForceTemp = SOMTempBL
+            Me.Host.CurrProc.SOMForceValue = BLSOMValue
+            Me.Host.CurrProc.EOMRestrictTime = BLASTMEOM
+            Me.Host.CurrProc.EOMRestrictTemp = BLTempEOM
+            Me.Host.CurrProc.EOMRestrictValue = BLValueEOM
+            Me.Host.CurrProc.EOMForceTime = EOMTimeBL
+            Me.Host.CurrProc.EOMForceTemp = EOMTempBL
+            Me.Host.CurrProc.EOMForceValue = BLEOMValue
+        End Try
 
 
         'Log this event
