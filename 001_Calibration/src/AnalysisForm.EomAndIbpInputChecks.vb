@@ -22,6 +22,7 @@ Partial Public NotInheritable Class AnalysisForm
         If CallByName(CallByName(o_sender, ResourceStrings.GetString(18835), CallType.Get), ResourceStrings.GetString(105594), CallType.Get) = ResourceData.ReadInt32(94484) Then
             CallByName(o_sender, ResourceStrings.GetString(18835), CallType.Let, FormatNumber(AppSettings.DefaultAnalysisMethodFBPRestrictVal, ResourceData.ReadInt32(94500), CType(ResourceData.ReadInt32(94504), TriState), CType(ResourceData.ReadInt32(94508), TriState), CType(ResourceData.ReadInt32(94512), TriState)))
             ShowMessage(ResourceStrings.GetString(143729), CType(ResourceData.ReadInt32(94516), MessageBoxButtons), CType(ResourceData.ReadInt32(94520), MessageBoxIcon))
+            ErrorProvider1.SetError(CType(o_sender, Control), "")
 
             CallByName(o_sender, ResourceStrings.GetString(18907), CallType.Let, ValidBackColor)
             CallByName(o_sender, ResourceStrings.GetString(18926), CallType.Let, ValidForeColor)
@@ -85,6 +86,7 @@ Partial Public NotInheritable Class AnalysisForm
         If CallByName(CallByName(o_sender, ResourceStrings.GetString(18835), CallType.Get), ResourceStrings.GetString(105594), CallType.Get) = ResourceData.ReadInt32(94724) Then
             CallByName(o_sender, ResourceStrings.GetString(18835), CallType.Let, FormatNumber(AppSettings.DefaultAnalysisMethodFBPOverMaterialValue, ResourceData.ReadInt32(94740), CType(ResourceData.ReadInt32(94744), TriState), CType(ResourceData.ReadInt32(94748), TriState), CType(ResourceData.ReadInt32(94752), TriState)))
             ShowMessage(ResourceStrings.GetString(143729), CType(ResourceData.ReadInt32(94756), MessageBoxButtons), CType(ResourceData.ReadInt32(94760), MessageBoxIcon))
+            ErrorProvider1.SetError(CType(o_sender, Control), "")
 
             CallByName(o_sender, ResourceStrings.GetString(18907), CallType.Let, ValidBackColor)
             CallByName(o_sender, ResourceStrings.GetString(18926), CallType.Let, ValidForeColor)
@@ -139,6 +141,7 @@ Partial Public NotInheritable Class AnalysisForm
             ' The restored value comes from a resource string, not AppSettings, and no message is
             ' shown.
             CallByName(o_sender, ResourceStrings.GetString(18835), CallType.Let, ResourceStrings.GetString(16817))
+            ErrorProvider1.SetError(CType(o_sender, Control), "")
             CallByName(o_sender, ResourceStrings.GetString(18907), CallType.Let, ValidBackColor)
             CallByName(o_sender, ResourceStrings.GetString(18926), CallType.Let, ValidForeColor)
             Call MarkControlModified(o_sender)

@@ -65,6 +65,7 @@ Partial Public Class AnalysisForm
             ' field is never left in this state.
             CallByName(sender, ResourceStrings.GetString(18835), CallType.Let, FormatNumber(AppSettings.DefaultAnalysisMethodIBPRestrictVal, ResourceData.ReadInt32(94020), CType(ResourceData.ReadInt32(94024), TriState), CType(ResourceData.ReadInt32(94028), TriState), CType(ResourceData.ReadInt32(94032), TriState)))
             ShowMessage(ResourceStrings.GetString(143729), CType(ResourceData.ReadInt32(94036), MessageBoxButtons), CType(ResourceData.ReadInt32(94040), MessageBoxIcon))
+            ErrorProvider1.SetError(sender, "")
             CallByName(sender, ResourceStrings.GetString(18907), CallType.Let, ValidBackColor)
             CallByName(sender, ResourceStrings.GetString(18926), CallType.Let, ValidForeColor)
             MarkControlModified(sender)
@@ -119,6 +120,7 @@ Partial Public Class AnalysisForm
         If CallByName(CallByName(sender, ResourceStrings.GetString(18835), CallType.Get), ResourceStrings.GetString(105594), CallType.Get) = ResourceData.ReadInt32(94244) Then
             CallByName(sender, ResourceStrings.GetString(18835), CallType.Let, FormatNumber(AppSettings.DefaultAnalysisMethodIBPOverMaterialValue, ResourceData.ReadInt32(94260), CType(ResourceData.ReadInt32(94264), TriState), CType(ResourceData.ReadInt32(94268), TriState), CType(ResourceData.ReadInt32(94272), TriState)))
             ShowMessage(ResourceStrings.GetString(143729), CType(ResourceData.ReadInt32(94276), MessageBoxButtons), CType(ResourceData.ReadInt32(94280), MessageBoxIcon))
+            ErrorProvider1.SetError(sender, "")
             CallByName(sender, ResourceStrings.GetString(18907), CallType.Let, ValidBackColor)
             CallByName(sender, ResourceStrings.GetString(18926), CallType.Let, ValidForeColor)
             MarkControlModified(sender)
