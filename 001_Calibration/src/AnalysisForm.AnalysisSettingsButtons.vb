@@ -15,11 +15,12 @@ Partial Public NotInheritable Class AnalysisForm
         'Data Preprocessor: performs some basic sanity checks on the user defined text fields to make sure they are numeric and within range.
 
         If sender.Text.Length = 0 Then
-            ' Empty input is filled with "0.00" and styled as valid. It never reaches the range
-            ' check below.
+            ' Empty input is filled with "0.00", which is outside the range allowed below, so it
+            ' is flagged with the same range error.
             sender.Text = "0.00"
-            sender.BackColor = ValidBackColor
-            sender.ForeColor = ValidForeColor
+            ErrorProvider1.SetError(sender, "Analysis Component:  Value must be between 0% and 100%")
+            sender.BackColor = ErrorBackColor
+            sender.ForeColor = ErrorForeColor
             MarkControlModified(sender)
         ElseIf Not IsNumeric(sender.Text) Then
             ErrorProvider1.SetError(sender, "Analysis Component:  Value must be numeric.")
