@@ -91,7 +91,7 @@ Partial Public NotInheritable Class AnalysisForm
 
         ' These checks run before the ErrorProvider scans below. That order lets their errors
         ' be counted in this same pass.
-        If txtAnalysisBaselineExpectedIBP.Text <> ResourceStrings.GetString(16504) And txtAnalysisBaselineExpectedFBP.Text <> ResourceStrings.GetString(16504) Then
+        If txtAnalysisBaselineExpectedIBP.Text <> ResourceStrings.GetString(16504) And txtAnalysisBaselineExpectedFBP.Text <> ResourceStrings.GetString(16504) And IsNumeric(txtAnalysisBaselineExpectedIBP.Text) And IsNumeric(txtAnalysisBaselineExpectedFBP.Text) Then
             If CDbl(txtAnalysisBaselineExpectedFBP.Text) < CDbl(txtAnalysisBaselineExpectedIBP.Text) Then
                 ErrorProvider1.SetError(txtAnalysisBaselineExpectedFBP, ResourceStrings.GetString(144716))
             Else
@@ -357,18 +357,18 @@ Partial Public NotInheritable Class AnalysisForm
 
 #Region "Get analysis settings"
     ''' <summary>
-    ''' Uses the current culture, unlike CollectAnalysisSettings, so the same text can give
-    ''' different numbers in validation and in the stored settings. Unparsable text returns 0.
+    ''' Uses InvariantCulture, like CollectAnalysisSettings, so the same text gives the same
+    ''' number in validation and in the stored settings. Unparsable text returns 0.
     ''' </summary>
     Private Function GetSomValue() As Double
 
         If chkAnalysisSOMSearch.Checked Then
             Dim nSOMRV As Double
-            Double.TryParse(txtAnalysisSOMRestrictValue.Text, nSOMRV)
+            Double.TryParse(txtAnalysisSOMRestrictValue.Text, CType(ResourceData.ReadInt32(96688), NumberStyles), CultureInfo.InvariantCulture, nSOMRV)
             Return nSOMRV
         Else
             Dim nSOMFV As Double
-            Double.TryParse(txtAnalysisSOMForceValue.Text, nSOMFV)
+            Double.TryParse(txtAnalysisSOMForceValue.Text, CType(ResourceData.ReadInt32(96756), NumberStyles), CultureInfo.InvariantCulture, nSOMFV)
             Return nSOMFV
         End If
 
@@ -384,17 +384,17 @@ Partial Public NotInheritable Class AnalysisForm
         End If
     End Function
     ''' <summary>
-    ''' Same rules as GetSomValue: current culture, 0 on unparsable text, and the forced value
+    ''' Same rules as GetSomValue: invariant culture, 0 on unparsable text, and the forced value
     ''' whenever search is unchecked.
     ''' </summary>
     Private Function GetEomValue() As Double
         If chkAnalysisEOMSearch.Checked Then
             Dim nEOMRV As Double
-            Double.TryParse(txtAnalysisEOMRestrictValue.Text, nEOMRV)
+            Double.TryParse(txtAnalysisEOMRestrictValue.Text, CType(ResourceData.ReadInt32(96824), NumberStyles), CultureInfo.InvariantCulture, nEOMRV)
             Return nEOMRV
         Else
             Dim nEOMFV As Double
-            Double.TryParse(txtAnalysisEOMForceValue.Text, nEOMFV)
+            Double.TryParse(txtAnalysisEOMForceValue.Text, CType(ResourceData.ReadInt32(96892), NumberStyles), CultureInfo.InvariantCulture, nEOMFV)
             Return nEOMFV
         End If
     End Function
