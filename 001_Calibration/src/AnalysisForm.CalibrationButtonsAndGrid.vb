@@ -545,12 +545,12 @@ Partial Public NotInheritable Class AnalysisForm
             CalibrationCalculator.ApplyRowColors(CType(ResourceData.ReadInt32(98184), PlotMode))
             UpdatePointLabels(CType(ResourceData.ReadInt32(98188), PlotMode))
         End If
-        ' Reverting reads BackupPoints(BackupIndex) directly, so this path needs the edited name
-        ' to be present in BackupPoints.
+        ' Reverting reads BackupPoints(BackupIndex), so the cell is only reverted when the edited
+        ' name is present in BackupPoints.
         If CalPoint.IsFixed And (IsValid = (ResourceData.ReadInt32(98192) <> 0)) Then
             If LogWriter.DebugLogLevel = ResourceData.ReadInt32(98196) Then LogWriter.WriteDebugLog(ResourceStrings.GetString(149330), ResourceData.ReadInt32(98200) <> 0)
             If LogWriter.DebugLogLevel = ResourceData.ReadInt32(98204) Then LogWriter.WriteDebugLog(ResourceStrings.GetString(149241), ResourceData.ReadInt32(98208) <> 0)
-            CalibrationCalculator.SetCell(e.RowIndex, CType(ResourceData.ReadInt32(98212), CalibrationCalculator.ColumnKind), CalibrationCalculator.BackupPoints(BackupIndex).RetentionTime)
+            If BackupIndex >= 0 Then CalibrationCalculator.SetCell(e.RowIndex, CType(ResourceData.ReadInt32(98212), CalibrationCalculator.ColumnKind), CalibrationCalculator.BackupPoints(BackupIndex).RetentionTime)
             ShowMessage(ErrMsg, CType(ResourceData.ReadInt32(98216), MessageBoxButtons), CType(ResourceData.ReadInt32(98220), MessageBoxIcon))
         End If
         If (CalPoint.IsFixed = (ResourceData.ReadInt32(98224) <> 0)) And IsValid Then
