@@ -706,6 +706,7 @@ Partial Public NotInheritable Class AnalysisForm
         Dim result As DialogResult = CType(ResourceData.ReadInt32(99032), DialogResult)
         SaveFileDialog1.Filter = ResourceStrings.GetString(136705)
         SaveFileDialog1.FileName = ""
+        If IsNothing(Me.ActiveRTMixFile) Then Exit Sub
         Dim rtMixPath As String = Me.ActiveRTMixFile.FileName
         If IsNothing(rtMixPath) Then Exit Sub
         Dim procedurePath As String = Me.Host.CurrProc.FileName
