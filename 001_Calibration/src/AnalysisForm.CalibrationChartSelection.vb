@@ -96,7 +96,7 @@ Partial Public NotInheritable Class AnalysisForm
                     Next
                     sPoint = Nothing
 
-                    InputComponentPoint.Label = Nothing
+                    If Not IsNothing(InputComponentPoint) Then InputComponentPoint.Label = Nothing
 
                     If bolIDd = True Then
                         sPoint = ResourceStrings.GetString(112263) & FormatNumber(dblp, ResourceData.ReadInt32(99348), CType(ResourceData.ReadInt32(99352), TriState), CType(ResourceData.ReadInt32(99356), TriState), CType(ResourceData.ReadInt32(99360), TriState)) & ResourceStrings.GetString(130520) & strID
@@ -110,7 +110,7 @@ Partial Public NotInheritable Class AnalysisForm
                     End If
                     ' The label goes on the point at FC, the peak's own index, not on the span
                     ' that was cleared.
-                    If If(IsNothing(sPoint), 1, 0) = ResourceData.ReadInt32(99392) Then
+                    If If(IsNothing(sPoint), 1, 0) = ResourceData.ReadInt32(99392) AndAlso FC < Chart1.Series(sPeakLabel).Points.Count Then
                         InputComponentPoint = Chart1.Series(sPeakLabel).Points.Item(CInt(FC))
                         InputComponentPoint.Font = BC
                         InputComponentPoint.LabelForeColor = Chart1.Series(sPeakLabel).Color
@@ -174,7 +174,7 @@ Partial Public NotInheritable Class AnalysisForm
                     Next
                     sPoint = Nothing
 
-                    InputComponentPoint.Label = Nothing
+                    If Not IsNothing(InputComponentPoint) Then InputComponentPoint.Label = Nothing
 
                     ' In this mode a fixed peak gets its name in the label only when IsEnabled is
                     ' set, and IsValid switches the label prefix. The area rule below also
@@ -191,7 +191,7 @@ Partial Public NotInheritable Class AnalysisForm
                         sPoint = ResourceStrings.GetString(112263) & FormatNumber(dblp, ResourceData.ReadInt32(99536), CType(ResourceData.ReadInt32(99540), TriState), CType(ResourceData.ReadInt32(99544), TriState), CType(ResourceData.ReadInt32(99548), TriState))
                     End If
 
-                    If If(IsNothing(sPoint), 1, 0) = ResourceData.ReadInt32(99552) Then
+                    If If(IsNothing(sPoint), 1, 0) = ResourceData.ReadInt32(99552) AndAlso FC < Chart1.Series(sPeakLabel).Points.Count Then
                         InputComponentPoint = Chart1.Series(sPeakLabel).Points.Item(CInt(FC))
                         InputComponentPoint.Font = BC
                         InputComponentPoint.LabelForeColor = Chart1.Series(sPeakLabel).Color
@@ -249,7 +249,7 @@ Partial Public NotInheritable Class AnalysisForm
                     Next
                     sPoint = Nothing
 
-                    InputComponentPoint.Label = Nothing
+                    If Not IsNothing(InputComponentPoint) Then InputComponentPoint.Label = Nothing
 
 
                     ' This mode has no IsEnabled check. IsValid gates both the named label and the
@@ -261,7 +261,7 @@ Partial Public NotInheritable Class AnalysisForm
                     If If(bolIDd, 1, 0) = ResourceData.ReadInt32(99668) And bolUnder And Math.Round(dblPeakArea, ResourceData.ReadInt32(99672)) > Math.Round(dblThresholdPeakArea, ResourceData.ReadInt32(99676)) Then
                         sPoint = ResourceStrings.GetString(112263) & FormatNumber(dblp, ResourceData.ReadInt32(99680), CType(ResourceData.ReadInt32(99684), TriState), CType(ResourceData.ReadInt32(99688), TriState), CType(ResourceData.ReadInt32(99692), TriState))
                     End If
-                    If If(IsNothing(sPoint), 1, 0) = ResourceData.ReadInt32(99696) Then
+                    If If(IsNothing(sPoint), 1, 0) = ResourceData.ReadInt32(99696) AndAlso FC < Chart1.Series(sPeakLabel).Points.Count Then
                         InputComponentPoint = Chart1.Series(sPeakLabel).Points.Item(CInt(FC))
                         InputComponentPoint.Font = BC
                         InputComponentPoint.LabelForeColor = Chart1.Series(sPeakLabel).Color
