@@ -263,7 +263,7 @@ Partial Public NotInheritable Class AnalysisForm
             ' Bpf is formatted with a stored format string. MarkSettingChanged then flags the box
             ' as edited.
             txtESTDCalculateBPDistributionToTemperature.Text = point.Bpf.ToString(ResourceStrings.GetString(16511))
-            MarkSettingChanged(e)
+            MarkSettingChanged(txtESTDCalculateBPDistributionToTemperature)
             point = Nothing
             ErrorProvider1.SetError(txtESTDSetTempAtRT, "")
         End If
