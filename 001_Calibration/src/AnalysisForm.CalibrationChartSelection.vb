@@ -681,7 +681,7 @@ Partial Public NotInheritable Class AnalysisForm
     End Sub
     ''' <summary>
     ''' Non-numeric text is replaced by a stored default and nothing else changes. Numeric text is
-    ''' parsed with the invariant culture, while IsNumeric follows the current culture. When
+    ''' parsed with the current culture, as IsNumeric checks it. When
     ''' TryParse fails it sets the value to 0. Values under the stored limit are replaced by the
     ''' stored floor in both the text and the value.
     ''' </summary>
@@ -692,7 +692,7 @@ Partial Public NotInheritable Class AnalysisForm
             txtCalibrationAreaReject.Text = CStr(ResourceData.ReadInt32(100204))
 
         Else
-            Double.TryParse(txtCalibrationAreaReject.Text, CType(ResourceData.ReadInt32(100208), NumberStyles), CultureInfo.InvariantCulture, LPeakAreaThresh)
+            Double.TryParse(txtCalibrationAreaReject.Text, CType(ResourceData.ReadInt32(100208), NumberStyles), CultureInfo.CurrentCulture, LPeakAreaThresh)
 
 
             txtCalibrationAreaReject.Text = Format(LPeakAreaThresh, ResourceStrings.GetString(105607))

@@ -56,7 +56,7 @@ Partial Public NotInheritable Class AnalysisForm
     End Sub
     ''' <summary>
     ''' This is the reverse of ShowEstdSettings. ShowEstdSettings writes numbers as text with the
-    ''' current culture, while this method parses them with InvariantCulture, so any change to the
+    ''' current culture, and this method parses them with the current culture as well, so any change to the
     ''' display format must be matched here.
     ''' </summary>
     Private Sub ReadEstdSettings()
@@ -64,14 +64,14 @@ Partial Public NotInheritable Class AnalysisForm
         ' to ReportTarget, so unparsable text stores 0 rather than keeping the old value. Text too
         ' short to pass the length check leaves the setting untouched. The same holds for every
         ' TryParse call in this method.
-        If txtESTDResponseFactor.Text.Length > ResourceData.ReadInt32(103940) Then Double.TryParse(txtESTDResponseFactor.Text, CType(ResourceData.ReadInt32(103944), Globalization.NumberStyles), System.Globalization.CultureInfo.InvariantCulture, AppSettings.ReportTarget.ResponseFactor)
-        If txtESTDStartOfMaterial.Text.Length > ResourceData.ReadInt32(103948) Then Double.TryParse(txtESTDStartOfMaterial.Text, CType(ResourceData.ReadInt32(103952), Globalization.NumberStyles), System.Globalization.CultureInfo.InvariantCulture, AppSettings.ReportTarget.StartOfMaterial)
-        If txtESTDEndOfMaterial.Text.Length > ResourceData.ReadInt32(103956) Then Double.TryParse(txtESTDEndOfMaterial.Text, CType(ResourceData.ReadInt32(103960), Globalization.NumberStyles), System.Globalization.CultureInfo.InvariantCulture, AppSettings.ReportTarget.EndOfMaterial)
-        If txtESTDTotalArea.Text.Length > ResourceData.ReadInt32(103964) Then Double.TryParse(txtESTDTotalArea.Text, CType(ResourceData.ReadInt32(103968), Globalization.NumberStyles), System.Globalization.CultureInfo.InvariantCulture, AppSettings.ReportTarget.TotalArea)
+        If txtESTDResponseFactor.Text.Length > ResourceData.ReadInt32(103940) Then Double.TryParse(txtESTDResponseFactor.Text, CType(ResourceData.ReadInt32(103944), Globalization.NumberStyles), System.Globalization.CultureInfo.CurrentCulture, AppSettings.ReportTarget.ResponseFactor)
+        If txtESTDStartOfMaterial.Text.Length > ResourceData.ReadInt32(103948) Then Double.TryParse(txtESTDStartOfMaterial.Text, CType(ResourceData.ReadInt32(103952), Globalization.NumberStyles), System.Globalization.CultureInfo.CurrentCulture, AppSettings.ReportTarget.StartOfMaterial)
+        If txtESTDEndOfMaterial.Text.Length > ResourceData.ReadInt32(103956) Then Double.TryParse(txtESTDEndOfMaterial.Text, CType(ResourceData.ReadInt32(103960), Globalization.NumberStyles), System.Globalization.CultureInfo.CurrentCulture, AppSettings.ReportTarget.EndOfMaterial)
+        If txtESTDTotalArea.Text.Length > ResourceData.ReadInt32(103964) Then Double.TryParse(txtESTDTotalArea.Text, CType(ResourceData.ReadInt32(103968), Globalization.NumberStyles), System.Globalization.CultureInfo.CurrentCulture, AppSettings.ReportTarget.TotalArea)
 
         If txtESTDFile.Text.Length > ResourceData.ReadInt32(103972) Then AppSettings.ReportTarget.FileName = txtESTDFile.Text
-        If txtESTDSampleWeight.Text.Length > ResourceData.ReadInt32(103976) Then Double.TryParse(txtESTDSampleWeight.Text, CType(ResourceData.ReadInt32(103980), Globalization.NumberStyles), System.Globalization.CultureInfo.InvariantCulture, AppSettings.ReportTarget.SampleWeight)
-        If txtESTDSolventWeight.Text.Length > ResourceData.ReadInt32(103984) Then Double.TryParse(txtESTDSolventWeight.Text, CType(ResourceData.ReadInt32(103988), Globalization.NumberStyles), System.Globalization.CultureInfo.InvariantCulture, AppSettings.ReportTarget.SolventWeight)
+        If txtESTDSampleWeight.Text.Length > ResourceData.ReadInt32(103976) Then Double.TryParse(txtESTDSampleWeight.Text, CType(ResourceData.ReadInt32(103980), Globalization.NumberStyles), System.Globalization.CultureInfo.CurrentCulture, AppSettings.ReportTarget.SampleWeight)
+        If txtESTDSolventWeight.Text.Length > ResourceData.ReadInt32(103984) Then Double.TryParse(txtESTDSolventWeight.Text, CType(ResourceData.ReadInt32(103988), Globalization.NumberStyles), System.Globalization.CultureInfo.CurrentCulture, AppSettings.ReportTarget.SolventWeight)
         If chkESTDAutoCalculateAndReplaceRF.Checked = True Then
             AppSettings.ReportTarget.AutoCalculateandReplaceAutoRF = ResourceData.ReadInt32(103992) <> 0
         Else
@@ -87,7 +87,7 @@ Partial Public NotInheritable Class AnalysisForm
         Else
             AppSettings.ReportTarget.LockEndOfMaterial = ResourceData.ReadInt32(104012) <> 0
         End If
-        If txtESTDStartSearchTime.Text.Length > ResourceData.ReadInt32(104016) Then Double.TryParse(txtESTDStartSearchTime.Text, CType(ResourceData.ReadInt32(104020), Globalization.NumberStyles), System.Globalization.CultureInfo.InvariantCulture, AppSettings.ReportTarget.StartSearchTime)
+        If txtESTDStartSearchTime.Text.Length > ResourceData.ReadInt32(104016) Then Double.TryParse(txtESTDStartSearchTime.Text, CType(ResourceData.ReadInt32(104020), Globalization.NumberStyles), System.Globalization.CultureInfo.CurrentCulture, AppSettings.ReportTarget.StartSearchTime)
         If rdoESTDUseCalculatedMatBal.Checked = True Then
             AppSettings.ReportTarget.CalculateCumCondDistWith_MaterialBalance = ResourceData.ReadInt32(104024) <> 0
         Else
@@ -97,13 +97,13 @@ Partial Public NotInheritable Class AnalysisForm
         ' is stored. When the check box is not checked, the stored threshold is replaced by a
         ' fixed value whatever the text box holds.
         Dim TheEntrySetting As Double
-        Dim TheResult As Boolean = Double.TryParse(txtESTDForceMatBalGreaterThanPercent.Text, CType(ResourceData.ReadInt32(104032), Globalization.NumberStyles), System.Globalization.CultureInfo.InvariantCulture, TheEntrySetting)
+        Dim TheResult As Boolean = Double.TryParse(txtESTDForceMatBalGreaterThanPercent.Text, CType(ResourceData.ReadInt32(104032), Globalization.NumberStyles), System.Globalization.CultureInfo.CurrentCulture, TheEntrySetting)
         If chkESTDForceTo100IfMatBalGreaterThan.Checked = True And TheEntrySetting > ResourceData.ReadDouble(104036) Then
             AppSettings.ReportTarget.ForceMatBalTo100IfMatBalGreaterThan = TheEntrySetting
         Else
             AppSettings.ReportTarget.ForceMatBalTo100IfMatBalGreaterThan = ResourceData.ReadDouble(104044)
         End If
-        If txtESTDCalculateBPDistributionToTemperature.Text.Length > ResourceData.ReadInt32(104052) Then Double.TryParse(txtESTDCalculateBPDistributionToTemperature.Text, CType(ResourceData.ReadInt32(104056), Globalization.NumberStyles), System.Globalization.CultureInfo.InvariantCulture, AppSettings.ReportTarget.BPDistributionLimit)
+        If txtESTDCalculateBPDistributionToTemperature.Text.Length > ResourceData.ReadInt32(104052) Then Double.TryParse(txtESTDCalculateBPDistributionToTemperature.Text, CType(ResourceData.ReadInt32(104056), Globalization.NumberStyles), System.Globalization.CultureInfo.CurrentCulture, AppSettings.ReportTarget.BPDistributionLimit)
 
     End Sub
     ''' <summary>
@@ -390,7 +390,7 @@ Partial Public NotInheritable Class AnalysisForm
         ' The order matters here. ShowSampleValues puts the newly computed coefficients into the
         ' text boxes, and ReadEstdSettings then reads every control back into ReportTarget. The
         ' file's values therefore reach the settings only through the controls, after the same
-        ' length checks and invariant-culture parsing.
+        ' length checks and current-culture parsing.
         ShowSampleValues()
         ReadEstdSettings()
         BindLoadFile()
@@ -570,7 +570,7 @@ Partial Public NotInheritable Class AnalysisForm
     ''' </summary>
     Private Sub PopulateRgoList(ByVal sender As Object, ByVal e As System.EventArgs) Handles RgoCombo.DropDown
         Dim TempOpenedRGO As New IniFile(ProcedureDescription)
-        Dim TempGroups() As String = TempOpenedRGO.GetSectionNames(ProcedureDescription)
+        Dim TempGroups() As String = If(TempOpenedRGO.GetSectionNames(ProcedureDescription), New String() {})
         Dim FoundpForgI As Boolean = ResourceData.ReadInt32(104568) <> 0
         If If(IsNothing(TempGroups), 1, 0) = ResourceData.ReadInt32(104572) Then
             For ggg As Integer = ResourceData.ReadInt32(104580) To TempGroups.GetUpperBound(ResourceData.ReadInt32(104576)) Step ResourceData.ReadInt32(104612)

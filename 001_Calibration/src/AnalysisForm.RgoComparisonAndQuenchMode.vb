@@ -447,13 +447,12 @@ Partial Public NotInheritable Class AnalysisForm
     ''' this is called.
     ''' </summary>
     Private Sub ReadQuenchAutoInputs()
-        ' Parsing uses the invariant culture, so only "." is accepted as a decimal separator
-        ' whatever the user's locale. A failed parse stores 0 in the setting rather than
-        ' keeping its old value.
-        Double.TryParse(txtQuenchAutoStartTime.Text, ResourceData.ReadInt32(105420), CultureInfo.InvariantCulture, AppSettings.OptionState.AutoStartTime)
-        Double.TryParse(txtQuenchAutoEndTime.Text, ResourceData.ReadInt32(105424), CultureInfo.InvariantCulture, AppSettings.OptionState.AutoEndTime)
-        Double.TryParse(txtQuenchAutoThreshold.Text, ResourceData.ReadInt32(105428), CultureInfo.InvariantCulture, AppSettings.OptionState.AutoThreshold)
-        Double.TryParse(txtQuenchAutoFactor.Text, ResourceData.ReadInt32(105432), CultureInfo.InvariantCulture, AppSettings.OptionState.AutoFactor)
+        ' Parsing uses the current culture, as the boxes are filled with FormatNumber. A failed
+        ' parse stores 0 in the setting rather than keeping its old value.
+        Double.TryParse(txtQuenchAutoStartTime.Text, ResourceData.ReadInt32(105420), CultureInfo.CurrentCulture, AppSettings.OptionState.AutoStartTime)
+        Double.TryParse(txtQuenchAutoEndTime.Text, ResourceData.ReadInt32(105424), CultureInfo.CurrentCulture, AppSettings.OptionState.AutoEndTime)
+        Double.TryParse(txtQuenchAutoThreshold.Text, ResourceData.ReadInt32(105428), CultureInfo.CurrentCulture, AppSettings.OptionState.AutoThreshold)
+        Double.TryParse(txtQuenchAutoFactor.Text, ResourceData.ReadInt32(105432), CultureInfo.CurrentCulture, AppSettings.OptionState.AutoFactor)
     End Sub
 
     Private Sub ApplyQuenchMode(ByVal mode As AnalysisViewMode)
