@@ -197,7 +197,7 @@ Partial Public NotInheritable Class AnalysisForm
                         blnMatchFound = False
                         For aR2 As Integer = 0 To iLastQuenchCnt
                             ' The IsNot Nothing guard skips the unused slot 0 of the saved array.
-                            If _quenchItems(aR2) IsNot Nothing AndAlso aQItems(aR1).QStart = _quenchItems(aR2).QStart And aQItems(aR1).QEnd = _quenchItems(aR2).QEnd Then
+                            If _quenchItems(aR2) IsNot Nothing AndAlso aQItems(aR1).QStart = _quenchItems(aR2).QStart AndAlso aQItems(aR1).QEnd = _quenchItems(aR2).QEnd Then
                                 blnMatchFound = True
                             End If
                         Next
@@ -246,10 +246,10 @@ Partial Public NotInheritable Class AnalysisForm
     Private Sub ValidateAutoTimes(Optional ByRef ErrorString As String = Nothing)
         Dim AutoStart As Double = Nothing
         Dim AutoEnd As Double = Nothing
-        Dim booStartisValid = Double.TryParse(txtQuenchAutoStartTime.Text, Globalization.NumberStyles.AllowLeadingWhite Or Globalization.NumberStyles.AllowTrailingWhite, Globalization.CultureInfo.InvariantCulture, AutoStart)
-        Double.TryParse(txtQuenchAutoEndTime.Text, Globalization.NumberStyles.AllowLeadingWhite Or Globalization.NumberStyles.AllowTrailingWhite, Globalization.CultureInfo.InvariantCulture, AutoEnd)
+        Dim booStartisValid = Double.TryParse(txtQuenchAutoStartTime.Text, Globalization.NumberStyles.AllowLeadingWhite Or Globalization.NumberStyles.AllowTrailingWhite Or Globalization.NumberStyles.AllowDecimalPoint, Globalization.CultureInfo.CurrentCulture, AutoStart)
+        Double.TryParse(txtQuenchAutoEndTime.Text, Globalization.NumberStyles.AllowLeadingWhite Or Globalization.NumberStyles.AllowTrailingWhite Or Globalization.NumberStyles.AllowDecimalPoint, Globalization.CultureInfo.CurrentCulture, AutoEnd)
         ' AutoStart and AutoEnd stay 0 when their text does not parse.
-        If AutoStart >= AutoEnd And (AutoStart = Nothing And AutoEnd = Nothing) Then
+        If AutoStart >= AutoEnd And Not (AutoStart = Nothing And AutoEnd = Nothing) Then
             ErrorProvider1.SetError(txtQuenchAutoEndTime, "The Auto End of Quench value must be greater than Auto Start.")
             txtQuenchAutoEndTime.ForeColor = ErrorBackColor
             txtQuenchAutoEndTime.BackColor = ErrorForeColor
@@ -275,7 +275,7 @@ Partial Public NotInheritable Class AnalysisForm
                 End If
             End If
         Next
-        If iSCnt > 1 Then
+        If iSCnt > 0 Then
             ErrorString = iSCnt.ToString & "Errors found."
         End If
     End Sub
