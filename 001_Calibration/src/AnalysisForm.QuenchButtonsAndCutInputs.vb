@@ -205,11 +205,6 @@ Partial Public NotInheritable Class AnalysisForm
     Private Sub SaveQuenchChanges(
         ByVal sender As System.Object, ByVal e As System.EventArgs
     ) Handles btnQuenchApplyChanges.Click
-        '
-        ' Clear our chart annotations.
-        '
-        Call ClearAnnotations()
-
         Dim VAR_TEMP_ARRAY As String = ""
         ' ValidateAutoTimes fills the string with a message. Any text means stop before the
         ' settings are touched.
@@ -218,6 +213,11 @@ Partial Public NotInheritable Class AnalysisForm
             ShowMessage(VAR_TEMP_ARRAY, MessageBoxButtons.OK, MessageBoxIcon.Error)
             Exit Sub
         End If
+
+        '
+        ' Clear our chart annotations.
+        '
+        Call ClearAnnotations()
 
         Call ReadQuenchAutoInputs()
 
@@ -298,9 +298,8 @@ Partial Public NotInheritable Class AnalysisForm
             ' was.
             btnCutPointsGenerateCuts.Enabled = 0
         Else
-            btnCutPointsGenerateCuts.Enabled = 1
-
             ErrorProvider1.SetError(sender, "")
+            btnCutPointsGenerateCuts.Enabled = CutPointFieldsValid()
             sender.BackColor = ValidBackColor
             sender.ForeColor = ValidForeColor
 
@@ -346,9 +345,8 @@ Partial Public NotInheritable Class AnalysisForm
 
             btnCutPointsGenerateCuts.Enabled = 0
         Else
-            btnCutPointsGenerateCuts.Enabled = 1
-
             ErrorProvider1.SetError(sender, "")
+            btnCutPointsGenerateCuts.Enabled = CutPointFieldsValid()
             sender.BackColor = ValidBackColor
             sender.ForeColor = ValidForeColor
 
@@ -398,9 +396,8 @@ Partial Public NotInheritable Class AnalysisForm
             ' A negative size also disables Generate.
             btnCutPointsGenerateCuts.Enabled = 0
         Else
-            btnCutPointsGenerateCuts.Enabled = 1
-
             ErrorProvider1.SetError(sender, "")
+            btnCutPointsGenerateCuts.Enabled = CutPointFieldsValid()
             sender.BackColor = ValidBackColor
             sender.ForeColor = ValidForeColor
 
@@ -485,5 +482,11 @@ Partial Public NotInheritable Class AnalysisForm
         ' then cancelled.
         SetEditButtonsEnabled(1)
     End Sub
+
+    Private Function CutPointFieldsValid() As Boolean
+        Return ErrorProvider1.GetError(txtCutPointsStartTemp) = "" AndAlso
+            ErrorProvider1.GetError(txtCutPointsEndTemp) = "" AndAlso
+            ErrorProvider1.GetError(txtCutPointsSize) = ""
+    End Function
 
 End Class
