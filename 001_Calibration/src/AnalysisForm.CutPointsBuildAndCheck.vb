@@ -263,7 +263,7 @@ Partial Public NotInheritable Class AnalysisForm
                     gridCutPointsTable.Rows(i).Cells(ResourceData.ReadInt32(109172)).Style.ForeColor = System.Drawing.Color.White
                 End If
 
-                If isgood = True And (time1 >= time2) = True Then
+                If isgood = True And (time1 >= time2) = True And (isKeyTime = False) Then
                     IsBad = True
                     gridCutPointsTable.Rows(i).Cells(ResourceData.ReadInt32(109188)).Style.BackColor = System.Drawing.Color.Red
                     gridCutPointsTable.Rows(i).Cells(ResourceData.ReadInt32(109192)).Style.ForeColor = System.Drawing.Color.White
@@ -276,11 +276,11 @@ Partial Public NotInheritable Class AnalysisForm
 
         ' IsSubsequentBad decides which of the two row messages is reported.
         If IsBad = True And IsSubsequentBad = False Then
-            ReDim Preserve userErrors(0)
+            ReDim Preserve userErrors(If(userErrors Is Nothing, 0, userErrors.GetUpperBound(0) + 1))
             userErrors(userErrors.GetUpperBound(0)) = ResourceStrings.GetString(160687)
         End If
         If IsBad = True And IsSubsequentBad = True Then
-            ReDim Preserve userErrors(0)
+            ReDim Preserve userErrors(If(userErrors Is Nothing, 0, userErrors.GetUpperBound(0) + 1))
             userErrors(userErrors.GetUpperBound(0)) = ResourceStrings.GetString(160847)
         End If
 
