@@ -21,12 +21,12 @@ Partial Public NotInheritable Class AnalysisForm
                 For Each ctrl As Control In Me.SplitBlankSettings.Panel2.Controls
 
                     ' textboxes:
-                    If TypeOf ctrl Is TextBox And ctrl.Name.ToUpper.StartsWith("txtAnalysisSetting") Then
+                    If TypeOf ctrl Is TextBox And ctrl.Name.ToUpper.StartsWith("TXTANALYSISSETTING") Then
                         If ctrl.Tag = 1 Then
                             Return True
                         End If
 
-                    ElseIf TypeOf ctrl Is CheckBox And ctrl.Name.ToUpper.StartsWith("chkAnalysisSetting") Then
+                    ElseIf TypeOf ctrl Is CheckBox And ctrl.Name.ToUpper.StartsWith("CHKANALYSISSETTING") Then
                         If ctrl.Tag = 1 Then
                             Return True
                         End If
@@ -44,12 +44,12 @@ Partial Public NotInheritable Class AnalysisForm
                         For Each ctrl2 As Control In ctrl.Controls
 
                             ' textboxes:
-                            If TypeOf ctrl2 Is TextBox And ctrl2.Name.ToUpper.StartsWith("txtAnalysisSetting") Then
+                            If TypeOf ctrl2 Is TextBox And ctrl2.Name.ToUpper.StartsWith("TXTANALYSISSETTING") Then
                                 If ctrl2.Tag = 1 Then
                                     Return True
                                 End If
 
-                            ElseIf TypeOf ctrl2 Is CheckBox And ctrl2.Name.ToUpper.StartsWith("chkAnalysisSetting") Then
+                            ElseIf TypeOf ctrl2 Is CheckBox And ctrl2.Name.ToUpper.StartsWith("CHKANALYSISSETTING") Then
                                 If ctrl2.Tag = 1 Then
                                     Return True
                                 End If
@@ -74,17 +74,17 @@ Partial Public NotInheritable Class AnalysisForm
                         For Each ctrl As Control In ctrl_.Controls
 
                             ' textboxes:
-                            If TypeOf ctrl Is TextBox And ctrl.Name.ToUpper.StartsWith("txtCalibrationSetting") Then
+                            If TypeOf ctrl Is TextBox And ctrl.Name.ToUpper.StartsWith("TXTCALIBRATIONSETTING") Then
                                 If ctrl.Tag = 1 Then
                                     Return True
                                 End If
 
-                            ElseIf TypeOf ctrl Is CheckBox And ctrl.Name.ToUpper.StartsWith("chkCalibrationSetting") Then
+                            ElseIf TypeOf ctrl Is CheckBox And ctrl.Name.ToUpper.StartsWith("CHKCALIBRATIONSETTING") Then
                                 If ctrl.Tag = 1 Then
                                     Return True
                                 End If
 
-                            ElseIf TypeOf ctrl Is RadioButton And ctrl.Name.ToUpper.StartsWith("optCalibrationSetting") Then
+                            ElseIf TypeOf ctrl Is RadioButton And ctrl.Name.ToUpper.StartsWith("OPTCALIBRATIONSETTING") Then
                                 If ctrl.Tag = 1 Then
                                     Return True
                                 End If
@@ -97,17 +97,17 @@ Partial Public NotInheritable Class AnalysisForm
                 For Each ctrl As Control In Me.splitESTDSettings.Panel2.Controls
 
                     ' textboxes:
-                    If TypeOf ctrl Is TextBox And ctrl.Name.ToUpper.StartsWith("txtCalibrationSetting") Then
+                    If TypeOf ctrl Is TextBox And ctrl.Name.ToUpper.StartsWith("TXTCALIBRATIONSETTING") Then
                         If ctrl.Tag = 1 Then
                             Return True
                         End If
 
-                    ElseIf TypeOf ctrl Is CheckBox And ctrl.Name.ToUpper.StartsWith("chkCalibrationSetting") Then
+                    ElseIf TypeOf ctrl Is CheckBox And ctrl.Name.ToUpper.StartsWith("CHKCALIBRATIONSETTING") Then
                         If ctrl.Tag = 1 Then
                             Return True
                         End If
 
-                    ElseIf TypeOf ctrl Is RadioButton And ctrl.Name.ToUpper.StartsWith("optCalibrationSetting") Then
+                    ElseIf TypeOf ctrl Is RadioButton And ctrl.Name.ToUpper.StartsWith("OPTCALIBRATIONSETTING") Then
                         If ctrl.Tag = 1 Then
                             Return True
                         End If
@@ -128,7 +128,7 @@ Partial Public NotInheritable Class AnalysisForm
                 For Each ctrl_ As Control In Me.splitAnalysisSettings.Panel1.Controls
 
                     ' textboxes:
-                    If TypeOf ctrl_ Is TextBox And ctrl_.Name.ToUpper.StartsWith("txtAnalysisSetting") Then
+                    If TypeOf ctrl_ Is TextBox And ctrl_.Name.ToUpper.StartsWith("TXTANALYSISSETTING") Then
                         If ctrl_.Tag = 1 Then
                             Return True
                         End If
@@ -141,25 +141,25 @@ Partial Public NotInheritable Class AnalysisForm
                         For Each ctrl As Control In ctrl_.Controls
 
                             ' textboxes:
-                            If TypeOf ctrl Is TextBox And ctrl.Name.ToUpper.StartsWith("txtAnalysisSetting") Then
+                            If TypeOf ctrl Is TextBox And ctrl.Name.ToUpper.StartsWith("TXTANALYSISSETTING") Then
                                 If ctrl.Tag = 1 Then
                                     Return True
                                 End If
 
                                 ' checkboxes:
-                            ElseIf TypeOf ctrl Is CheckBox And ctrl.Name.ToUpper.StartsWith("chkAnalysisSetting") Then
+                            ElseIf TypeOf ctrl Is CheckBox And ctrl.Name.ToUpper.StartsWith("CHKANALYSISSETTING") Then
                                 If ctrl.Tag = 1 Then
                                     Return True
                                 End If
 
                                 ' radio buttons
-                            ElseIf TypeOf ctrl Is RadioButton And ctrl.Name.ToUpper.StartsWith("optAnalysisSetting") Then
+                            ElseIf TypeOf ctrl Is RadioButton And ctrl.Name.ToUpper.StartsWith("OPTANALYSISSETTING") Then
                                 If ctrl.Tag = 1 Then
                                     Return True
                                 End If
 
                                 ' combobox
-                            ElseIf TypeOf ctrl Is ComboBox And ctrl.Name.ToUpper.StartsWith("cboAnalysisSetting") Then
+                            ElseIf TypeOf ctrl Is ComboBox And ctrl.Name.ToUpper.StartsWith("CBOANALYSISSETTING") Then
                                 If ctrl.Tag = 1 Then
                                     Return True
                                 End If
@@ -170,25 +170,25 @@ Partial Public NotInheritable Class AnalysisForm
                     Else
 
                         ' textboxes:
-                        If TypeOf ctrl_ Is TextBox And ctrl_.Name.ToUpper.StartsWith("txtAnalysisSetting") Then
+                        If TypeOf ctrl_ Is TextBox And ctrl_.Name.ToUpper.StartsWith("TXTANALYSISSETTING") Then
                             If ctrl_.Tag = 1 Then
                                 Return True
                             End If
 
                             ' checkboxes:
-                        ElseIf TypeOf ctrl_ Is CheckBox And ctrl_.Name.ToUpper.StartsWith("chkAnalysisSetting") Then
+                        ElseIf TypeOf ctrl_ Is CheckBox And ctrl_.Name.ToUpper.StartsWith("CHKANALYSISSETTING") Then
                             If ctrl_.Tag = 1 Then
                                 Return True
                             End If
 
                             ' radio buttons
-                        ElseIf TypeOf ctrl_ Is RadioButton And ctrl_.Name.ToUpper.StartsWith("optAnalysisSetting") Then
+                        ElseIf TypeOf ctrl_ Is RadioButton And ctrl_.Name.ToUpper.StartsWith("OPTANALYSISSETTING") Then
                             If ctrl_.Tag = 1 Then
                                 Return True
                             End If
 
                             ' combobox
-                        ElseIf TypeOf ctrl_ Is ComboBox And ctrl_.Name.ToUpper.StartsWith("cboAnalysisSetting") Then
+                        ElseIf TypeOf ctrl_ Is ComboBox And ctrl_.Name.ToUpper.StartsWith("CBOANALYSISSETTING") Then
                             If ctrl_.Tag = 1 Then
                                 Return True
                             End If
@@ -441,11 +441,10 @@ Partial Public NotInheritable Class AnalysisForm
                 ' Checking OpenForms first means the My.Forms default instance is not created just
                 ' to be closed.
                 If (From f In My.Application.OpenForms.OfType(Of FeedbackForm)()).Any Then
-                    ' ts is 10 seconds minus the time since the message appeared. Shown 8.5 s ago
-                    ' gives 1.5 s, so it pauses. Shown 1 s ago gives 9 s, so there is no pause.
-                    ' Shown 15 s ago gives -5 s, so it pauses.
-                    Dim ts As TimeSpan = _lastRefreshTime - Date.Now.AddSeconds(-10)
-                    If ts.Seconds < 2 Then
+                    ' ts is the time since the message appeared. Shown 1 s ago, it pauses before
+                    ' closing. Shown 8.5 s or 15 s ago, there is no pause.
+                    Dim ts As TimeSpan = Date.Now - _lastRefreshTime
+                    If ts.TotalSeconds < 2 Then
                         Thread.Sleep(500)
                     End If
                     My.Forms.FeedbackForm.Close()
