@@ -360,8 +360,8 @@ Partial Public NotInheritable Class AnalysisForm
 
     Me.lblCalibrationAssignComponentShortCut.Text = preText & ResourceStrings.GetString(130932) & linkedTextAS
     Me.lblCalibrationClearComponentShortCut.Text = preText & ResourceStrings.GetString(130932) & linkedTextCC
-    Me.lblCalibrationAssignPeaksForwardShortCut.Text = preText & ResourceStrings.GetString(130932) & linkedTextCL
-    Me.lblCalibrationClearPeaksForwardShortCut.Text = preText & ResourceStrings.GetString(130932) & linkedTextAC
+    Me.lblCalibrationAssignPeaksForwardShortCut.Text = preText & ResourceStrings.GetString(130932) & linkedTextAC
+    Me.lblCalibrationClearPeaksForwardShortCut.Text = preText & ResourceStrings.GetString(130932) & linkedTextCL
     Me.lblCalibrationSelectNextCalPeakComponentShortCut.Text = preText & ResourceStrings.GetString(130932) & linkedTextAS
     Me.lblCalibrationSelectNextCalPeakComponentShortCut.Text = preText & ResourceStrings.GetString(130932) & linkedTextPF
     Me.lblCalibrationSelectPreviousCalPeakComponentShortCut.Text = preText & ResourceStrings.GetString(130932) & linkedTextPC
