@@ -319,6 +319,7 @@ Partial Public Module CalibrationCalculator
                     .Rows(i).Cells(4).Style.ForeColor = Color.White
                     SetCell(i, ColumnKind.Height, 0.0)
                     SetCell(i, ColumnKind.Density, 0.0)
+                    SetCell(i, ColumnKind.MolecularWeight, Double.PositiveInfinity)
                     Dim coordinateMode As String = AppSettings.GetCoordinateMode()
                     ' The mode text must match one of these two strings exactly to take the branch
                     ' that copies Factor and Mass.
@@ -339,7 +340,6 @@ Partial Public Module CalibrationCalculator
                     SetCell(i, ColumnKind.Window, Double.PositiveInfinity)
                     SetCell(i, ColumnKind.ResponseFactor, Double.PositiveInfinity)
                     SetCell(i, ColumnKind.Rmr, Double.PositiveInfinity)
-                    SetCell(i, ColumnKind.MolecularWeight, Double.PositiveInfinity)
                     SetCell(i, ColumnKind.Weight, Double.PositiveInfinity)
                     SetCell(i, ColumnKind.Offset, False)
                 Next
@@ -368,6 +368,7 @@ Partial Public Module CalibrationCalculator
                         .Rows(newRow).Cells(4).Style.ForeColor = Color.White
                         SetCell(newRow, ColumnKind.Height, 0.0)
                         SetCell(newRow, ColumnKind.Density, 0.0)
+                        SetCell(newRow, ColumnKind.MolecularWeight, Double.PositiveInfinity)
                         Dim coordinateMode As String = AppSettings.GetCoordinateMode()
                         If coordinateMode = "GPS Latitude/Longitudes" OrElse coordinateMode = "XY and Latitude/Longitudes" Then
                             SetCell(newRow, ColumnKind.IsFixed, entries(i).Factor)
@@ -385,7 +386,6 @@ Partial Public Module CalibrationCalculator
                         SetCell(newRow, ColumnKind.Window, Double.PositiveInfinity)
                         SetCell(newRow, ColumnKind.ResponseFactor, Double.PositiveInfinity)
                         SetCell(newRow, ColumnKind.Rmr, Double.PositiveInfinity)
-                        SetCell(newRow, ColumnKind.MolecularWeight, Double.PositiveInfinity)
                         SetCell(newRow, ColumnKind.Weight, Double.PositiveInfinity)
                         SetCell(newRow, ColumnKind.Offset, False)
                         Exit For
@@ -429,6 +429,7 @@ Partial Public Module CalibrationCalculator
                     .Rows(rowIndex).Cells(4).Style.ForeColor = Color.White
                     SetCell(rowIndex, ColumnKind.Height, 0.0)
                     SetCell(rowIndex, ColumnKind.Density, 0.0)
+                    SetCell(rowIndex, ColumnKind.MolecularWeight, Double.PositiveInfinity)
                     Dim coordinateMode As String = AppSettings.GetCoordinateMode()
                     If coordinateMode = "GPS Latitude/Longitudes" OrElse coordinateMode = "XY and Latitude/Longitudes" Then
                         SetCell(rowIndex, ColumnKind.IsFixed, entry.Factor)
@@ -446,7 +447,6 @@ Partial Public Module CalibrationCalculator
                     SetCell(rowIndex, ColumnKind.Window, Double.PositiveInfinity)
                     SetCell(rowIndex, ColumnKind.ResponseFactor, Double.PositiveInfinity)
                     SetCell(rowIndex, ColumnKind.Rmr, Double.PositiveInfinity)
-                    SetCell(rowIndex, ColumnKind.MolecularWeight, Double.PositiveInfinity)
                     SetCell(rowIndex, ColumnKind.Weight, Double.PositiveInfinity)
                     SetCell(rowIndex, ColumnKind.Offset, False)
                 End If
