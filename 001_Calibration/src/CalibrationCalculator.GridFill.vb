@@ -49,7 +49,6 @@ Partial Public Module CalibrationCalculator
                             End Select
 
                             SetCell(rowIndex, ColumnKind.Window, 0)
-                            SetCell(rowIndex, ColumnKind.Volume, 0)
                             SetCell(rowIndex, ColumnKind.MolecularWeight, 0)
                             SetCell(rowIndex, ColumnKind.Rmr, 0)
                             SetCell(rowIndex, ColumnKind.Offset, 0)
@@ -69,10 +68,10 @@ Partial Public Module CalibrationCalculator
                             If IsNothing(BackupPoints) = False Then
                                 For index = 0 To BackupPoints.GetUpperBound(0)
 
-                                    pointName = BackupPoints(index).Name.ToUpper
+                                    pointName = BackupPoints(index).Name
 
                                     If IsNothing(pointName) = False Then
-                                        If pointName = rowName Then
+                                        If pointName.ToUpper = rowName Then
                                             point = BackupPoints(index)
                                             SetCell(rowIndex, ColumnKind.RT, point)
                                             SetCell(rowIndex, ColumnKind.Offset, point)
@@ -115,10 +114,10 @@ Partial Public Module CalibrationCalculator
 
                                 For index = 0 To ChannelThreePeaks.GetUpperBound(0)
 
-                                    pointName = ChannelThreePeaks(index).Name.ToUpper
+                                    pointName = ChannelThreePeaks(index).Name
 
                                     If IsNothing(pointName) = False Then
-                                        If pointName = rowName Then
+                                        If pointName.ToUpper = rowName Then
                                             point = ChannelThreePeaks(index)
                                             SetCell(rowIndex, ColumnKind.IS_RT, point)
                                             SetCell(rowIndex, ColumnKind.IS_MN, point)
