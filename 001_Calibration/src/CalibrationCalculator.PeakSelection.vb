@@ -402,13 +402,13 @@ Partial Public Module CalibrationCalculator
         End If
 
         'Uncheck
-        If mode = AnalysisForm.PlotMode.New_MS_Calibration And point.IsValid = True And point.IsFixed = True And isToggle = True Then
+        If mode = AnalysisForm.PlotMode.New_MS_Calibration And point.IsEnabled = True And point.IsFixed = True And isToggle = True Then
             ChannelThreePeaks(point.Index).IsFixed = False
             ChannelThreePeaks(point.Index).Name = ResourceStrings.GetString(130531)
         End If
 
         'Check
-        If mode = AnalysisForm.PlotMode.New_MS_Calibration And point.IsValid = True And point.IsFixed = False And isToggle = True Then
+        If mode = AnalysisForm.PlotMode.New_MS_Calibration And point.IsEnabled = True And point.IsFixed = False And isToggle = True Then
             'Block the check if a data table peak in the same range is already checked
             If HasBandInRange(AnalysisForm.PlotMode.Data_Table_In_Use, point.WindowStart, point.WindowEnd) = True Then
                 Dim tablePeaks() As CalibrationPoint = Channels(AnalysisForm.PlotMode.Data_Table_In_Use, point.WindowStart, point.WindowEnd)
