@@ -17,7 +17,7 @@ Partial Public Module CalibrationCalculator
 
             upper = CalibrationRows.GetUpperBound(0)
             For i = 0 To upper Step 1
-                If CalibrationRows(i).Temperature > -1 Then
+                If CalibrationRows(i).Temperature > -1 AndAlso IsNothing(CalibrationRows(i).Label) = 0 Then
                     ' Add throws if two rows share a label, so labels must be unique when values
                     ' are kept.
                     savedValues.Add(CalibrationRows(i).Label, CalibrationRows(i).Temperature)
@@ -40,7 +40,7 @@ Partial Public Module CalibrationCalculator
                 .Label = CStr(AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows(row).Cells(0).Value)
                 Double.TryParse(CStr(AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows(row).Cells(1).Value), NumberStyles.AllowLeadingWhite Or NumberStyles.AllowTrailingWhite, CultureInfo.InvariantCulture, parsedValue)
 
-                If keepValues And savedValues.ContainsKey(CalibrationRows(row).Label) Then
+                If keepValues AndAlso IsNothing(CalibrationRows(row).Label) = 0 AndAlso savedValues.ContainsKey(CalibrationRows(row).Label) Then
                     CalibrationRows(row).Temperature = savedValues.Item(CalibrationRows(row).Label)
                 Else
                     ' -2 marks a row whose temperature was not carried over. It sits below the -1
@@ -75,11 +75,11 @@ Partial Public Module CalibrationCalculator
             With CalibrationRows(row)
 
                 .Label = CStr(AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows(row).Cells(0).Value)
-                ' These styles allow only leading and trailing whitespace, with no sign or decimal
-                ' point. " 12 " parses to 12, but "1.5" or "-3" fails, and TryParse then sets
-                ' parsedValue to 0, which is stored as Temperature.
+                ' These styles allow leading and trailing whitespace, a sign, a decimal point and
+                ' an exponent. " 12 ", "1.5" and "-3" all parse; text that still fails makes
+                ' TryParse set parsedValue to 0, which is stored as Temperature.
                 Dim parsed As Boolean = Double.TryParse(CStr(AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows(row).Cells(1).Value),
-                    NumberStyles.AllowLeadingWhite Or NumberStyles.AllowTrailingWhite, CultureInfo.InvariantCulture, parsedValue)
+                    NumberStyles.Float, CultureInfo.InvariantCulture, parsedValue)
 
                 ' Temperature comes from the grid only when the channel-three band with this label
                 ' is not fixed. Otherwise this method never assigns it. ChannelThreePeaks must
