@@ -207,12 +207,16 @@ Partial Public Module CalibrationCalculator
                 Case CalibrationConfig.ByRetentionTime
                     If Me.RetentionTime < other.RetentionTime Then
                         Return ResourceData.ReadInt32(163244)
+                    ElseIf Me.RetentionTime = other.RetentionTime Then
+                        Return 0
                     Else
                         Return ResourceData.ReadInt32(163248)
                     End If
                 Case ResourceData.ReadInt32(163240)
                     If Me.Bpf < other.Bpf Then
                         Return ResourceData.ReadInt32(163252)
+                    ElseIf Me.Bpf = other.Bpf Then
+                        Return 0
                     Else
                         Return ResourceData.ReadInt32(163256)
                     End If
