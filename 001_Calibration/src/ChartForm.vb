@@ -710,7 +710,11 @@ Public Class ChartForm
         If Chart1.Series("File5: ").Enabled = True Then
             If FileStats5.LastTime > tMax Then tMax = FileStats5.LastTime
         End If
-        Chart1.ChartAreas(0).AxisX.Maximum = tMax
+        If tMax > 0 Then
+            Chart1.ChartAreas(0).AxisX.Maximum = tMax
+        Else
+            Chart1.ChartAreas(0).AxisX.Maximum = Double.NaN
+        End If
     End Sub
     ''' <summary>
     ''' Fits Y to the lowest and highest values over enabled series that have a loaded file with
@@ -719,7 +723,7 @@ Public Class ChartForm
     ''' </summary>
     Private Sub SubResetChartYAxisMinimumAndMaximumToMinAndMaxPointsInAnyGraphs()
         ' Normal state with unrestricted view shows ALL POINTS forcing the user to ZOOM FOR SCOPE only when needed
-        Dim tMax As Double = 0
+        Dim tMax As Double = -1.8 * 10 ^ 308
         ' Starts just below Double.MaxValue so the first enabled series always replaces it.
         Dim tMin As Double = 1.8 * 10 ^ 308
         Dim PlotOffset2 As Double = 0.05
@@ -762,8 +766,13 @@ Public Class ChartForm
         With Chart1.ChartAreas(0)
             ' Padding on both ends is 5% of the maximum, not of the span. Example: min 2, max 10
             ' gives Minimum 2 - 0.5 = 1.5 and Maximum 10 + 0.5 = 10.5.
-            .AxisY.Minimum = tMin - (tMax * PlotOffset1)
-            .AxisY.Maximum = tMax + (tMax * PlotOffset2)
+            If tMin > tMax Then
+                .AxisY.Minimum = Double.NaN
+                .AxisY.Maximum = Double.NaN
+            Else
+                .AxisY.Minimum = tMin - (Math.Abs(tMax) * PlotOffset1)
+                .AxisY.Maximum = tMax + (Math.Abs(tMax) * PlotOffset2)
+            End If
         End With
         With Chart1.ChartAreas(0).AxisY.MinorTickMark
             ' The minor tick step is a fixed 0.005 axis units whatever the fitted range.
@@ -925,6 +934,8 @@ Public Class ChartForm
             PRINTMANAGER.Print()
         End If
         Chart1.Titles.Clear()
+        PPV.Dispose()
+        PRINTMANAGER.Dispose()
     End Sub
     ''' <summary>
     ''' Scales the chart image to the page's margin rectangle rather than the full page.
