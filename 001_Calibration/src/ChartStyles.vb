@@ -163,7 +163,7 @@ Friend Module ChartStyles
             ' borderless callouts move labels that would overlap.
             .Series.Add(ResourceStrings.GetString(126323))
             With .Series(ResourceStrings.GetString(126323))
-                .ChartType = SeriesChartType.Bar
+                .ChartType = SeriesChartType.Column
                 .Color = System.Drawing.ColorTranslator.FromWin32(CInt(ColorSettings.DisplayInfo.asMaterialLines))
                 .SmartLabelStyle.Enabled = True
                 .SmartLabelStyle.CalloutStyle = LabelCalloutStyle.None
