@@ -366,6 +366,8 @@ Partial Public NotInheritable Class CorrelationModelForm
         If IsNothing(sampleNames) = False Then
             txtCustomModelSampleNames.Text = sampleNames
             _lastSampleNames = sampleNames
+        Else
+            txtCustomModelSampleNames.Text = ""
         End If
         Dim isFahrenheit As Boolean
         ' A file without the marked line is treated as Fahrenheit. Its predicted and residual
@@ -431,7 +433,6 @@ Partial Public NotInheritable Class CorrelationModelForm
             Dim fileOk As Boolean = False
             PromptSaveModelFile(newPath, fileOk)
             If fileOk = False Then Exit Sub
-            If File.Exists(newPath) Then File.Delete(newPath)
             modelPath = newPath
         End If
         If saveAs = False Then modelPath = _currentFilePath
