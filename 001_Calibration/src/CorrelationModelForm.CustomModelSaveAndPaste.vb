@@ -76,7 +76,7 @@ Partial Public NotInheritable Class CorrelationModelForm
             'This will be used to indicate what type of regression was used in determining the coefficients.
             ' Least Square (LSR) = 0
             ' Weibull = 1
-            If gridCustomModel.Rows(idx).Cells(ModelColumn.ModelType).Value = CBool(LSR) Then jtype = 0
+            If gridCustomModel.Rows(idx).Cells(ModelColumn.ModelType).Value = CBool(LSR) Then jtype = 0 Else jtype = 1
             'Now write all the information about the model
 
             tmpFlg = False
@@ -493,7 +493,7 @@ Partial Public NotInheritable Class CorrelationModelForm
         End If
 
         ' Each line of the text box is one sample name.
-        Dim cmds() As String = txtCustomModelSampleNames.Text.Split(vbLf)
+        Dim cmds() As String = txtCustomModelSampleNames.Text.Replace(vbCr, "").Split(vbLf)
         Dim no_match As String = String.Empty
         Dim fs As Boolean = True
         Dim noMatchSamples As String = String.Empty
