@@ -49,9 +49,12 @@ Public Module CsvGridIO
                 ' A blank line ends the table.
                 Exit For
             End If
-            ' Each line needs at least three comma-separated fields. Text after a third comma
+            ' Missing fields are left as Nothing. Text after a third comma
             ' is dropped, so "a,1,x,y" keeps "x" as the description.
             fields = line(i).Split(CChar(delimiter))
+            If fields.Length < 3 Then
+                ReDim Preserve fields(2)
+            End If
             indx = indx + 1
             resultsArray(0, indx) = fields(0)
             resultsArray(1, indx) = fields(1)
@@ -86,11 +89,11 @@ Public Module CsvGridIO
                 If IsNothing(name) Then
                     ' skip unused rows
                 Else
-                    ' Commas in the name become ";" so the name stays in the first field when
-                    ' read back. Value and description are written unchanged.
+                    ' Commas in the name, value and description become ";" so each stays in
+                    ' its own field when read back.
                     name = name.Replace(",", ";")
-                    value = rows(1, i)
-                    description = rows(2, i)
+                    value = Replace(rows(1, i), ",", ";")
+                    description = Replace(rows(2, i), ",", ";")
                     sw.WriteLine(name & "," & value & "," & description)
                 End If
             Next
