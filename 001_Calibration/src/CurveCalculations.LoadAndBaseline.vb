@@ -47,6 +47,9 @@ Partial Public Module CurveCalculations
         End If
         Series.Amounts = Nothing
         Series.Amounts = Series.Primary
+        If IsNothing(Series.Secondary) Then
+            Return
+        End If
         ' The baseline reads the reference's RawPoints directly, not the shortened Secondary.
         Series.Offset = ComputeBaseline(e)
         Dim r As New List(Of [Double])
@@ -384,6 +387,7 @@ Partial Public Module CurveCalculations
                 ' Points after the first one later than sMaxT are not tested here, so this relies
                 ' on Amounts rising in time order.
                 If (Series.Amounts(x) > sMaxT) Then
+                    x += ResourceData.ReadInt32(66156)
                     Exit For
                 End If
             Next
