@@ -81,13 +81,13 @@ Partial Public Module CurveCalculations
                 Dim endIndex As Integer = 0
                 ' Finds the first point whose Amount is at or past windowStart. The next loop
                 ' continues from that point to the first Amount at or past windowEnd.
-                For index = 0 To Series.Amounts.Count
+                For index = 0 To Series.Amounts.Count - 1
                     If (Series.Amounts(index) < windowStart) = False Then
                         startIndex = index
                         Exit For
                     End If
                 Next
-                For index = index To Series.Amounts.Count
+                For index = index To Series.Amounts.Count - 1
                     If (Series.Amounts(index) < windowEnd) = False Then
                         endIndex = index
                         Exit For
@@ -130,13 +130,13 @@ Partial Public Module CurveCalculations
             End If
         End If
         ' Scanning starts at the first point whose Amount is at or past lowerLimit.
-        For index = 0 To Series.Amounts.Count
+        For index = 0 To Series.Amounts.Count - 1
             If (Series.Amounts(index) < lowerLimit) = False Then
                 startIndex = index
                 Exit For
             End If
         Next
-        For index = startIndex To Series.Amounts.Count
+        For index = startIndex To Series.Amounts.Count - 1
             level = Series.Levels(index)
             If level > threshold Then
                 If AppSettings.IsExcluded(Series.Amounts(index)) = False Then
@@ -155,7 +155,7 @@ Partial Public Module CurveCalculations
         End If
         ' Last resort with no configured limit: scans from the first point, ignoring the
         ' default of 200.
-        For index = 0 To Series.Amounts.Count
+        For index = 0 To Series.Amounts.Count - 1
             level = Series.Levels(index)
             If level > threshold Then
                 If AppSettings.IsExcluded(Series.Amounts(index)) = False Then
@@ -233,13 +233,13 @@ Partial Public Module CurveCalculations
             End If
             If windowEnd < maxTime Then
                 Dim endIndex As Integer = 0
-                For index = 0 To Series.Amounts.Count
+                For index = 0 To Series.Amounts.Count - 1
                     If (Series.Amounts(index) < windowStart) = False Then
                         startIndex = index
                         Exit For
                     End If
                 Next
-                For index = index To Series.Amounts.Count
+                For index = index To Series.Amounts.Count - 1
                     If (Series.Amounts(index) < windowEnd) = False Then
                         endIndex = index
                         Exit For
@@ -281,7 +281,7 @@ Partial Public Module CurveCalculations
         End If
         ' Finds the last point with a positive Amount that is not beyond upperLimit. Points
         ' with an Amount of 0 are skipped.
-        For index = Series.Amounts.Count To 0 Step -1
+        For index = Series.Amounts.Count - 1 To 0 Step -1
             If Series.Amounts(index) > 0.0# And (Series.Amounts(index) > upperLimit) = False Then
                 startIndex = index
                 Exit For
@@ -310,7 +310,7 @@ Partial Public Module CurveCalculations
         End If
         If found = True Then Return
         ' Last resort: scans down from the last point with a positive Amount.
-        For index = Series.Amounts.Count To 0 Step -1
+        For index = Series.Amounts.Count - 1 To 0 Step -1
             If Series.Amounts(index) > 0.0# Then
                 startIndex = index
                 Exit For
