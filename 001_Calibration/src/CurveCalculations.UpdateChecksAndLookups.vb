@@ -49,7 +49,7 @@ Partial Public Module CurveCalculations
         ' With Cutoff 20 the step is 5, so readings of 3 then 8 give a slope of 1.
         Dim stepSize As Double = 100 / Series.Cutoff
         Dim slopes As New List(Of Double)
-        For i As Integer = 0 To Series.Intervals.Count
+        For i As Integer = 0 To Series.Intervals.Count - 2
             Dim current As Double = Series.Valleys(i)
             Dim nextValue As Double = Series.Valleys(i + 1)
             slopes.Add(Math.Abs((nextValue - current) / stepSize))
@@ -60,7 +60,7 @@ Partial Public Module CurveCalculations
     Private Sub FilterNoise()
         If IsNothing(AppSettings.ExclusionItems) Then Exit Sub
         Dim filtered As New List(Of Double)
-        For i As Integer = 0 To Series.Intervals.Count
+        For i As Integer = 0 To Series.Intervals.Count - 1
             ' Each excluded reading is replaced by 0 rather than removed, so the list stays
             ' aligned with Intervals by index.
             If AppSettings.IsExcluded(Series.Intervals(i)) Then
@@ -181,7 +181,6 @@ Partial Public Module CurveCalculations
         Dim index As Integer = Nothing
         Dim lastWeight As Double
         For Each value As Double In Series.Peaks
-            index += 1
             weight = Series.Weights(index)
             If IsNothing(weight) = False Then
                 ' The last available weight is remembered so that a later reading without its
@@ -202,6 +201,7 @@ Partial Public Module CurveCalculations
                     result.Add(0)
                 End If
             End If
+            index += 1
         Next
         Return result
     End Function
@@ -216,7 +216,7 @@ Partial Public Module CurveCalculations
                 Exit For
             End If
         Next
-        For i As Integer = Series.Intervals.Count To 0 Step -1
+        For i As Integer = Series.Intervals.Count - 1 To 0 Step -1
             ' The end search skips an interval of exactly 100, the value the edge searches
             ' store when they find nothing.
             If Series.Intervals(i) <> 100 And Series.Intervals(i) <= Coefficients.LinearTerm Then
@@ -409,13 +409,13 @@ Partial Public Module CurveCalculations
         Dim target As Double = InterpolateTime(value, scaled)
         Dim index As Integer = 0
         For Each timestamp As Double In Series.Timestamps
-            index += 1
             ' This returns the first timestamp whose baseline reaches the interpolated target.
             ' If none does, the initial value is returned.
             If Series.Baselines(index) >= target Then
                 result = Series.Timestamps(index)
                 Exit For
             End If
+            index += 1
         Next
         Return result
     End Function
@@ -426,8 +426,8 @@ Partial Public Module CurveCalculations
         Dim second As Double = 2278
         Dim index As Integer = 0
         For Each timestamp As Double In Series.Timestamps
-            index += 1
             If Series.Timestamps(index) >= time Then Exit For
+            If index < Series.Timestamps.Count - 1 Then index += 1
         Next
         InterpolateAt(Series.Baselines(index), first, second)
         If useSecond Then
