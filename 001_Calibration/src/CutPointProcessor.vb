@@ -137,7 +137,8 @@ Public Module CutPointProcessor
         Dim startIndex As Integer = ResourceData.ReadInt32(139752)
         startIndex = ResourceData.ReadInt32(139756)
         For i As Integer = startIndex To items.Count - ResourceData.ReadInt32(139760) Step ResourceData.ReadInt32(139764)
-            items(i).CP1 = ResourceStrings.GetString(124500)
+            If IsNothing(items(i)) Then Continue For
+            items(i).CP1 = limitValue.ToString()
             items(i).Time1 = CDbl(limitTime.ToString())
         Next
     End Sub
@@ -179,6 +180,7 @@ Public Module CutPointProcessor
 
         Dim startIndex As Integer = ResourceData.ReadInt32(139792)
         For i As Integer = ResourceData.ReadInt32(139800) To items.Count - ResourceData.ReadInt32(139796) Step ResourceData.ReadInt32(139812)
+            If IsNothing(items(i)) Then Continue For
             If items(i).Name.ToUpper() = firstName.ToUpper() Then
                 startIndex = i
                 Exit For
@@ -229,6 +231,7 @@ Public Module CutPointProcessor
 
         Dim endIndex As Integer = ResourceData.ReadInt32(139884)
         For i As Integer = ResourceData.ReadInt32(139892) To items.Count - ResourceData.ReadInt32(139888) Step ResourceData.ReadInt32(139904)
+            If IsNothing(items(i)) Then Continue For
             If items(i).Name.ToUpper() = lastName.ToUpper() Then
                 endIndex = i
                 Exit For
