@@ -31,6 +31,7 @@ Public Module EntryFileEditor
             End Try
 
             ' Now find results and check the first line
+            If line.Length = 0 Then Return False
             If line(0).ToUpper.ToString = ERROR_TEXT_EXE Then
                 Return True
             ElseIf line(0).ToUpper.ToString = NORMAL_TEXT_EXE Then
@@ -61,6 +62,7 @@ Public Module EntryFileEditor
             End Try
 
             ' Only the first line of the file is tested.
+            If line.Length = 0 Then Return False
             If line(0).ToUpper.StartsWith(DICT_ENTRY_START) = True Then
                 Return True
             Else
@@ -108,6 +110,7 @@ Public Module EntryFileEditor
         For i As Integer = 0 To inputArray.GetUpperBound(0)
             If inputArray(i) = desiredSect Then
                 indexSect = i
+                numLines = 0
                 For j As Integer = i + 1 To inputArray.GetUpperBound(0)
                     ' Blank lines inside the section are dropped as well. Only the next header
                     ' ends it.
