@@ -109,7 +109,7 @@ Friend Module GeneralHelpers
         End If
 
         Try
-            Process.Start("iexplore.exe", FilePath)
+            Process.Start("iexplore.exe", """" & FilePath & """")
         Catch ex As Exception
             Dim msg As String = "Failed : " & ex.Message
             AppContext.AppContext.AnalysisForm.ShowMessage(msg, MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -316,8 +316,8 @@ Friend Module GeneralHelpers
         If (Double.IsNaN(b) = True) Then
             Return Double.NaN
         End If
-        ' A zero a returns 0 before b is looked at, so (0, 0) gives 0 rather than infinity.
-        If (a = 0) Then
+        ' A zero a with a zero b returns 0, so (0, 0) gives 0 rather than infinity.
+        If (a = 0) AndAlso (b = 0) Then
             Return 0
         End If
         If (b = 0) Then
@@ -331,14 +331,18 @@ Friend Module GeneralHelpers
         ' Check the Windows version
 
         Dim key As Microsoft.Win32.RegistryKey = Nothing
-        key = Microsoft.Win32.RegistryKey.OpenBaseKey(Microsoft.Win32.RegistryHive.LocalMachine,
-                                                      Microsoft.Win32.RegistryView.Registry32).OpenSubKey("SOFTWARE\Microsoft\Windows NT\CurrentVersion")
+        Dim baseKey As Microsoft.Win32.RegistryKey = Microsoft.Win32.RegistryKey.OpenBaseKey(Microsoft.Win32.RegistryHive.LocalMachine,
+                                                      Microsoft.Win32.RegistryView.Registry32)
+        key = baseKey.OpenSubKey("SOFTWARE\Microsoft\Windows NT\CurrentVersion")
+        baseKey.Dispose()
         If (IsNothing(key) = True) Then
             Return False
         End If
         Dim build As Integer
         ' A missing value converts to 0 and returns False. A non-numeric value throws.
-        build = CType(key.GetValue("CurrentBuild"), Integer)
+        Dim currentBuild As Object = key.GetValue("CurrentBuild")
+        key.Dispose()
+        build = CType(currentBuild, Integer)
         ' Every branch below returns False, so only builds of 17134 or later return True.
         If (build < 7600) Then
             Return False
@@ -453,7 +457,7 @@ Friend Module GeneralHelpers
             If fname.Substring(fname.Length - 4).ToUpper <> ".DAT" Then
                 out = dirPath & SL & fname & AMPERSAND & dateStr & DOT & CSV_EXTENSION
             Else
-                out = dirPath & SL & fname.Substring(fname.Length - 4) & AMPERSAND & dateStr & DOT & CSV_EXTENSION
+                out = dirPath & SL & fname.Substring(0, fname.Length - 4) & AMPERSAND & dateStr & DOT & CSV_EXTENSION
             End If
         End If
         ' Together with the branch above this covers every length, so out is always set.
