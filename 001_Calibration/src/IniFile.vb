@@ -124,6 +124,9 @@ Public NotInheritable Class IniFile
     Public Sub WriteString(ByVal section As String, ByVal key As String, ByVal value As String)
         Dim result As Integer
         result = WritePrivateProfileString(section, key, value, _path)
+        If result = 0 Then
+            LastErrorCode = System.Runtime.InteropServices.Marshal.GetLastWin32Error()
+        End If
         Flush()
     End Sub
 
@@ -221,11 +224,11 @@ Public NotInheritable Class IniFile
     ' Constructor with ini file param
     Public Sub New(ByVal fileName As String)
 
-        ' _path is set only for an existing file; otherwise it stays Nothing and every later
-        ' call passes Nothing as the file name.
+        ' _path is set whether or not the file exists yet; the first write creates the file.
         If System.IO.File.Exists(fileName) = False Then
 
             ' file does not exist
+            _path = fileName
         Else
 
             ' set path
