@@ -32,6 +32,9 @@ Public Module NumberFileIO
             Return values
         End Try
 
+        If lines.Length = 0 Then
+            Return values
+        End If
         ' first line is the header ending in the unit code
         Dim fullStr As String = lines(0)
         If fullStr.ToUpper.StartsWith(NUMBERS_FILE_HEADER) = False Then
@@ -94,6 +97,9 @@ Public Module NumberFileIO
             Return scaled
         End Try
 
+        If lines.Length = 0 Then
+            Return scaled
+        End If
         Dim fullStr As String = lines(0)
         If fullStr.ToUpper.StartsWith(NUMBERS_FILE_HEADER) = False Then
             Return scaled
