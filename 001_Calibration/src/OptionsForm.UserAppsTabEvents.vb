@@ -279,7 +279,7 @@ Partial Public NotInheritable Class OptionsForm
     ''' </summary>
     Private Sub ValidateRequiredText(sender As Object, e As EventArgs) Handles txtUserApplicationsMenuItemText.Leave
         If _isLoading Then Exit Sub
-        If IsNothing(sender.Text) = True Then
+        If String.IsNullOrEmpty(sender.Text) = True Then
             ErrorProvider1.SetError(sender, "No value entered.")
             RefreshControlEnabledState()
             sender.ForeColor = _chartColor5
@@ -295,7 +295,7 @@ Partial Public NotInheritable Class OptionsForm
 
     Private Sub ValidateTextPattern(sender As Object, e As EventArgs) Handles txtUserApplicationsUniqueIDName.Leave
         If _isLoading Then Exit Sub
-        If IsNothing(sender.Text) = True Then
+        If String.IsNullOrEmpty(sender.Text) = True Then
             ErrorProvider1.SetError(sender, "No unique ID entered.")
             RefreshControlEnabledState()
             sender.ForeColor = _chartColor5
