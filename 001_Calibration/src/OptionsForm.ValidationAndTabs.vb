@@ -205,16 +205,23 @@ Partial Public NotInheritable Class OptionsForm
                 checkedControl = Nothing
 
                 'add a check for final > initial %
-                If CType(Me.txtReportingReverseInitialPercent.Text, Double) > CType(Me.txtReportingReverseFinalPercent.Text, Double) Then
+                Dim initialPercent As Double
+                Dim finalPercent As Double
+                If Not (Double.TryParse(Me.txtReportingReverseInitialPercent.Text, initialPercent) AndAlso Double.TryParse(Me.txtReportingReverseFinalPercent.Text, finalPercent)) Then
+                    errorCount += 1
+                    ReDim Preserve errors(errorCount)
+                    errors(errorCount) = "Reporting - Reverse Initial Percent and Final Percent must be numeric"
+                ElseIf initialPercent > finalPercent Then
                     ' Only a larger initial value is flagged: initial 90 with final 80 adds
-                    ' this line, while 80 and 80 pass. Both boxes must hold text that converts
-                    ' to Double, or the CType above throws.
+                    ' this line, while 80 and 80 pass. Text that does not convert to Double
+                    ' is reported by the branch above.
                     errorCount += 1
                     ReDim Preserve errors(errorCount)
                     errors(errorCount) = "Reporting - Reverse Initial Percent must be less than Final Percent"
                 End If
 
             Case AnalysisScope.UserApplications
+                tabName = "User Applications"
                 checkedControl = Me.txtUserApplicationsFileName
                 errorText = Me.ErrorProvider1.GetError(checkedControl)
                 If errorText <> "" Then
