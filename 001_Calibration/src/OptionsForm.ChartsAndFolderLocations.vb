@@ -432,11 +432,11 @@ Partial Public NotInheritable Class OptionsForm
 
         'If present, remve from dictionary
         Dim DialogResult As Boolean
-        ' The list match ignores case, but Remove uses the text as typed, so the entry is removed
-        ' only if the typed case matches the stored key.
+        ' The list match ignores case, and Remove uses the matched list text, which is the stored
+        ' key.
         For Each itm In Me.lstFoldersLocations.Items
             If itm.ToString.ToUpper = currLocation.ToUpper Then
-                DialogResult = _folderSets.Remove(currLocation)
+                DialogResult = _folderSets.Remove(itm.ToString)
                 Exit For
             End If
         Next
@@ -465,7 +465,7 @@ Partial Public NotInheritable Class OptionsForm
         Call ApplyControlSetting(Me.lstFoldersLocations)
 
         'Message about removal from list 
-        MessageBox.Show(ResourceStrings.GetString(108976) + currLocation + ResourceStrings.GetString(108995), _messageCaption, CType(ResourceData.ReadInt32(54424), MessageBoxButtons), CType(ResourceData.ReadInt32(54428), MessageBoxIcon))
+        If DialogResult Then MessageBox.Show(ResourceStrings.GetString(108976) + currLocation + ResourceStrings.GetString(108995), _messageCaption, CType(ResourceData.ReadInt32(54424), MessageBoxButtons), CType(ResourceData.ReadInt32(54428), MessageBoxIcon))
 
     End Sub
 
