@@ -147,8 +147,8 @@ Partial Public NotInheritable Class OptionsForm
     End Sub
     Private Sub FormatIntegerValue(e As Object, o As EventArgs) Handles txtAnalysisBlankAndSamplePointCountDifference.Leave
         If (IsNumeric(e.Text) = CBool(False)) Then Exit Sub
-        ' CInt rounds half to even, so "3.7" becomes "4" and "2.5" becomes "2".
-        e.Text = FormatNumber(CInt(e.Text), CInt(0), TriState.UseDefault, TriState.UseDefault, TriState.UseDefault)
+        ' Math.Round rounds half to even, so "3.7" becomes "4" and "2.5" becomes "2".
+        e.Text = FormatNumber(Math.Round(CDbl(e.Text)), CInt(0), TriState.UseDefault, TriState.UseDefault, TriState.UseDefault)
         ValidateControlState(e)
     End Sub
 

@@ -25,7 +25,7 @@ Partial Public NotInheritable Class OptionsForm
             If IsNumeric(sender.Text) Then
                 ' The bounds come from stored data. An out-of-range entry keeps its raw text and
                 ' is not reformatted.
-                If CInt(sender.Text) < ResourceData.ReadInt32(55764) Or CInt(sender.Text) > ResourceData.ReadInt32(55772) Then
+                If Math.Round(CDbl(sender.Text)) < ResourceData.ReadInt32(55764) Or Math.Round(CDbl(sender.Text)) > ResourceData.ReadInt32(55772) Then
                     ErrorProvider1.SetError(sender, ResourceStrings.GetString(111001))
                     MarkChangedControl(sender)
                     sender.BackColor = _chartColor5
