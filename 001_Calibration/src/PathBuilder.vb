@@ -70,7 +70,7 @@ Public Module PathBuilder
         End If
 
         ' build output
-        outputpath = My.Application.Info.DirectoryPath & Chr(92) & Path.GetFileNameWithoutExtension(preText) & FILENAME_EXT_CLASS
+        outputpath = My.Application.Info.DirectoryPath & DIR_SIMDIS_FILES & Chr(92) & Path.GetFileNameWithoutExtension(preText) & FILENAME_EXT_CLASS
         Return outputpath
     End Function
 
