@@ -342,6 +342,8 @@ Public NotInheritable Class PressureCurveForm
             chartBPCurve.Printing.PrintDocument.DefaultPageSettings.Landscape = True
             printDoc.Print()
         End If
+        dlgChartPrintPreview.Dispose()
+        printDoc.Dispose()
         chartBPCurve.Series("bp_series").MarkerSize = 1
 
         ' Reset to the original maximum or normal form state
