@@ -3,6 +3,8 @@ Imports System.Windows.Forms.DataVisualization.Charting
 Partial Public Class QcReportForm
     Inherits System.Windows.Forms.Form
 
+    Private chartLabelFont As Font
+
     Private Sub UpdateSkewCompliance()
 
         ' These flags are declared outside the row loop, so each one holds whatever the last
@@ -178,6 +180,12 @@ Partial Public Class QcReportForm
 
         lblD7096Info.Visible = ResourceData.ReadInt32(8536) <> 0
         ApplyC3Limit(ResourceData.ReadDouble(8540))
+        txtLeastSquaresFit.Text = String.Empty
+        txtLeastSquaresFit.BackColor = Color.White
+        txtLeastSquaresFit.ForeColor = Color.Black
+        txt7096LeastSquaresFitInCompliance.Text = String.Empty
+        txt7096LeastSquaresFitInCompliance.BackColor = Color.White
+        txt7096LeastSquaresFitInCompliance.ForeColor = Color.Black
         ' The starting value is irrelevant, because EvaluatePercentDiffs assigns the flag on
         ' entry.
         Dim d7096CompliantLowLimit As Boolean = ResourceData.ReadInt32(8548) <> 0
@@ -356,6 +364,9 @@ Partial Public Class QcReportForm
             pointIndex += ResourceData.ReadInt32(8716)
             chartPoint.Label = labels(pointIndex)
         Next
+
+        If chartLabelFont IsNot Nothing Then chartLabelFont.Dispose()
+        chartLabelFont = labelFont
 
         Chart2.Visible = ResourceData.ReadInt32(8720) <> 0
 
