@@ -446,8 +446,8 @@ Partial Module ReportWriter
         Dim g As String = AppContext.AppContext.AnalysisForm.lstRGOResults.Columns(1).Text + ": "
         Dim r As ListViewItem
         For Each r In AppContext.AppContext.AnalysisForm.lstRGOResults.Items
-            '' it's got more than 0 subitems, so append the rest
-            If r.SubItems.Count >= 1 Then
+            '' it has the subitem for this column, so append it
+            If r.SubItems.Count >= 2 Then
                 g = g & r.SubItems(1).Text + ": "
             Else
                 '' there is no subitem, it's null
@@ -463,8 +463,8 @@ Partial Module ReportWriter
         Dim g As String = AppContext.AppContext.AnalysisForm.lstRGOResults.Columns(2).Text + ": "
         Dim r As ListViewItem
         For Each r In AppContext.AppContext.AnalysisForm.lstRGOResults.Items
-            '' it's got more than 0 subitems, so append the rest
-            If r.SubItems.Count >= 1 Then
+            '' it has the subitem for this column, so append it
+            If r.SubItems.Count >= 3 Then
                 g = g & r.SubItems(2).Text + ": "
             Else
                 '' there is no subitem, it's null
@@ -480,8 +480,8 @@ Partial Module ReportWriter
         Dim g As String = AppContext.AppContext.AnalysisForm.lstRGOResults.Columns(3).Text + ": "
         Dim r As ListViewItem
         For Each r In AppContext.AppContext.AnalysisForm.lstRGOResults.Items
-            '' it's got more than 0 subitems, so append the rest
-            If r.SubItems.Count >= 1 Then
+            '' it has the subitem for this column, so append it
+            If r.SubItems.Count >= 4 Then
                 g = g & r.SubItems(3).Text + ": "
             Else
                 '' there is no subitem, it's null
@@ -498,9 +498,9 @@ Partial Module ReportWriter
         Dim r As ListViewItem
 
         For Each r In AppContext.AppContext.AnalysisForm.lstRGOResults.Items
-            '' it's got more than 0 subitems, so append the rest
+            '' it has the subitem for this column, so append it
 
-            If r.SubItems.Count >= 1 Then
+            If r.SubItems.Count >= 5 Then
                 g = g + r.SubItems(4).Text + ": "
             Else
                 '' there is no subitem, it's null
@@ -517,9 +517,9 @@ Partial Module ReportWriter
         Dim r As ListViewItem
 
         For Each r In AppContext.AppContext.AnalysisForm.lstRGOResults.Items
-            '' it's got more than 0 subitems, so append the rest
+            '' it has the subitem for this column, so append it
 
-            If r.SubItems.Count >= 1 Then
+            If r.SubItems.Count >= 6 Then
                 g = g + r.SubItems(5).Text + ": "
             Else
                 '' there is no subitem, it's null
