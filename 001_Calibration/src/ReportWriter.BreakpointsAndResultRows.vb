@@ -20,7 +20,7 @@ Partial Module ReportWriter
         ' call always returns Nothing.
         If IsNothing(cutPoints) Then Return Nothing
 
-        Dim report As String = Nothing
+        Dim report As String = String.Empty
         Dim item As SDProcLib.CutPointItem = Nothing
 
         Dim name As String
