@@ -436,7 +436,7 @@ Partial Module ReportWriter
 			.StartTimeLine = FormatField(ResourceStrings.GetString(18528), CurveCalculations.Limits.StartTime.ToString(ResourceStrings.GetString(199152)), forExport)
 			.EndTimeLine = FormatField(ResourceStrings.GetString(18557), CurveCalculations.Limits.EndTime.ToString(ResourceStrings.GetString(199152)), forExport)
 			.UnitsLine = FormatField(ResourceStrings.GetString(199157), ResourceStrings.GetString(199182), forExport)
-			.ModeLine = FormatField(ResourceStrings.GetString(199199), ResourceStrings.GetString(199182), forExport)
+			.ModeLine = FormatField(ResourceStrings.GetString(199199), ResourceStrings.GetString(199232), forExport)
 
 			' Other sources get the same placeholder text for both factor and initial point.
 			If AppSettings.ActiveOptions.SourceName <> ResourceStrings.GetString(5550) Then
