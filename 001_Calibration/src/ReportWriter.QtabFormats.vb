@@ -587,8 +587,8 @@ Partial Module ReportWriter
             ' Percents(0) is skipped; the initial value appears only through includeInitial.
             For index = 1 To CurveCalculations.CurrentSample.Percents.Count - 1
                 percent = CurveCalculations.CurrentSample.Percents(index)
-                ' Only 1.0, 2.0 and negative step sizes add middle rows. Any other value leaves
-                ' just the initial and final rows.
+                ' 1.0 and 2.0 have their own tests; any other step size goes through the general
+                ' Mod filter below.
                 If stepSize = 1.0 Then
                     valueText = FormatRounded(CurveCalculations.CurrentSample.PrimaryValues(index), decimals, True)
                     line = FormatLine(CStr(percent), valueText, False)
@@ -605,7 +605,7 @@ Partial Module ReportWriter
                         labels.Add(line)
                     End If
                 End If
-                If (stepSize >= 0.0) = False Then
+                If stepSize <> 1.0 And stepSize <> 2.0 Then
                     scale = CType(stepSize, Int32)
                     If percent * scale Mod (stepSize * scale) = 0.0 Then
                         valueText = FormatRounded(CurveCalculations.CurrentSample.PrimaryValues(index), decimals, True)
@@ -644,7 +644,7 @@ Partial Module ReportWriter
                         labels.Add(line)
                     End If
                 End If
-                If (stepSize >= 0.0) = False Then
+                If stepSize <> 1.0 And stepSize <> 2.0 Then
                     scale = CType(stepSize, Int32)
                     If percent * scale Mod (stepSize * scale) = 0.0 Then
                         valueText = FormatRounded(CurveCalculations.CurrentSample.SecondaryValues(index), decimals, True)
