@@ -6,10 +6,9 @@ Partial Module ReportWriter
     ''' label.
     ''' </summary>
     Private Function BuildSummaryLine(detailed As Boolean) As String
-        ' This returns an empty summary unless the source name matches the first resource string,
-        ' and also when it matches the second one, because Not binds only to the bracketed
-        ' comparison.
-        If Not (AppSettings.ActiveOptions.SourceName = ResourceStrings.GetString(5539)) Or AppSettings.ActiveOptions.SourceName = ResourceStrings.GetString(6194) Then
+        ' This returns an empty summary unless the source name matches the first or the second
+        ' resource string.
+        If Not (AppSettings.ActiveOptions.SourceName = ResourceStrings.GetString(5539) Or AppSettings.ActiveOptions.SourceName = ResourceStrings.GetString(6194)) Then
             Return String.Empty
         End If
         Dim value1 As String = String.Empty
@@ -67,9 +66,9 @@ Partial Module ReportWriter
             Try
                 IO.Directory.CreateDirectory(folder)
             Catch ex As Exception
-                ' Only an IOException switches to the startup folder. Any other failure keeps the
-                ' planned path, which may not exist.
-                If TypeOf ex Is System.IO.IOException Then
+                ' Only an IOException or an access-denied error switches to the startup folder. Any
+                ' other failure keeps the planned path, which may not exist.
+                If TypeOf ex Is System.IO.IOException OrElse TypeOf ex Is UnauthorizedAccessException Then
                     folder = Application.StartupPath
                 End If
             End Try
@@ -107,9 +106,9 @@ Partial Module ReportWriter
             Try
                 Dim createdFolder As IO.DirectoryInfo = IO.Directory.CreateDirectory(folder)
             Catch ex As Exception
-                ' Only an IOException switches to the startup folder. Any other failure keeps the
-                ' planned path, which may not exist.
-                If TypeOf ex Is System.IO.IOException Then
+                ' Only an IOException or an access-denied error switches to the startup folder. Any
+                ' other failure keeps the planned path, which may not exist.
+                If TypeOf ex Is System.IO.IOException OrElse TypeOf ex Is UnauthorizedAccessException Then
                     folder = Application.StartupPath
                 End If
             End Try
