@@ -149,7 +149,7 @@ Partial Module ReportWriter
 
             Case "UNDERWATER"
 
-                Dim underwaterStamp As String = Format(Now, "dd-MMM-yyyy; hh-ss-tt")
+                Dim underwaterStamp As String = Format(Now, "dd-MMM-yyyy; hh-mm-tt")
                 If ReportSettingsCache.SavedSettings.StripTextDateTime = True Then Return sampleName Else Return underwaterStamp & " - " & sampleName
 
             Case "TARGETSET"
@@ -169,7 +169,7 @@ Partial Module ReportWriter
 
             Case "SKIES"
 
-                Dim skiesStamp As String = Format(Now, "dd-MMM-yyyy; hh-ss-tt")
+                Dim skiesStamp As String = Format(Now, "dd-MMM-yyyy; hh-mm-tt")
                 If ReportSettingsCache.SavedSettings.StripTextDateTime = True Then Return trialNumber Else Return trialNumber & " - " & skiesStamp
 
             Case Else
