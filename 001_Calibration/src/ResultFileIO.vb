@@ -73,8 +73,8 @@ Public Module ResultFileIO
             logPath = filePath.ToUpper().Replace(ResourceStrings.GetString(68546), ResourceStrings.GetString(139536))
             Using writer As StreamWriter = New StreamWriter(File.Open(logPath, CType(ResourceData.ReadInt32(143724), FileMode)))
                 writer.WriteLine(ResourceStrings.GetString(194866))
-                writer.WriteLine(ResourceStrings.GetString(194891) & firstValue.ToString())
-                writer.WriteLine(ResourceStrings.GetString(194910) & secondValue.ToString())
+                writer.WriteLine(ResourceStrings.GetString(194891) & firstValue.ToString(CultureInfo.InvariantCulture))
+                writer.WriteLine(ResourceStrings.GetString(194910) & secondValue.ToString(CultureInfo.InvariantCulture))
                 writer.Close()
             End Using
         End If
@@ -89,11 +89,11 @@ Public Module ResultFileIO
         If File.Exists(filePath) = False Then
         Else
             Dim ini As IniFile = New IniFile(filePath)
-            SettingsStore.SetSampleValue(CType(ResourceData.ReadInt32(143736), SettingsStore.SampleField), firstValue.ToString(), IS_UPDATED, ini)
+            SettingsStore.SetSampleValue(CType(ResourceData.ReadInt32(143736), SettingsStore.SampleField), firstValue.ToString(CultureInfo.InvariantCulture), IS_UPDATED, ini)
             If IS_UPDATED = False Then
                 ini = Nothing
             Else
-                SettingsStore.SetSampleValue(CType(ResourceData.ReadInt32(143744), SettingsStore.SampleField), secondValue.ToString(), IS_UPDATED, ini)
+                SettingsStore.SetSampleValue(CType(ResourceData.ReadInt32(143744), SettingsStore.SampleField), secondValue.ToString(CultureInfo.InvariantCulture), IS_UPDATED, ini)
                 If IS_UPDATED = False Then
                     ini = Nothing
                 Else
