@@ -176,7 +176,7 @@ Partial Class RgoEditorForm
         '
         Me.btnSaveChanges.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
         Me.btnSaveChanges.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.btnSaveChanges.Location = New System.Drawing.Point(775, 528)
+        Me.btnSaveChanges.Location = New System.Drawing.Point(497, 528)
         Me.btnSaveChanges.Margin = New System.Windows.Forms.Padding(3, 3, 3, 0)
         Me.btnSaveChanges.Name = "btnSaveChanges"
         Me.btnSaveChanges.Size = New System.Drawing.Size(112, 25)
