@@ -72,6 +72,7 @@ Public Module FileEntryStore
                     If IsEntryLine(fullStr) Then
                         '
                         ' the entry will be in the form of "ident = value,text"
+                        If indx > resultsArray.GetUpperBound(1) Then ReDim Preserve resultsArray(2, indx)
                         resultsArray(0, indx) = fullStr.Substring(0, fullStr.IndexOf(delimiter))
                         resultsArray(1, indx) = fullStr.Substring(fullStr.IndexOf(delimiter) + 1, fullStr.IndexOf(valueDelimiter) - fullStr.IndexOf(delimiter) - 1)
                         resultsArray(2, indx) = fullStr.Substring(fullStr.IndexOf(valueDelimiter) + 1, fullStr.Length - fullStr.IndexOf(valueDelimiter) - 1)

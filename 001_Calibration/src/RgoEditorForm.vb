@@ -296,14 +296,14 @@ Public NotInheritable Class RgoEditorForm
         End If
 
         'Replace the Destroyed and Disabled entries with their configured values
-        If gridRGO.Rows(e.RowIndex).Cells(e.ColumnIndex).Value.ToString = "Destroyed" Then
+        If CStr(gridRGO.Rows(e.RowIndex).Cells(e.ColumnIndex).Value) = "Destroyed" Then
             If AppSettings.ActiveOptions.AnalysisIBPDefinition = 0 Then gridRGO.Rows(e.RowIndex).Cells(e.ColumnIndex).Value = 100.0
             If AppSettings.ActiveOptions.AnalysisIBPDefinition > 0 Then gridRGO.Rows(e.RowIndex).Cells(e.ColumnIndex).Value = AppSettings.ActiveOptions.AnalysisIBPDefinition
         End If
 
         ' Same rule with option AnalysisFBPDefinition: 0 gives 100.0, a positive AnalysisFBPDefinition gives AnalysisFBPDefinition, a negative AnalysisFBPDefinition leaves the
         ' text.
-        If gridRGO.Rows(e.RowIndex).Cells(e.ColumnIndex).Value.ToString = "Disabled" Then
+        If CStr(gridRGO.Rows(e.RowIndex).Cells(e.ColumnIndex).Value) = "Disabled" Then
             If AppSettings.ActiveOptions.AnalysisFBPDefinition = 0 Then gridRGO.Rows(e.RowIndex).Cells(e.ColumnIndex).Value = 100.0
             If AppSettings.ActiveOptions.AnalysisFBPDefinition > 0 Then gridRGO.Rows(e.RowIndex).Cells(e.ColumnIndex).Value = AppSettings.ActiveOptions.AnalysisFBPDefinition
         End If
@@ -876,7 +876,8 @@ Public NotInheritable Class RgoEditorForm
         Dim myLine As RgoRecord()
         myLine = GetRgoRecords(strRGOType)
 
-        ' With no valid records, the grid is left as it was, not cleared.
+        ' With no valid records, the grid is left empty.
+        Me.gridRGO.Rows.Clear()
         If IsNothing(myLine) = True Then Exit Sub
 
         'Populate the data
@@ -1156,7 +1157,7 @@ Public NotInheritable Class RgoEditorForm
     Private Function GetRgoNames() As String()
 
         ' Slot 0 stays empty and names fill 1 to count, which is why LoadRgoList starts at 1.
-        ' Names fit in indexes 1 to 100.
+        ' The array starts at indexes 1 to 100 and grows when more names are found.
         Dim RGOCollection(100) As String
 
         If System.IO.File.Exists(AppContext.AppContext.AnalysisForm.ProcedureDescription) = False Then
@@ -1192,6 +1193,7 @@ Public NotInheritable Class RgoEditorForm
 
                 If strHeaderTypeLine.Length > 0 Then
                     count += 1
+                    If count > RGOCollection.GetUpperBound(0) Then ReDim Preserve RGOCollection(count)
                     RGOCollection(count) = strHeaderTypeLine
                 End If
             End If
@@ -1216,7 +1218,7 @@ Public NotInheritable Class RgoEditorForm
     Private Function GetRgoRecords(ByVal strRGOType As String) As RgoRecord()
 
         ' Slot 0 is never filled. Records occupy indexes 1 to count, so callers loop from 1, and
-        ' records fit in indexes 1 to 100.
+        ' the array grows past index 100 when more records are found.
         Dim RGOCollection(100) As RgoRecord
 
         'Make sure file exists
@@ -1273,19 +1275,19 @@ Public NotInheritable Class RgoEditorForm
             pntr1 = thisline.IndexOf(index1)
             pntr2 = thisline.IndexOf(index2)
 
-            ' A data line is used only when at least one character comes before a tab and a comma
-            ' comes after that tab. The split is at the first tab and the first comma: for
+            ' A data line is used only when at least one non-blank character comes before a tab and
+            ' a comma comes after that tab. The split is at the first tab and the first comma: for
             ' "12.5<Tab>300,10", pntr1 = 4 and pntr2 = 8, giving "12.5", "300" and "10". The
             ' Units= line has no tab, so it is skipped here.
             If pntr1 > 0 And pntr2 > pntr1 Then
                 index1value = thisline.Substring(0, pntr1)
-                index1value.Trim()
+                index1value = index1value.Trim()
 
                 index2value = thisline.Substring(pntr1 + 1, pntr2 - pntr1 - 1)
-                index2value.Trim()
+                index2value = index2value.Trim()
 
                 index3value = thisline.Substring(pntr2 + 1, thisline.Length - pntr2 - 1)
-                index3value.Trim()
+                index3value = index3value.Trim()
 
                 If index1value.Length > 0 And index2value.Length > 0 And index3value.Length > 0 Then
                     If IsNumeric(index2value) = False Then bLineValid = False
@@ -1293,11 +1295,14 @@ Public NotInheritable Class RgoEditorForm
                     If IsNumeric(index1value) = False Then
                         If index1value <> "Destroyed" And index1value <> "Disabled" Then bLineValid = False
                     End If
+                ElseIf index1value.Length = 0 Then
+                    bLineValid = False
                 End If
 
                 'Add the line to the collection if valid 
                 If bLineValid Then
                     count += 1
+                    If count > RGOCollection.GetUpperBound(0) Then ReDim Preserve RGOCollection(count)
                     RGOCollection(count).Name = index1value
                     RGOCollection(count).Temperature = index2value
                     RGOCollection(count).ValidWindow = index3value
