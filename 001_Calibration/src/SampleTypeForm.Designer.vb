@@ -184,7 +184,7 @@ Partial Class SampleTypeForm
         'Label5
         '
         Me.Label5.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.Label5.Location = New System.Drawing.Point(12, 196)
+        Me.Label5.Location = New System.Drawing.Point(12, 20)
         Me.Label5.Name = "Label5"
         Me.Label5.Size = New System.Drawing.Size(127, 18)
         Me.Label5.TabIndex = 39
@@ -193,7 +193,7 @@ Partial Class SampleTypeForm
         '
         'txtExpectedIBPTemperature
         '
-        Me.txtExpectedIBPTemperature.Location = New System.Drawing.Point(159, 195)
+        Me.txtExpectedIBPTemperature.Location = New System.Drawing.Point(159, 19)
         Me.txtExpectedIBPTemperature.Name = "txtExpectedIBPTemperature"
         Me.txtExpectedIBPTemperature.Size = New System.Drawing.Size(100, 20)
         Me.txtExpectedIBPTemperature.TabIndex = 40
@@ -233,7 +233,7 @@ Partial Class SampleTypeForm
         '
         'txtExpectedIBPWindow
         '
-        Me.txtExpectedIBPWindow.Location = New System.Drawing.Point(158, 221)
+        Me.txtExpectedIBPWindow.Location = New System.Drawing.Point(158, 47)
         Me.txtExpectedIBPWindow.Name = "txtExpectedIBPWindow"
         Me.txtExpectedIBPWindow.Size = New System.Drawing.Size(100, 20)
         Me.txtExpectedIBPWindow.TabIndex = 45
@@ -241,7 +241,7 @@ Partial Class SampleTypeForm
         'Label6
         '
         Me.Label6.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.Label6.Location = New System.Drawing.Point(12, 223)
+        Me.Label6.Location = New System.Drawing.Point(12, 47)
         Me.Label6.Name = "Label6"
         Me.Label6.Size = New System.Drawing.Size(127, 18)
         Me.Label6.TabIndex = 46
