@@ -46,7 +46,7 @@ Public Module SettingsStore
     End Sub
 
     Public Sub SetCutPointDouble(ByVal section As String, ByVal setting As CutPointSetting, ByVal value As Double, ByRef ini As IniFile)
-        ini.WriteString(section, setting.ToString, value.ToString)
+        ini.WriteString(section, setting.ToString, value.ToString(CultureInfo.InvariantCulture))
     End Sub
 
     ''' <summary>
