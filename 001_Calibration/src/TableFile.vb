@@ -135,6 +135,7 @@ Public Module TableFile
         For i = 0 To lines.GetUpperBound(0)
             '----------
             Dim line As String = lines(i)
+            If (String.IsNullOrEmpty(line)) Then Continue For
             fields = line.Split(" ")
             '----------
             If fields(keyIndex).ToUpper = key.ToUpper Then
@@ -195,6 +196,7 @@ Public Module TableFile
             Dim line As String = lines(i)
             ' The key match ignores case. The returned Label is the caller's key as passed, not
             ' the spelling in the file.
+            If (String.IsNullOrEmpty(line)) Then Continue For
             fields = line.Split(" ")
             '-----------------------------------
             If fields(keyIndex).ToUpper = key.ToUpper Then
@@ -278,6 +280,7 @@ Public Module TableFile
                 row = Nothing
                 '-----------------------------------
                 Dim line As String = lines(i)
+                If (String.IsNullOrEmpty(line)) Then Continue For
                 fields = line.Split(" ")
                 '-----------------------------------
                 If (fields(stateIndex) = ResourceStrings.GetString(16524)) Then
@@ -320,6 +323,7 @@ Public Module TableFile
                 row = Nothing
                 '-----------------------------------
                 Dim line As String = lines(i)
+                If (String.IsNullOrEmpty(line)) Then Continue For
                 fields = line.Split(" ")
                 '-----------------------------------
                 If (fields(stateIndex) = ResourceStrings.GetString(16524)) Then
@@ -430,6 +434,7 @@ Public Module TableFile
             Dim line As String = lines(i)
             ' A row is returned only when both the mode column and the flag column hold the flag
             ' value.
+            If (String.IsNullOrEmpty(line)) Then Continue For
             fields = line.Split(" ")
             '-----------------------------------
             If (fields(stateIndex) = ResourceStrings.GetString(16524) And fields(flagIndex) = ResourceStrings.GetString(16524)) Then
@@ -516,9 +521,10 @@ Public Module TableFile
         '----------
         For i = 0 To lines.GetUpperBound(0)
             Dim line As String = lines(i)
+            If (String.IsNullOrEmpty(line)) Then Continue For
             fields = line.Split(" ")
             '----------
-            If fields(stateIndex) = ResourceStrings.GetString(16524) And fields(flagIndex) = ResourceStrings.GetString(16524) Then values.Add(fields(keyIndex), CInt(CDbl(fields(startIndex))))
+            If fields(stateIndex) = ResourceStrings.GetString(16524) And fields(flagIndex) = ResourceStrings.GetString(16524) AndAlso Not values.ContainsKey(fields(keyIndex)) Then values.Add(fields(keyIndex), CInt(CDbl(fields(startIndex))))
             '----------
         Next
         '----------
@@ -564,6 +570,7 @@ Public Module TableFile
             Dim line As String = lines(i)
             ' Unlike the mode-aware readers, only the flag column is checked here, not the mode
             ' column.
+            If (String.IsNullOrEmpty(line)) Then Continue For
             fields = line.Split(" ")
             '-----------------------------------
             If fields(flagIndex) = ResourceStrings.GetString(16524) Then
