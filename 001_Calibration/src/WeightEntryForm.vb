@@ -168,8 +168,8 @@ Public NotInheritable Class WeightEntryForm
         Me.txtSolventWeight.Enabled = True
     End Sub
     Private Sub unset_sample()
-        Me.txtSampleWeight.Enabled = True
-        Me.txtSolventWeight.Enabled = True
+        Me.txtSampleWeight.Enabled = False
+        Me.txtSolventWeight.Enabled = False
     End Sub
 
 
