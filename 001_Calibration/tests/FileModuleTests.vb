@@ -34,6 +34,16 @@ Public Class FileModuleTests
     End Sub
 
     <Fact>
+    Public Sub CutPointCsv_LineWithMissingFieldsIsReadWithoutThem()
+        Dim file As String = Path.Combine(_dir, "short.csv")
+        IO.File.WriteAllLines(file, {"IBP,100", "Kerosene,160,250"})
+        Dim exists As Boolean
+        Dim back As String(,) = CsvGridIO.LoadRows(file, exists)
+        Assert.Equal({"IBP", "100", Nothing}, {back(0, 1), back(1, 1), back(2, 1)})
+        Assert.Equal("250", back(2, 2))
+    End Sub
+
+    <Fact>
     Public Sub BackupPath_KeepsFolderAndNameAndNeedsAnExtension()
         Dim result As String = PathBuilder.BuildBackupPath(Path.Combine(_dir, "run.csv"), "bat")
         Assert.StartsWith(_dir & "\run.", result)
