@@ -89,4 +89,24 @@ Public Class FileModuleTests
         Assert.Equal({"FBP", "900", "12"}, {table(0, 2), table(1, 2), table(2, 2)})
     End Sub
 
+    <Fact>
+    Public Sub EntryFile_AnEmptyFileIsNotMarked()
+        Dim file As String = Path.Combine(_dir, "entry.txt")
+        IO.File.WriteAllText(file, "")
+        Assert.False(EntryFileEditor.IsMarkedLine(file))
+    End Sub
+
+    <Fact>
+    Public Sub PercentDifference_ZeroAgainstAValueIsAFullMismatch()
+        Dim t As Type = Type.GetType("Calibration.GeneralHelpers, Calibration")
+        Assert.Equal(100.0, CDbl(t.GetMethod("PercentDifference").Invoke(Nothing, {0.0, 250.0})))
+    End Sub
+
+    <Fact>
+    Public Sub TimestampedPath_KeepsTheNameBeforeTheDataSuffix()
+        Dim t As Type = Type.GetType("Calibration.GeneralHelpers, Calibration")
+        Dim result As String = t.GetMethod("BuildTimestampedPath").Invoke(Nothing, {Path.Combine(_dir, "crude7.dat.csv")})
+        Assert.StartsWith(Path.Combine(_dir, "crude7&_"), result)
+    End Sub
+
 End Class
