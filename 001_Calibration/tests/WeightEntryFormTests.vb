@@ -17,4 +17,15 @@ Public Class WeightEntryFormTests
         Assert.Equal("8.5", t.GetProperty("txtSolventWeight", Members).GetValue(form).Text)
         form.Dispose()
     End Sub
+
+    <Fact>
+    Public Sub Load_ViewOnlyDialogKeepsTheWeightsFromBeingEdited()
+        Dim t As Type = Type.GetType("Calibration.WeightEntryForm, Calibration")
+        Dim form As Object = Activator.CreateInstance(t)
+        form.IsReadOnly = False
+        t.GetMethod("Form_Load", Members).Invoke(form, {form, EventArgs.Empty})
+        Assert.False(t.GetProperty("txtSampleWeight", Members).GetValue(form).Enabled)
+        Assert.False(t.GetProperty("txtSolventWeight", Members).GetValue(form).Enabled)
+        form.Dispose()
+    End Sub
 End Class
