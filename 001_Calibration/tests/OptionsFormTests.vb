@@ -90,4 +90,27 @@ Public Class OptionsFormTests
         Assert.Equal(2, list.SelectedIndex)
         form.Dispose()
     End Sub
+
+    <Fact>
+    Public Sub AnalysisPage_PointCountBeyondIntegerRangeIsFormattedOnLeave()
+        Dim t As Type = Type.GetType("Calibration.OptionsForm, Calibration")
+        Dim form As Object = Activator.CreateInstance(t)
+        Dim box As Object = t.GetProperty("txtAnalysisBlankAndSamplePointCountDifference", Members).GetValue(form)
+        box.Text = "3000000000"
+        t.GetMethod("FormatIntegerValue", Members).Invoke(form, {box, EventArgs.Empty})
+        Assert.Equal(3000000000.0, CDbl(box.Text))
+        form.Dispose()
+    End Sub
+
+    <Fact>
+    Public Sub ReportsPage_NonNumericReversePercentIsListedAsAnError()
+        Dim t As Type = Type.GetType("Calibration.OptionsForm, Calibration")
+        Dim form As Object = Activator.CreateInstance(t)
+        t.GetProperty("txtReportingReverseInitialPercent", Members).GetValue(form).Text = "abc"
+        t.GetProperty("txtReportingReverseFinalPercent", Members).GetValue(form).Text = "80"
+        Dim args As Object() = {[Enum].Parse(t.GetNestedType("AnalysisScope", Members), "Reporting"), ""}
+        t.GetMethod("CollectValidationErrors", Members).Invoke(form, args)
+        Assert.NotEqual("", args(1))
+        form.Dispose()
+    End Sub
 End Class
