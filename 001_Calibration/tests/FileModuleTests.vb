@@ -109,4 +109,19 @@ Public Class FileModuleTests
         Assert.StartsWith(Path.Combine(_dir, "crude7&_"), result)
     End Sub
 
+    <Fact>
+    Public Sub RgoTable_ReadsASectionOfMoreThanAHundredLines()
+        Dim file As String = Path.Combine(_dir, "rgo.txt")
+        Dim lines As New Collections.Generic.List(Of String) From {"[Long]", "Units=Deg C"}
+        For i As Integer = 0 To 119
+            lines.Add((i * 0.5).ToString(Globalization.CultureInfo.InvariantCulture) & Convert.ToChar(9) & (100 + i).ToString() & ",5")
+        Next
+        IO.File.WriteAllLines(file, lines)
+        Dim readOK, foundSect As Boolean
+        Dim table As String(,) = FileEntryStore.LoadTable(file, "Long", readOK, foundSect)
+        Assert.True(foundSect)
+        Assert.Equal(119, table.GetUpperBound(1))
+        Assert.Equal({"59.5", "219", "5"}, {table(0, 119), table(1, 119), table(2, 119)})
+    End Sub
+
 End Class
