@@ -34,6 +34,16 @@ Public Class FileModuleTests
     End Sub
 
     <Fact>
+    Public Sub CutPointCsv_LineWithMissingFieldsIsReadWithoutThem()
+        Dim file As String = Path.Combine(_dir, "short.csv")
+        IO.File.WriteAllLines(file, {"IBP,100", "Kerosene,160,250"})
+        Dim exists As Boolean
+        Dim back As String(,) = CsvGridIO.LoadRows(file, exists)
+        Assert.Equal({"IBP", "100", Nothing}, {back(0, 1), back(1, 1), back(2, 1)})
+        Assert.Equal("250", back(2, 2))
+    End Sub
+
+    <Fact>
     Public Sub BackupPath_KeepsFolderAndNameAndNeedsAnExtension()
         Dim result As String = PathBuilder.BuildBackupPath(Path.Combine(_dir, "run.csv"), "bat")
         Assert.StartsWith(_dir & "\run.", result)
@@ -77,6 +87,41 @@ Public Class FileModuleTests
         Assert.Equal(2, table.GetUpperBound(1))
         Assert.Equal({"IBP", "300", "10"}, {table(0, 0), table(1, 0), table(2, 0)})
         Assert.Equal({"FBP", "900", "12"}, {table(0, 2), table(1, 2), table(2, 2)})
+    End Sub
+
+    <Fact>
+    Public Sub EntryFile_AnEmptyFileIsNotMarked()
+        Dim file As String = Path.Combine(_dir, "entry.txt")
+        IO.File.WriteAllText(file, "")
+        Assert.False(EntryFileEditor.IsMarkedLine(file))
+    End Sub
+
+    <Fact>
+    Public Sub PercentDifference_ZeroAgainstAValueIsAFullMismatch()
+        Dim t As Type = Type.GetType("Calibration.GeneralHelpers, Calibration")
+        Assert.Equal(100.0, CDbl(t.GetMethod("PercentDifference").Invoke(Nothing, {0.0, 250.0})))
+    End Sub
+
+    <Fact>
+    Public Sub TimestampedPath_KeepsTheNameBeforeTheDataSuffix()
+        Dim t As Type = Type.GetType("Calibration.GeneralHelpers, Calibration")
+        Dim result As String = t.GetMethod("BuildTimestampedPath").Invoke(Nothing, {Path.Combine(_dir, "crude7.dat.csv")})
+        Assert.StartsWith(Path.Combine(_dir, "crude7&_"), result)
+    End Sub
+
+    <Fact>
+    Public Sub RgoTable_ReadsASectionOfMoreThanAHundredLines()
+        Dim file As String = Path.Combine(_dir, "rgo.txt")
+        Dim lines As New Collections.Generic.List(Of String) From {"[Long]", "Units=Deg C"}
+        For i As Integer = 0 To 119
+            lines.Add((i * 0.5).ToString(Globalization.CultureInfo.InvariantCulture) & Convert.ToChar(9) & (100 + i).ToString() & ",5")
+        Next
+        IO.File.WriteAllLines(file, lines)
+        Dim readOK, foundSect As Boolean
+        Dim table As String(,) = FileEntryStore.LoadTable(file, "Long", readOK, foundSect)
+        Assert.True(foundSect)
+        Assert.Equal(119, table.GetUpperBound(1))
+        Assert.Equal({"59.5", "219", "5"}, {table(0, 119), table(1, 119), table(2, 119)})
     End Sub
 
 End Class
