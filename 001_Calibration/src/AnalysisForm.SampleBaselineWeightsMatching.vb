@@ -232,14 +232,14 @@ Partial Public NotInheritable Class AnalysisForm
         If GeneralHelpers.HasMatchingProcFileSuffix() Then
             WeightEntryForm.SampleWeight = ProcedureFile.SampleWeight
             WeightEntryForm.SolventWeight = ProcedureFile.SolventWeight
-            WeightEntryForm.IsReadOnly = False
+            WeightEntryForm.IsEditable = False
             WeightEntryForm.StartPosition = FormStartPosition.CenterScreen
             WeightEntryForm.ShowDialog()
 
         Else
-            ' IsReadOnly is set True explicitly (Continue validates and copies the boxes) because the
+            ' IsEditable is set True explicitly (Continue validates and copies the boxes) because the
             ' branch above clears it on the same form.
-            WeightEntryForm.IsReadOnly = True
+            WeightEntryForm.IsEditable = True
 
             Dim weightFile As String = Path.GetDirectoryName(ProcedureFile.FileName) & "\" & Path.GetFileNameWithoutExtension(ProcedureFile.FileName) & ".sdi"
             Dim hasWeightFile As Boolean = False

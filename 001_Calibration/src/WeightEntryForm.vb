@@ -19,7 +19,7 @@ Public NotInheritable Class WeightEntryForm
     ''' While True, Continue validates both boxes and copies them into the fields; when False it
     ''' closes with OK and keeps the values loaded at startup.
     ''' </summary>
-    Public IsReadOnly As Boolean = True
+    Public IsEditable As Boolean = True
 
     Private Sub Form_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
         If e.KeyCode = Keys.F1 Then
@@ -30,7 +30,7 @@ Public NotInheritable Class WeightEntryForm
 
     Private Sub btnOk_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnOk.Click
 
-        If Me.IsReadOnly = True Then
+        If Me.IsEditable = True Then
             ' test returns True when something failed, so True means stay open.
             If Me.test() Then
                 Return
@@ -153,10 +153,10 @@ Public NotInheritable Class WeightEntryForm
         Me.txtSolventWeight.BackColor = System.Drawing.Color.White
         Me.ErrorProvider1.SetError(Me.txtSolventWeight, "")
 
-        If Me.IsReadOnly Then
+        If Me.IsEditable Then
             Me.set_sample()
         End If
-        If Me.IsReadOnly = False Then
+        If Me.IsEditable = False Then
             Me.unset_sample()
         End If
 

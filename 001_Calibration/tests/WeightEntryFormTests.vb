@@ -22,7 +22,7 @@ Public Class WeightEntryFormTests
     Public Sub Load_ViewOnlyDialogKeepsTheWeightsFromBeingEdited()
         Dim t As Type = Type.GetType("Calibration.WeightEntryForm, Calibration")
         Dim form As Object = Activator.CreateInstance(t)
-        form.IsReadOnly = False
+        form.IsEditable = False
         t.GetMethod("Form_Load", Members).Invoke(form, {form, EventArgs.Empty})
         Assert.False(t.GetProperty("txtSampleWeight", Members).GetValue(form).Enabled)
         Assert.False(t.GetProperty("txtSolventWeight", Members).GetValue(form).Enabled)
