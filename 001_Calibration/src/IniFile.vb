@@ -225,16 +225,7 @@ Public NotInheritable Class IniFile
     Public Sub New(ByVal fileName As String)
 
         ' _path is set whether or not the file exists yet; the first write creates the file.
-        If System.IO.File.Exists(fileName) = False Then
-
-            ' file does not exist
-            _path = fileName
-        Else
-
-            ' set path
-            _path = fileName
-
-        End If
+        _path = fileName
 
     End Sub
 
