@@ -293,6 +293,7 @@ Partial Public NotInheritable Class AnalysisForm
             Me.SaveFileDialog1.Filter = ResourceStrings.GetString(136705)
 
             Me.SaveFileDialog1.FileName = ""
+            If IsNothing(Me.OutputFile) Then Exit Sub
             Dim NameofGoodFolderToUse As String = Me.OutputFile.FileName
             If IsNothing(NameofGoodFolderToUse) = True Then
                 Exit Sub

@@ -159,6 +159,7 @@ Partial Public NotInheritable Class AnalysisForm
         SaveFileDialog1.Filter = ResourceStrings.GetString(136705)
         SaveFileDialog1.FileName = ""
 
+        If IsNothing(ReferenceFile) Then Exit Sub
         Dim s As String = ReferenceFile.FileName
         If IsNothing(s) = True Then Exit Sub
 
