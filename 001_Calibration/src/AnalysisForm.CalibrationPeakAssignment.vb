@@ -78,13 +78,12 @@ Partial Public NotInheritable Class AnalysisForm
       End If
     End If
 
-    If Me.CurrentMode = ResourceData.ReadInt32(100396) Then
+    ' With no point at the click position this mode leaves the menu items as they are.
+    If Me.CurrentMode = ResourceData.ReadInt32(100396) AndAlso Not IsNothing(pnt) Then
       ' This replaces the threshold read above with the tertiary threshold. ApplyAreaRejectValue
       ' sets that value from a clicked point's rounded area, and the area test below compares
       ' against it.
       threshold = ChartStyles.TertiaryColors.Threshold
-      ' pnt.Area is read without a null check, so in this mode a point must have been found at
-      ' the click position.
       If pnt.Area < threshold Then
         Me.ContextMenuCalibrationChart.Items(ResourceStrings.GetString(150708)).Visible = ResourceData.ReadInt32(100400) <> 0
         Me.ContextMenuCalibrationChart.Items(ResourceStrings.GetString(150739)).Visible = ResourceData.ReadInt32(100404) <> 0
