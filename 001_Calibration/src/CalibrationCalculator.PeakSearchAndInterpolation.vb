@@ -387,13 +387,15 @@ Partial Public Module CalibrationCalculator
 
         If r = True Then 'Find the beginning point.
             b = v - (t * span)
-            If b < 0 Then b = 0
+            ' The walk also reads the point before b, so it stops at index 1.
+            If b < 1 Then b = 1
             direction = -1
         End If
 
         If r = True = False Then 'Find the end point.
             b = v + (t * span)
-            If b > u - 1 Then b = u - 1
+            ' The walk also reads the point after b, so it stops one before the last point.
+            If b > u - 2 Then b = u - 2
         End If
 
         ' The threshold sits the fraction p of the way from the stable level up to the chart
