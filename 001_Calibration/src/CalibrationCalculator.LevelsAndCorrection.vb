@@ -27,7 +27,7 @@ Partial Public Module CalibrationCalculator
         previousBand = FindPreviousBandByName(bandName, mode)
         Dim startIndex As Integer = 1
         Dim endIndex As Integer = 1
-        If IsNothing(previousBand) Then
+        If IsNothing(previousBand) = False Then
             If Double.IsNaN(band.OnsetTime) And Double.IsNaN(previousBand.PeakHeight) Then
                 If band.OnsetTime > previousBand.RetentionTime Then
                     startIndex = band.OnsetTime * sampleRate * 2.5
