@@ -53,9 +53,9 @@ Partial Public Module CalibrationCalculator
         Else
             Dim listed() As String = TableFile.GetNamesSortedByValue(tableName)
             Dim active() As String = TableFile.GetActiveNames()
-            ReDim names(active.GetUpperBound(ResourceData.ReadInt32(130008)) + ResourceData.ReadInt32(130012) - 1)
             Dim isNew As Boolean = ResourceData.ReadInt32(130016) <> 0
             If If(IsNothing(active), 1, 0) = ResourceData.ReadInt32(130020) Then
+                ReDim names(active.GetUpperBound(ResourceData.ReadInt32(130008)) + ResourceData.ReadInt32(130012) - 1)
                 If active.GetUpperBound(ResourceData.ReadInt32(130024)) > ResourceData.ReadInt32(130028) Then
                     For i As Integer = ResourceData.ReadInt32(130036) To active.GetUpperBound(ResourceData.ReadInt32(130032)) Step ResourceData.ReadInt32(130084)
                         ' isNew is reset for every active name so a match found for an earlier
