@@ -245,9 +245,9 @@ Partial Public NotInheritable Class CorrelationModelForm
         Dim yv As Double = 0
         Dim ix As Integer = 0
         For r As Integer = 0 To gridCustomModel.Rows.Count - 1
-            ' Every row's AVAL is overwritten with the rounded slope, including rows that have a
-            ' GUIDX value.
-            gridCustomModel.Rows(r).Cells(AVAL).Value = Math.Round(slope, _selectedRowIndex)
+            ' Every row gets the rounded slope in ZVAL, as ApplyCalibration writes it, including rows
+            ' that have a GUIDX value. AVAL holds the fit's y values and is kept for the next fit.
+            gridCustomModel.Rows(r).Cells(ZVAL).Value = Math.Round(slope, _selectedRowIndex)
 
             yv = CDbl(gridCustomModel.Rows(r).Cells(YVAL).Value)
             If IsNothing(gridCustomModel.Rows(r).Cells(GUIDX).Value) = True Then
@@ -319,7 +319,7 @@ Partial Public NotInheritable Class CorrelationModelForm
         Dim yv As Double = 0
         Dim ix As Integer = 0
         For r As Integer = 0 To gridCustomModel.Rows.Count - 1
-            gridCustomModel.Rows(r).Cells(AVAL).Value = Math.Round(slope, _selectedRowIndex)
+            gridCustomModel.Rows(r).Cells(ZVAL).Value = Math.Round(slope, _selectedRowIndex)
 
             yv = CDbl(gridCustomModel.Rows(r).Cells(YVAL).Value)
             If IsNothing(gridCustomModel.Rows(r).Cells(GUIDX).Value) = True Then
