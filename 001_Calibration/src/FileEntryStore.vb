@@ -88,10 +88,10 @@ Public Module FileEntryStore
             End If
         Next
 
-        ' A section with a single entry returns Nothing and leaves foundSect False, the same
-        ' as an absent section.
-        If indx > 1 Then
-            ' We found something - if arraybounds is at least 2, .ini load assumed okay
+        ' A section with no entry returns Nothing and leaves foundSect False, the same as an
+        ' absent section. One entry is a section, as RgoEditorForm saves one valid line.
+        If indx > 0 Then
+            ' We found something
             ReDim Preserve resultsArray(2, indx - 1)
             foundSect = True
 

@@ -87,6 +87,9 @@ Public Class FileModuleTests
         Assert.Equal(2, table.GetUpperBound(1))
         Assert.Equal({"IBP", "300", "10"}, {table(0, 0), table(1, 0), table(2, 0)})
         Assert.Equal({"FBP", "900", "12"}, {table(0, 2), table(1, 2), table(2, 2)})
+        table = FileEntryStore.LoadTable(file, "Other", readOK, foundSect)
+        Assert.True(foundSect)
+        Assert.Equal({"10", "100", "5"}, {table(0, 0), table(1, 0), table(2, 0)})
     End Sub
 
     <Fact>
