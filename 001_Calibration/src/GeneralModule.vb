@@ -168,19 +168,21 @@ Partial Friend Module ReportWriter
         ProcessInfo.Append(ResourceStrings.GetString(222754))
         ProcessInfo.AppendLine()
 
-        ' The value read here is always replaced by one of the two branches. When no secondary run
-        ' file is loaded, PrimaryRunFile must not be Nothing.
+        ' The value read here is replaced by LogFile's rate, else OutputFile's. With neither
+        ' loaded it stays, and the lines below are left out.
         sampleRate = ResourceData.ReadDouble(161036)
         If IsNothing(AnalysisForm.LogFile) = False Then
             sampleRate = AnalysisForm.LogFile.SampleRate
-        Else
+        ElseIf IsNothing(AnalysisForm.OutputFile) = False Then
             sampleRate = AnalysisForm.OutputFile.SampleRate
         End If
-        ' Intervals and Deltas are used without a Nothing check.
-        For j As Integer = ResourceData.ReadInt32(161048) To CInt(sampleRate) Step ResourceData.ReadInt32(161052)
-            ProcessInfo.Append(CurveCalculations.Series.Intervals.ElementAtOrDefault(j) & ResourceStrings.GetString(66361) & CurveCalculations.Series.Deltas.ElementAtOrDefault(j))
-            ProcessInfo.AppendLine()
-        Next
+        ' Intervals and Deltas are set together, from one of those two files.
+        If IsNothing(CurveCalculations.Series.Intervals) = False Then
+            For j As Integer = ResourceData.ReadInt32(161048) To CInt(sampleRate) Step ResourceData.ReadInt32(161052)
+                ProcessInfo.Append(CurveCalculations.Series.Intervals.ElementAtOrDefault(j) & ResourceStrings.GetString(66361) & CurveCalculations.Series.Deltas.ElementAtOrDefault(j))
+                ProcessInfo.AppendLine()
+            Next
+        End If
         ProcessInfo.AppendLine()
         ProcessInfo.AppendLine()
 
