@@ -170,9 +170,9 @@ Partial Public NotInheritable Class QcReportForm
 
     ''' <summary>
     ''' Validated fires after focus leaves the box and validation succeeds. A value failing the
-    ''' range check shows a message and returns before the skew table and resolution are
-    ''' rebuilt. The rejected text stays in the box, and the next UpdateResolutionPeaks call
-    ''' reads it as the resolution limit.
+    ''' range check shows a message, is replaced by the threshold the form loaded with, and
+    ''' returns before the skew table and resolution are rebuilt. The next UpdateResolutionPeaks
+    ''' call reads that threshold as the resolution limit.
     ''' </summary>
     Private Sub OnBaselineThresholdValidated(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtBaselineThreshold.Validated
         If _isInitialized Then Return
@@ -187,6 +187,8 @@ Partial Public NotInheritable Class QcReportForm
                     Dim sMsg As String
                     sMsg = ResourceStrings.GetString(16291)
                     MessageBox.Show(sMsg, AppContext.AppContext.AnalysisForm.ApplicationTitle, CType(ResourceData.ReadInt32(6832), MessageBoxButtons), CType(ResourceData.ReadInt32(6836), MessageBoxIcon))
+                    ' The rejected value goes: the box takes the threshold that the form loaded with.
+                    Me.txtBaselineThreshold.Text = GetCorrectedValue().ToString
                     Return
                 End If
 
