@@ -276,7 +276,8 @@ Partial Module ReportWriter
         ' PrintSimDis2 section has added it.
         If If(ReportSettingsCache.ActiveFilter.PrintSimDis2, 1, 0) = ResourceData.ReadInt32(157844) Then lrpc_listofRPC.Add(New ReportParameter(ResourceStrings.GetString(209223), ResourceStrings.GetString(61344)))
 
-        ' firstReport is built only when CutPointsReport is set. The three tests below choose combinedReport
+        ' firstReport is built only when CutPointsReport is set, secondReport only when
+        ' CarbonNumberDistributionWeight is set. The three tests below choose combinedReport
         ' by which of the two parts are empty. If none of them matches, combinedReport stays
         ' empty and the switch gets the 61344 value.
         If ReportSettingsCache.ActiveFilter.CutPointsReport Or ReportSettingsCache.ActiveFilter.CarbonNumberDistributionWeight Then
@@ -284,6 +285,7 @@ Partial Module ReportWriter
             Dim secondReport As String = String.Empty
             Dim combinedReport As String = String.Empty
             If ReportSettingsCache.ActiveFilter.CutPointsReport Then firstReport = BuildCutPointReport(ResourceData.ReadInt32(157848) <> 0)
+            If ReportSettingsCache.ActiveFilter.CarbonNumberDistributionWeight Then secondReport = BuildCutPointReport(True)
             If If(String.IsNullOrEmpty(firstReport), 1, 0) = ResourceData.ReadInt32(157852) And If(String.IsNullOrEmpty(secondReport), 1, 0) = ResourceData.ReadInt32(157856) Then combinedReport = firstReport & ResourceStrings.GetString(209627) & secondReport
             If String.IsNullOrEmpty(firstReport) And If(String.IsNullOrEmpty(secondReport), 1, 0) = ResourceData.ReadInt32(157860) Then combinedReport = ResourceStrings.GetString(209694) & secondReport
             If If(String.IsNullOrEmpty(firstReport), 1, 0) = ResourceData.ReadInt32(157864) And String.IsNullOrEmpty(secondReport) Then combinedReport = firstReport

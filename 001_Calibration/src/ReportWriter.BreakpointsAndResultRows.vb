@@ -11,13 +11,14 @@ Partial Module ReportWriter
     Public Function BuildCutPointReport(ByVal isCustom As Boolean) As String
 
         Dim cutPoints() As SDProcLib.CutPointItem = Nothing
+        ' isCustom takes the cut points by carbon number, with their times and percents.
         If isCustom Then
+            cutPoints = CutPointProcessor.LoadCutPoints(False)
         Else
             cutPoints = AppContext.AppContext.AnalysisForm.ReadCutPointsFromGrid()
         End If
 
-        ' Returns Nothing when no list was obtained. With isCustom True no list is read, so such a
-        ' call always returns Nothing.
+        ' Returns Nothing when no list was obtained.
         If IsNothing(cutPoints) Then Return Nothing
 
         Dim report As String = String.Empty

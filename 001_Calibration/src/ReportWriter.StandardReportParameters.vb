@@ -339,9 +339,7 @@ Partial Module ReportWriter
             param.Add(New Microsoft.Reporting.WinForms.ReportParameter(ResourceStrings.GetString(209223), ResourceStrings.GetString(61344)))
         End If
 
-        ' The Or evaluates both flags. The cut-point text is built only when its own flag is
-        ' set, so with only the secondary flag set the combined text comes from the empty
-        ' cut-point part.
+        ' The Or evaluates both flags. Each part's text is built only when its own flag is set.
         If ReportSettingsCache.ActiveFilter.IncludeCutPointReport Or ReportSettingsCache.ActiveFilter.IncludeSecondaryReport Then
             Dim strOPHCross As String = String.Empty
             Dim strOPHDown As String = String.Empty
@@ -350,6 +348,7 @@ Partial Module ReportWriter
             If ReportSettingsCache.ActiveFilter.IncludeCutPointReport Then
                 strOPHCross = BuildCutPointReport(CBool(ResourceData.ReadInt32(157096)))
             End If
+            If ReportSettingsCache.ActiveFilter.IncludeSecondaryReport Then strOPHDown = BuildCutPointReport(True)
 
             ' The three blocks below choose how the two parts combine, based on which are
             ' empty. When both parts are empty, none of them assigns, and strOPHFull stays
