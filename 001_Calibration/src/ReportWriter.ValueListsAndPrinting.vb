@@ -33,8 +33,9 @@ Partial Friend Module ReportWriter
         Dim currCalibrationResult As String = Nothing
 
         ' Same six-row groups as JoinCalibrationValues, taking row 1 of each, so entries line up
-        ' by position with that list.
-        For adx As Integer = 1 To AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows.Count - 5 Step 6
+        ' by position with that list: the bound is one higher, as row 1 sits one after the group's
+        ' start.
+        For adx As Integer = 1 To AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows.Count - 4 Step 6
             ' 10 MHz Avg
             Dim result As Double = Math.Round(AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows(adx).Cells(11).Value, ResourceData.ReadInt32(159756))
             If result > 0 Then
@@ -50,8 +51,8 @@ Partial Friend Module ReportWriter
     Private Function JoinCalibrationOffsets() As String
         Dim currCalibrationResult As String = Nothing
 
-        ' Same six-row groups, taking row 2 of each.
-        For adx As Integer = 2 To AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows.Count - 5 Step 6
+        ' Same six-row groups, taking row 2 of each, with the bound two higher.
+        For adx As Integer = 2 To AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows.Count - 3 Step 6
             ' 10 MHz AVG
             Dim result As Double = Math.Round(AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows(adx).Cells(11).Value, ResourceData.ReadInt32(159816))
             If result > 0 Then
