@@ -471,14 +471,14 @@ Partial Friend Module ReportWriter
                 number = Math.Round(number, ReportSettingsCache.ActiveFilter.TempPrecision)
                 If Double.IsNaN(result#) = False Then
                     result# = Math.Round(result#, ReportSettingsCache.ActiveFilter.ReportPrecision)
-                    ' Keys are rounded to TempPrecision digits before Add, so two input numbers that round to
-                    ' the same key make Dictionary.Add throw ArgumentException.
-                    lookup.Add(number, result#)
+                    ' Keys are rounded to TempPrecision digits, so two input numbers that round to the same
+                    ' key share one entry, which keeps the later number's value.
+                    lookup(number) = result#
 
                 Else
                     ' A NaN interpolation result is stored as 0, while NaN input numbers get no
                     ' entry at all.
-                    lookup.Add(number, 0)
+                    lookup(number) = 0
                 End If
             End If
         Next
