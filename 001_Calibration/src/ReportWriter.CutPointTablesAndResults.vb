@@ -410,7 +410,7 @@ Partial Module ReportWriter
                     If Double.IsNaN(key) Then
                     ElseIf Double.IsNaN(amount) Then
                         ' A NaN amount writes the key alone without a second field.
-                        text &= quote & PadDecimalString(key.ToString, ReportSettingsCache.SavedSettings.TempPrecision) & ResourceStrings.GetString(62650)
+                        text &= quote & PadDecimalString(key.ToString, ReportSettingsCache.SavedSettings.TempPrecision) & quote & ResourceStrings.GetString(62650)
                     Else
                         ' Keys are padded using the TempPrecision setting and amounts using the ReportPrecision
                         ' setting, so the two columns are formatted independently.
