@@ -59,7 +59,8 @@ Partial Friend Module ReportWriter
             If lines(i% + 1).ToUpper = ResourceStrings.GetString(197048) Then Continue For
 
             ' Drops a fixed 28-character lead before splitting; a following line shorter than 28
-            ' characters makes Remove throw ArgumentOutOfRangeException.
+            ' characters carries no tokens either.
+            If lines(i% + 1).Length < 28 Then Continue For
             Dim rest$ = lines(i% + 1).Remove(0, 28)
 
 
