@@ -744,6 +744,8 @@ Public Class SampleTypeForm
             Exit Sub
         End If
         WriteSampleType(False)
+        ' A type with no file at its path was not written (WriteSampleType said so): its edits stay.
+        If File.Exists(_sampleTypeFilePath) = False Then Exit Sub
         ResetTags()
         SetSaveButtonHighlight(False)
         ResetTextBoxColors()
