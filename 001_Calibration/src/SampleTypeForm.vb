@@ -527,6 +527,7 @@ Public Class SampleTypeForm
             If result = DialogResult.No Then Exit Sub
         End If
         ClearForm()
+        _sampleTypeFilePath = Nothing
         SetFormMode(FormMode.Empty)
     End Sub
 
