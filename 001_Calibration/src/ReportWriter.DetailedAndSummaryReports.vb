@@ -167,8 +167,8 @@ Partial Module ReportWriter
         Dim tempStr As String = GeneralHelpers.PrependUtf8Preamble(sb.ToString())
 
 
-        ' Any exception ends the remaining steps here and does not reach the caller. A failed
-        ' write leaves nothing registered and no backup made.
+        ' Any exception ends the remaining steps here and does not reach the caller; its message is
+        ' shown. A failed write leaves nothing registered and no backup made.
         Try
             System.IO.File.WriteAllText(sFile, tempStr)
             ' The file is registered only if it exists after the write.
@@ -195,6 +195,7 @@ Partial Module ReportWriter
             End If
 
         Catch ex As Exception
+            AppContext.AppContext.AnalysisForm.ShowMessage(ex.Message, MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
             sb = Nothing
         End Try
@@ -325,6 +326,7 @@ Partial Module ReportWriter
             End If
 
         Catch ex As Exception
+            AppContext.AppContext.AnalysisForm.ShowMessage(ex.Message, MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
             sb = Nothing
         End Try
