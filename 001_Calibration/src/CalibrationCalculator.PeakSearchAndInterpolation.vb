@@ -510,12 +510,12 @@ Partial Public Module CalibrationCalculator
         Dim r2 As CalibrationPoint
         Dim f As Double
         ' low = 1 also marks that no usable previous band was found. The fallback then reaches
-        ' back Scale × sample rate points from the start, clamped at 0. A previous band whose
-        ' bound maps exactly to index 1 takes this fallback too.
+        ' back Scale × sample rate points from the start, clamped at 1, as the walk also reads the
+        ' point before. A previous band whose bound maps exactly to index 1 takes this fallback too.
         If low = 1 Then
             f = s * 1 * 1
             low = z - u * f
-            If low < 0 Then low = 0
+            If low < 1 Then low = 1
         End If
 
         ' This walk does not stop at a crossing, so a ends with the crossing reached last, the one
