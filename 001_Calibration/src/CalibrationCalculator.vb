@@ -268,11 +268,9 @@ Partial Public Module CalibrationCalculator
         Dim result As New Dictionary(Of String, Double)
         For i As Integer = ResourceData.ReadInt32(130612) To AppContext.AppContext.AnalysisForm.gridCalibrationTable.RowCount - ResourceData.ReadInt32(130608) Step ResourceData.ReadInt32(130636)
             If AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows(i).Cells(ResourceData.ReadInt32(130616)).Value = (ResourceData.ReadInt32(130620) <> 0) Then
-                ' CDbl converts text with the current culture and throws on text it cannot
-                ' convert, unlike the invariant-culture TryParse calls elsewhere in this module;
-                ' on a machine using a comma as decimal separator, "1.5" may not read as one and a
-                ' half.
-                Dim value As Double = CDbl(AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows(i).Cells(ResourceData.ReadInt32(130628)).Value)
+                ' Text is read with the invariant culture, as the TryParse calls elsewhere in this
+                ' module read the grid, so "1.5" is one and a half whatever the decimal separator.
+                Dim value As Double = Convert.ToDouble(AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows(i).Cells(ResourceData.ReadInt32(130628)).Value, CultureInfo.InvariantCulture)
                 Dim name As String = AppContext.AppContext.AnalysisForm.gridCalibrationTable.Rows(i).Cells(ResourceData.ReadInt32(130632)).Value.ToString
                 ' Dictionary.Add throws ArgumentException on a repeated key, so the selected rows
                 ' must carry distinct names.
