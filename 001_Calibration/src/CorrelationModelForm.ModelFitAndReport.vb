@@ -327,16 +327,17 @@ Partial Public NotInheritable Class CorrelationModelForm
                 Dim ck As Boolean = CBool(gridCustomModel.Rows(r).Cells(CCK).Value)
                 ix = GeneralHelpers.CountDecimals(gridCustomModel.Rows(r).Cells(AUNIT).Value.ToString())
                 If ck = True Then
-                    ' The precision is three less than the AUNIT decimals. For example 5 decimals
-                    ' gives "f2". With no decimals the default ToString is used.
+                    ' The precision is three less than the AUNIT decimals, and no less than 0. For
+                    ' example 5 decimals gives "f2", 1 gives "f0". With no decimals the default
+                    ' ToString is used.
                     If ix > 0 Then
-                        gridCustomModel.Rows(r).Cells(MVAL).Value = (Intercept).ToString("f" & CStr(ix - 3))
+                        gridCustomModel.Rows(r).Cells(MVAL).Value = (Intercept).ToString("f" & CStr(Math.Max(ix - 3, 0)))
                     Else
                         gridCustomModel.Rows(r).Cells(MVAL).Value = (Intercept).ToString()
                     End If
                 Else
                     If ix > 0 Then
-                        gridCustomModel.Rows(r).Cells(MVAL).Value = (Intercept + yv).ToString("f" & CStr(ix - 3))
+                        gridCustomModel.Rows(r).Cells(MVAL).Value = (Intercept + yv).ToString("f" & CStr(Math.Max(ix - 3, 0)))
                     Else
                         gridCustomModel.Rows(r).Cells(MVAL).Value = (Intercept + yv).ToString()
                     End If
