@@ -176,7 +176,8 @@ Public Module FileEntryStore
             End If
         Next
 
-        If foundSect = False Then
+        ' A header on the last line has no setting line after it.
+        If foundSect = False OrElse indexSect = inputArray.GetUpperBound(0) Then
             Return False
         End If
 
