@@ -104,9 +104,9 @@ Partial Friend Module ReportWriter
         End If
         ProcessInfo.AppendLine()
         ProcessInfo.AppendLine()
-        ' Valleys has no Nothing check here, unlike the sum further down. For example, valleys {3,
-        ' 5} with ScaleFactor 2 give 16, which is then divided by the configured divisor.
-        ProcessInfo.Append(ResourceStrings.GetString(222628) & CurveCalculations.Series.Valleys.Sum() * AppSettings.ActiveOptions.ScaleFactor / ResourceData.ReadDouble(160928))
+        ' With no Valleys (neither run file loaded) the sum is 0. For example, valleys {3, 5} with
+        ' ScaleFactor 2 give 16, which is then divided by the configured divisor.
+        ProcessInfo.Append(ResourceStrings.GetString(222628) & If(IsNothing(CurveCalculations.Series.Valleys), 0, CurveCalculations.Series.Valleys.Sum()) * AppSettings.ActiveOptions.ScaleFactor / ResourceData.ReadDouble(160928))
         ProcessInfo.AppendLine()
         ProcessInfo.Append(ResourceStrings.GetString(221103) & Math.Round(CurveCalculations.Limits.Minimum, ResourceData.ReadInt32(160936)))
         ProcessInfo.AppendLine()
