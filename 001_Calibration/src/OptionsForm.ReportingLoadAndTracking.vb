@@ -442,7 +442,7 @@ Partial Public NotInheritable Class OptionsForm
                     'RadioButtons
                     If TypeOf GBctl Is RadioButton And GBctl.Name.ToUpper.StartsWith("RDO") Then
                         rdo = CType(GBctl, RadioButton)
-                        _reportValues.Add(rdo.Name, rdo.Text)
+                        _reportValues.Add(rdo.Name, rdo.Checked.ToString)
                     End If
                 Next
 

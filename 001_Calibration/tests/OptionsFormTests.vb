@@ -77,6 +77,20 @@ Public Class OptionsFormTests
     End Sub
 
     <Fact>
+    Public Sub ReportsPage_RadioButtonSetBackIsNoLongerMarkedChanged()
+        Dim t As Type = Type.GetType("Calibration.OptionsForm, Calibration")
+        Dim form As Object = Activator.CreateInstance(t)
+        t.GetMethod("SnapshotControlValues2", Members).Invoke(form, Nothing)
+        Dim button As Object = t.GetProperty("rdoReportingDownloadCSVtoLIMS", Members).GetValue(form)
+        Dim was As Boolean = button.Checked
+        button.Checked = Not was
+        Assert.Equal(17, CInt(button.Tag))
+        button.Checked = was
+        Assert.Equal(16, CInt(button.Tag))
+        form.Dispose()
+    End Sub
+
+    <Fact>
     Public Sub ReportsPage_PercentOffResolutionIsSavedAndReloadedByPosition()
         Dim t As Type = Type.GetType("Calibration.OptionsForm, Calibration")
         Dim form As Object = Activator.CreateInstance(t)
