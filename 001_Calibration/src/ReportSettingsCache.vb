@@ -99,9 +99,9 @@ Module ReportSettingsCache
         count = AppContext.AppContext.AnalysisForm.Host.CurrProc.ReportSettings.CustomBPList.Get_Count
         Dim items As SDProcLib.CustomBPItem() = Nothing
         If count > 0 Then
-            ' Upper bound count + 4 gives count + 5 slots. For example, 3 items give an array of 8
-            ' with slots 1 to 3 filled and slots 0 and 4 to 7 left Nothing.
-            ReDim items(count + 4)
+            ' Upper bound count gives count + 1 slots. For example, 3 items give an array of 4
+            ' with slots 1 to 3 filled and slot 0 left Nothing.
+            ReDim items(count)
 
             Dim item As SDProcLib.CustomBPItem = Nothing
 
@@ -116,15 +116,15 @@ Module ReportSettingsCache
     End Function
 
     ''' <summary>
-    ''' Clears the live list first, then adds every slot of SavedCustomBps from index 0 to the upper
-    ''' bound, including the slots ReadCustomBpItems left as Nothing.
+    ''' Clears the live list first, then adds the slots of SavedCustomBps from index 1 to the upper
+    ''' bound, the items ReadCustomBpItems read; slot 0 stays out.
     ''' </summary>
     Public Sub RestoreCustomBps()
         If IsNothing(AppContext.AppContext.AnalysisForm.Host.CurrProc) Then Return
 
         ClearCustomBpList()
         If IsNothing(SavedCustomBps) = False Then
-            For index As Int32 = 0 To SavedCustomBps.GetUpperBound(0)
+            For index As Int32 = 1 To SavedCustomBps.GetUpperBound(0)
                 Dim item As SDProcLib.CustomBPItem = SavedCustomBps(index)
                 AppContext.AppContext.AnalysisForm.Host.CurrProc.ReportSettings.CustomBPList.Add(item)
             Next index
