@@ -6,6 +6,7 @@ Partial Module ReportWriter
     ''' One row per custom boiling point found in the sample.
     ''' </summary>
     Private Function BuildDistributionSection(ByVal forExport As Boolean) As String
+        If IsNothing(ReportSettingsCache.SavedCustomBps) Then Return Nothing
         Dim rows As List(Of String) = BuildPercentRows(AppSettings.ActiveOptions.AnalysisUseCelcius, ReportSettingsCache.SavedSettings.TempPrecision)
         If IsNothing(rows) OrElse rows.Count = 0 Then Return Nothing
         Return FormatPaddedLines(rows, forExport)

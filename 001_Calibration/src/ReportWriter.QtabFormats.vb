@@ -680,7 +680,7 @@ Partial Module ReportWriter
         If isPrimary Then
             ' startPoint carries across items and stays on the last match, so the search for each
             ' item starts at the previous match. A repeated percent finds the same point again.
-            For itemIndex = 0 To ReportSettingsCache.SavedCustomBps.GetUpperBound(0)
+            For itemIndex = 1 To ReportSettingsCache.SavedCustomBps.GetUpperBound(0)
                 Dim item As SDProcLib.CustomBPItem = ReportSettingsCache.SavedCustomBps(itemIndex)
                 If item.Percent = AppSettings.ActiveOptions.InitialPercent Then
                     ' Math.Round rounds halves to even, so with decimals 0, 2.5 gives "2" and 3.5
@@ -716,7 +716,7 @@ Partial Module ReportWriter
                 item = Nothing
             Next
         Else
-            For itemIndex = 0 To ReportSettingsCache.SavedCustomBps.GetUpperBound(0)
+            For itemIndex = 1 To ReportSettingsCache.SavedCustomBps.GetUpperBound(0)
                 Dim item As SDProcLib.CustomBPItem = ReportSettingsCache.SavedCustomBps(itemIndex)
                 If item.Percent = AppSettings.ActiveOptions.InitialPercent Then
                     valueText = Math.Round(CurveCalculations.CurrentSample.SecondaryInitial, decimals).ToString
