@@ -251,11 +251,12 @@ Partial Module ReportWriter
                 With CurveCalculations.Series
                     Dim line As String
                     ' Without Secondary a row has 8 columns; with it, Primary, Secondary and
-                    ' Weights are added for 11. This matches the choice of sums above.
+                    ' Weights are added for 11. This matches the choice of sums above; a column
+                    ' whose series the sums find Nothing is left empty.
                     If IsNothing(CurveCalculations.Series.Secondary) Then
-                        line = String.Concat(.Amounts(row), vbTab, .Baselines(row), vbTab, .Margins(row), vbTab, .Samples(row), vbTab, .Readings(row), vbTab, .Levels(row), vbTab, .Ticks(row), vbTab, .Timestamps(row))
+                        line = String.Concat(.Amounts(row), vbTab, .Baselines(row), vbTab, .Margins?(row), vbTab, .Samples?(row), vbTab, .Readings?(row), vbTab, .Levels(row), vbTab, .Ticks?(row), vbTab, .Timestamps(row))
                     Else
-                        line = String.Concat(.Amounts(row), vbTab, .Primary(row), vbTab, .Secondary(row), vbTab, .Weights(row), vbTab, .Baselines(row), vbTab, .Margins(row), vbTab, .Samples(row), vbTab, .Readings(row), vbTab, .Levels(row), vbTab, .Ticks(row), vbTab, .Timestamps(row))
+                        line = String.Concat(.Amounts(row), vbTab, .Primary(row), vbTab, .Secondary(row), vbTab, .Weights?(row), vbTab, .Baselines(row), vbTab, .Margins?(row), vbTab, .Samples?(row), vbTab, .Readings?(row), vbTab, .Levels(row), vbTab, .Ticks?(row), vbTab, .Timestamps(row))
                     End If
                     report.Append(line)
                     report.AppendLine()
