@@ -59,7 +59,8 @@ Partial Friend Module ReportWriter
             If lines(i% + 1).ToUpper = ResourceStrings.GetString(197048) Then Continue For
 
             ' Drops a fixed 28-character lead before splitting; a following line shorter than 28
-            ' characters makes Remove throw ArgumentOutOfRangeException.
+            ' characters carries no tokens either.
+            If lines(i% + 1).Length < 28 Then Continue For
             Dim rest$ = lines(i% + 1).Remove(0, 28)
 
 
@@ -471,14 +472,14 @@ Partial Friend Module ReportWriter
                 number = Math.Round(number, ReportSettingsCache.ActiveFilter.TempPrecision)
                 If Double.IsNaN(result#) = False Then
                     result# = Math.Round(result#, ReportSettingsCache.ActiveFilter.ReportPrecision)
-                    ' Keys are rounded to TempPrecision digits before Add, so two input numbers that round to
-                    ' the same key make Dictionary.Add throw ArgumentException.
-                    lookup.Add(number, result#)
+                    ' Keys are rounded to TempPrecision digits, so two input numbers that round to the same
+                    ' key share one entry, which keeps the later number's value.
+                    lookup(number) = result#
 
                 Else
                     ' A NaN interpolation result is stored as 0, while NaN input numbers get no
                     ' entry at all.
-                    lookup.Add(number, 0)
+                    lookup(number) = 0
                 End If
             End If
         Next

@@ -527,6 +527,7 @@ Public Class SampleTypeForm
             If result = DialogResult.No Then Exit Sub
         End If
         ClearForm()
+        _sampleTypeFilePath = Nothing
         SetFormMode(FormMode.Empty)
     End Sub
 
@@ -744,6 +745,8 @@ Public Class SampleTypeForm
             Exit Sub
         End If
         WriteSampleType(False)
+        ' A type with no file at its path was not written (WriteSampleType said so): its edits stay.
+        If File.Exists(_sampleTypeFilePath) = False Then Exit Sub
         ResetTags()
         SetSaveButtonHighlight(False)
         ResetTextBoxColors()
