@@ -303,7 +303,7 @@ Partial Module ReportWriter
         ' WriteAllText without an encoding writes UTF-8 with no byte order mark. The text goes
         ' through PrependUtf8Preamble first.
         Dim reportText As String = GeneralHelpers.PrependUtf8Preamble(builder.ToString)
-        ' Any exception in this block ends the remaining steps without a message, so a failed
+        ' Any exception in this block ends the remaining steps and shows its message, so a failed
         ' write also skips the export copy.
         Try
             ' Any existing file at this path is replaced.
@@ -327,9 +327,7 @@ Partial Module ReportWriter
                 If System.IO.File.Exists(secondaryCopy) Then AppContext.AppContext.AnalysisForm.SaveResultsEntries(secondaryCopy)
             End If
         Catch ex As Exception
-            If TypeOf ex Is System.IO.IOException Then
-
-            End If
+            AppContext.AppContext.AnalysisForm.ShowMessage(ex.Message, MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
             builder = Nothing
         End Try
