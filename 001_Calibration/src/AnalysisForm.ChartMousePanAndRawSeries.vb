@@ -499,12 +499,11 @@ Partial Public NotInheritable Class AnalysisForm
             movingDown = ResourceData.ReadInt32(83628) <> 0
         End If
 
-        ' Only the Y maximum moves, and it moves from the current view rather than the
-        ' press-time view. Repeated moves therefore stretch the range. With a view of 0..100,
-        ' a press at 50 and the pointer held at 40, the first move gives 0..110 and the next
-        ' gives 0..120.
+        ' Both Y ends move by the drag distance from the current view, so the value pressed
+        ' stays under the pointer and the width is kept. With a view of 0..100, a press at 50
+        ' and the pointer held at 40, the first move gives 10..110 and the next leaves it.
         Dim delta As Double = _cursorValue - yValue
-        Dim newMinimum As Double = Chart1.ChartAreas(ResourceData.ReadInt32(83632)).AxisY.ScaleView.ViewMinimum
+        Dim newMinimum As Double = Chart1.ChartAreas(ResourceData.ReadInt32(83632)).AxisY.ScaleView.ViewMinimum + delta
         Dim newMaximum As Double = Chart1.ChartAreas(ResourceData.ReadInt32(83636)).AxisY.ScaleView.ViewMaximum + delta
 
         Chart1.ChartAreas(ResourceData.ReadInt32(83644)).AxisY.ScaleView.Zoom(newMinimum, newMaximum)
