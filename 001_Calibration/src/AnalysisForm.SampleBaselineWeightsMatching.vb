@@ -235,6 +235,7 @@ Partial Public NotInheritable Class AnalysisForm
             WeightEntryForm.IsEditable = False
             WeightEntryForm.StartPosition = FormStartPosition.CenterScreen
             WeightEntryForm.ShowDialog()
+            WeightEntryForm.Dispose()
 
         Else
             ' IsEditable is set True explicitly (Continue validates and copies the boxes) because the
