@@ -59,9 +59,9 @@ Partial Class AnalysisForm
 
         'Use Peak Areas or Not
         If AppSettings.ActiveOptions.CurrAnalysisUsePeakAreas Then
-            rdoAnalysisUsePeakAreas.Select()
+            rdoAnalysisUsePeakAreas.Checked = True
         Else
-            rdoAnalysisUseSlopeModels.Select()
+            rdoAnalysisUseSlopeModels.Checked = True
         End If
 
         'SOM Restrict Value, Search Enabled, Units
