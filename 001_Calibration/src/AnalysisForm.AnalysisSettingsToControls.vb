@@ -213,18 +213,18 @@ Partial Class AnalysisForm
 
         'baseline start and end percent slope execution values 
         If AppSettings.ActiveOptions.CurrAnalysisSlopeStartPercent = AppSettings.DefaultASTMStartSlopeFactor Then
-            rdoAnalysisBaselineASTMSlopeStart.Select()
+            rdoAnalysisBaselineASTMSlopeStart.Checked = True
             txtAnalysisSlopeStartPercent.Text = FormatNumber(AppSettings.DefaultASTMStartSlopeFactor, 0, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault)
         Else
-            rdoAnalysisBaselineUserDefinedSlopeStart.Select()
+            rdoAnalysisBaselineUserDefinedSlopeStart.Checked = True
             txtAnalysisSlopeStartPercent.Text = FormatNumber(AppSettings.ActiveOptions.CurrAnalysisSlopeStartPercent, 0, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault)
         End If
         ' The end slope uses the same exact-equality test against its own default factor.
         If AppSettings.ActiveOptions.CurrAnalysisSlopeEndPercent = AppSettings.DefaultASTMEndSlopeFactor Then
-            rdoAnalysisBaselineASTMSlopeEnd.Select()
+            rdoAnalysisBaselineASTMSlopeEnd.Checked = True
             txtAnalysisSlopeEndPercent.Text = FormatNumber(AppSettings.DefaultASTMEndSlopeFactor, 0, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault)
         Else
-            rdoAnalysisBaselineUserDefinedSlopeEnd.Select()
+            rdoAnalysisBaselineUserDefinedSlopeEnd.Checked = True
             txtAnalysisSlopeEndPercent.Text = FormatNumber(AppSettings.ActiveOptions.CurrAnalysisSlopeEndPercent, 0, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault)
         End If
 
