@@ -555,7 +555,7 @@ Partial Public Module CalibrationCalculator
         If high = 1 Then
             g = s * 1 * 1
             high = start + u * g
-            If high > y Then high = y - 1
+            If high >= y Then high = y - 1
         End If
 
         ' As in the backward walk, b ends with the last crossing found, the one nearest high.
