@@ -93,7 +93,7 @@ Partial Public Module CalibrationCalculator
         Return 0
     End Function
     Public Function ComputeCeilingLevel(ByVal mode As AnalysisForm.PlotMode) As Double
-        If mode = AnalysisForm.PlotMode.EQUAL And mode = AnalysisForm.PlotMode.OTHER Then Return 0
+        If mode <> AnalysisForm.PlotMode.Active_RTMix And mode <> AnalysisForm.PlotMode.New_RTMix Then Return 0
 
         Dim dataFile As SDFileLib.FileObj = Nothing
 
@@ -116,7 +116,7 @@ Partial Public Module CalibrationCalculator
         Return Math.Ceiling(level)
     End Function
     Public Function AverageOverSampleRate(ByVal mode As AnalysisForm.PlotMode) As Double
-        If mode = AnalysisForm.PlotMode.EQUAL And mode = AnalysisForm.PlotMode.OTHER Then Return 0
+        If mode <> AnalysisForm.PlotMode.Active_RTMix And mode <> AnalysisForm.PlotMode.New_RTMix Then Return 0
 
         Dim dataFile As SDFileLib.FileObj = Nothing
 
