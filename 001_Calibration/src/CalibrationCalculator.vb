@@ -378,7 +378,7 @@ Partial Public Module CalibrationCalculator
             Next
         End If
         If lowerByLevel.Count > ResourceData.ReadInt32(130844) Then
-            If lowerByLevel.ContainsKey(lowerName) Then lowerLevel = lowerByLevel.Item(lowerName)
+            If IsNothing(lowerName) = False AndAlso lowerByLevel.ContainsKey(lowerName) Then lowerLevel = lowerByLevel.Item(lowerName)
         End If
         Dim limit As Double
         ' If AnalysisForm.CurrentMode equals neither stored value, limit keeps its default of 0.
@@ -398,7 +398,7 @@ Partial Public Module CalibrationCalculator
             Next
         End If
         If upperByLevel.Count > ResourceData.ReadInt32(130876) Then
-            If upperByLevel.ContainsKey(upperName) Then upperLevel = upperByLevel.Item(upperName)
+            If IsNothing(upperName) = False AndAlso upperByLevel.ContainsKey(upperName) Then upperLevel = upperByLevel.Item(upperName)
         End If
         Dim lowerFound As Boolean = If(String.IsNullOrEmpty(lowerName), 1, 0) = ResourceData.ReadInt32(130880)
         Dim upperFound As Boolean = If(String.IsNullOrEmpty(upperName), 1, 0) = ResourceData.ReadInt32(130884)
