@@ -128,9 +128,11 @@ Public Module EntryFileEditor
             End If
         Next
 
-        ' If no line is left, the file is left unchanged.
+        ' If no line is left, the file is emptied.
         If total > 0 Then
             File.WriteAllLines(AnalysisForm.ReportFooter, resultsArray)
+        Else
+            File.WriteAllText(AnalysisForm.ReportFooter, String.Empty)
         End If
 
         '
