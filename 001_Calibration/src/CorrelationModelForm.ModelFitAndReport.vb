@@ -120,6 +120,8 @@ Partial Public NotInheritable Class CorrelationModelForm
                 'write out new file.
                 If fillIndex > 0 Then
                     File.WriteAllLines(AppContext.AppContext.AnalysisForm.ReportFooter, tempGeoFile)
+                Else
+                    File.WriteAllText(AppContext.AppContext.AnalysisForm.ReportFooter, String.Empty)
                 End If
         End Select
 
