@@ -88,8 +88,8 @@ Public Class SampleTypeForm
     End Sub
 
     ''' <summary>
-    ''' The unit buttons are set before ClearForm. Setting Checked in code does not raise Click, so
-    ''' no conversion runs at load.
+    ''' The unit buttons are set before ClearForm. The boxes are still empty then, so the conversion
+    ''' that a change of unit runs changes nothing at load.
     ''' </summary>
     Private Sub SampleTypeForm_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         If LogWriter.DebugLogLevel = 1 Then LogWriter.WriteDebugLog(ResourceStrings.GetString(76819), False)
@@ -438,13 +438,13 @@ Public Class SampleTypeForm
         End If
     End Sub
 
-    Private Sub rdoDegF_Click(sender As Object, e As EventArgs) Handles rdoDegF.Click
-        If _suppressEvents Then Exit Sub
+    Private Sub rdoDegF_Click(sender As Object, e As EventArgs) Handles rdoDegF.CheckedChanged
+        If _suppressEvents Or rdoDegF.Checked = False Then Exit Sub
         ConvertToFahrenheit()
     End Sub
 
-    Private Sub rdoDegC_Click(sender As Object, e As EventArgs) Handles rdoDegC.Click
-        If _suppressEvents Then Exit Sub
+    Private Sub rdoDegC_Click(sender As Object, e As EventArgs) Handles rdoDegC.CheckedChanged
+        If _suppressEvents Or rdoDegC.Checked = False Then Exit Sub
         ConvertToCelsius()
     End Sub
 
