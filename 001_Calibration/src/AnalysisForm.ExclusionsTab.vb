@@ -518,10 +518,10 @@ Partial Public NotInheritable Class AnalysisForm
 
         Dim dblStartTime As Double = 0
         Dim dblEndTime As Double = 0
-        ' The text is parsed with the invariant culture, while the listed values are read back
-        ' with CType under the current culture.
-        Dim blnStartParsed As Boolean = Double.TryParse(txtExclusionsStartTime.Text, NumberStyles.Any, CultureInfo.InvariantCulture, dblStartTime)
-        Dim blnEndParsed As Boolean = Double.TryParse(txtExclusionsEndTime.Text, NumberStyles.Any, CultureInfo.InvariantCulture, dblEndTime)
+        ' The text is parsed with the current culture, as the boxes' numeric checks and the
+        ' listed values read back with CType are.
+        Dim blnStartParsed As Boolean = Double.TryParse(txtExclusionsStartTime.Text, NumberStyles.Any, CultureInfo.CurrentCulture, dblStartTime)
+        Dim blnEndParsed As Boolean = Double.TryParse(txtExclusionsEndTime.Text, NumberStyles.Any, CultureInfo.CurrentCulture, dblEndTime)
 
         ValidateAndAddExclusion(dblStartTime, dblEndTime)
     End Sub
