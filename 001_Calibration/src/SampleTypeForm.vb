@@ -694,12 +694,12 @@ Public Class SampleTypeForm
                 ErrorProvider1.SetError(txtExpectedIBPTemperature, ResourceStrings.GetString(77428))
                 errorCount = errorCount + 1
             Else
-                ' When the bands are apart, all four error marks are cleared, not just the one on
-                ' the IBP box.
+                ' When the bands are apart, the band marks on both temperature boxes are cleared, and
+                ' a window's mark only while the window is above zero.
                 ErrorProvider1.SetError(txtExpectedIBPTemperature, "")
-                ErrorProvider1.SetError(txtExpectedIBPWindow, "")
+                If CDbl(txtExpectedIBPWindow.Text) > 0 Then ErrorProvider1.SetError(txtExpectedIBPWindow, "")
                 ErrorProvider1.SetError(txtExpectedFBPTemperature, "")
-                ErrorProvider1.SetError(txtExpectedFBPWindow, "")
+                If CDbl(txtExpectedFBPWindow.Text) > 0 Then ErrorProvider1.SetError(txtExpectedFBPWindow, "")
             End If
         End If
         errorText = ErrorProvider1.GetError(txtExpectedIBPTemperature)
