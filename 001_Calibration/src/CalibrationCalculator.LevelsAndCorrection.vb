@@ -6,7 +6,7 @@ Partial Public Module CalibrationCalculator
         If mode = AnalysisForm.PlotMode.EQUAL And mode = AnalysisForm.PlotMode.OTHER Then Return 0
         If String.IsNullOrEmpty(bandName) Then Return 0
         If windowLength <= 0 Then Return 0
-        If IsNothing(baseline) Then baseline = AverageOverSampleRate(mode)
+        If baseline = 0 Or Double.IsNaN(baseline) Then baseline = AverageOverSampleRate(mode)
         If IsNothing(baseline) Then
             If Double.IsNaN(baseline) Then baseline = AverageOverSampleRate(mode)
         End If
