@@ -379,7 +379,7 @@ Partial Public NotInheritable Class CorrelationModelForm
         lblIntercept.Text = Math.Round(b, _correlationCount).ToString()
 
         'if all values are nothing then
-        If m = Double.NaN Then
+        If Double.IsNaN(m) Then
             Exit Sub
         End If
 
