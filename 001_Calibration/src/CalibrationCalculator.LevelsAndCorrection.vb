@@ -50,8 +50,9 @@ Partial Public Module CalibrationCalculator
         If requiredCount < 1 Then requiredCount = 1
         Dim total As Double = 0
         Dim stableValues As New List(Of Double)
-        ' startIndex must lie inside RawPoints, because this read happens before the range
-        ' check inside the loop.
+        ' startIndex is held within the samples the loop reads, because this read happens before
+        ' the range check inside the loop.
+        If startIndex > dataFile.PointCount - 2 Then startIndex = dataFile.PointCount - 2
         Dim minimum As Double = dataFile.RawPoints(startIndex)
         Dim stableCount As Integer = 1
         ' Walks backwards from startIndex down to endIndex, looking for a run of flat samples.
