@@ -6,7 +6,7 @@ Partial Public Module CalibrationCalculator
         If mode = AnalysisForm.PlotMode.EQUAL And mode = AnalysisForm.PlotMode.OTHER Then Return 0
         If String.IsNullOrEmpty(bandName) Then Return 0
         If windowLength <= 0 Then Return 0
-        If IsNothing(baseline) Then baseline = AverageOverSampleRate(mode)
+        If baseline = 0 Or Double.IsNaN(baseline) Then baseline = AverageOverSampleRate(mode)
         If IsNothing(baseline) Then
             If Double.IsNaN(baseline) Then baseline = AverageOverSampleRate(mode)
         End If
@@ -50,8 +50,9 @@ Partial Public Module CalibrationCalculator
         If requiredCount < 1 Then requiredCount = 1
         Dim total As Double = 0
         Dim stableValues As New List(Of Double)
-        ' startIndex must lie inside RawPoints, because this read happens before the range
-        ' check inside the loop.
+        ' startIndex is held within the samples the loop reads, because this read happens before
+        ' the range check inside the loop.
+        If startIndex > dataFile.PointCount - 2 Then startIndex = dataFile.PointCount - 2
         Dim minimum As Double = dataFile.RawPoints(startIndex)
         Dim stableCount As Integer = 1
         ' Walks backwards from startIndex down to endIndex, looking for a run of flat samples.
@@ -93,7 +94,7 @@ Partial Public Module CalibrationCalculator
         Return 0
     End Function
     Public Function ComputeCeilingLevel(ByVal mode As AnalysisForm.PlotMode) As Double
-        If mode = AnalysisForm.PlotMode.EQUAL And mode = AnalysisForm.PlotMode.OTHER Then Return 0
+        If mode <> AnalysisForm.PlotMode.Active_RTMix And mode <> AnalysisForm.PlotMode.New_RTMix Then Return 0
 
         Dim dataFile As SDFileLib.FileObj = Nothing
 
@@ -116,7 +117,7 @@ Partial Public Module CalibrationCalculator
         Return Math.Ceiling(level)
     End Function
     Public Function AverageOverSampleRate(ByVal mode As AnalysisForm.PlotMode) As Double
-        If mode = AnalysisForm.PlotMode.EQUAL And mode = AnalysisForm.PlotMode.OTHER Then Return 0
+        If mode <> AnalysisForm.PlotMode.Active_RTMix And mode <> AnalysisForm.PlotMode.New_RTMix Then Return 0
 
         Dim dataFile As SDFileLib.FileObj = Nothing
 

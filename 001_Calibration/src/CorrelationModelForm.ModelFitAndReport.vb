@@ -120,6 +120,8 @@ Partial Public NotInheritable Class CorrelationModelForm
                 'write out new file.
                 If fillIndex > 0 Then
                     File.WriteAllLines(AppContext.AppContext.AnalysisForm.ReportFooter, tempGeoFile)
+                Else
+                    File.WriteAllText(AppContext.AppContext.AnalysisForm.ReportFooter, String.Empty)
                 End If
         End Select
 
@@ -377,7 +379,7 @@ Partial Public NotInheritable Class CorrelationModelForm
         lblIntercept.Text = Math.Round(b, _correlationCount).ToString()
 
         'if all values are nothing then
-        If m = Double.NaN Then
+        If Double.IsNaN(m) Then
             Exit Sub
         End If
 
