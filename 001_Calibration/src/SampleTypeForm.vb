@@ -576,8 +576,8 @@ Public Class SampleTypeForm
         If units.ToUpper() = ResourceStrings.GetString(4390) And rdoDegF.Checked Then ConvertToFahrenheit()
         If units.ToUpper() = ResourceStrings.GetString(4387) And rdoDegC.Checked Then ConvertToCelsius()
         ' Removes the last character, which is the separator appended after the final name. When
-        ' no names are found, the text box keeps whatever it already held.
-        If count > 0 Then txtSampleTypeSampleNames.Text = names.Substring(0, names.Length - 1)
+        ' no names are found, the text box is emptied, so no earlier type's names stay.
+        If count > 0 Then txtSampleTypeSampleNames.Text = names.Substring(0, names.Length - 1) Else txtSampleTypeSampleNames.Text = ""
         ini = Nothing
     End Sub
 
